@@ -1,0 +1,132 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmBaseDkDelKon
+    Inherits ComCalLib.frmBaseDkOrg
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
+    'Windows フォーム デザイナーを使用して変更できます。  
+    'コード エディターを使って変更しないでください。
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+		Dim resources As ComponentModel.ComponentResourceManager = New ComponentModel.ComponentResourceManager(GetType(frmBaseDkDelKon))
+		Me.uscSisetuCmb = New ComCalLib.uscComCmb()
+		Me.uscEdaCmb = New ComCalLib.uscComCmb()
+		Me.uscRdoDel = New ComCalLib.uscComRadioGrp()
+		Me.uscDate = New ComCalLib.uscComDateFromTo()
+		Me.SuspendLayout()
+		'
+		'uscProgress
+		'
+		Me.uscProgress.TabIndex = 7
+		'
+		'btnExec
+		'
+		Me.btnExec.BackColor = System.Drawing.Color.LightBlue
+		Me.btnExec.BackgroundImage = CType (resources.GetObject("btnExec.BackgroundImage"),System.Drawing.Image)
+		Me.btnExec.TabIndex = 8
+		Me.btnExec.Text = "削　除"
+		'
+		'btnEnd
+		'
+		Me.btnEnd.TabIndex = 9
+		'
+		'uscSisetuCmb
+		'
+		Me.uscSisetuCmb.BackColor = System.Drawing.Color.Transparent
+		Me.uscSisetuCmb.Font = New System.Drawing.Font("ＭＳ ゴシック", 12!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128,Byte))
+		Me.uscSisetuCmb.Location = New System.Drawing.Point(30, 30)
+		Me.uscSisetuCmb.Margin = New System.Windows.Forms.Padding(4)
+		Me.uscSisetuCmb.Name = "uscSisetuCmb"
+		Me.uscSisetuCmb.Prp_CmbKind = ComCalLib.clsEnum.e_cmb_kind.sisetu_nm
+		Me.uscSisetuCmb.Prp_FontSize = ComCalLib.clsEnum.e_font_size.fontsize_12
+		Me.uscSisetuCmb.Prp_LblFontSize = 12!
+		Me.uscSisetuCmb.Prp_LblTitle = "学　校"
+		Me.uscSisetuCmb.Size = New System.Drawing.Size(600, 28)
+		Me.uscSisetuCmb.TabIndex = 0
+		'
+		'uscEdaCmb
+		'
+		Me.uscEdaCmb.BackColor = System.Drawing.Color.Transparent
+		Me.uscEdaCmb.Font = New System.Drawing.Font("ＭＳ ゴシック", 12!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128,Byte))
+		Me.uscEdaCmb.Location = New System.Drawing.Point(30, 90)
+		Me.uscEdaCmb.Margin = New System.Windows.Forms.Padding(4)
+		Me.uscEdaCmb.Name = "uscEdaCmb"
+		Me.uscEdaCmb.Prp_CmbKind = ComCalLib.clsEnum.e_cmb_kind.eda
+		Me.uscEdaCmb.Prp_FontSize = ComCalLib.clsEnum.e_font_size.fontsize_12
+		Me.uscEdaCmb.Prp_LblFontSize = 12!
+		Me.uscEdaCmb.Prp_LblTitle = "枝　番"
+		Me.uscEdaCmb.Size = New System.Drawing.Size(276, 28)
+		Me.uscEdaCmb.TabIndex = 1
+		'
+		'uscRdoDel
+		'
+		Me.uscRdoDel.BackColor = System.Drawing.Color.Transparent
+		Me.uscRdoDel.Font = New System.Drawing.Font("ＭＳ ゴシック", 12!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128,Byte))
+		Me.uscRdoDel.Location = New System.Drawing.Point(30, 223)
+		Me.uscRdoDel.Margin = New System.Windows.Forms.Padding(4)
+		Me.uscRdoDel.Name = "uscRdoDel"
+		Me.uscRdoDel.Prp_FontSize = ComCalLib.clsEnum.e_font_size.fontsize_12
+		Me.uscRdoDel.Prp_LblFontSize = 12!
+		Me.uscRdoDel.Prp_LblTitle = "削除ｵﾌﾟｼｮﾝ"
+		Me.uscRdoDel.Prp_rdoCount = 2
+		Me.uscRdoDel.Prp_rdoPtn = ComCalLib.clsEnum.e_com_size.large
+		Me.uscRdoDel.Prp_rdoTitle1 = "個々に確認"
+		Me.uscRdoDel.Prp_rdoTitle2 = "一括削除"
+		Me.uscRdoDel.Size = New System.Drawing.Size(464, 29)
+		Me.uscRdoDel.TabIndex = 6
+		Me.uscRdoDel.Visible = false
+		'
+		'uscDate
+		'
+		Me.uscDate.BackColor = System.Drawing.Color.Transparent
+		Me.uscDate.Font = New System.Drawing.Font("ＭＳ ゴシック", 12!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128,Byte))
+		Me.uscDate.Location = New System.Drawing.Point(30, 146)
+		Me.uscDate.Margin = New System.Windows.Forms.Padding(4)
+		Me.uscDate.Name = "uscDate"
+		Me.uscDate.Prp_DateRange = ComCalLib.clsEnum.e_date_range.none
+		Me.uscDate.Prp_FmtYmd = ComCalLib.clsEnum.e_ymd_kind.yyyymmdd
+		Me.uscDate.Prp_FontSize = ComCalLib.clsEnum.e_font_size.fontsize_12
+		Me.uscDate.Prp_FromDate = New Date(2000, 12, 10, 0, 0, 0, 0)
+		Me.uscDate.Prp_InitDate = ComCalLib.clsEnum.e_init_date.this_m
+		Me.uscDate.Prp_LblFontSize = 12!
+		Me.uscDate.Prp_LblTitle = "日　付"
+		Me.uscDate.Prp_ToDate = New Date(2000, 12, 10, 0, 0, 0, 0)
+		Me.uscDate.Prp_VisibleWareki = ComCalLib.clsEnum.e_visible_pos.visible_btm
+		Me.uscDate.Size = New System.Drawing.Size(684, 60)
+		Me.uscDate.TabIndex = 2
+		'
+		'frmBaseDkDelKon
+		'
+		Me.AutoScaleDimensions = New System.Drawing.SizeF(8!, 16!)
+		Me.ClientSize = New System.Drawing.Size(1016, 706)
+		Me.Controls.Add(Me.uscDate)
+		Me.Controls.Add(Me.uscRdoDel)
+		Me.Controls.Add(Me.uscEdaCmb)
+		Me.Controls.Add(Me.uscSisetuCmb)
+		Me.Name = "frmBaseDkDelKon"
+		Me.Controls.SetChildIndex(Me.btnExec, 0)
+		Me.Controls.SetChildIndex(Me.uscProgress, 0)
+		Me.Controls.SetChildIndex(Me.btnEnd, 0)
+		Me.Controls.SetChildIndex(Me.uscSisetuCmb, 0)
+		Me.Controls.SetChildIndex(Me.uscEdaCmb, 0)
+		Me.Controls.SetChildIndex(Me.uscRdoDel, 0)
+		Me.Controls.SetChildIndex(Me.uscDate, 0)
+		Me.ResumeLayout(false)
+
+End Sub
+	Protected WithEvents uscSisetuCmb As uscComCmb
+	Protected WithEvents uscEdaCmb As uscComCmb
+	Protected WithEvents uscRdoDel As uscComRadioGrp
+	Protected WithEvents uscDate As uscComDateFromTo
+End Class
