@@ -1,6 +1,5 @@
 Option Strict On
 Option Explicit On
-Imports VB = Microsoft.VisualBasic
 Imports System.ComponentModel
 
 ''' <summary>

@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports VB = Microsoft.VisualBasic
 Imports System.Math
 Imports System.Data.OleDb
 Imports System.Data.SqlClient

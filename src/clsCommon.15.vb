@@ -1,10 +1,6 @@
 Option Strict On
 Option Explicit On
 
-Imports ComClass
-Imports ComNumText
-Imports ComDB
-Imports ComSeirekiChangeLib
 Imports System.Text
 
 Imports FarPoint.Win.Spread

@@ -2,10 +2,8 @@ Option Explicit On
 
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Data.SqlClient
-Imports FarPoint.CalcLib
 Imports ComCalLib.clsShard
 Imports ComCalLib.clsEnum
-Imports ComNumerics
 Imports System.Text
 Imports System.Reflection
 

@@ -1,6 +1,5 @@
 Imports System.Runtime.InteropServices
 Imports System.Math
-Imports VB = Microsoft.VisualBasic
 Imports System.Text.RegularExpressions
 Imports System.Drawing
 Imports System.Windows.Forms

@@ -5,15 +5,6 @@ Imports System.Runtime.InteropServices
 
 Partial Public Class clsCommon
 
-#Region "WinAPI"
-
-    '---------------------------------------------------------------------------
-    '   WinAPI定数
-    '---------------------------------------------------------------------------
-    Const WM_SETREDRAW As Integer = &HB
-
-#End Region
-
 #Region "テーブルロック処理"
 
     ''' <summary>

@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports FarPoint.Win.Spread
-Imports VBRErrHandler
-Imports ComVBRLib
 Imports System.Text
 Imports System.Windows.Forms
 

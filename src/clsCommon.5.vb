@@ -1,10 +1,6 @@
 Option Strict Off
 
 Partial Public Class clsCommon
-    ''' <summary>
-    ''' Windows message number for WM_SETREDRAW.
-    ''' </summary>
-    Private Const WM_SETREDRAW = &HB '再描画
 #Region "部分クラス clsCommon で使用している宣言等"
 #End Region
 #Region "栄養価集計処理（全体）"

@@ -2,8 +2,6 @@ Imports FarPoint.Win.Spread.CellType
 
 Partial Public Class clsCommon
 	
-	Private Const WM_SETREDRAW = &HB '再描画コントロール用　定数
-
 	''' <summary>
 	''' 実績用 純使用量の計算を行い、SQLを返す
 	''' </summary>

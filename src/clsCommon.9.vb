@@ -1,9 +1,6 @@
 Imports FarPoint.Win.Spread.CellType
 Imports FarPoint.Win.Spread.Model
 Imports FarPoint.Win.Spread
-Imports VBReport7.Xls.Report
-Imports VBReport7.Viewer
-Imports VBReport7.Document
 
 
 Partial Public Class clsCommon

@@ -34,7 +34,7 @@ Public Class clsFurigana
     Public Shared Function ImmReleaseContext(ByVal Handle As IntPtr, ByVal hIMC As IntPtr) As Integer
     End Function
 
-    Public Function fncGetImePhonetic(ByVal txtBox As RTF.rxtRichTextBox) As String
+    Public Function fncGetImePhonetic(ByVal txtBox As rxtRichTextBox) As String
 
         Dim alen As Integer
         Dim hndIme As IntPtr

@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports ComCalDB.clsBaseUpdate
-Imports ComCalDB.clsAcceDB
 Imports ComCalLib.clsEnum
 Imports ComCalLib.clsDate
 

@@ -1,14 +1,8 @@
 Option Strict On
 Option Explicit On
 
-Imports ComClassLibrary
 Imports System.Windows.Forms
-Imports ComClassLibrary.clsShard
 Imports AdvanceSoftware.VBReport7
-Imports ComGetCombo
-Imports ComCalPrint
-Imports FarPoint.Win.SpreadJ
-Imports ComPrint = ComCalPrint.ComPrint
 
 Public Class clsHPrintHaizen
     Inherits clsBasePrint

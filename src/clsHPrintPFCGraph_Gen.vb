@@ -52,13 +52,13 @@ Public Class clsHPrintPFCGraph_Gen
     ''' <summary>
     ''' The base constructor creates pro_clsHPrintFunc and sets the nutrient number list.
     ''' </summary>
-    Public Sub New(ByVal prm_form As clsBase.frmBasePrintOrg)
+    Public Sub New(ByVal prm_form As frmBasePrintOrg)
 
         MyBase.New(prm_form)
 
     End Sub
 
-    Public Sub New(ByVal prm_form As clsBase.frmBaseOrg, ByVal prm_scale As Integer, ByVal pri_paperKind As clsEnum.e_youshi, ByVal prm_srtPrmkey As clsShard.srtPrmKey, ByVal prm_clsDb As clsDbMain)
+    Public Sub New(ByVal prm_form As frmBaseOrg, ByVal prm_scale As Integer, ByVal pri_paperKind As clsEnum.e_youshi, ByVal prm_srtPrmkey As clsShard.srtPrmKey, ByVal prm_clsDb As clsDbMain)
 
         MyBase.New(prm_form, prm_scale, pri_paperKind, prm_srtPrmkey, prm_clsDb)
 

@@ -4,7 +4,6 @@ Option Explicit On
 Imports System.Data.SqlServerCe
 
 Imports AdvanceSoftware.VBReport7
-Imports ComClassLibrary
 
 
 ''' <summary>

@@ -1,6 +1,4 @@
 Imports FarPoint.Win.Chart
-Imports FarPoint.Win.SpreadJ
-Imports AdvanceSoftware.SpreadLib
 
 ''' <summary>
 ''' 発注一覧表

@@ -1,4 +1,3 @@
-Imports FarPoint.Win.SpreadJ
 Public Class clsHPrintTanaorosiList
     Inherits clsBasePrint
     '***************************************************************************************

@@ -1,12 +1,5 @@
 Option Explicit On
 
-Imports r_framework.Const.cnst_Const
-Imports r_framework.Dao
-Imports r_framework.Dao.clsDaoBase
-Imports r_framework.Logic
-Imports r_framework.FarPoint.Win.Spread
-Imports r_framework.FarPoint.Win.Spread.CellType
-Imports VB = Microsoft.VisualBasic
 Imports System.Drawing
 
 Partial Public Class clsKonEdit

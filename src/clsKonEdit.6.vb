@@ -340,7 +340,7 @@ Partial Public Class clsKonEdit
 #End Region
 
 #Region "単位選択スプレッドイベント"
-    Protected Overridable Sub subEvtTaniListLostFocus() Handles spdTani.evtLostFocus
+    Protected Overridable Sub subEvtTaniListLostFocus()
         Try
             spdTani.Visible = False
         Catch ex As clsShard.ThrowException

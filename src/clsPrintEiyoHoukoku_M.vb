@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports VBReport7.Document
 Imports FarPoint.Win.Spread
 Imports System.Windows.Forms
 Imports FarPoint.Win.Spread.SheetView

@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports VBReport7.Xls
 Imports FarPoint.Win.Spread
 
 ''' <summary>

@@ -1,6 +1,5 @@
 Option Explicit On
 
-Imports AdvanceSoftware
 Imports System.Data.SqlServerCe
 
 ''' <summary>

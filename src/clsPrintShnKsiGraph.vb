@@ -1,5 +1,4 @@
 Imports System.Data.SqlServerCe
-Imports VBReport7
 
 Public Class clsPrintShnKsiGraph
     Inherits clsBasePrint

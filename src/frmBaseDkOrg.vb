@@ -1,7 +1,5 @@
 Imports System.ComponentModel
 
-Imports VB = Microsoft.VisualBasic
-Imports CalCommon
 Imports CalMake
 
 Partial Public Class frmBaseDkOrg

@@ -1,4 +1,3 @@
-Imports VBReport7
 Imports System.Runtime.InteropServices
 Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.CellType

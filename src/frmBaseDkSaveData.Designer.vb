@@ -1,4 +1,3 @@
-Imports PrgrsBar
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmBaseDkSaveData
     Inherits frmBaseDkSaveOrg

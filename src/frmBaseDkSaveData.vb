@@ -1,5 +1,3 @@
-Imports ComFunc
-Imports PrgrsBar
 Public Class frmBaseDkSaveData
     Dim pri_strGmnNm As String = "データ保守_保存"
     Const pri_conProgBarMsg As String = "データベースを保存中です"

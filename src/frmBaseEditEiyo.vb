@@ -5,7 +5,6 @@ Imports System.Math
 Imports System.Reflection
 Imports ComCalLib.clsShard
 Imports ComCalLib.clsEnum
-Imports VB = Microsoft.VisualBasic
 
 Public Class frmBaseEditEiyo
 

@@ -1,7 +1,5 @@
 Imports System.IO
-Imports FarPoint.Win.SpreadJ
 Imports System.Data.SqlServerCe
-Imports VB = Microsoft.VisualBasic
 
 Partial Public Class frmBaseEditRyoMstCnv
 

@@ -2,7 +2,6 @@ Imports ComCalLib.ComFunction
 Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.CellType
 Imports System.Reflection
-Imports VB = Microsoft.VisualBasic
 
 Partial Public Class frmBaseEditShn
     Inherits frmBaseEditOrg

@@ -1,8 +1,3 @@
-Imports GarroTro.clsConst_COMCAL
-Imports GarroTro.clsEnum
-Imports GarroTro.clsShard
-Imports GarroTro.clsType
-Imports GarroTro.clsCommon
 
 
 Public Class frmBaseEditUserKanri

@@ -1,7 +1,6 @@
 Option Strict On
 
 Option Explicit On
-Imports VB = Microsoft.VisualBasic
 Imports System.Reflection
 
 ''' <summary>

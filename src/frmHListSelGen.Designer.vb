@@ -19,9 +19,9 @@ Partial Class frmHListSelGen
     'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.uscShokusyu = New ComCalLib.uscComCmb12()
-        Me.uscTimeKbn = New ComCalLib.uscComCmb12()
-        Me.uscKonBaseNo = New ComCalLib.uscComCmb12()
+        Me.uscShokusyu = New ComCalLib.uscComCmb()
+        Me.uscTimeKbn = New ComCalLib.uscComCmb()
+        Me.uscKonBaseNo = New ComCalLib.uscComCmb()
         Me.lblBaseKonName = New ComCalLib.lblLabel()
         Me.SuspendLayout()
         '
@@ -121,8 +121,8 @@ Partial Class frmHListSelGen
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents uscShokusyu As ComCalLib.uscComCmb12
-    Friend WithEvents uscTimeKbn As ComCalLib.uscComCmb12
-    Friend WithEvents uscKonBaseNo As ComCalLib.uscComCmb12
+    Friend WithEvents uscShokusyu As ComCalLib.uscComCmb
+    Friend WithEvents uscTimeKbn As ComCalLib.uscComCmb
+    Friend WithEvents uscKonBaseNo As ComCalLib.uscComCmb
     Friend WithEvents lblBaseKonName As ComCalLib.lblLabel
 End Class

@@ -20,19 +20,19 @@ Partial Class frmHListSelKojin
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Me.uscNyushosyaKbn = New ComCalLib.uscComCmb12()
-        Me.uscSisetuCmb = New ComCalLib.uscComCmb12()
+        Me.uscNyushosyaKbn = New ComCalLib.uscComCmb()
+        Me.uscSisetuCmb = New ComCalLib.uscComCmb()
         Me.uscSerchOpt = New ComCalLib.uscRadioGrpEx12()
         Me.txtSerchText = New ComCalLib.rxtRichTextBox()
-        Me.uscHeya = New ComCalLib.uscComCmb12()
+        Me.uscHeya = New ComCalLib.uscComCmb()
         Me.LblCornerLabel9 = New ComCalLib.lblCornerLabel()
         Me.LblCornerLabel8 = New ComCalLib.lblCornerLabel()
-        Me.uscByoutou = New ComCalLib.uscComCmb12()
+        Me.uscByoutou = New ComCalLib.uscComCmb()
         Me.uscDate = New ComCalLib.uscComDate()
         Me.LblLabel1 = New ComCalLib.lblLabel()
         Me.chkTaisyo = New ComCalLib.uscComChk()
         Me.LblCornerLabel2 = New ComCalLib.lblCornerLabel()
-        Me.uscShokusyu = New ComCalLib.uscComCmb12()
+        Me.uscShokusyu = New ComCalLib.uscComCmb()
         Me.uscCmbTime = New ComCalLib.uscComCmb()
         Me.SuspendLayout()
         '
@@ -264,18 +264,18 @@ Partial Class frmHListSelKojin
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents uscNyushosyaKbn As ComCalLib.uscComCmb12
-    Protected WithEvents uscSisetuCmb As ComCalLib.uscComCmb12
+    Friend WithEvents uscNyushosyaKbn As ComCalLib.uscComCmb
+    Protected WithEvents uscSisetuCmb As ComCalLib.uscComCmb
     Friend WithEvents uscSerchOpt As ComCalLib.uscRadioGrpEx12
     Protected WithEvents txtSerchText As ComCalLib.rxtRichTextBox
-    Friend WithEvents uscHeya As ComCalLib.uscComCmb12
+    Friend WithEvents uscHeya As ComCalLib.uscComCmb
     Friend WithEvents LblCornerLabel9 As ComCalLib.lblCornerLabel
     Friend WithEvents LblCornerLabel8 As ComCalLib.lblCornerLabel
-    Friend WithEvents uscByoutou As ComCalLib.uscComCmb12
+    Friend WithEvents uscByoutou As ComCalLib.uscComCmb
     Protected WithEvents uscDate As ComCalLib.uscComDate
     Friend WithEvents LblLabel1 As ComCalLib.lblLabel
     Friend WithEvents chkTaisyo As ComCalLib.uscComChk
     Friend WithEvents LblCornerLabel2 As ComCalLib.lblCornerLabel
-    Friend WithEvents uscShokusyu As ComCalLib.uscComCmb12
+    Friend WithEvents uscShokusyu As ComCalLib.uscComCmb
     Protected WithEvents uscCmbTime As ComCalLib.uscComCmb
 End Class

@@ -1,7 +1,5 @@
-Imports WorksCommon
 Imports System.Math
 Imports System.ComponentModel
-Imports WorksCommon.clsEnum
 
 Public Class uscComDateFromTo : Inherits uscBaseOrg
 

@@ -1,4 +1,3 @@
-Imports ComBaseLib.clsShard
 
 Public Class uscComDateLarge
     '表示用コントロール

@@ -1,4 +1,3 @@
-Imports FarPoint.Win.Spread.DrawingSpace
 Imports FarPoint.Win.Spread.CellType
 
 
