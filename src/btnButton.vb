@@ -12,7 +12,7 @@ Public Class btnButton
     ''' <summary>
     ''' Preset applied by the constructor.
     ''' </summary>
-    Private Const pri_conButtonSize = clsEnum.e_btn_size.nomal
+    Private Const pri_conButtonSize As clsEnum.e_btn_size = clsEnum.e_btn_size.nomal
 
     Private _Prp_ButtonSize As clsEnum.e_btn_size                                               'ボタンサイズ
     Private _Prp_GrdEndColor       As System.Drawing.Color                                      'グラデーション終了色

@@ -1,7 +1,6 @@
 Option Explicit On
 
 Imports System.Drawing
-Imports System.Drawing.Pen
 Imports System.Windows.Forms
 Imports ComCalLib.clsShard
 

@@ -976,7 +976,7 @@ Public Class clsBasePrint
     ''' <param name="prm_strVal">設定値</param>
     ''' <param name="prm_blnNumFlg">数値フラグ</param>
     ''' <remarks></remarks>
-    Protected Sub subHeadItemSetItem(ByVal prm_col_idx As Integer, ByVal prm_row_idx As Integer, ByVal prm_strVal As String, Optional ByVal prm_blnNumFlg As Boolean = False)
+    Protected Sub subHeadItemSetItem(ByVal prm_col_idx As Integer, ByVal prm_row_idx As Integer, Optional ByVal prm_strVal As String = "", Optional ByVal prm_blnNumFlg As Boolean = False)
 
         Dim srtItem As New srtPrintHeaderSub
         Dim srtTmp() As srtPrintHeaderSub
@@ -3450,7 +3450,7 @@ Public Class clsBasePrint
     ''' <param name="prm_dblEiyo">栄養価配列</param>
     ''' <param name="prm_intColCnt">列数</param>
     ''' <remarks></remarks>
-    Protected Sub subDataItemSetEiyo(ByVal prm_col_idx As Integer, ByVal prm_row_idx As Integer, ByVal prm_dblEiyo() As Double, ByVal prm_intColCnt As Integer)
+    Protected Sub subDataItemSetEiyo(ByVal prm_col_idx As Integer, ByVal prm_row_idx As Integer, ByVal prm_dblEiyo() As Double, Optional ByVal prm_intColCnt As Integer = 1)
 
         Dim intCol As Integer
         Dim intAdd As Integer
@@ -3650,7 +3650,7 @@ Public Class clsBasePrint
     ''' <param name="prm_row_idx">行インデックス</param>
     ''' <param name="prm_fit_flg">設定有無</param>
     ''' <remarks></remarks>
-    Protected Sub subSetColumnFit(ByVal prm_col_idx As Integer, ByVal prm_row_idx As Integer, ByVal prm_fit_flg As Boolean)
+    Protected Sub subSetColumnFit(ByVal prm_col_idx As Integer, ByVal prm_row_idx As Integer, Optional ByVal prm_fit_flg As Boolean = True)
 
         fncGetCellObj(prm_col_idx, prm_row_idx).Attr.ShrinkToFit = prm_fit_flg
 

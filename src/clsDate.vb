@@ -294,7 +294,7 @@ Public Class clsDate
     End Function
     ''' <summary>日付型の文字列を指定のフォーマットに変更</summary>
     Private Function fncConvDateTimeFmt(ByVal prm_ret_type As clsEnum.e_date_type _
-                                        , ByVal prmDateTime) As Object
+                                        , ByVal prmDateTime As Object) As Object
         Dim ret_val As Object = prmDateTime
 
         ' Only text that IsDate rejects, such as yyyyMMdd digits, goes through slash insertion.
@@ -404,7 +404,7 @@ Public Class clsDate
     ''' <param name="prmFmt">変換出力形式</param>
     ''' <returns>和歴</returns>
     Function fncGetWareki(ByVal strPrmDate As String _
-                          , ByVal prmFmt As clsEnum.e_ymd_kind _
+                          , Optional ByVal prmFmt As clsEnum.e_ymd_kind = clsEnum.e_ymd_kind.gmd _
                           , Optional ByVal prm_gannen_disp As Boolean = True) As String
 
         Dim strDate As String = ""
@@ -475,7 +475,7 @@ Public Class clsDate
     ''' <param name="objDate">年月日</param>
     ''' <param name="prm_ret_week_fmt">曜日の出力フォーマット</param>
     ''' <returns>曜日</returns>
-    Function fncGetYoubiName(ByVal objDate,
+    Function fncGetYoubiName(ByVal objDate As Object,
                                   Optional ByVal prm_ret_week_fmt As clsEnum.e_week_fmt = clsEnum.e_week_fmt.kakko) As String
         Dim fncbefore As String = ""
         Dim dateval As Date

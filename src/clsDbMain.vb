@@ -2150,4 +2150,16 @@ Public Class clsDbMain
 
 #End Region
 
+    ''' <summary>
+    '''     既定のデータベース接続文字列を取得します（clsShard.pub_CnStr）。</summary>
+    Public Function fncGetConStr() As String
+        Return clsShard.pub_CnStr
+    End Function
+
+    ''' <summary>
+    '''     マスタテーブル名に付ける接尾辞を取得します（clsShard.pub_strTableNmSuf、未設定なら空文字）。</summary>
+    Public Function fncGetTableNmSufStr() As String
+        Return If(clsShard.pub_strTableNmSuf, "")
+    End Function
+
 End Class

@@ -3057,4 +3057,21 @@ Partial Public Class clsDbSqlPri
         Return strRet
     End Function
 
+    ''' <summary>
+    ''' 施設版SQL取得
+    ''' 処理概要 : 個別のSQLを持たない種類は、指定の項目・テーブル・条件から SELECT 文を組み立てる（テーブル指定が無ければ空文字）
+    ''' </summary>
+    ''' <param name="prm_data_kind">データ種類</param>
+    ''' <param name="strPrmSelect">項目（タブ区切りを分けたもの、先頭を使う）</param>
+    ''' <param name="strPrmWhere">Where条件（同上）</param>
+    ''' <param name="strPrmTblNm">テーブル名（同上）</param>
+    ''' <param name="strPrmFlg">フラグ</param>
+    ''' <param name="prm_work_where">別名置換済みの共通Where句</param>
+    Protected Overridable Function fncGetSqlSisetu(ByVal prm_data_kind As clsEnum.e_data_kind, ByVal strPrmSelect() As String, ByVal strPrmWhere() As String, _
+                                                   ByVal strPrmTblNm() As String, ByVal strPrmFlg() As String, ByVal prm_work_where As String) As String
+        If strPrmTblNm(0) = "" Then Return ""
+        Return "SELECT " & If(strPrmSelect(0) = "", "*", strPrmSelect(0)) & " FROM " & strPrmTblNm(0) & Environment.NewLine & _
+               If(strPrmWhere(0) = "", "", "WHERE " & strPrmWhere(0) & Environment.NewLine)
+    End Function
+
 End Class

@@ -20,6 +20,10 @@ Public Class clsEnum
         sisitu          '脂質比
         kokurui         '穀類比
         tansuikabutu    '炭水化物比
+        Iou = 0             'tanpakuと同じ(×4)
+        Iou9 = 1            'sisituと同じ(×9)
+        Protein = 2         'kokuruiと同じ(熱量比)
+        Tou = 3             'tansuikabutuと同じ(×4)
     End Enum
     Public Enum e_tax_rate_kbn
         none = 0
@@ -62,6 +66,9 @@ Public Class clsEnum
         btn = 1
         radio = 2
         pic = 3
+        button = 1          'btnと同じ
+        radiobutton = 2     'radioと同じ
+        pictrurebox = 3     'picと同じ
     End Enum
     Public Enum e_milk_chk
         milk = 1
@@ -101,6 +108,42 @@ Public Class clsEnum
         sqlcpt = 2
         access = 3
         sqllcl = 4
+        [Nothing] = 0       '指定なし(pub_DbKindに従う)
+        none = 0
+        any = 0
+        sqlexp = 5          'SQLサーバー Express(SqlClient)
+        PostGreSQL = 6
+        sqlserver = 1       'sqlsvrと同じ
+        sqlsrv = 1
+        sql_server = 1
+        compact = 2         'sqlcptと同じ
+        sqlce = 2
+        '以下は接続先の呼び名。接続文字列と種類は共通設定(pub_CnStr/pub_DbKind)による
+        main = 0
+        main_db = 0
+        MainDB = 0
+        p_main = 0
+        local = 0
+        Normal = 0
+        kihon = 0
+        base = 0
+        mst = 0
+        usr = 0
+        code = 0
+        data = 0
+        kon = 0
+        cal = 0
+        process = 0
+        mine = 0
+        mami = 0
+        ego = 0
+        cot_Base = 0
+        AllType = 0
+        RSCV4 = 0
+        GenbaDB = 0
+        ChunDB = 0
+        SolvovoDB = 0
+        sql_new = 0
     End Enum
     Public Enum e_hac_edit_kbn
         none = 0            '編集なし
@@ -348,6 +391,28 @@ Public Class clsEnum
         p_hSisetuChouriShokusuuList = 26271
         '計画表のみ
         p_hShnKanetukakou = 25621
+        gmnPrt25511 = 25511     'p_hKojinAlyShnUseKonと同じ
+        gmnPrt25512 = 25512     'p_hKojinAlyShnUseKonShnと同じ
+        m_gyousha = 103         'g_gyoushaと同じ
+        m_sanchi = 104          'g_sanchiと同じ
+        m_arlkmk = 105          'g_arlkmkと同じ
+        m_shiharai = 106        'g_shiharaiと同じ
+        m_kozuke = 108          'g_kozukeと同じ
+        m_shokuhingun = 114     'g_shngunと同じ
+        m_kirikata = 115        'g_kirikataと同じ
+        m_shuuhouBun = 117      'g_shuuhouと同じ
+        g_master = 700          'マスタ
+        m_kjkbo = 701
+        m_gyousha_master = 702
+        m_sanchi_master = 703
+        m_shnkosei_master = 704
+        m_shiharai_master = 705
+        m_shuuhonmst_master = 706
+        p_System = 710          'システム
+        p_Sisetu = 711          '施設
+        p_Kijun = 712           '基準
+        p_KinmuBunrui = 713
+        p_BunruiKoumoku = 714
     End Enum
     ''' <summary>
     ''' Values are fixed per member and grouped in blocks: 1001 to 1231, 2001 to 2029, 3001 to 3030,
@@ -710,6 +775,168 @@ Public Class clsEnum
         o_menu = 9990            'メニュー
         o_calsys = 9998            'SolvedorSystem
         o_tbllst = 9999            'テーブル定義
+        '原案(clsDbSqlGen)
+        k_gen_attestation = 2030
+        k_gen_attestation2 = 2031
+        k_gen_disp_meal_base_food = 2032
+        k_getListMealData = 2033
+        k_gen_SelectMenu = 2034
+        '献立(clsDbSqlKon)
+        k_kon = 3031
+        k_kon_data_shokuzai = 3032
+        k_kon_tsk = 3033
+        k_kon_kaori = 3034
+        k_menu = 3035
+        k_memo = 3036
+        k_kon_kaori_ryouri = 3037
+        k_cost_chk = 3038
+        k_kon_shokuzei_menu = 3039
+        k_menu_shokuzai = 3040
+        k_kon_kaori2 = 3041
+        k_kon_kakutei = 3042
+        k_kon_kaori_ryouri2 = 3043
+        k_kon_kaori_reg = 3044
+        j_kon3 = 3045
+        k_yotei3 = 3046
+        k_jyis3 = 3047
+        k_yotei30 = 3048
+        k_jisseki30 = 3049
+        k_yot = 3050
+        k_jis = 3051
+        k_data_ren = 3052
+        '食数(clsDbSqlShs)
+        y_sisetu_shs_syo = 4032
+        j_sisetu_shs_syo = 4033
+        t_yotei_ninzu = 4034
+        t_jitu_ninzu = 4035
+        '個人(clsDbSqlKojin)
+        個人情報 = 4509
+        個人履歴 = 4510
+        個人測定結果 = 4511
+        帳票個人履歴 = 4512
+        個人帳票全項目 = 4513
+        個人帳票非計画 = 4514
+        個人帳票履歴条件 = 4515
+        '食品(clsDbSqlShn)
+        SH_SHOHIN = 5045
+        SS_SEIBUN_ALL = 5046
+        MAX_SEIBUN_CD = 5047
+        SH_SEIBUN = 5048
+        MAX_HINCD = 5049
+        SEIBUN_HYO_SHOHIN = 5050
+        SS_SEIBUN = 5051
+        SS_SHOHIN = 5052
+        SL_ALL = 5053
+        FS_KOUSEI = 5054
+        MAX_HYOJI = 5055
+        MAX_SW_KOUSEI = 5056
+        MAX_SW_GYOUSHA = 5057
+        SH_SHOHIN_ALL = 5058
+        '発注(clsDbSqlhac)
+        all_cmn_05 = 6028
+        all_cmn_06 = 6029
+        all_cmn_07 = 6030
+        all_cmn_08 = 6031
+        all_cmn_08_01 = 6032
+        all_cmn_08_02 = 6033
+        all_cmn_19 = 6034
+        all_cmn_20 = 6035
+        all_cmn_21 = 6036
+        all_cmn_23 = 6037
+        all_cmn_24 = 6038
+        sisetu_cmn_08_02 = 6039
+        sisetu_cmn_23_02 = 6040
+        sisetu_cmn_23_03 = 6041
+        sisetu_cmn_23_06 = 6042
+        '実績(clsDbSqlJsk) 同じ番号のk_jskと同じ値
+        gam_data_kintai_sinsei = 7001
+        gam_data_kintai_suuryouryouhinmeisai = 7002
+        g_am_data_mikaku = 7003
+        gam_data_kintai_mikaku = 7006
+        g_amGrp_para_Plan_Menu = 7009
+        ti_su = 7021
+        book_dairyoryouhityou = 7022
+        kintai_suuryou_comment_p = 7023
+        g_amGrp_para_Plan_Menu_JisiEntry = 7029
+        '名称リスト(clsDbSqlNm)
+        m_shisetsu_sel = 8036
+        m_konrei_sel = 8037
+        m_konrei_genan_sel = 8038
+        m_shisetsu_syokushu_sel = 8039
+        m_shisetsu_syokushu_cmb = 8040
+        m_syokushu_sel = 8041
+        m_sisetsu_category_sel = 8042
+        m_shisetsu_jikan_sel = 8043
+        m_gyousha_sel = 8044
+        m_gyousha_mei_sel = 8045
+        m_syoubunrui_sel = 8046
+        m_syokuhin_kousei_sel = 8047
+        t_syokuhin_kousei_cmb = 8048
+        m_syokuhin_seibun_sel = 8049
+        m_sisand_sel = 8050
+        m_ko_tani_sel = 8051
+        m_gakunen_sel = 8052
+        m_syzm_sel = 8053
+        m_chourikeitai_sel = 8054
+        m_chourikeitai_Dsel = 8055
+        m_chourikeitai_Ssel = 8056
+        m_ryouritorokukubun_sel = 8057
+        m_zairyou_sel = 8058
+        m_kogurishu_sel = 8059
+        m_ryouri_sel = 8060
+        m_ryouri_sel_ch = 8061
+        m_shiharai_bunrui_sel = 8062
+        m_shisetsu_sGrp_sel = 8063
+        m_shokuhin_kousei_group_sel = 8064
+        m_shisetsu_syokushu_kubun_sel = 8065
+        m_buil_syokushu_kubun_sel = 8066
+        m_room_syokushu_kubun_sel = 8067
+        m_yotei_konrei_gennsann_kubun_sel = 8068
+        '帳票(clsDbSqlPri)
+        Plan_Syokuzi = 90126
+        Jissi_Syokuzi = 90127
+        Kihon_Syokuzi = 90128
+        Plan_sisyoku = 90129
+        Jissi_sisyoku = 90130
+        Kihon_Sisyoku = 90131
+        PlanKikanMemo = 90132
+        Plan_Kokurui = 90133
+        Jissi_Kokurui = 90134
+        Kihon_sisyou = 90135
+        Kihon_kaihi = 90136
+        Plan_kaihi = 90137
+        Jissi_kaihi = 90138
+        HukugouSyokuhin = 90139
+        Kei_kouKmk = 90140
+        Sisetu = 90141
+        Kihon_sisyou_syoku = 90142
+        Januzu_syokuhin = 90143
+        SisetuSize_syokuhin = 90144
+        SisetuSize_sisyoku = 90145
+        KobetuSize_sisyoku = 90146
+        KobetuSize_sisyokuTyuuBun = 90147
+        Kobetu_ryouSisyoku = 90148
+        SisetsuSize_taika_syuukei = 90149
+        SisetuSize_taikaiKikan_syuukei = 90150
+        Kobetu_ryouSisyokuMeisai = 90151
+        HukugouSyokuhinList = 90152
+        Hattyu_syuukei = 90153
+        Hattyu_syuukeiBikou = 90154
+        Hattyu_ichiran = 90155
+        Hattyu_ichiranBikou = 90156
+        Nouhin_syuukei = 90157
+        SisetuSyokuzaiLot = 90158
+        Plan_kaihiSyokuzaiLot = 90159
+        Jissi_kaihiSyokuzaiLot = 90160
+        KaihiKikanMemo = 90161
+        JissiKikanMemo = 90162
+        vw_List_ksn_eiyoka_keisan_sub_menu = 90163
+        vw_List_ksn_eiyoka_keisan_sub_subGr_menu = 90164
+        v_shokuji_keisiki_m = 90165
+        v_shokuji_keisiki_s = 90166
+        f_shokuji_keisiki_m = 90167
+        t_eiyou = 90168
+        m_nyusyosha = 1205             'm_nyusyosyaと同じ
     End Enum
 
     Public Enum e_chk_kind
@@ -717,6 +944,8 @@ Public Class clsEnum
         time_kbn = 1     '時間区分しばり
         time_kbn_3 = 2     '時間区分 3食
         alrmark = 3     'アレルギー記号確認
+        all = 4             '全て
+        withoutZenjitu = 5  '前日以外
     End Enum
 
     Public Enum e_cmb_kind
@@ -769,12 +998,82 @@ Public Class clsEnum
         sisetu_rnm2 = 47            '施設略称
         ryo_shokusuu_copy = 48             '料理食数複写
         shokusyu_hachu_grp = 49  '発注用食種グループ
+        Jisseki_shisetu = 50
+        Hatyu_sisetu = 51
+        Jisseki_edaban = 52
+        Yoteikanri_genkbn = 53
+        Jisseki_shokusyu = 54
+        Shokusyu_hatyu = 55
+        Timekbn = 56
+        Time = 57
+        Day = 58
+        Zeikbn = 59
+        Shouhinkbn = 60
+        Kontable = 61
+        Kodumi_tani = 62
+        Nakamaclass = 63
+        Gyousha_rnm_rireki = 64
+        Hatyu_sisetu_rnm = 65
+        Kdskeiseirui = 66
+        Siharaibun = 67
+        Chori_dai_hyoujimei = 68
+        Chori_sho_hyoujimei = 69
+        Chori_dai_hyoujimei_teirei = 70
+        Chori_sho_hyoujimei_teirei = 71
+        Chori_dai_hyoujimei_Jisseki = 72
+        Chori_sho_hyoujimei_Jisseki = 73
+        Chori_dai_hyoujimei_teirei_Jisseki = 74
+        Chori_sho_hyoujimei_teirei_Jisseki = 75
+        Koduke_hyoujimei = 76
+        Konkbn_mst = 77
+        Hatuyu_name_sisetu = 78
+        Nyushosyakbn = 79
+        Byoutou = 80
+        Byoutoubetu_heyabangou = 81
+        gakkou = 82
+        syokuhin = 83
+        siharai = 84
+        ryori_keitai = 85
+        jiin = 86
+        shisetsu = 87
+        syokushu = 88
+        shisetsu2 = 89
+        menu1 = 90
+        shisetsukbn = 91
+        address = 92
+        targetdays = 93
+        taxkbn = 94
+        hasyuukbn = 95
+        menu_no = 96
+        tani = 97
+        kisyokaisou = 98
+        r_moto = 99
+        ryouri_moto = 100
+        zg_cyouzai = 101
+        zg_sinai = 102
+        r_moto_sub = 103
+        ryouri_moto_sub = 104
+        zg_syokuzai = 105
+        zg_sinai_sub = 106
+        ryouri_kbn = 107
+        zairyou_kbn = 108
+        menu_kbn = 109
+        kihon_no = 110
+        Kousei = 111
     End Enum
 
     Public Enum e_dk_kakunin
         dk_exec = 1     '動作確認済
         dk_skip = 2     '飛ばし
         dk_stop = 3     '中止
+        cancel = 3          'dk_stopと同じ
+        delete_on = 4       '削除する
+        delete_notexec = 5  '削除しない
+        dk_recent = 6
+        dk_close = 7
+        sel_next = 8
+        sel_no = 9
+        sel_cancel = 10
     End Enum
 
     ''' <summary>
@@ -788,6 +1087,8 @@ Public Class clsEnum
         all_lock = 5       '全体ロック
         menu_nomal = 10
         menu_sub = 11
+        edit_end = 6        '編集終了
+        end_exec = 7        '終了処理
     End Enum
 
     ''' <summary>
@@ -809,6 +1110,21 @@ Public Class clsEnum
         nm = 80
         pri = 90
         oth = 99
+        'fncGetTblDataでの呼び名(clsDbMain)
+        m_master = 10       'マスター登録
+        m_master2 = 11
+        m_master3 = 12
+        m_master4 = 13
+        m_genka = 20        '原案
+        m_konsado = 30      '献立
+        m_tenpo = 40        '食数
+        m_kojin = 45        '個人
+        m_shokuhin = 50     '食品
+        m_hacchu = 60       '発注
+        m_jisseki = 70      '実績
+        m_namelist = 80     '名称リスト
+        m_print = 90        '帳票
+        m_others = 99       'その他
     End Enum
 
     Public Enum e_col_sizewidth
@@ -872,6 +1188,8 @@ Public Class clsEnum
         network_sqlsvr = 1
         local_compact = 2
         local_local_db = 3
+        local_server = 0    'local_sqlsvrと同じ
+        remote_server = 1   'network_sqlsvrと同じ
     End Enum
 
 
@@ -891,6 +1209,9 @@ Public Class clsEnum
         gmn_back_gen = 13
         gmn_back_yti = 14
         gmn_back_jsk = 15
+        [Nothing] = 0       '色指定なし
+        shiroBase = 16      '白(背景)
+        black = 17          '黒
     End Enum
     ''各種
     Public Enum e_keyno_gen
@@ -931,6 +1252,8 @@ Public Class clsEnum
         genan = 1
         yotei = 2
         jisseki = 3
+        Keikaku = 2         'yoteiと同じ(計画)
+        jissi = 3           'jissekiと同じ
     End Enum
     ''' <summary>
     ''' genan, yotei and jisseki keep the numbers they have in e_kon_kind, and ryo adds 0. Every
@@ -942,6 +1265,8 @@ Public Class clsEnum
         genan = 1
         yotei = 2
         jisseki = 3
+        yotei_yti = 2       'yoteiと同じ
+        edit = 4
     End Enum
 
     Public Enum e_konmei_read_mode
@@ -949,6 +1274,9 @@ Public Class clsEnum
         read_ryo = 2
         read_rcl_yti = 3
         read_rcl_jsk = 4
+        read_rcl_yotei = 3  'read_rcl_ytiと同じ
+        read_rcl_jisi = 4   'read_rcl_jskと同じ
+        read_jis = 5
     End Enum
 
     ''各時間区分
@@ -960,6 +1288,8 @@ Public Class clsEnum
         diner = 5      '夕食
         kei = 6        '計
         other = 7
+        Dinner = 5          'dinerと同じ
+        NextDay_Lunch = 8   '翌日昼食
     End Enum
 
 
@@ -1005,6 +1335,17 @@ Public Class clsEnum
         all = 60              '一括
         pic = 61              '写真の保存
         all_bak = 70         'フルバックアップ
+        shn2 = 31
+        h_gensi_file = 10   'genと同じ
+        h_kondate_file = 20 'konと同じ
+        h_syokuhin_file = 30    'shn1と同じ
+        h_syokuhin_file_all = 31    'shn2と同じ
+        h_ryouri_file = 40  'ryoと同じ
+        h_master_file = 50  'mstと同じ
+        h_pic_file = 61     'picと同じ
+        h_hosyu_file = 60   'allと同じ
+        Kind_Kyodo = 30     'shn1と同じ(食品コード指定)
+        Kind_All = 31       'shn2と同じ(全て)
     End Enum
 
     Public Enum e_save_mode
@@ -1019,6 +1360,7 @@ Public Class clsEnum
         ryo_save_ryo = 1
         ryo_save_kon = 2
         ryo_save_dk = 3
+        ry_save_ry = 0      'ryo_save_batと同じ(一括保存)
     End Enum
 
     Public Enum e_ryo_sel_mode
@@ -1030,6 +1372,12 @@ Public Class clsEnum
         dk_ryore = 5
         daigae = 6
         sel_continue = 7
+        ryo_load_mrs = 8
+        ryo_load_ms = 9
+        saihu = 10
+        select_gun = 11
+        select_kanri = 12
+        moto_seisaku = 13
     End Enum
 
     Public Enum e_tool_kind
@@ -1095,6 +1443,52 @@ Public Class clsEnum
         tool_ryo_del = 47              '料理削除
         tool_kon_detail = 48              '献立詳細表示
         tool_ryo_ssu = 49
+        tool_save_over = tool_save     'tool_save Or tool_save_overで使用
+        update = tool_save  '登録
+        form_end = tool_exit    '終了
+        toolRegist = 50
+        toolLoadKikaku = 51
+        toolLoadKondateA = 52
+        toolLoadMePakageTemp = 53
+        toolEnd = 54
+        toolNew = 55
+        toolClearRow = 56
+        toolDeleteRow = 57
+        toolInsertRow = 58
+        toolUndo = 59
+        toolRedo = 60
+        toolCopy = 61
+        toolDeleteLine = 62
+        toolOnepersonConverter = 63
+        toolPrinter = 64
+        toolPFGraph = 65
+        toolKousei1Grahp = 66
+        toolSaiyouKondateCopyA = 67
+        toolKondatetenkai = 68
+        toolRyourihenkan = 69
+        toolshokuhinhenkan = 70
+        toolSWITCH = 71
+        toolSwitchkaijo = 72
+        toolOverlap = 73
+        toolOverlapKaijo = 74
+        toolToJikanNone = 75
+        tooMePakageRepace = 76
+        tooMePakageNomalCopy = 77
+        toolTool = 78
+        toolMePackageTempDataCopy = 79
+        toolMePackageTempModoru = 80
+        toolKondateSave = 81
+        toolMst = 82
+        toolRMst = 83
+        toolSMst = 84
+        toolRyorihenkan = 85
+        toolSyukei = 86
+        toolSyukeiCancel = 87
+        toolHacchuMarume = 88
+        toolDetailView = 89
+        toolShokuhinDelete = 90
+        toolShokuhinInsert = 91
+        toolRyourihenkanDelete = 92
     End Enum
 
 
@@ -1125,6 +1519,11 @@ Public Class clsEnum
         del = 3
         ins_hatyu = 4
         ins_kounyu = 5
+        Kari = 0            '仮登録(ステータス0)
+        sire_zou = 0
+        Hontouroku = 1      '本登録(ステータス1)
+        Hac_Hontouroku = 1
+        Hac_Sumi = 2        '発注済
     End Enum
 
     Public Enum e_kon_row_kind
@@ -1132,6 +1531,11 @@ Public Class clsEnum
         ryo = 1
         shn = 2
         shn_koduke = 3
+        compose = 2         'shnと同じ
+        shn_ryo = 2
+        sgr = 2             'これ以上が食品行
+        koduke = 3          'shn_kodukeと同じ
+        ktu = 3
     End Enum
 
     Public Enum e_ken_ryokbn
@@ -1144,6 +1548,9 @@ Public Class clsEnum
         none = 0
         alr = 1
         cont = 2
+        en_alr_kbn_alr = 1  'alrと同じ
+        en_alr_kbn_kansen = 2   'contと同じ(コンタミ)
+        repA = 2            'contと同じ(△)
     End Enum
 
     Public Enum e_kojin_syori_kbn
@@ -1232,6 +1639,8 @@ Public Class clsEnum
         mlt_cmb = 6     'マルチコンボ
         date_time       'DateTime
         image           '画像
+        chk_lst = 9
+        cmb_lst = 10
     End Enum
 
     ''' <summary>
@@ -1267,6 +1676,9 @@ Public Class clsEnum
         clr = 2
         ins = 3
         copy = 4
+        act_Drop = 1        'delと同じ
+        act_Clr = 2         'clrと同じ
+        act_Add = 3         'insと同じ
     End Enum
 
     Public Enum e_spd_op_mode
@@ -1291,12 +1703,19 @@ Public Class clsEnum
         none = 0
         visible_btm = 1
         visible_right = 2
+        no_visible = 0      'noneと同じ
+        invisible = 0
+        not_visible = 0
+        visible_down = 1    'visible_btmと同じ
+        visible_bottom = 1
     End Enum
 
     Public Enum e_focus_set
         fcs_none = 1
         fcs_first = 2
         fcs_next = 3
+        fcs_form = 4        'フォーム
+        fcs_list = 5        'リスト
     End Enum
 
     ''' <summary>
@@ -1346,6 +1765,10 @@ Public Class clsEnum
         ippan = 0
         ikkatu = 1
         nashi = 2
+        hacchu_null = 0     '指定なし
+        none = 0
+        All = 8             '全て
+        NO_SELECT = 9       '選択なし
     End Enum
 
     Public Enum e_hacchu_term
@@ -1364,6 +1787,10 @@ Public Class clsEnum
         syorinasi = 1
         kirisute = 2
         sisyagonyu = 3
+        kiri_age = 0        'kiriageと同じ
+        nashi = 1           'syorinasiと同じ
+        suteru = 2          'kirisuteと同じ
+        shoyu_ten_1 = 3     'sisyagonyuと同じ(四捨五入)
     End Enum
 
     ''' <summary>
@@ -1381,6 +1808,12 @@ Public Class clsEnum
     Public Enum e_callback
         sel = 1
         close
+        cb_return = 1       'selと同じ
+        cb_cancel = 2       'closeと同じ
+        cb_gyousya = 1      'selと同じ(業者・産地の選択)
+        cb_koukai = 2       'closeと同じ
+        cllbk_ReadData = 1  'selと同じ
+        cllbk_Close = 2     'closeと同じ
     End Enum
 
     ''' <summary>
@@ -1431,6 +1864,18 @@ Public Class clsEnum
         w150h27 = 29
         w20h20 = 30
         w270h27 = 31
+        nomal2 = 32
+        nomal3 = 33
+        nomal4 = 34
+        nomal5 = 35
+        nomal6 = 36
+        nomal7 = 37
+        nomal8 = 38
+        wide = 39
+        hohei = 40
+        hohei2 = 41
+        mainButton = 42
+        w60h25 = 43
     End Enum
 
     Public Enum e_align
@@ -1448,6 +1893,7 @@ Public Class clsEnum
         left = 1
         center
         right
+        none = 0            '指定なし
     End Enum
     ''' <summary>
     ''' top is 1 here, but top is 4 in e_align, so the two enums cannot be swapped.
@@ -1469,6 +1915,12 @@ Public Class clsEnum
         g
         gm              'y/mを入れる
         gmd             'y/m/dを入れる
+        y = 8               '年
+        ym = 9              '年月
+        yymm = 10
+        nendo_gesshi_nichi = 11     '年度・月・日
+        nendo_gesshi = 12   '年度・月
+        nendo = 13          '年度
     End Enum
 
     Public Enum e_week_kind
@@ -1529,6 +1981,13 @@ Public Class clsEnum
         koukou = 5
         ippan = 6
         sonota = 7
+        SionHou = 8
+        _2SyoKou = 9
+        Tanki = 10
+        Tousyo = 11
+        Kenkyuu = 12
+        Kainin = 13
+        HayasiKeiyaku = 14
     End Enum
 
     Public Enum e_sort
@@ -1540,6 +1999,9 @@ Public Class clsEnum
         year = 1
         month = 2
         day = 3
+        y = 1               'yearと同じ
+        ym = 2              'monthと同じ
+        ymd = 3             'dayと同じ
     End Enum
 
     Public Enum e_init_date
@@ -1548,6 +2010,8 @@ Public Class clsEnum
         pre_y = 2     '前年度
         next_m = 3    '来月
         today = 4
+        last_m = 1          'pre_mと同じ
+        last_year = 2       'pre_yと同じ
     End Enum
 
     Public Enum e_date_range
@@ -1573,11 +2037,22 @@ Public Class clsEnum
         nhn_day_sitei
         nhn_time_kbn
         ryo_shokusuu_copy
+        ageing_kbn = 11
+        hejun_ptn = 12
+        betubetu_hyou = 13
+        bussi_kbn = 14
+        sire_zeikbn = 15
+        syousuu_coe_kbn = 16
+        hasu_syori = 17
+        sire_day = 18
+        emergency_day = 19
+        kakou_reuse_h = 20
     End Enum
 
     Public Enum e_kijun_shokusuu
         shokusyu = 0
         ryouri = 1
+        ryori = 1           'ryouriと同じ
     End Enum
 
     Public Enum e_time_sel
@@ -1592,6 +2067,10 @@ Public Class clsEnum
     Public Enum e_zanshoku
         yes = 0
         no = 1
+        eZanSyoku_Nothing = 2   '指定なし
+        koumoku = 3
+        Zanshoku = 4
+        don_zan = 5
     End Enum
 
     Public Enum e_nhn_hani_set
@@ -1800,6 +2279,7 @@ Public Class clsEnum
         t_kjn_rireki = 117
         t_zaiko = 118
         t_konbase_link = 119
+        m_version = 0       'verと同じ
     End Enum
 
     Public Enum e_textalign
@@ -1895,13 +2375,213 @@ Public Class clsEnum
         e_print_csv = 56  'csvを出力中です
         w_shoku_gasan = 57
         w_ver_err = 58
+        i_temp = 59
     End Enum
 
     Public Enum e_from_to
         date_from = 1
         date_to = 2
+        [From] = 1          'date_fromと同じ
+        [To] = 2            'date_toと同じ
     End Enum
 
+
+    Public Enum e_ageing_kbn
+        sonota = 0          'その他
+        akarui = 1
+        akai_niku = 2
+        akai_nyuu = 3
+        kiiro_aburasyokuryou = 4
+        midoriiro_tyoyousai = 5
+        midoriiro_hidoki = 6
+    End Enum
+
+    Public Enum e_BorderStyle
+        Continuous = 1      '実線
+        DotDash = 4         '一点鎖線
+        DoubleTop = 9       '二重線
+        lsMedium = -4138
+    End Enum
+
+    Public Enum e_clr
+        none = 0            '色指定なし
+    End Enum
+
+    Public Enum e_defaltpath
+        dsp = 1             'デスクトップ
+    End Enum
+
+    Public Enum e_default_kahi_kbn
+        kahi = 1            '可否
+    End Enum
+
+    Public Enum e_disp_shubetu
+        食品 = 1
+        食品構成 = 2
+    End Enum
+
+    Public Enum e_eiyo
+        栄養価1 = 1
+    End Enum
+
+    Public Enum e_hac_toroku_kbn
+        pickup = 1
+    End Enum
+
+    Public Enum e_hac_tourok_kbn
+        Hat = 1             '発注
+    End Enum
+
+    Public Enum e_hacchuu_kbn
+        Oufuku = 1          '往復
+    End Enum
+
+    Public Enum e_hattyu_kbn
+        SisetuOutSource = 1 '施設外部委託
+    End Enum
+
+    Public Enum e_hejun_ptn
+        nasi = 0
+        hyou1 = 1
+        hyou2 = 2
+        hyou3 = 3
+        hyou4 = 4
+        hyou5 = 5
+        hyou6 = 6
+        fuhyou1 = 7
+        fuhyou2 = 8
+        fuhyou3 = 9
+        besshu_hyou1 = 10
+        besshu_hyou2 = 11
+        besshu_hyou3 = 12
+        besshu_hyou4 = 13
+        besshu_hyou5 = 14
+        tokusyu = 15
+    End Enum
+
+    Public Enum e_jdge_kbn
+        jdge_sel_rec = 1    '選択行
+    End Enum
+
+    Public Enum e_jenre_cd
+        ryouri = 1          '料理
+    End Enum
+
+    Public Enum e_jikan_kbn
+        asa = 1             '朝
+        oyatu = 2           'おやつ
+        hiru = 3            '昼
+        saji = 4
+        yakan = 5           '夕
+    End Enum
+
+    Public Enum e_kojin_mst_status
+        seisiti = 1
+        kyoyou = 2
+    End Enum
+
+    Public Enum e_kon_time_code
+        Brkfast = 1    '朝食
+        Oyatsu10 = 2    '10時おやつ
+        Lunch = 3    '昼食
+        Oyatsu3 = 4    '3時おやつ
+        Dinner = 5    '夕食
+        Keishoku = 6    '軽食
+        Other = 7    'その他
+    End Enum
+
+    Public Enum e_konyotei_status
+        updated = 1
+        branch = 2
+        delete = 3
+        objectStts = 4
+        konyuryo_sansyutu = 5
+    End Enum
+
+    Public Enum e_lineColor
+        noLines = 0         '線なし
+        WaffleLines = 1
+    End Enum
+
+    Public Enum e_now_ver_kind
+        db = 1              'データベース
+    End Enum
+
+    Public Enum e_Oisn_Status
+        Touroku = 0         '登録(ステータス0)
+        Henkou = 1          '変更(ステータス1)
+    End Enum
+
+    Public Enum e_paper_size
+        size_A4 = 1         'e_youshiと同じ値
+        size_A3 = 2
+        size_B4 = 3
+    End Enum
+
+    Public Enum e_RtnCode
+        SELECT_TRUE = 1
+    End Enum
+
+    Public Enum e_ryo_shokusyu_copy_sel_kind
+        All = 0
+        Ryouri = 1
+        shokusyu = 2
+    End Enum
+
+    Public Enum e_Sakusei_kbn
+        wait = 0            'ステータス0
+        decision = 1        'ステータス1
+    End Enum
+
+    Public Enum e_shori_syubetM
+        合計_単位_給与量_栄養価 = 1   '処理種別 入所
+        期間_単位_給与量_栄養価 = 3   '処理種別 状況変更
+    End Enum
+
+    Public Enum e_shorihenkou_kbn
+        taisyo_hen = 2      '処理種別 退所
+        teishi = 3          '処理種別 状況変更
+        sp_hen = 4          '処理種別 スポット
+    End Enum
+
+    Public Enum e_status
+        ST_KARI = 0         '仮(ステータス0)
+        ST_TYOUSEIZUMI = 1 '調整済(ステータス1)
+    End Enum
+
+    Public Enum e_status_kind
+        k_status_yotei = 0  'ステータス0
+        k_status_jisseki = 1    'ステータス1
+    End Enum
+
+    Public Enum e_syori_syubetu
+        kihon = 1           '処理種別 入所
+        syokuji = 3         '処理種別 状況変更
+    End Enum
+
+    Public Enum e_tblNo
+        no0 = 0
+    End Enum
+
+    Public Enum e_tyoribi_settei
+        sisetu = 99         '施設設定(e_thoribi_set.sisetu_defと同じ)
+    End Enum
+
+    Public Enum e_xl_border
+        xlThin = 2
+    End Enum
+
+    Public Enum e_xl_color
+        white = 2
+    End Enum
+
+    Public Enum e_youbi_kbn
+        all = 0             '全曜日
+    End Enum
+
+    Public Enum excel_color
+        Black = 1
+    End Enum
 
 #End Region
 

@@ -17,6 +17,11 @@ Partial Public Class clsHPrintNenreibetuSessyuAvg_1
         Dim intYosiki As Integer
         Dim printKind As clsEnum.e_print_kind
     End Structure
+
+    ''' <summary>ヘッダー印刷内容</summary>
+    Protected Structure srtPrintHead
+        Dim strTitle As String                             '帳票タイトル
+    End Structure
     Protected pro_srtCdtn As srtCdtn
 
     Protected pro_clsHPrintFunc As clsHPrintFunc

@@ -77,6 +77,11 @@ Public Class clsHPrintNenreibetuSessyuAvg_2
         Dim printKind As e_print_kind
     End Structure
 
+    ''' <summary>ヘッダー印刷内容</summary>
+    Protected Structure srtPrintHead
+        Dim strTitle As String                             '帳票タイトル
+    End Structure
+
     ''' <summary>
     ''' One printed line. Both arrays have pro_EiyokaCnt elements and are indexed by output
     ''' position, not by pro_eiyoka index.

@@ -83,6 +83,11 @@ Partial Public Class clsHPrintPrintKoukanTounyou
         Dim blnAlrMark As Boolean     ''アレルギーマーク
         Dim printKind As e_print_kind 'A/B組み合わせ区分
     End Structure
+
+    ''' <summary>ヘッダー印刷内容</summary>
+    Protected Structure srtPrintHead
+        Dim strTitle As String                             '帳票タイトル
+    End Structure
     Protected pro_srtCdtn As srtCdtn    ''ヘッダタイトル用
 
 

@@ -49,6 +49,11 @@ Public Class clsHPrintShnKsiEiyoList
         Public intSelKbn As Integer
         Public printKind As clsEnum.e_print_kind
     End Structure
+
+    ''' <summary>ヘッダー印刷内容</summary>
+    Protected Structure srtPrintHead
+        Dim strTitle As String                             '帳票タイトル
+    End Structure
     Protected pro_srtCdtn As srtCdtn
 #End Region
 

@@ -71,6 +71,11 @@ Partial Public Class clsHPrintShnKsiList
         Dim printKind As clsEnum.e_print_kind
     End Structure
 
+    ''' <summary>ヘッダー印刷内容</summary>
+    Protected Structure srtPrintHead
+        Dim strTitle As String                             '帳票タイトル
+    End Structure
+
 
     ''' <summary>
     ''' One printed row. strEiyouKa holds one formatted string per nutrient, in pro_eiyoka

@@ -245,7 +245,7 @@ Public Class clsPrintFunc
     ''' <returns>SQL指定された食品構成数</returns>
     ''' <remarks></remarks>
     Public Function fncGetSihiBunInfo(ByVal prm_intSchoolNo As Integer, ByRef prm_ListSihiBun As Hashtable, ByRef prm_intSihiBunCdList() As Integer, _
-                                      ByRef prm_intBaseKozukeNo As Integer, Optional ByVal prm_intSihiBunCd_Min As Integer = -1, Optional ByVal prm_intSihiBunCd_Max As Integer = 9999, _
+                                      Optional ByRef prm_intBaseKozukeNo As Integer = 0, Optional ByVal prm_intSihiBunCd_Min As Integer = -1, Optional ByVal prm_intSihiBunCd_Max As Integer = 9999, _
                                       Optional ByVal prm_intEiyoMax As Integer = -1) As Integer
         Try
             Dim strWhere As String
@@ -929,7 +929,7 @@ Public Class clsPrintFunc
                 ' at least as many entries as prm_srtEiyoInfo. Example: 12.345 with 1 digit gives
                 ' 12.3.
                 decValueWk = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, prm_dblData(i), intKeta)
-                fncEiyoDecKetaFormat(i) = Double.Parse(decValueWk.ToString())
+                Dim dblRet As Double() = fncEiyoDecKetaFormat : dblRet(i) = Double.Parse(decValueWk.ToString())
             Next
 
             Return fncEiyoDecKetaFormat

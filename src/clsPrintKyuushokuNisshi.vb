@@ -196,7 +196,7 @@ Public Class clsPrintKyuushokuNisshi
 
             'DBから取得する
             Return pro_clsDb.fncGetTblData( _
-                        clsEnum.e_data_kind.p_Print2_jsk, "", strWhere, "", "", "", clsEnum.e_db_kind.calmake_main)
+                        clsEnum.e_data_kind.p_Print2_jsk, "", strWhere, "", "", "", clsEnum.e_db_kind.main)
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod.Name)

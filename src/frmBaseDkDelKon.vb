@@ -134,7 +134,7 @@ Public Class frmBaseDkDelKon
 			'---------------------------------------------------------------------
 			' 実行ボタン画像設定
 			'---------------------------------------------------------------------
-			pro_clsCom.subSetIconBtn(btnExec, My.Resources.del, 3)
+			pro_clsCom.subSetIconBtn(CType(btnExec, Button), My.Resources.del, 3)
 
 			' Each control starts from the form's shared key.
 			Me.uscSisetuCmb.subSetInit(Me.pro_srtPrmkey, "", "", "", "")

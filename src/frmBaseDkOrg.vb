@@ -797,7 +797,7 @@ Partial Public Class frmBaseDkOrg
                     ' If the table has no primary key, the loop never runs and Nothing is
                     ' returned.
                     ReDim Preserve fncGetTblPKeyAry(i)
-                    fncGetTblPKeyAry(i) = dt.Rows(i)("FIELD_NAME")
+                    Dim strAry As String() = fncGetTblPKeyAry : strAry(i) = dt.Rows(i)("FIELD_NAME")
                 Next
             End Using
 
@@ -809,7 +809,7 @@ Partial Public Class frmBaseDkOrg
         End Try
     End Function
 
-    Protected Sub subPrgrsBarStart(ByVal prm_strMsg As String, ByVal prm_intMax As Integer, Optional ByVal prm_intMin As Integer = 0)
+    Protected Sub subPrgrsBarStart(ByVal prm_strMsg As String, Optional ByVal prm_intMax As Integer = 0, Optional ByVal prm_intMin As Integer = 0)
         uscProgress.subSetInit(prm_strMsg, prm_intMax, prm_intMin)
         Prp_VisiblePrgrsBar = True
         ' DoEvents and the short sleep let the bar repaint while the work runs on the UI thread.

@@ -98,7 +98,7 @@ Public Class frmBaseEditAllergySet
         Try
             ' The grid's button click also reaches spdList_CheckBoxChanged through Handles. This
             ' adds subEditChanged as a second handler on the same event.
-            AddHandler spdList.evtButtonClicked, AddressOf subEditChanged
+            AddHandler spdList.evtButtonClicked, Sub(r, c, k, v) subEditChanged()
         Catch ue As clsShard.ThrowException
             ' Exceptions of the shared type already carry their call route, so this method's name
             ' is added and the same exception is rethrown. Every method in this class follows this

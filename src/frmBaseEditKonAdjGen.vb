@@ -762,7 +762,7 @@ Public Class frmBaseEditKonAdjGen
             spdList.subSetAutoNo(e_col_no.no, 1)
 
             subOvrSetIconCol(e_spd_inf_act.column_set)
-            spdList.subSetActiveCell()
+            spdList.subSetActiveCell(1, e_col_no.name, clsEnum.e_focus_set.fcs_none)
             subOvrTtlSet(False)
 
             Call subOvrTglClickMain(tabMain.SelectedIndex)

@@ -168,7 +168,13 @@ Partial Public Class frmBaseEditKonAdjJsk
         pro_clsKonEditJsk.pub_blnEditFlg = prm_edit_flg
     End Sub
     '******************************************************************************************************************
-    Private Sub subSetCtlEditCanged()
+    Private Sub subSetCtlEditCanged() Handles uscKonKbn.evtSelectedIndexChanged, uscEnvTenTenki.evtTextChanged, uscEnvTenKion1.evtTextChanged, uscEnvTenKion2.evtTextChanged, _
+            uscEnvTenShitudo1.evtTextChanged, uscEnvTenShitudo2.evtTextChanged, uscEnvZanShusyoku.evtTextChanged, uscEnvZanGyunyu.evtTextChanged, _
+            uscEnvZanFukusyoku.evtTextChanged, uscEnvHknReizou1.evtTextChanged, uscEnvHknReizou2.evtTextChanged, uscEnvHknReitou1.evtTextChanged, _
+            uscEnvHknReitou2.evtTextChanged, uscEnvHknHorei1.evtTextChanged, uscEnvHknHorei2.evtTextChanged, uscEnvHknGyunyuHokan1.evtTextChanged, _
+            uscEnvHknGyunyuHokan2.evtTextChanged, uscEnvHknShokuHokan1.evtTextChanged, uscEnvHknShokuHokan2.evtTextChanged, uscEnvHknEnso1.evtTextChanged, _
+            uscEnvHknEnso2.evtTextChanged, uscEnvSagyoAM1.evtTextChanged, uscEnvSagyoAM2.evtTextChanged, uscEnvSagyoPM1.evtTextChanged, _
+            uscEnvSagyoPM2.evtTextChanged
         ' Changes made while pro_blnExecFlg is set come from code and do not mark the form as
         ' edited.
         If pro_blnExecFlg Then Exit Sub

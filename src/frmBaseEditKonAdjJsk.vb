@@ -287,13 +287,44 @@ Partial Public Class frmBaseEditKonAdjJsk
     End Sub
 
     '-------------------------------------------------------------------------------
+    '　処理概要：画像設定ボタンのクリック（選んだ画像は更新時に M_画像管理 へ登録）
+    '　引数　　：sender このイベントを発生させた object 変数 
+    '　　　　　：e      イベント データの格納元となる EventArgs オブジェクト 
+    '　戻り値　：なし
+    '-------------------------------------------------------------------------------
+    Private Sub btnPicSet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPicSet.Click
+        Try
+            '添付ファイル連携用のパラメータ設定（種別、表示名、初回、現在の画像）
+            pro_srtPrmkey.subSetPrmKey("K", uscDate.Prp_FromDate.ToString("yyyy/MM/dd"), pri_blnPicSetFirst, pri_img)
+            '画面遷移
+            pro_clsCom.subShowNextForm(Me, "frmPicSet", pro_srtPrmkey, False, True, True, True)
+            '選ばれた画像と新しい画像IDを保持（画像なしはIDも空）
+            If pro_srtPrmkey.selected = True Then
+                pri_img = pro_srtPrmkey.prm_ary_key(0)
+                pri_ImgId = If(IsNothing(pri_img), "", pro_clsCom.fncGetImageId("K"))
+                subOvrSetEditFlg(True)
+            End If
+        Catch ex As ThrowException
+            ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, pro_strGmnNm, ex.Message, MessageBoxIcon.Error, ex.strBiko)
+        Catch ex As Exception
+            Dim shdTe As New ThrowException(ex.Message, ex, MethodBase.GetCurrentMethod.DeclaringType.ToString, _
+                                                            MethodBase.GetCurrentMethod.Name)
+            Call shdTe.subErrMsgDisp(MethodBase.GetCurrentMethod.DeclaringType.ToString, _
+                                     MethodBase.GetCurrentMethod.Name, _
+                                     pro_strGmnNm, ex.Message, MessageBoxIcon.Error, "なし")
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
+    '-------------------------------------------------------------------------------
     '　処理概要：編集モート終了イベント処理
     '　引数　　：prm_intRow      行
     '　　　　　：prm_intCol      列
     '　　　　　：prm_edit_value  編集値
     '　戻り値　：なし
     '-------------------------------------------------------------------------------
-    Private Sub spdList_evtEditModeOff(ByVal prm_intRow As Integer, ByVal prm_intCol As Integer, ByVal prm_edit_value As Object)
+    Private Sub spdList_evtEditModeOff(ByVal prm_intRow As Integer, ByVal prm_intCol As Integer, ByVal prm_edit_value As Object) Handles spdList.evtEditModeOff
         ''編集されたフラグをセット--------------------------->>>>>
         Select Case prm_intCol
             ' Name, short name and seibun_more are text columns. They skip both the

@@ -27,7 +27,7 @@ Partial Public Class frmBaseEditRyoMstCnv
     Friend WithEvents lblGuide As ComCalLib.lblLabel
     Friend WithEvents spdList As ComCalLib.uscComList
     Friend WithEvents lGuide As ComCalLib.lblLabel
-    Friend WithEvents uscAllergyCmb As ComCalLib.uscComCmb12
+    Friend WithEvents uscAllergyCmb As ComCalLib.uscComCmb
     Friend WithEvents uscDateFromTo As ComCalLib.uscComDateFromTo
     Friend WithEvents uscSerchChar As ComCalLib.uscComText
     Friend WithEvents spdTani As ComCalLib.uscComList
@@ -51,14 +51,14 @@ Partial Public Class frmBaseEditRyoMstCnv
     Friend WithEvents lblRyoKanaBef As ComCalLib.lblLabel
     Friend WithEvents LblCornerLabel1 As ComCalLib.lblCornerLabel
     Friend WithEvents LblLabel3 As ComCalLib.lblLabel
-    Friend WithEvents uscCmbChouriDai As ComCalLib.uscComCmb12
+    Friend WithEvents uscCmbChouriDai As ComCalLib.uscComCmb
     Friend WithEvents uscSelectSitei As ComCalLib.uscRadioGrpEx12
     Friend WithEvents lblRyoShnName As ComCalLib.lblCornerLabel
     Friend WithEvents btnSiteiClear As ComCalLib.btnButton
     Friend WithEvents uscSerchText As ComCalLib.uscComText
     Friend WithEvents btnItiran As ComCalLib.btnButton
     Friend WithEvents lblSerch As ComCalLib.lblLabel
-    Friend WithEvents uscCmbChouriSho As ComCalLib.uscComCmb12
+    Friend WithEvents uscCmbChouriSho As ComCalLib.uscComCmb
 
 #Region "定数定義"
 

@@ -32,6 +32,7 @@ Public Class tlsToolStrip
     Private Const pri_conIconBtnSize As clsEnum.e_icon_btn_size = clsEnum.e_icon_btn_size.w24h24
 
     Public Sub New()
+        MyBase.New()
         Prp_IconBtnSize = clsEnum.e_icon_btn_size.w24h24
     End Sub
 

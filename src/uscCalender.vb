@@ -1,7 +1,5 @@
 Option Explicit On
 
-Imports ComCalLib.clsShard.clsMsg
-Imports ComCalLib.clsShard.clsShard
 
 Public Class uscCalender
 #Region "定数定義           ******************************************************"

@@ -502,6 +502,17 @@ Partial Public Class uscComList
         pri_MouseClickRow = -1
     End Sub
 
+    ' キー押下: evtKeyDownBefore (制御用) の後に evtKeyDown を発生させる。
+    ' evtKeyDownBefore で e.Handled = True にすると、グリッドの処理と evtKeyDown は行わない。
+    Private Sub spdList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles spdList.KeyDown
+        RaiseEvent evtKeyDownBefore(e)
+        If Not e.Handled Then RaiseEvent evtKeyDown(e)
+    End Sub
+
+    Private Sub spdList_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles spdList.KeyUp
+        RaiseEvent evtKeyUp(e)
+    End Sub
+
     Private Sub spdList_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles spdList.Validating
         Dim blnCancel As Boolean = False
         Dim objActive As Object

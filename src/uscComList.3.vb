@@ -337,7 +337,30 @@ Partial Public Class uscComList
                 Next
             Next
             pri_blnExecFlg = False
+            pri_paste_flg = True ' 以降のコントロール既定の貼付を spdList_ModelChanged でチェックする
         End If
+    End Sub
+
+    ' 貼付後: 貼付中フラグ (spdList_ModelChanged の貼付値チェック) を戻し、evtClipboardPasted を発生させる。
+    Private Sub spdList_ClipboardPasted(ByVal sender As Object, ByVal e As System.EventArgs) Handles spdList.ClipboardPasted
+        pri_paste_flg = False
+        RaiseEvent evtClipboardPasted()
+    End Sub
+
+    ' 複写後: クリップボードの内容を行数・列数・テキスト・タグに分けて evtClipboardChanged で渡す。
+    Private Sub spdList_ClipboardChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles spdList.ClipboardChanged
+        Dim cp_range As CellInfoRange = Nothing
+        Dim clip_text() As String = Nothing
+        Dim clip_tag() As String = Nothing
+        Dim row_cnt As Integer
+        Dim col_cnt As Integer
+
+        Me.subSetClipborad(cp_range, clip_text, clip_tag, row_cnt, col_cnt)
+        RaiseEvent evtClipboardChanged(row_cnt, col_cnt, clip_text, clip_tag)
+    End Sub
+
+    Private Sub spdList_ColumnWidthChanged(ByVal sender As Object, ByVal e As ColumnWidthChangedEventArgs) Handles spdList.ColumnWidthChanged
+        RaiseEvent evtColumnWidthChanged(e)
     End Sub
 
     Private Sub spdList_ModelChanged(ByVal sender As Object, ByVal e As SheetDataModelEventArgs) Handles pri_Model.Changed

@@ -1,0 +1,106 @@
+''' <summary>
+''' ホストプログラム（メインメニュー）の役割だけを行う起動例
+''' 処理概要 : キー情報と共通設定をこのマシン用に設定し、画面を名前で開く。
+'''            データベースと空のテンプレートが無ければ、ライブラリのスキーマとデータのスクリプトから作る。
+''' 使い方   : ComCalHost.exe frmXxx [キー項目=値 ...]
+'''            ComCalHost.exe print clsPrintXxx [キー項目=値 ...] [抽出条件 ...]
+''' </summary>
+Public Module modStart
+
+    Public Const pub_conDbName As String = "CAL7SCHOOL.sdf"
+    Public Const pub_conTempDbName As String = "CAL7SCHOOL_TEMP.sdf"
+    Public pub_strPrintClass As String = ""
+    Public pub_strConditions As New List(Of String)
+
+    Public Sub Main(ByVal prm_args() As String)
+        Try
+            Application.EnableVisualStyles()
+            If prm_args.Length = 0 Then
+                Console.WriteLine("usage: ComCalHost frmXxx [field=value ...] | print clsPrintXxx [field=value ...] [condition ...]")
+                Exit Sub
+            End If
+
+            Dim key As clsShard.srtPrmKey = fncInitKey()
+            Dim strScreen As String = prm_args(0)
+            Dim intStart As Integer = 1
+            If strScreen = "print" Then
+                pub_strPrintClass = prm_args(1)
+                strScreen = "frmPrintHost"
+                intStart = 2
+            End If
+            '画面に渡すキー項目（項目名=値）と印刷の抽出条件
+            Dim boxKey As Object = key
+            For i As Integer = intStart To prm_args.Length - 1
+                Dim intEq As Integer = prm_args(i).IndexOf("="c)
+                Dim fld = If(intEq > 0, GetType(clsShard.srtPrmKey).GetField(prm_args(i).Substring(0, intEq)), Nothing)
+                If fld Is Nothing Then
+                    pub_strConditions.Add(prm_args(i))
+                Else
+                    fld.SetValue(boxKey, fncConvert(prm_args(i).Substring(intEq + 1), fld.FieldType))
+                End If
+            Next
+            key = CType(boxKey, clsShard.srtPrmKey)
+
+            Using frmMenu As New Form
+                frmMenu.Text = "ComCalHost"
+                Dim clsCom As New clsCommon
+                clsCom.subShowNextForm(frmMenu, strScreen, key, False)
+            End Using
+        Catch ex As clsShard.ThrowException
+            Console.Error.WriteLine(ex.strClassName & "." & ex.strMethodName & ": " & ex.Message)
+            Environment.ExitCode = 1
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 文字列を項目の型に変換する（列挙型は名前でも数値でもよい）
+    ''' </summary>
+    Public Function fncConvert(ByVal prm_value As String, ByVal prm_type As Type) As Object
+        If prm_type.IsEnum Then
+            Return [Enum].Parse(prm_type, prm_value)
+        End If
+        Return Convert.ChangeType(prm_value, prm_type, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
+    ''' キー情報と共通設定の初期化（フォルダはこのプログラムのフォルダの下）
+    ''' </summary>
+    Public Function fncInitKey() As clsShard.srtPrmKey
+        Dim key As New clsShard.srtPrmKey
+        Dim sep As String = IO.Path.DirectorySeparatorChar
+        key.exec_dir = AppDomain.CurrentDomain.BaseDirectory
+        If Not key.exec_dir.EndsWith(sep) Then key.exec_dir &= sep
+        key.asm_name = "ComCalHost"
+        key.data_dir = key.exec_dir & "data" & sep
+        key.pic_dir = key.data_dir & "pic" & sep
+        key.excel_dir = key.exec_dir & "Templates" & sep
+        key.db_name = pub_conDbName
+        key.user_nm = Environment.UserName
+        IO.Directory.CreateDirectory(key.pic_dir)
+
+        Dim clsDb As New clsDbMain
+        clsShard.pub_DbKind = clsEnum.e_db_kind.sqlcpt
+        subMakeDb(clsDb, key.data_dir & pub_conTempDbName, False)
+        subMakeDb(clsDb, key.data_dir & pub_conDbName, True)
+        clsShard.pub_CnStr = clsDb.fncGetConStr(clsEnum.e_db_kind.sqlcpt, key.data_dir & pub_conDbName, clsShard.pub_PkgInfo.pkg_db_password, clsEnum.e_con_kind.local_compact, key, True)
+        Return key
+    End Function
+
+    ''' <summary>
+    ''' データベースが無ければスキーマ（と必要な行）のスクリプトから作る
+    ''' </summary>
+    Private Sub subMakeDb(ByVal clsDb As clsDbMain, ByVal prm_path As String, ByVal prm_blnData As Boolean)
+        If IO.File.Exists(prm_path) Then Exit Sub
+        IO.File.Create(prm_path).Dispose()
+        Dim strSqlDir As String = AppDomain.CurrentDomain.BaseDirectory & "Sql" & IO.Path.DirectorySeparatorChar
+        Dim strFiles As New List(Of String) From {"CreateTables.sql"}
+        If prm_blnData Then strFiles.AddRange({"InitData.sql", "InitReport.sql"})
+        Dim strCnStr As String = clsDb.fncGetConStr(clsEnum.e_db_kind.sqlcpt, prm_path, clsShard.pub_PkgInfo.pkg_db_password, clsEnum.e_con_kind.local_compact, Nothing, True)
+        For Each strFile As String In strFiles
+            Dim strSql() As String = Text.RegularExpressions.Regex.Split(IO.File.ReadAllText(strSqlDir & strFile), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline).
+                Where(Function(s) s.Trim <> "").ToArray
+            clsDb.fncDbExec(strSql, strCnStr, Nothing, 1, 10, clsEnum.e_db_kind.sqlcpt)
+        Next
+    End Sub
+
+End Module

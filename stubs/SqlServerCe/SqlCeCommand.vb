@@ -1,0 +1,181 @@
+' SQL Server Compact (System.Data.SqlServerCe) の代替実装：SQLite（Mono.Data.Sqlite）上で動作する。
+Imports System.Data
+Imports System.Data.Common
+Imports System.Collections.Generic
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports Mono.Data.Sqlite
+
+Namespace System.Data.SqlServerCe
+
+    ''' <summary>
+    '''     コマンドの代替。実行のたびに CommandText を SQLite 用に書き換えて実行します。</summary>
+    Public Class SqlCeCommand
+        Inherits DbCommand
+
+        Private ReadOnly pri_cmd As New SqliteCommand()
+        Private pri_ceCon As SqlCeConnection
+        Private pri_ceTran As SqlCeTransaction
+
+        Public Sub New(Optional ByVal prm_sql As String = "", Optional ByVal prm_con As SqlCeConnection = Nothing)
+            CommandText = prm_sql
+            pri_ceCon = prm_con
+        End Sub
+
+        Public Overrides Property CommandText As String
+        Public Overrides Property CommandTimeout As Integer
+        Public Overrides Property CommandType As CommandType = CommandType.Text
+        Public Overrides Property DesignTimeVisible As Boolean
+        Public Overrides Property UpdatedRowSource As UpdateRowSource
+
+        Protected Overrides Property DbConnection As DbConnection
+            Get
+                Return pri_ceCon
+            End Get
+            Set(value As DbConnection)
+                pri_ceCon = CType(value, SqlCeConnection)
+            End Set
+        End Property
+
+        Protected Overrides Property DbTransaction As DbTransaction
+            Get
+                Return pri_ceTran
+            End Get
+            Set(value As DbTransaction)
+                pri_ceTran = CType(value, SqlCeTransaction)
+            End Set
+        End Property
+
+        Protected Overrides ReadOnly Property DbParameterCollection As DbParameterCollection
+            Get
+                Return pri_cmd.Parameters
+            End Get
+        End Property
+
+        ''' <summary>
+        '''     SQLite コマンドに接続・トランザクション・書き換えた SQL を渡します。
+        '''     書き換え後が空（SET 文など）なら False。</summary>
+        Private Function fncPrepare() As Boolean
+            pri_cmd.Connection = pri_ceCon.pri_con
+            pri_cmd.Transaction = If(pri_ceTran Is Nothing, Nothing, pri_ceTran.pri_tran)
+            pri_cmd.CommandText = clsTsqlConv.fncConv(CommandText)
+            Return pri_cmd.CommandText.Length > 0
+        End Function
+
+        Public Overrides Function ExecuteNonQuery() As Integer
+            If Not fncPrepare() Then Return 0
+            Try
+                Return pri_cmd.ExecuteNonQuery()
+            Catch ex As SqliteException When fncFitInsert(ex.Message)
+                Return pri_cmd.ExecuteNonQuery()
+            End Try
+        End Function
+
+        ''' <summary>
+        '''     列リストの無い INSERT INTO 表 SELECT … の値が表の列より少ないとき、先頭から値の数だけの
+        '''     列リストを付けます（残りの列は既定値）。付けたら True。</summary>
+        Private Function fncFitInsert(ByVal prm_msg As String) As Boolean
+            Dim mErr As Match = Regex.Match(prm_msg, "table (.+) has \d+ columns but (\d+) values were supplied")
+            Dim mIns As Match = Regex.Match(pri_cmd.CommandText, "^\s*INSERT\s+INTO\s+(\[[^\]]+\]|\S+)\s+SELECT", RegexOptions.IgnoreCase)
+            If Not mErr.Success OrElse Not mIns.Success Then Return False
+            Dim lstCol As New List(Of String)
+            Using cmd As New SqliteCommand("PRAGMA table_info([" & mErr.Groups(1).Value & "])", pri_cmd.Connection)
+                Using rd As SqliteDataReader = cmd.ExecuteReader()
+                    While lstCol.Count < CInt(mErr.Groups(2).Value) AndAlso rd.Read()
+                        lstCol.Add("[" & rd.GetString(1) & "]")
+                    End While
+                End Using
+            End Using
+            pri_cmd.CommandText = pri_cmd.CommandText.Insert(mIns.Groups(1).Index + mIns.Groups(1).Length, " (" & String.Join(", ", lstCol) & ")")
+            Return True
+        End Function
+
+        Public Overrides Function ExecuteScalar() As Object
+            If Not fncPrepare() Then Return Nothing
+            Return pri_cmd.ExecuteScalar()
+        End Function
+
+        Protected Overrides Function ExecuteDbDataReader(behavior As CommandBehavior) As DbDataReader
+            fncPrepare()
+            Return pri_cmd.ExecuteReader(behavior)
+        End Function
+
+        Public Overrides Sub Prepare()
+            fncPrepare()
+        End Sub
+
+        Public Overrides Sub Cancel()
+            pri_cmd.Cancel()
+        End Sub
+
+        Protected Overrides Function CreateDbParameter() As DbParameter
+            Return pri_cmd.CreateParameter()
+        End Function
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then pri_cmd.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    '''     データアダプタの代替（Fill に使う SelectCommand を作るだけ）。</summary>
+    Public Class SqlCeDataAdapter
+        Inherits DbDataAdapter
+
+        Public Sub New(ByVal prm_sql As String, ByVal prm_conStr As String)
+            SelectCommand = New SqlCeCommand(prm_sql, New SqlCeConnection(prm_conStr))
+        End Sub
+
+        Public Sub New(ByVal prm_cmd As SqlCeCommand)
+            SelectCommand = prm_cmd
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    '''     エンジンの代替。Shrink/Compact は SQLite の VACUUM で行います。</summary>
+    Public Class SqlCeEngine
+
+        Private ReadOnly pri_conStr As String
+
+        Public Sub New(ByVal prm_conStr As String)
+            pri_conStr = prm_conStr
+        End Sub
+
+        ''' <summary>
+        '''     空のデータベースファイルを作ります（既にあればエラー）。</summary>
+        Public Sub CreateDatabase()
+            Dim strPath As String = SqlCeConnection.fncGetPath(pri_conStr)
+            If File.Exists(strPath) Then Throw New IOException("データベースファイルが既に存在します。" & strPath)
+            File.Create(strPath).Dispose()
+        End Sub
+
+        ''' <summary>
+        '''     空き領域を詰めます。</summary>
+        Public Sub Shrink()
+            subVacuum("VACUUM")
+        End Sub
+
+        ''' <summary>
+        '''     最適化します。接続文字列を渡すとその Data Source へ最適化した複写を作ります。</summary>
+        Public Sub Compact(ByVal prm_destConStr As String)
+            If String.IsNullOrEmpty(prm_destConStr) Then
+                subVacuum("VACUUM")
+            Else
+                subVacuum("VACUUM INTO '" & SqlCeConnection.fncGetPath(prm_destConStr).Replace("'", "''") & "'")
+            End If
+        End Sub
+
+        Private Sub subVacuum(ByVal prm_sql As String)
+            Using con As SqliteConnection = SqlCeConnection.fncOpenSqlite(pri_conStr)
+                Using cmd As New SqliteCommand(prm_sql, con)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
