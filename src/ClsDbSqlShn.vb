@@ -289,6 +289,56 @@ Public Class clsDbSqlShn
                 strSQL += " ORDER BY A.食品群, A.食品コード, A.食品枝番 "
 
                 strSQL = String.Format(strSQL, w_strSQLWhere, w_strWhere(1))
+            Case clsEnum.e_data_kind.m_shnSeiMst3, clsEnum.e_data_kind.m_shnMst2
+                '食品群内の件数と空き番号(Where:食品群の値) m_shnSeiMst3:成分 m_shnMst2:食品
+                Dim strTbl As String = If(emGyoumuKind = clsEnum.e_data_kind.m_shnMst2, "M_食品", "M_食品成分")
+                Dim strGun As String = If(emGyoumuKind = clsEnum.e_data_kind.m_shnMst2, "食品群", "食品成分群")
+                Dim strCd As String = If(emGyoumuKind = clsEnum.e_data_kind.m_shnMst2, "食品コード", "食品成分コード")
+                strSQL = "SELECT COUNT(A.{2}) AS cnt " & Environment.NewLine
+                strSQL += ", CASE WHEN SUM(CASE WHEN A.{2} = 1 THEN 1 ELSE 0 END) = 0 THEN 1 " & Environment.NewLine
+                strSQL += "  ELSE MIN(CASE WHEN B.{2} IS NULL THEN A.{2} + 1 END) END AS 空番 " & Environment.NewLine
+                strSQL += "FROM {0} A LEFT JOIN {0} B ON B.{1} = A.{1} AND B.{2} = A.{2} + 1 " & Environment.NewLine
+                strSQL += "WHERE A.{1} = {3} "
+                strSQL = String.Format(strSQL, strTbl, strGun, strCd, Val(w_strWhere(0)))
+            Case clsEnum.e_data_kind.m_shnMst1, clsEnum.e_data_kind.m_shnMst3, clsEnum.e_data_kind.m_shnMst5
+                '食品(名称・成分・アレルギー有無付き) Select:栄養価項目(","始まり)
+                strSQL = "SELECT M_食品.*, SE.食品名, SE.成分表フラグ, SE.小分類コード " & Environment.NewLine
+                strSQL += ", CASE WHEN SB.週報分類名 IS NULL THEN '' ELSE SB.週報分類名 END [週報分類名] " & Environment.NewLine
+                strSQL += ", CASE WHEN KS.食品構成名 IS NULL THEN '' ELSE KS.食品構成名 END [食品構成名] " & Environment.NewLine
+                strSQL += ", CASE WHEN SC.産地名 IS NULL THEN '' ELSE SC.産地名 END [産地名] " & Environment.NewLine
+                strSQL += ", CASE WHEN SP.支払分類名 IS NULL THEN '' ELSE SP.支払分類名 END [支払分類名] " & Environment.NewLine
+                strSQL += ", M_食品.発注業者コード [業者コード] " & Environment.NewLine
+                strSQL += ", CASE WHEN GY.業者名 IS NULL THEN '' ELSE GY.業者名 END [業者名] " & Environment.NewLine
+                strSQL += ", CASE WHEN GY.業者略称 IS NULL THEN '' ELSE GY.業者略称 END [業者略称] " & Environment.NewLine
+                strSQL += ", CASE WHEN EXISTS (SELECT * FROM M_アレルギー食品 AL WHERE AL.食品群 = M_食品.食品群 AND AL.食品コード = M_食品.食品コード AND AL.食品枝番 = M_食品.食品枝番) THEN 1 ELSE 0 END [アレルギーフラグ] " & Environment.NewLine
+                strSQL += ", CASE WHEN EXISTS (SELECT * FROM M_複合食品 FK INNER JOIN M_アレルギー食品 AL ON AL.食品群 = FK.構成食品群 AND AL.食品コード = FK.構成食品コード AND AL.食品枝番 = FK.構成食品枝番 "
+                strSQL += "WHERE FK.食品群 = M_食品.食品群 AND FK.食品コード = M_食品.食品コード AND FK.食品枝番 = M_食品.食品枝番) THEN 1 ELSE 0 END [複合食品アレルギーフラグ] " & Environment.NewLine
+                strSQL += w_strSelect(0) & Environment.NewLine
+                strSQL += "FROM M_食品 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_食品成分 SE ON SE.食品成分群 = M_食品.食品成分群 AND SE.食品成分コード = M_食品.食品成分コード AND SE.食品成分枝番 = M_食品.食品成分枝番 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_週報分類 SB ON SB.週報分類コード = M_食品.週報分類コード " & Environment.NewLine
+                strSQL += "LEFT JOIN M_食品構成 KS ON KS.食品構成グループコード = 0 AND KS.食品構成コード = M_食品.食品構成コード " & Environment.NewLine
+                strSQL += "LEFT JOIN M_産地 SC ON SC.産地コード = M_食品.産地コード " & Environment.NewLine
+                strSQL += "LEFT JOIN M_支払分類 SP ON SP.支払分類コード = M_食品.支払分類コード " & Environment.NewLine
+                strSQL += "LEFT JOIN M_業者 GY ON GY.業者コード = M_食品.発注業者コード " & Environment.NewLine
+                strSQL += w_strSQLWhere
+                strSQL += "ORDER BY M_食品.食品群, M_食品.食品コード, M_食品.食品枝番 "
+            Case clsEnum.e_data_kind.m_shnMst6
+                '食品アレルギー
+                strSQL = "SELECT * FROM M_アレルギー食品 " & Environment.NewLine & w_strSQLWhere
+                strSQL += "ORDER BY 食品群, 食品コード, 食品枝番, アレルギー項目コード "
+            Case clsEnum.e_data_kind.m_shnMst8
+                '食品構成割当(食品構成名付き)
+                strSQL = "SELECT M_食品構成割当.*, KS.食品構成名 FROM M_食品構成割当 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_食品構成 KS ON KS.食品構成グループコード = M_食品構成割当.食品構成グループコード AND KS.食品構成コード = M_食品構成割当.食品構成コード " & Environment.NewLine
+                strSQL += w_strSQLWhere
+                strSQL += "ORDER BY M_食品構成割当.食品群, M_食品構成割当.食品コード, M_食品構成割当.食品枝番, M_食品構成割当.食品構成グループコード "
+            Case clsEnum.e_data_kind.m_shnMst9
+                '食品業者割当(業者略称付き)
+                strSQL = "SELECT M_食品業者割当.*, GY.業者略称 FROM M_食品業者割当 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_業者 GY ON GY.業者コード = M_食品業者割当.業者コード " & Environment.NewLine
+                strSQL += w_strSQLWhere
+                strSQL += "ORDER BY M_食品業者割当.食品群, M_食品業者割当.食品コード, M_食品業者割当.食品枝番, M_食品業者割当.発注グループ番号 "
         End Select
 
         Return strSQL

@@ -362,8 +362,8 @@ Partial Public Class clsCommon
                                           ByVal prm_shokushuKbn As Integer, _
                                           ByVal prm_edaNo As Integer, _
                                           ByVal prm_konday As String, _
-                                          ByVal prm_ryoriNo As Integer, _
-                                          ByVal prm_sys_netu_umu As Boolean, _
+                                          Optional ByVal prm_ryoriNo As Integer = -1, _
+                                          Optional ByVal prm_sys_netu_umu As Boolean = False, _
                                           Optional ByRef prm_hitoriBunG As Double = 0, _
                                           Optional ByRef prm_konkind As e_kon_kind = e_kon_kind.yotei, _
                                           Optional ByVal prm_Zanshoku_flg As e_zanshoku = e_zanshoku.no, _

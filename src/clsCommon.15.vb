@@ -640,7 +640,7 @@ Partial Public Class clsCommon
     Public Function fncGetKojinDt(ByVal prm_sisetu As Integer, _
                                          ByVal prm_date As String, _
                                          ByVal prm_taisyo_komi As Boolean, _
-                                         ByVal prm_spot_komi As Boolean, _
+                                         Optional ByVal prm_spot_komi As Boolean = False, _
                                          Optional ByVal prm_rireki_ari As Boolean = True, _
                                          Optional ByVal prm_kyuusyoku_flg As Integer = -1, _
                                          Optional ByVal prm_kojin_code As Integer = 0, _

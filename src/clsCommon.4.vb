@@ -409,7 +409,7 @@ Partial Public Class clsCommon
     End Sub
 
     Public Function fncGetEiyoka(ByVal prm_eiyoka_inf() As clsShard.srtEiyoka, ByVal prm_shn_gun As String, ByVal prm_shn_cd As String, _
-                                ByVal prm_shn_eda As String, ByVal prm_hitori_g As Double, ByVal prm_netu_flg As Boolean, ByVal prm_sys_netu_umu As Boolean, Optional ByVal prm_strWhere As String = "") As Double()
+                                ByVal prm_shn_eda As String, ByVal prm_hitori_g As Double, Optional ByVal prm_netu_flg As Boolean = False, Optional ByVal prm_sys_netu_umu As Boolean = False, Optional ByVal prm_strWhere As String = "") As Double()
 
         Dim db As New clsDbMain
 

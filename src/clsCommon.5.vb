@@ -26,8 +26,8 @@ Partial Public Class clsCommon
     ''' </history>
     Public Function fncGetKonEiyoka(ByVal prm_eiyoka_inf() As clsShard.srtEiyoka, ByVal prm_schoolNo As Integer _
                                     , ByVal prm_timeKbn As Integer, ByVal prm_shokushuKbn As Integer, ByVal prm_edaNo As Integer _
-                                    , ByVal prm_konday As String, ByVal prm_ryoriNo As Integer _
-                                    , ByVal prm_sys_netu_umu As Boolean, Optional ByRef prm_hitoriBunG As Double = 0 _
+                                    , ByVal prm_konday As String, Optional ByVal prm_ryoriNo As Integer = -1 _
+                                    , Optional ByVal prm_sys_netu_umu As Boolean = False, Optional ByRef prm_hitoriBunG As Double = 0 _
                                     , Optional ByRef prm_konkind As clsEnum.e_kon_kind = clsEnum.e_kon_kind.yotei _
                                     , Optional ByVal prm_Zanshoku_flg As clsEnum.e_zanshoku = clsEnum.e_zanshoku.no, Optional ByVal prm_strTblNm_Pre As String = "") As Double()
         Dim work As New clsDbMain '独自instance作成
@@ -155,7 +155,7 @@ Partial Public Class clsCommon
     Public Function fncGetGenEiyoka(ByVal prm_eiyoka_inf() As clsShard.srtEiyoka _
                                      , ByVal prm_genNo As Integer, ByVal prm_konMonth As String, ByVal prm_timeKbn As Integer _
                                      , ByVal prm_shokushuKbn As Integer, ByVal prm_edaNo As Integer, ByVal prm_konNo As Integer _
-                                     , ByVal prm_ryoriNo As Integer, ByVal prm_sys_netu_umu As Boolean _
+                                     , Optional ByVal prm_ryoriNo As Integer = -1, Optional ByVal prm_sys_netu_umu As Boolean = False _
                                      , Optional ByRef prm_hitoriBunG As Double = 0 _
                                      , Optional ByVal prm_strTblNm_Pre As String = "" _
                                      , Optional ByVal prm_kozukeNo As Integer = 0 _
@@ -259,8 +259,8 @@ Partial Public Class clsCommon
     ''' </summary>
     Public Function fncGetKokuruiEiyoka(ByVal prm_eiyoka_inf() As clsShard.srtEiyoka, ByVal prm_schoolNo As Integer _
                                     , ByVal prm_timeKbn As Integer, ByVal prm_shokushuKbn As Integer, ByVal prm_edaNo As Integer _
-                                    , ByVal prm_konday As String, ByVal prm_ryoriNo As Integer _
-                                    , ByVal prm_sys_netu_umu As Boolean _
+                                    , ByVal prm_konday As String, Optional ByVal prm_ryoriNo As Integer = -1 _
+                                    , Optional ByVal prm_sys_netu_umu As Boolean = False _
                                     , Optional ByRef prm_konkind As clsEnum.e_kon_kind = clsEnum.e_kon_kind.yotei _
                                     , Optional ByVal prm_Zanshoku_flg As clsEnum.e_zanshoku = clsEnum.e_zanshoku.no) As Double()
 

@@ -209,7 +209,7 @@ Partial Public Class clsCommon
     '	機能：端数処理を行う
     '	返り値：処理が終了したら、計算結果の数字を返す。
     '	更新履歴：　2007/8/8　作成
-    Public Function fncHasuShori(ByVal prm_HasuMode As clsEnum.e_hasu_mode, ByVal prm_decInput As Decimal, ByVal prm_intYuketa As Integer) As Decimal
+    Public Function fncHasuShori(ByVal prm_HasuMode As clsEnum.e_hasu_mode, ByVal prm_decInput As Decimal, Optional ByVal prm_intYuketa As Integer = 0) As Decimal
 
         Dim dblRate As Decimal
         Dim decJyo As Decimal

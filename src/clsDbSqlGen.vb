@@ -62,6 +62,22 @@ Public Class clsDbSqlGen
                 strSql = strSql & "ORDER BY 献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号"
                 strSql = String.Format(strSql, TableName, strWhere)
 
+            Case clsEnum.e_data_kind.k_gen9, clsEnum.e_data_kind.k_gen10, clsEnum.e_data_kind.k_gen29
+                '原案一覧(料理単位) k_gen10:献立日(反映年月日)付き k_gen29:食種略称・時間区分略称付き
+                Dim TableName As String = If(arrTblNm(0).Length > 0, arrTblNm(0), "T_献立基本料理")
+                strSql = "SELECT KBR.* "
+                strSql = strSql & ", CASE WHEN KBT.反映年月日 IS NULL OR LEN(KBT.反映年月日) < 8 THEN KBR.献立年月 + '01' ELSE KBT.反映年月日 END [献立日] "
+                strSql = strSql & ", CASE WHEN SY.食種略称 IS NULL THEN '' ELSE SY.食種略称 END [食種略称] "
+                strSql = strSql & ", CASE WHEN TK.時間区分略称 IS NULL THEN '' ELSE TK.時間区分略称 END [時間区分略称] "
+                strSql = strSql & "FROM {0} KBR "
+                strSql = strSql & "LEFT JOIN T_献立基本 KBT ON KBT.献立原案番号 = KBR.献立原案番号 AND KBT.献立年月 = KBR.献立年月 AND KBT.時間区分 = KBR.時間区分 "
+                strSql = strSql & " AND KBT.食種区分 = KBR.食種区分 AND KBT.献立枝番 = KBR.献立枝番 AND KBT.献立番号 = KBR.献立番号 "
+                strSql = strSql & "LEFT JOIN M_食種 SY ON SY.食種区分 = KBR.食種区分 "
+                strSql = strSql & "LEFT JOIN M_時間区分 TK ON TK.時間区分 = KBR.時間区分 "
+                strSql = strSql & "{1} "
+                strSql = strSql & "ORDER BY KBR.献立年月, KBR.時間区分, KBR.食種区分, KBR.献立枝番, KBR.献立番号, KBR.料理番号"
+                strSql = String.Format(strSql, TableName, strWhere)
+
             Case clsEnum.e_data_kind.k_gen3
 
                 '食品成分を除き、同一の食品の考え方を使用しない

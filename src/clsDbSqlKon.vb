@@ -72,6 +72,11 @@ Public Class clsDbSqlKon
                 strReturnSql = strReturnSql & "ORDER BY 施設番号, 時間区分, 食種区分, 献立枝番, 献立日"
                 strReturnSql = String.Format(strReturnSql, strTNm, strWhere)
 
+            Case clsEnum.e_data_kind.k_yotei30, clsEnum.e_data_kind.k_jisseki30
+                '献立一覧(料理単位) Tbl:T_献立予定料理/T_献立実績料理
+                strReturnSql = "SELECT KR.* FROM " & strTblNm(0) & " KR " & Environment.NewLine & _
+                               strWhere.Replace(strTblNm(0) & ".", "KR.") & Environment.NewLine & _
+                               "ORDER BY KR.献立日, KR.施設番号, KR.時間区分, KR.食種区分, KR.献立枝番, KR.料理番号"
             Case clsEnum.e_data_kind.k_kon_data_shokuzai
 
                 strReturnSql = "SELECT KR.料理番号, KS.連番, KS.個付番号 " '連番追加2012/04/06

@@ -31,7 +31,7 @@ Public Class clsDbSqlNm
         strWhrKariJoken = If(strWhr(0).Length > 0, _
                              "WHERE " + strWhr(0) + System.Environment.NewLine, "")
         Select Case emGyoumuKind
-            Case e_data_kind.m_shisetsu_sel     'M_施設テーブル名称取得用
+            Case e_data_kind.m_shisetsu_sel, e_data_kind.n_sisetu     'M_施設テーブル名称取得用
                 sql = _
                     "SELECT {0} AS KEY1, {2} +':'+ 施設名 AS 施設名 " + System.Environment.NewLine + _
                     "FROM M_施設 " + System.Environment.NewLine + _
@@ -39,19 +39,19 @@ Public Class clsDbSqlNm
                     "ORDER BY 施設番号" + System.Environment.NewLine
                 M具体系 = dbMain.fncGetSqlStr("施設番号", 2)
                 sql = String.Format(sql, strSel(0), strWhrKariJoken, M具体系)
-            Case e_data_kind.m_konrei_sel     '献立枝番取得用
+            Case e_data_kind.m_konrei_sel, e_data_kind.n_eda     '献立枝番取得用
                 sql = "SELECT 献立枝番 AS KEY1, STR(献立枝番,2) +':'+ 献立枝番名 AS 枝番名 " + System.Environment.NewLine + _
                       "FROM M_献立枝番 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 献立枝番 " + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_konrei_genan_sel     '献立原案テーブル名称取得用
+            Case e_data_kind.m_konrei_genan_sel, e_data_kind.n_genkbn     '献立原案テーブル名称取得用
                 sql = "SELECT 献立原案番号 AS KEY1, 献立原案名 " + System.Environment.NewLine + _
                       " FROM M_献立原案番号 " + System.Environment.NewLine + _
                       "{0} " + _
                       " ORDER BY 献立原案番号" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_shisetsu_syokushu_sel    '予定献立 所外食の食種取得用
+            Case e_data_kind.m_shisetsu_syokushu_sel, e_data_kind.n_shokusyu    '予定献立 所外食の食種取得用
                 If (IsNothing(strWhrKariJoken) Or strWhrKariJoken.Length = 0) Then
                     strWhrKariJoken = strWhrKariJoken + "WHERE"
                 Else
@@ -65,7 +65,7 @@ Public Class clsDbSqlNm
                     "{0} " + _
                     "ORDER BY A.表示順 " + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_shisetsu_syokushu_cmb    '食種名コンボボックス用
+            Case e_data_kind.m_shisetsu_syokushu_cmb, e_data_kind.n_shokusyu_hatyu    '食種名コンボボックス用
                 If (IsNothing(strWhrKariJoken) Or strWhrKariJoken.Length = 0) Then
                     strWhrKariJoken = strWhrKariJoken + "WHERE"
                 Else
@@ -91,19 +91,19 @@ Public Class clsDbSqlNm
                     "    ON b.食種区分 = c.食種区分 " + System.Environment.NewLine + _
                     " ORDER BY b.ソート順 " + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_syokushu_sel    '食種表(集約設定)
+            Case e_data_kind.m_syokushu_sel, e_data_kind.n_shokusyu_mst    '食種表(集約設定)
                 sql = "SELECT 食種区分 AS KEY1, STR(食種区分,3) +':'+ 食種名 AS 食種名 " + System.Environment.NewLine + _
                       "FROM M_食種 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 食種区分 " + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_sisetsu_category_sel     '施設区分取得用
+            Case e_data_kind.m_sisetsu_category_sel, e_data_kind.n_sisetukbn     '施設区分取得用
                 sql = "SELECT 施設区分 AS KEY1, 施設区分名 " + System.Environment.NewLine + _
                       "FROM M_施設区分 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 施設区分" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_shisetsu_jikan_sel   '予定献立 所外食の時間区分取得用
+            Case e_data_kind.m_shisetsu_jikan_sel, e_data_kind.n_timekbn   '予定献立 所外食の時間区分取得用
                 strWhrKariJoken = Replace(strWhrKariJoken, "M_施設時間", "A")
                 sql = "SELECT B.時間区分 AS KEY1, B.時間区分名 " + System.Environment.NewLine + _
                       "FROM M_施設時間 A INNER JOIN M_時間区分 B " + System.Environment.NewLine + _
@@ -111,13 +111,13 @@ Public Class clsDbSqlNm
                       "{0} " + _
                       "ORDER BY B.時間区分" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_gyousha_sel          'M_業者テーブル名称取得用
+            Case e_data_kind.m_gyousha_sel, e_data_kind.n_gyousha          'M_業者テーブル名称取得用
                 sql = "SELECT 業者コード AS KEY1, STR(業者コード,3) +':'+ 業者名 AS 業者名 " + System.Environment.NewLine + _
                     "FROM M_業者 " + System.Environment.NewLine + _
                     "{0} " + _
                     "ORDER BY 業者コード " + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_gyousha_mei_sel          'M_業者テーブル名称取得用(業者略称)
+            Case e_data_kind.m_gyousha_mei_sel, e_data_kind.n_gyousha_rnm          'M_業者テーブル名称取得用(業者略称)
                 sql = "SELECT 業者コード AS KEY1, STR(業者コード,3) +':'+ 業者略称 AS 業者名 " + System.Environment.NewLine + _
                     "FROM M_業者 " + System.Environment.NewLine + _
                     "{0} " + _
@@ -129,7 +129,7 @@ Public Class clsDbSqlNm
                       "{0} " + _
                       "ORDER BY 小分類コード" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_syokuhin_kousei_sel  'M_食品構成テーブル名称取得用
+            Case e_data_kind.m_syokuhin_kousei_sel, e_data_kind.n_shnksi  'M_食品構成テーブル名称取得用
                 sql = "SELECT 食品構成コード AS KEY1, 食品構成名 " + System.Environment.NewLine + _
                       "FROM M_食品構成 " + System.Environment.NewLine + _
                       "{0} " + _
@@ -151,25 +151,25 @@ Public Class clsDbSqlNm
                       "{0} " + _
                       "ORDER BY 食品成分群, 食品成分コード" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_sisand_sel           'M_食品テーブル名称取得用
+            Case e_data_kind.m_sisand_sel, e_data_kind.n_Yobina           'M_食品テーブル名称取得用
                 sql = "SELECT 呼び名 AS KEY1, 呼び名 " + System.Environment.NewLine + _
                       "FROM M_食品 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 食品群, 食品コード, 食品枝番" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_ko_tani_sel          'M_個付単位テーブル名称取得用
+            Case e_data_kind.m_ko_tani_sel, e_data_kind.n_koduke_tani          'M_個付単位テーブル名称取得用
                 sql = "SELECT 個付単位コード AS KEY1, 個付単位名 " + System.Environment.NewLine + _
                       " FROM M_個付単位 " + System.Environment.NewLine + _
                       "{0} " + _
                       " ORDER BY 個付単位コード ASC" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_gakunen_sel          'M_学年クラステーブル名称取得用
+            Case e_data_kind.m_gakunen_sel, e_data_kind.n_gakunen          'M_学年クラステーブル名称取得用
                 sql = "SELECT 学年番号 AS KEY1, 学年名 " + System.Environment.NewLine + _
                       "FROM M_学年クラス " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 施設番号, 学年番号, クラス番号" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_syzm_sel             'M_施設テーブル名称取得用
+            Case e_data_kind.m_syzm_sel, e_data_kind.n_sisetu_rnm             'M_施設テーブル名称取得用
                 sql = "SELECT 施設番号 AS KEY1, STR(施設番号,2) +':'+ 施設略称 AS 施設略称 " + System.Environment.NewLine + _
                       "FROM M_施設 " + System.Environment.NewLine + _
                       "{0} " + _
@@ -181,55 +181,62 @@ Public Class clsDbSqlNm
                       "{0} " + _
                       "ORDER BY 表示順" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_chourikeitai_Dsel     'M_調理形態テーブル大分類のKEYと名称を取得
+            Case e_data_kind.n_chourikeitai     '調理形態名称取得用(Select:KEY1項目 未指定時は調理形態名を表示)
+                sql = "SELECT {0} AS KEY1, {1}, {2} " + System.Environment.NewLine + _
+                      "FROM M_調理形態 " + System.Environment.NewLine + _
+                      "{3} " + _
+                      "ORDER BY 表示順" + System.Environment.NewLine
+                sql = String.Format(sql, If(strSel(0).Length > 0, strSel(0), "表示順"), If(strSel(0).Length > 0, "調理形態表示名", "調理形態名"), _
+                                    If(strSel(0).Length > 0, "調理形態名", "調理形態表示名"), strWhrKariJoken)
+            Case e_data_kind.m_chourikeitai_Dsel, e_data_kind.n_chori_dai     'M_調理形態テーブル大分類のKEYと名称を取得
                 sql = "SELECT 調理形態大分類 AS KEY1, 調理形態表示名 " + System.Environment.NewLine + _
                       "FROM M_調理形態 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 表示順" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_chourikeitai_Ssel     'M_調理形態テーブル小分類のKEYと名称を取得
+            Case e_data_kind.m_chourikeitai_Ssel, e_data_kind.n_chori_sho     'M_調理形態テーブル小分類のKEYと名称を取得
                 sql = "SELECT 調理形態小分類 AS KEY1, 調理形態表示名 " + System.Environment.NewLine + _
                       "FROM M_調理形態 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 表示順" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_ryouritorokukubun_sel 'M_料理区分テーブル名称取得用
+            Case e_data_kind.m_ryouritorokukubun_sel, e_data_kind.n_ryo_kbn 'M_料理区分テーブル名称取得用
                 sql = "SELECT 料理区分 AS KEY1, 料理区分名 " + System.Environment.NewLine + _
                       " FROM M_料理区分 " + System.Environment.NewLine + _
                       "{0} " + _
                       " ORDER BY 料理区分 ASC" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_zairyou_sel          'M_材料テーブル名称取得用
+            Case e_data_kind.m_zairyou_sel, e_data_kind.n_zai_kbn          'M_材料テーブル名称取得用
                 sql = "SELECT 材料区分 AS KEY1, 材料名 " + System.Environment.NewLine + _
                       " FROM M_材料 " + System.Environment.NewLine + _
                       "{0} " + _
                       " ORDER BY 材料区分 ASC" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_kogurishu_sel        'M_個付設定テーブル名称取得用
+            Case e_data_kind.m_kogurishu_sel, e_data_kind.n_koduke_settei        'M_個付設定テーブル名称取得用
                 sql = "SELECT 個付番号 AS KEY1, 個付表示名 " + System.Environment.NewLine + _
                       " FROM M_個付設定 " + System.Environment.NewLine + _
                       "{0} " + _
                       " ORDER BY 個付番号 ASC" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_ryouri_sel           'M_料理テーブル名称取得用
+            Case e_data_kind.m_ryouri_sel, e_data_kind.n_ryouri           'M_料理テーブル名称取得用
                 sql = "SELECT 料理番号 AS KEY1, STR(料理番号,3) +':'+ 料理名 AS 料理名  " + System.Environment.NewLine + _
                       " FROM M_料理 " + System.Environment.NewLine + _
                       "{0} " + _
                       " ORDER BY 料理番号 ASC" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_ryouri_sel_ch           'M_料理テーブル名称取得用
+            Case e_data_kind.m_ryouri_sel_ch, e_data_kind.n_ryouri2           'M_料理テーブル名称取得用
                 sql = "SELECT 料理番号 AS KEY1, STR(料理番号,4) +':'+ 料理名 AS 料理名  " + System.Environment.NewLine + _
                       " FROM M_料理 " + System.Environment.NewLine + _
                       "{0} " + _
                       " ORDER BY 料理番号 ASC" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_shiharai_bunrui_sel 'M_支払分類テーブル名称取得用
+            Case e_data_kind.m_shiharai_bunrui_sel, e_data_kind.n_siharaibun 'M_支払分類テーブル名称取得用
                 sql = "SELECT 支払分類コード AS KEY1, 支払分類名 " + System.Environment.NewLine + _
                       "FROM M_支払分類 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 支払分類コード" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_shisetsu_sGrp_sel 'グループ列の表示名称設定
+            Case e_data_kind.m_shisetsu_sGrp_sel, e_data_kind.n_hatyu_grp_name 'グループ列の表示名称設定
                 Dim dtData As DataTable
                 dtData = dbMain.fncGetQueryData("SELECT * FROM M_施設 ORDER BY 発注グループ番号, 施設番号", "", e_db_kind.main_db)
                 Try
@@ -273,14 +280,14 @@ Public Class clsDbSqlNm
                     End If
                 End Try
 
-            Case e_data_kind.m_shokuhin_kousei_group_sel    'M_食品構成グループテーブル名称取得
+            Case e_data_kind.m_shokuhin_kousei_group_sel, e_data_kind.n_shnksi_grp    'M_食品構成グループテーブル名称取得
                 sql = "SELECT 食品構成グループコード AS KEY1, STR(食品構成グループコード,3) + ':' + 食品構成グループ名 AS [食品構成グループ名] " + System.Environment.NewLine + _
                     "FROM M_食品構成グループ " + System.Environment.NewLine + _
                     "{0} " + _
                     "ORDER BY 食品構成グループコード" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
 
-            Case e_data_kind.m_shisetsu_syokushu_kubun_sel    'M_施設入所者区分コンボボックス名称取得用
+            Case e_data_kind.m_shisetsu_syokushu_kubun_sel, e_data_kind.n_nyushosyakbn    'M_施設入所者区分コンボボックス名称取得用
                 strWhrKariJoken = Replace(strWhrKariJoken, "M_施設入所者", "A")
                 sql = "SELECT B.入所者区分 AS KEY1, STR(B.入所者区分,1) + ':' + B.入所者区分名 [名称] " + System.Environment.NewLine + _
                       "FROM M_施設入所者 A INNER JOIN M_入所者区分 B " + System.Environment.NewLine + _
@@ -288,20 +295,20 @@ Public Class clsDbSqlNm
                       "{0} " + _
                       "ORDER BY A.入所者区分 " + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_buil_syokushu_kubun_sel    'M_棟コンボボックス名称取得用
+            Case e_data_kind.m_buil_syokushu_kubun_sel, e_data_kind.n_byoutou_byou    'M_棟コンボボックス名称取得用
                 sql = "SELECT 棟番号 AS KEY1, STR(棟番号,2) + ':' + 名称 [名称]" + System.Environment.NewLine + _
                       "FROM M_棟 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 表示順" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
-            Case e_data_kind.m_room_syokushu_kubun_sel    'M_部屋コンボボックス名称取得用
+            Case e_data_kind.m_room_syokushu_kubun_sel, e_data_kind.n_byoutou_heya    'M_部屋コンボボックス名称取得用
                 sql = "SELECT 部屋番号 AS KEY1, STR(部屋番号,2) + ':' + 名称 [名称]  " + System.Environment.NewLine + _
                       "FROM M_棟 " + System.Environment.NewLine + _
                       "{0} " + _
                       "ORDER BY 表示順" + System.Environment.NewLine
                 sql = String.Format(sql, strWhrKariJoken)
 
-            Case e_data_kind.m_yotei_konrei_gennsann_kubun_sel   '献立原案テーブル名称取得用
+            Case e_data_kind.m_yotei_konrei_gennsann_kubun_sel, e_data_kind.n_base_kon_no   '献立原案テーブル名称取得用
 
                 sql = "SELECT 献立原案番号 AS KEY1, STR(献立原案番号,2) [名称] " + System.Environment.NewLine + _
                       "FROM ( SELECT 献立原案番号 FROM T_献立基本 GROUP BY 献立原案番号) A " + System.Environment.NewLine + _

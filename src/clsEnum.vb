@@ -1346,6 +1346,7 @@ Public Class clsEnum
         h_hosyu_file = 60   'allと同じ
         Kind_Kyodo = 30     'shn1と同じ(食品コード指定)
         Kind_All = 31       'shn2と同じ(全て)
+        dkrecl_data = 60    'allと同じ(データ復元)
     End Enum
 
     Public Enum e_save_mode

@@ -242,7 +242,7 @@ Public Class clsHPrintSesshuList_M
             'SQL-WHERE句 食品テーブル名＋食品存在フラグ
             strTableNm = "T_献立" & pro_strKonKind(CInt(pri_srtCdtn.intKonKind)) & "食品"
             strSQL = pro_clsHPrintFunc.fncGetSqlWhere(strTableNm, pri_srtCdtn.srtShisetsu.intNo, _
-                                                          pri_srtCdtn.srtDate.strS, pri_srtCdtn.srtDate.strE, pri_srtCdtn.srtShokushu.intNo, pri_srtCdtn.srtEda.intNo, Nothing)
+                                                          pri_srtCdtn.srtDate.strS, pri_srtCdtn.srtDate.strE, pri_srtCdtn.srtShokushu.intNo, pri_srtCdtn.srtEda.intNo)
             'SQL-WHERE句.ロット番号追加
             If pri_srtCdtn.intKonKind = clsEnum.e_kon_kind.yotei Then
                 ' Only the planned menu is limited to lot number 0. The clause is added to the

@@ -525,7 +525,7 @@ Partial Public Class frmBaseEditKonAdjJsk
     ''' 項目列定義
     ''' </summary>
     ''' <param name="prm_key">鍵紐付きフラグ値(必須)</param>
-    Public Sub subSetColNo( _
+    Public Overrides Sub subSetColNo( _
                             ByVal prm_key As Integer, _
                             ByVal prm_ryo_shn_inf As Integer, _
                             ByVal prm_s_tani_no As Integer, _
@@ -564,51 +564,6 @@ Partial Public Class frmBaseEditKonAdjJsk
                             Optional ByVal prm_zan_zansyoku_kg As Integer = -99, _
                             Optional ByVal prm_zan_zanshoku_ritu As Integer = -99)
         Dim intCnt As Integer
-
-        ' Each column index is stored as given. Optional ones the caller leaves out stay at -99.
-        With e_col_no
-            .key = prm_key                      '鍵紐付きフラグ値(必須)
-            .ryo_shn_inf = prm_ryo_shn_inf
-            .s_tani_no = prm_s_tani_no
-            .s_tani_name = prm_s_tani_name
-            .s_tani_kanzan = prm_s_tani_kanzan
-            .s_tani_tanka = prm_s_tani_tanka
-            .k_h_g = prm_k_h_g
-            .k_naiyo = prm_k_naiyo
-            .k_tanka = prm_k_tanka
-
-            .no = prm_no
-            .shn_ico = prm_shn_ico
-            .ryo_ico = prm_ryo_ico
-            .ryo_no = prm_ryo_no
-            .name = prm_name
-            .kozuke = prm_kozuke
-            .netusonn = prm_netusonn
-            .haiki = prm_haiki
-            .h_bun1_start = prm_hitori_start
-            .cut_cd = prm_cut_cd
-            .cut_name = prm_cut_name
-            .gyo_cd = prm_gyo_cd
-            .gyo_name = prm_gyo_name
-            .tanka = prm_tanka
-            .tanka_tani = prm_tanka_tani
-            .tyouri_siji_txt = prm_tyouri_siji_txt
-            .tyouri_siji_btn = tyouri_siji_btn
-
-            .eiyoka_hitori = prm_eiyoka_hitori
-            .eiyoka_start = prm_eiyoka_start
-            'Renewal.V4.1.0.0 Start
-            .htu_start = prm_htu_start
-            .nhn_start = prm_nhn_start
-            .nhn_money = prm_nhn_money
-            'Renewal.V4.1.0.0 End
-            .sanchi_cd = prm_sanchi_cd
-            .sanchi_name = prm_sanchi_name
-            .biko = prm_biko
-            .zan_dekiagari_kg = prm_zan_dekiagari_kg
-            .zan_zansyoku_kg = prm_zan_zansyoku_kg
-            .zan_zanshoku_ritu = prm_zan_zanshoku_ritu
-        End With
 
         ' There are five per-person groups, each five columns wide, and the use column sits three
         ' columns into its group. With h_bun1_start = 10, the groups start at 10, 15, 20, 25 and

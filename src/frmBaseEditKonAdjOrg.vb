@@ -119,18 +119,10 @@ Public Class frmBaseEditKonAdjOrg
     Protected pro_intHitoriColStart(4) As Integer
     Protected pro_intUseColStart(4) As Integer
     Protected pro_BtnCol(4) As srtBtnCol                'タブ毎の表示列
-    Private pri_KonKind As e_kon_kind
 #End Region
 
     ''' <summary>献立種別(0 のときは呼出し元のキーのまま)</summary>
-    Public Property Prp_KonKind() As e_kon_kind
-        Get
-            Return pri_KonKind
-        End Get
-        Set(ByVal value As e_kon_kind)
-            pri_KonKind = value
-        End Set
-    End Property
+    Public Property Prp_KonKind As e_kon_kind
 
 #Region "初期処理"
     ''' <summary>
@@ -138,9 +130,9 @@ Public Class frmBaseEditKonAdjOrg
     ''' </summary>
     Protected Overrides Sub subOvrInitFirst()
         Try
-            If pri_KonKind > 0 Then pro_srtPrmkey.kon_kind = pri_KonKind
-            spdList.subSetInit(e_spd_op_mode.nomal, False, 0, True, False, -1, -1, -1, -1, 20, _
-                True, True, True, Nothing, False, False, 2, True, False, True, True, False, 0, True, False, False, False, False)
+            If Prp_KonKind > 0 Then pro_srtPrmkey.kon_kind = Prp_KonKind
+            spdList.subSetInit(e_spd_op_mode.nomal, False, 0, True, False, -1, -1, -1, 2, 20, _
+                True, True, True, Nothing, False, False, e_col_no.ryo_ico, True, False, True, True, False, 0, True, False, False, False, False)
             For col As Integer = 0 To e_col_no.eiyoka_hitori - 1
                 subAddListCol(col)
             Next
@@ -154,6 +146,13 @@ Public Class frmBaseEditKonAdjOrg
         Catch ex As Exception
             Throw New clsShard.ThrowException(ex.Message, ex, Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, Reflection.MethodBase.GetCurrentMethod.Name, "")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' タブ毎の表示列(subOvrInitPkg)が決まった後、表示中タブの列を表示します。
+    ''' </summary>
+    Protected Overrides Sub subOvrInitAfter()
+        subOvrTglClickMain(tabMain.SelectedIndex, True, False)
     End Sub
 
     ''' <summary>

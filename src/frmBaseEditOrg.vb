@@ -34,6 +34,11 @@ Public Class frmBaseEditOrg
         f_read2 = 170       '献立読込
         f_recycle = 180     '献立再利用
         f_recycle2 = 181    '献立再利用
+        f_result = 171      '実績
+        e_stat_exec = 150   '変換
+        e_prj_open = f_read '読込
+        e_prj_save = f_save '登録
+        e_end_proc = f_exit '終了
         f_exit = 189        '終了
         f_sep = 199         'セパレータId
         '-- 編集関連
@@ -52,9 +57,16 @@ Public Class frmBaseEditOrg
         e_paste = 245       '貼り付け
         e_undo = 260        '元に戻す
         e_redo = 261        'やり直し
+        exec_torikeshi = e_undo '元に戻す
+        e_clear = e_line_clr    '行クリア
+        e_delete = e_line_del   '行削除
+        e_change_mei = 262  '料理名かな表示切替
+        e_non = 297         'セパレータ（なし）
+        e_next_sep = 298    'セパレータId
         e_sep = 299         'セパレータId
         '-- 読込関連
         ttl_read = 300      '読込
+        e_read_shnRenkei = 310 '食品読込
         '-- ツール関連
         ttl_tool = 400      'ツール
         t_mst_menu = 401    'マスタ参照

@@ -463,6 +463,7 @@ Partial Public Class frmBaseEditRyoMstCnv
 
         ' 返り値初期化
         fncGetTaniInfo = New String(3) {}
+        Dim strRet As String() = fncGetTaniInfo
 
         Try
             ' 初期処理
@@ -470,7 +471,7 @@ Partial Public Class frmBaseEditRyoMstCnv
 
 
             For move_to As Integer = 1 To 3
-                fncGetTaniInfo(move_to) = ""
+                strRet(move_to) = ""
             Next
 
             ' 食品群・食品コード・食品枝番から食品情報を取得する
@@ -483,19 +484,19 @@ Partial Public Class frmBaseEditRyoMstCnv
                 For intIdx = 0 To dttData.Rows.Count - 1
                     rowx = dttData.Rows(intIdx)
 
-                    fncGetTaniInfo(1) = String.Format(strShokuhinKey _
+                    strRet(1) = String.Format(strShokuhinKey _
                                             , rowx("単位1") _
                                             , rowx("単位2") _
                                             , rowx("単位3") _
                                             , rowx("単位4"))
 
-                    fncGetTaniInfo(2) = String.Format(strShokuhinKey _
+                    strRet(2) = String.Format(strShokuhinKey _
                                             , rowx("換算1") _
                                             , rowx("換算2") _
                                             , rowx("換算3") _
                                             , rowx("換算4"))
 
-                    fncGetTaniInfo(3) = String.Format(strShokuhinKey _
+                    strRet(3) = String.Format(strShokuhinKey _
                                             , rowx("単価1") _
                                             , rowx("単価2") _
                                             , rowx("単価3") _

@@ -1,6 +1,5 @@
 Imports ComCalLib.clsEnum
 Imports ComCalLib.clsShard
-Imports ComCalLib.modMain
 Imports ComCalLib.clsDb
 
 Partial Public Class frmBaseEditShn

@@ -1,4 +1,3 @@
-Imports ComCalLib.ComFunction
 Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.CellType
 Imports System.Reflection

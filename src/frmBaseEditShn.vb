@@ -40,7 +40,7 @@ Partial Public Class frmBaseEditShn
             'コマンドボタンにアイコンを設定する
             '------------------------------------
             '削除
-            pro_clsCom.subSetIconBtn(btnDelete, My.Resources.del, IconBTNSize._24)
+            pro_clsCom.subSetIconBtn(btnDelete, My.Resources.del, 3)
 
             '------------------------------------
             '引用食品マスタCOMBOの初期値設定

@@ -21,6 +21,8 @@ Public Class uscGraphImg
         base = 11       '基本線
         data = 12       'データ1
         data2 = 13      'データ2
+        val1 = data     'データ1（棒の色分け）
+        val2 = data2    'データ2（棒の色分け）
     End Enum
 
     ''' <summary>

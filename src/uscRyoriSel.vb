@@ -465,7 +465,7 @@ Public Class uscRyoriSel
             pri_Key.selected = False
             pri_Key.select_inf = Nothing
             Call Me.uscEiyokaMain.subSetInit(pri_Key)
-            Me.uscEiyokaMain.subSetEiyouka({0, 0, 0, 0, 0, 0})
+            Me.uscEiyokaMain.subSetEiyouka(0, 0, 0, 0, 0, 0)
             ' The designer's sample text is cleared while pri_load_flg is set, so TextChanged does
             ' not start a read.
             Me.txtSerchText.Text = ""
@@ -1156,7 +1156,7 @@ Public Class uscRyoriSel
                 picPicture.BackgroundImage = Nothing
 
                 '栄養価非表示
-                Me.uscEiyokaMain.subSetEiyouka({0, 0, 0, 0, 0, 0})
+                Me.uscEiyokaMain.subSetEiyouka(0, 0, 0, 0, 0, 0)
                 '件数
                 Me.lblRyoCnt.Text = "0 件"
 
@@ -1319,7 +1319,7 @@ Public Class uscRyoriSel
         'ノードを選択した場合図と栄養価を初期化
         picPicture.BackgroundImage = Nothing
 
-        uscEiyokaMain.subSetEiyouka({0, 0, 0, 0, 0, 0})
+        uscEiyokaMain.subSetEiyouka(0, 0, 0, 0, 0, 0)
         Me.lblRyoCnt.Text = "0 件"
 
         Me.spdListRyo.TabStop = False
@@ -1411,7 +1411,7 @@ Public Class uscRyoriSel
                 For i = 0 To strEiyou.Length - 1
                     sngEiyou(i) = CType(strEiyou(i), Double)
                 Next i
-                uscEiyokaMain.subSetEiyouka({sngEiyou(0), sngEiyou(1), sngEiyou(2), sngEiyou(3), sngEiyou(4), sngEiyou(5)})
+                uscEiyokaMain.subSetEiyouka(sngEiyou(0), sngEiyou(1), sngEiyou(2), sngEiyou(3), sngEiyou(4), sngEiyou(5))
 
 
                 '画像ディレクトリ

@@ -105,6 +105,7 @@ Namespace FarPoint.Win.Spread.CellType
         Inherits CellTypeBase
         Public Property MaxLength As Integer = 255
         Public Property Multiline As Boolean
+        Public Property WordWrap As Boolean
     End Class
 
     Public Class NumberCellType
@@ -139,6 +140,7 @@ Namespace FarPoint.Win.Spread.CellType
     Public Class CheckBoxCellType
         Inherits CellTypeBase
         Public Property Caption As String = ""
+        Public Property ThreeState As Boolean
 
         Friend Overrides Function fncFormat(ByVal prm_value As Object) As String
             Return Caption
@@ -239,6 +241,10 @@ Namespace FarPoint.Win.Spread.CellType
     Public Class DateTimeCellType
         Inherits CellTypeBase
         Public Property DateTimeFormat As DateTimeFormat
+        Public Property DropDownButton As Boolean
+        Public Property SpinButton As Boolean
+        ''' <summary>空のセルの編集を始めたときの初期値</summary>
+        Public Property DefaultDateTime As Date = Date.Today
         Public Property MinimumDate As Date = New Date(1900, 1, 1)
         Public Property MaximumDate As Date = New Date(2999, 12, 31)
         Public Property UserDefinedFormat As String = "yyyy/MM/dd"

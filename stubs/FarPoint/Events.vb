@@ -209,6 +209,14 @@ Namespace FarPoint.Win.Spread
         Implements IFocusIndicatorRenderer
         Public Property Thickness As Integer = 2
 
+        Public Sub New()
+            Me.New(2)
+        End Sub
+
+        Public Sub New(ByVal thickness As Integer)
+            Me.Thickness = thickness
+        End Sub
+
         Public Sub Paint(ByVal g As Graphics, ByVal r As Rectangle) Implements IFocusIndicatorRenderer.Paint
             If Thickness <= 0 Then Return
             Using p As New Pen(Color.Black, Thickness) With {.Alignment = Drawing2D.PenAlignment.Inset}

@@ -23,6 +23,7 @@ Namespace FarPoint.Win.Spread
         Private pri_drag_row As Integer = -1
         Private pri_drag_col As Integer = -1
         Private pri_resize_col As Integer = -1
+        Private pri_bars_dirty As Boolean
         Private ReadOnly pri_view As SpreadView
         Private ReadOnly pri_def_col_renderer As New EnhancedColumnHeaderRenderer()
         Private ReadOnly pri_def_row_renderer As New EnhancedRowHeaderRenderer()
@@ -53,7 +54,7 @@ Namespace FarPoint.Win.Spread
             Controls.Add(VerticalScrollBar)
             Controls.Add(HorizontalScrollBar)
             AddHandler VerticalScrollBar.pri_bar.ValueChanged, Sub() subSetTop(VerticalScrollBar.pri_bar.Value)
-            AddHandler HorizontalScrollBar.pri_bar.ValueChanged, Sub() subSetLeft(HorizontalScrollBar.pri_bar.Value)
+            AddHandler HorizontalScrollBar.pri_bar.ValueChanged, Sub() subSetLeft(HorizontalScrollBar.pri_bar.Value + ActiveSheet.FrozenColumnCount)
             BackColor = SystemColors.ControlDark
             TabStop = True
         End Sub
@@ -241,9 +242,10 @@ Namespace FarPoint.Win.Spread
             If prm_sheet Is ActiveSheet Then subRefresh()
         End Sub
 
+        ''' <summary>再描画を予約する（スクロールバーは次の描画の前に合わせる）</summary>
         Private Sub subRefresh()
             If pri_init > 0 OrElse ActiveSheet Is Nothing Then Return
-            subUpdateBars()
+            pri_bars_dirty = True
             Invalidate()
         End Sub
 
@@ -285,6 +287,10 @@ Namespace FarPoint.Win.Spread
             Dim s As SheetView = ActiveSheet
             g.Clear(BackColor)
             If s Is Nothing Then Return
+            If pri_bars_dirty Then
+                pri_bars_dirty = False
+                subUpdateBars()
+            End If
             Dim rows As List(Of srtLine) = fncViewRows()
             Dim cols As List(Of srtLine) = fncViewCols()
             g.SetClip(pro_area)
@@ -358,7 +364,7 @@ Namespace FarPoint.Win.Spread
                 Dim tf As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.EndEllipsis Or
                     If(ha = CellHorizontalAlignment.Right, TextFormatFlags.Right, If(ha = CellHorizontalAlignment.Center, TextFormatFlags.HorizontalCenter, TextFormatFlags.Left)) Or
                     If(va = CellVerticalAlignment.Top, TextFormatFlags.Top, If(va = CellVerticalAlignment.Bottom, TextFormatFlags.Bottom, TextFormatFlags.VerticalCenter))
-                If TypeOf ct Is TextCellType AndAlso DirectCast(ct, TextCellType).Multiline Then tf = tf Or TextFormatFlags.WordBreak
+                If TypeOf ct Is TextCellType AndAlso (DirectCast(ct, TextCellType).Multiline OrElse DirectCast(ct, TextCellType).WordWrap) Then tf = tf Or TextFormatFlags.WordBreak
                 TextRenderer.DrawText(g, s.GetText(r, c), fnt, inner, fore, tf)
             End If
 
@@ -431,7 +437,7 @@ Namespace FarPoint.Win.Spread
 
         Private Sub subSetLeft(ByVal prm_left As Integer)
             Dim s As SheetView = ActiveSheet
-            prm_left = Math.Max(0, Math.Min(prm_left + If(prm_left < s.FrozenColumnCount, s.FrozenColumnCount, 0), s.pri_cols.Count - 1))
+            prm_left = Math.Max(0, Math.Min(Math.Max(prm_left, s.FrozenColumnCount), s.pri_cols.Count - 1))
             If prm_left = s.pri_left Then Return
             Dim old As Integer = s.pri_left
             s.pri_left = prm_left
@@ -440,26 +446,37 @@ Namespace FarPoint.Win.Spread
             RaiseEvent LeftChange(Me, New LeftChangeEventArgs(old, prm_left))
         End Sub
 
-        ''' <summary>アクティブセルが見えるようにスクロールする</summary>
+        ''' <summary>アクティブセルが見えるようにスクロールする（一度で目的の位置へ）</summary>
         Private Sub subShowActive()
             Dim s As SheetView = ActiveSheet
-            If s.ActiveRowIndex < s.pri_top Then
-                subSetTop(s.ActiveRowIndex)
-            Else
-                Do While s.pri_top < s.ActiveRowIndex AndAlso Not fncViewRows().Any(Function(l) l.Index = s.ActiveRowIndex AndAlso l.Pos + l.Size <= pro_area.Bottom)
-                    subSetTop(s.pri_top + 1)
-                Loop
+            Dim r As Integer = s.ActiveRowIndex, c As Integer = s.ActiveColumnIndex
+            If r >= 0 AndAlso r < s.pri_rows.Count Then
+                If r < s.pri_top Then
+                    subSetTop(r)
+                ElseIf Not fncViewRows().Any(Function(l) l.Index = r AndAlso l.Pos + l.Size <= pro_area.Bottom) Then
+                    subSetTop(fncFirstFitting(s.pri_rows, 0, r, pro_area.Height - pro_header_h))
+                End If
             End If
-            If s.ActiveColumnIndex >= s.FrozenColumnCount Then
-                If s.ActiveColumnIndex < s.pri_left Then
-                    subSetLeft(s.ActiveColumnIndex)
-                Else
-                    Do While s.pri_left < s.ActiveColumnIndex AndAlso Not fncViewCols().Any(Function(l) l.Index = s.ActiveColumnIndex AndAlso l.Pos + l.Size <= pro_area.Right)
-                        subSetLeft(s.pri_left + 1)
-                    Loop
+            If c >= s.FrozenColumnCount AndAlso c < s.pri_cols.Count Then
+                If c < s.pri_left Then
+                    subSetLeft(c)
+                ElseIf Not fncViewCols().Any(Function(l) l.Index = c AndAlso l.Pos + l.Size <= pro_area.Right) Then
+                    Dim fixedW As Integer = s.pri_cols.Take(s.FrozenColumnCount).Where(Function(d) d.Visible).Sum(Function(d) CInt(d.Size))
+                    subSetLeft(fncFirstFitting(s.pri_cols, s.FrozenColumnCount, c, pro_area.Width - pro_header_w - fixedW))
                 End If
             End If
         End Sub
+
+        ''' <summary>prm_last までを領域に収めるときの最初の行（列）</summary>
+        Private Shared Function fncFirstFitting(ByVal prm_lines As List(Of LineData), ByVal prm_min As Integer, ByVal prm_last As Integer, ByVal prm_space As Integer) As Integer
+            Dim first As Integer = prm_last
+            For i As Integer = prm_last To prm_min Step -1
+                If prm_lines(i).Visible Then prm_space -= CInt(prm_lines(i).Size)
+                If prm_space < 0 Then Exit For
+                first = i
+            Next
+            Return first
+        End Function
 
         Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
             MyBase.OnMouseWheel(e)
@@ -481,11 +498,15 @@ Namespace FarPoint.Win.Spread
                 Dim le As New LeaveCellEventArgs(pri_view, s.ActiveRowIndex, s.ActiveColumnIndex, prm_row, prm_col)
                 RaiseEvent LeaveCell(Me, le)
                 If le.Cancel Then Return False
+                prm_row = Math.Max(0, Math.Min(le.NewRow, s.pri_rows.Count - 1))
+                prm_col = Math.Max(0, Math.Min(le.NewColumn, s.pri_cols.Count - 1))
                 s.SetActiveCell(prm_row, prm_col, Not prm_keep_sel)
+                subRowSelect((ModifierKeys And Keys.Control) = Keys.Control)
                 subShowActive()
                 RaiseEvent EnterCell(Me, New EnterCellEventArgs(pri_view, s.ActiveRowIndex, s.ActiveColumnIndex))
             ElseIf Not prm_keep_sel Then
                 s.ClearSelection()
+                subRowSelect(False)
             End If
             Return True
         End Function
@@ -735,7 +756,7 @@ Namespace FarPoint.Win.Spread
             If pri_editor IsNot Nothing OrElse s Is Nothing OrElse s.RowCount = 0 OrElse s.ColumnCount = 0 Then Return
             Dim r As Integer = s.ActiveRowIndex, c As Integer = s.ActiveColumnIndex
             Dim ct As ICellType = s.GetCellType(r, c)
-            If s.fncGetLocked(r, c) OrElse TypeOf ct Is CheckBoxCellType OrElse TypeOf ct Is ButtonCellType Then Return
+            If s.fncGetLocked(r, c) OrElse TypeOf ct Is CheckBoxCellType OrElse TypeOf ct Is ButtonCellType OrElse Not fncEditable() Then Return
             Dim se As New EditModeStartingEventArgs()
             RaiseEvent EditModeStarting(Me, se)
             If se.Cancel Then Return
@@ -747,7 +768,7 @@ Namespace FarPoint.Win.Spread
                 Dim combo As New FpCombo With {.DropDownStyle = If(cb.Editable, ComboBoxStyle.DropDown, ComboBoxStyle.DropDownList), .Font = fnt}
                 combo.Items.AddRange(cb.Items)
                 combo.SelectedIndex = Math.Min(cb.fncIndexOf(s.GetValue(r, c)), cb.Items.Length - 1)
-                AddHandler combo.SelectionChangeCommitted, Sub() RaiseEvent ComboSelChange(Me, New EditorNotifyEventArgs(pri_view, combo, r, c))
+                AddHandler combo.SelectedIndexChanged, Sub() RaiseEvent ComboSelChange(Me, New EditorNotifyEventArgs(pri_view, combo, r, c))
                 ed = combo
             Else
                 Dim tb As New GeneralEditor With {.BorderStyle = BorderStyle.None, .Font = fnt}
@@ -756,6 +777,7 @@ Namespace FarPoint.Win.Spread
                     tb.Multiline = DirectCast(ct, TextCellType).Multiline
                     tb.MaxLength = DirectCast(ct, TextCellType).MaxLength
                 End If
+                If v Is Nothing AndAlso prm_text Is Nothing AndAlso TypeOf ct Is DateTimeCellType Then prm_text = DirectCast(ct, DateTimeCellType).fncFormat(DirectCast(ct, DateTimeCellType).DefaultDateTime)
                 tb.Text = If(prm_text, If(TypeOf ct Is NumberCellType AndAlso IsNumeric(v), CDbl(v).ToString(), s.GetText(r, c)))
                 tb.TextAlign = If(TypeOf ct Is NumberCellType, HorizontalAlignment.Right, HorizontalAlignment.Left)
                 AddHandler tb.TextChanged, Sub() RaiseEvent EditChange(Me, New EditorNotifyEventArgs(pri_view, tb, r, c))
@@ -776,6 +798,23 @@ Namespace FarPoint.Win.Spread
             End If
             RaiseEvent EditModeOn(Me, EventArgs.Empty)
             Invalidate()
+        End Sub
+
+        ''' <summary>操作モードが編集を許すか</summary>
+        Private Function fncEditable() As Boolean
+            Select Case ActiveSheet.OperationMode
+                Case OperationMode.Normal, OperationMode.RowMode
+                    Return True
+            End Select
+            Return False
+        End Function
+
+        ''' <summary>行モード系では、アクティブ行全体を選択範囲にする（MultiSelect は Ctrl で追加）</summary>
+        Private Sub subRowSelect(ByVal prm_add As Boolean)
+            Dim s As SheetView = ActiveSheet
+            If s.OperationMode < OperationMode.RowMode Then Return
+            If Not (prm_add AndAlso s.OperationMode >= OperationMode.MultiSelect) Then s.pri_sels.Clear()
+            s.AddSelection(s.ActiveRowIndex, -1, 1, -1)
         End Sub
 
         ''' <summary>編集コントロールをセルの位置に合わせる（画面外なら隠す）</summary>
@@ -808,10 +847,18 @@ Namespace FarPoint.Win.Spread
                 End If
                 If Not Object.Equals(v, s.GetValue(pri_edit_row, pri_edit_col)) Then s.Models.Data.SetValue(pri_edit_row, pri_edit_col, v)
             End If
-            Dim hadFocus As Boolean = ed.ContainsFocus
-            Controls.Remove(ed)
-            ed.Dispose()
-            If hadFocus Then Focus()
+            ' 編集コントロール自身のイベント中に呼ばれることがあるので、破棄は後で行う
+            If ed.ContainsFocus Then Focus()
+            ed.Visible = False
+            If IsHandleCreated Then
+                BeginInvoke(New MethodInvoker(Sub()
+                                                  Controls.Remove(ed)
+                                                  ed.Dispose()
+                                              End Sub))
+            Else
+                Controls.Remove(ed)
+                ed.Dispose()
+            End If
             RaiseEvent EditModeOff(Me, EventArgs.Empty)
             Invalidate()
             Return True

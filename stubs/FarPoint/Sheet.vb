@@ -19,6 +19,16 @@ Namespace FarPoint.Win.Spread
         Bottom = 3
     End Enum
 
+    ''' <summary>操作モード：ReadOnly は編集不可、行モード系はクリックで行全体を選ぶ（Select 系は編集不可）</summary>
+    Public Enum OperationMode
+        Normal = 0
+        [ReadOnly] = 1
+        RowMode = 2
+        SingleSelect = 3
+        MultiSelect = 4
+        ExtendedSelect = 5
+    End Enum
+
     Public Enum GridLineType
         None = 0
         Flat = 1

@@ -52,7 +52,7 @@ Namespace FarPoint.Win.Spread
             Charts = New Chart.SpreadChartCollection(Me)
             SheetName = "Sheet1"
             ColumnHeaderVisible = True : RowHeaderVisible = True
-            FrozenColumnCount = 0 : pri_top = 0 : pri_left = 0
+            FrozenColumnCount = 0 : pri_top = 0 : pri_left = 0 : OperationMode = OperationMode.Normal
             pri_active_row = 0 : pri_active_col = 0
             LockForeColor = Color.Empty : LockBackColor = Color.Empty
             HorizontalGridLine = New GridLine(GridLineType.Flat) : VerticalGridLine = New GridLine(GridLineType.Flat)
@@ -62,6 +62,7 @@ Namespace FarPoint.Win.Spread
 
 #Region "プロパティ"
         Public Property SheetName As String
+        Public Property OperationMode As OperationMode
         Public Property ReferenceStyle As ReferenceStyle
         Public Property AutoCalculation As Boolean = True
         Public Property LockForeColor As Color
