@@ -92,12 +92,12 @@ Public Module modStart
     Private Sub subMakeDb(ByVal clsDb As clsDbMain, ByVal prm_path As String, ByVal prm_blnData As Boolean)
         If IO.File.Exists(prm_path) Then Exit Sub
         IO.File.Create(prm_path).Dispose()
-        Dim strSqlDir As String = AppDomain.CurrentDomain.BaseDirectory & "Sql" & IO.Path.DirectorySeparatorChar
+        Dim strSqlDir As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sql")
         Dim strFiles As New List(Of String) From {"CreateTables.sql"}
         If prm_blnData Then strFiles.AddRange({"InitData.sql", "InitReport.sql"})
         Dim strCnStr As String = clsDb.fncGetConStr(clsEnum.e_db_kind.sqlcpt, prm_path, clsShard.pub_PkgInfo.pkg_db_password, clsEnum.e_con_kind.local_compact, Nothing, True)
         For Each strFile As String In strFiles
-            Dim strSql() As String = Text.RegularExpressions.Regex.Split(IO.File.ReadAllText(strSqlDir & strFile), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline).
+            Dim strSql() As String = Text.RegularExpressions.Regex.Split(IO.File.ReadAllText(IO.Path.Combine(strSqlDir, strFile)), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline).
                 Where(Function(s) s.Trim <> "").ToArray
             clsDb.fncDbExec(strSql, strCnStr, Nothing, 1, 10, clsEnum.e_db_kind.sqlcpt)
         Next

@@ -143,7 +143,7 @@ Public Class clsDbSqlKojin
                 strSQL += "ORDER BY JJ.施設番号, JJ.フリガナ, JJ.個人コード, JR.変更日, JR.時間区分 " & Environment.NewLine
                 strSQL = String.Format(strSQL, strTemp.Replace("M_個人情報.", "JJ."), strWhere(1).Replace("M_個人情報.", ""), strWhere(2).Replace("M_個人情報.", ""), strWhere(3), strWhere(4))
 
-            Case clsEnum.e_data_kind.個人帳票全項目
+            Case clsEnum.e_data_kind.個人帳票全項目, clsEnum.e_data_kind.j_kjn25
                 strSQL += "SELECT JJ.個人コード [個人情報_個人コード], JJ.個人ID [個人情報_個人ID] " & Environment.NewLine
                 strSQL += ", JJ.氏名, JJ.フリガナ, JJ.生年月日, JJ.性別, JS.処理名, JS.給食フラグ, JS.処理種別 " & Environment.NewLine
                 strSQL += ", JJ.生年月日 " & Environment.NewLine
@@ -213,7 +213,7 @@ Public Class clsDbSqlKojin
                 strSQL += "ORDER BY JJ.施設番号, JJ.フリガナ, JR.棟番号, JR.部屋番号, JJ.個人コード " & Environment.NewLine
                 strSQL = String.Format(strSQL, strTemp.Replace("M_個人情報.", "JJ.").Replace("M_個人履歴.", "JR.").Replace("M_個人処理区分.", "JS."), strWhere(1).Replace("M_個人情報.", ""))
 
-            Case clsEnum.e_data_kind.個人帳票非計画
+            Case clsEnum.e_data_kind.個人帳票非計画, clsEnum.e_data_kind.j_kjn27
                 strSQL = "SELECT JJ.個人コード [個人情報_個人コード], JJ.個人ID [個人情報_個人ID] " & Environment.NewLine
                 strSQL += ", JJ.氏名, JJ.フリガナ, JJ.生年月日, JJ.性別 " & Environment.NewLine
                 strSQL += ", JJ.生年月日 " & Environment.NewLine
@@ -225,7 +225,7 @@ Public Class clsDbSqlKojin
                 strSQL += "ORDER BY JJ.施設番号, JJ.フリガナ, JJ.個人コード " & Environment.NewLine
                 strSQL = String.Format(strSQL, strTemp.Replace("M_個人情報.", "JJ.").Replace("M_個人履歴.", "JR.").Replace("M_個人処理区分.", "JS."))
 
-            Case clsEnum.e_data_kind.個人帳票履歴条件
+            Case clsEnum.e_data_kind.個人帳票履歴条件, clsEnum.e_data_kind.j_kjn28
                 strSQL += "SELECT JJ.個人コード [個人情報_個人コード], JJ.個人ID [個人情報_個人ID] " & Environment.NewLine
                 strSQL += ", JJ.氏名, JJ.フリガナ, JJ.生年月日, JJ.性別, JS.処理名, JS.給食フラグ, JS.処理種別 " & Environment.NewLine
                 strSQL += ", JJ.生年月日 " & Environment.NewLine

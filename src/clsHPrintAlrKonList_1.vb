@@ -80,7 +80,7 @@ Public Class clsHPrintAlrKonList_1
                                                         IIf(prm_strKonDateE = "", pri_srtCdtn.srtDate.strE, prm_strKonDateE), _
                                                         pri_srtCdtn.srtShokushu.intNo, _
                                                         pri_srtCdtn.srtEda.intNo, _
-                                                        Nothing)
+                                                        -1)
 
             '検索条件が献立予定食品の場合はロット番号も条件に含める
             If prm_strTblNm = "T_献立予定食品" Then

@@ -146,7 +146,7 @@ Public Class clsHPrintAlrKonList_2
                                IIf(prm_strKonDateE = "", Me.pri_srtCdtn.srtDate.strE, prm_strKonDateE), _
                                Me.pri_srtCdtn.srtShokushu.intNo, _
                                Me.pri_srtCdtn.srtEda.intNo, _
-                               Nothing _
+                               -1 _
                                )
 
             '献立テーブル用
@@ -239,7 +239,7 @@ Public Class clsHPrintAlrKonList_2
                                prm_strDateE, _
                                prm_intShokushu, _
                                prm_intEda, _
-                               Nothing _
+                               -1 _
                                )
 
             '表示時のデータソース作成(レコード件数分作成)
@@ -365,7 +365,7 @@ Public Class clsHPrintAlrKonList_2
                                prm_strKonDate, _
                                Me.pri_srtCdtn.srtShokushu.intNo, _
                                Me.pri_srtCdtn.srtEda.intNo, _
-                               Nothing _
+                               -1 _
                                )
             strSQL &= " AND (T_献立予定食品.ロット番号 = 0)" + System.Environment.NewLine
             Return strSQL

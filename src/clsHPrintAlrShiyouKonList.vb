@@ -104,6 +104,13 @@ Public Class clsHPrintAlrShiyouKonList : Inherits clsBasePrint
         tmk_7
     End Enum
 
+    ''' <summary>M_個人処理区分.処理種別</summary>
+    Private Enum e_prcs_syubetu
+        prsTaisyo = 2       '退所
+        prsAribaiI = 3      '状況変更
+        prsSpotAri = 4      'スポット
+    End Enum
+
     ''' <summary>
     ''' 抽出条件
     ''' </summary>

@@ -180,7 +180,7 @@ Public Class clsHPrintEiyoList_M
 
             Dim strWhere As String
             strWhere = pro_clsHPrintFunc.fncGetSqlWhere(strKonKind, pri_srtCdtn.srtShisetsu.intNo, pri_srtCdtn.srtDate.strS, pri_srtCdtn.srtDate.strE, _
-                                        pri_srtCdtn.srtShokushu.intNo, pri_srtCdtn.srtEda.intNo, Nothing)
+                                        pri_srtCdtn.srtShokushu.intNo, pri_srtCdtn.srtEda.intNo, -1)
 
             Return pro_clsDb.fncGetTblData(intDataKind, "", strWhere, "", "", "", CType(0, clsEnum.e_db_kind))
 

@@ -144,7 +144,7 @@ Public Class clsHPrintEiyoList_Y
             ' The where clause is built only from the stored conditions, so subSetCondition
             ' must run before the data is fetched.
             Dim strWhere As String = pro_clsHPrintFunc.fncGetSqlWhere(strTbl, pri_srtCdtn.srtShisetsu.intNo, pri_srtCdtn.srtDate.strS, pri_srtCdtn.srtDate.strE, _
-                                                                      pri_srtCdtn.srtShokushu.intNo, pri_srtCdtn.srtEda.intNo, Nothing)
+                                                                      pri_srtCdtn.srtShokushu.intNo, pri_srtCdtn.srtEda.intNo, -1)
 
             fncOvrGetDataTable = pro_clsDb.fncGetTblData(dataKind, "", strWhere, "", "", "")
 

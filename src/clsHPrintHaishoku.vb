@@ -31,6 +31,18 @@ Public Class clsHPrintHaishoku
     ''' Indexed by time slot value, 0 to 7.
     ''' </summary>
     Private pri_ShisetuKyusyoku(7) As Boolean
+    ''' <summary>処理種別（taisyo_ari, taisyo_nasi, spot_ari）と個人処理区分（その他）</summary>
+    Private Enum e_syori_kbn
+        taisyo_nasi = 2     '処理種別 退所
+        taisyo_ari = 3      '処理種別 状況変更
+        spot_ari = 4        '処理種別 スポット
+        taisyo = 2          '給食継続
+        tome = 12           '食止め
+        spot = 20           'スポット
+        kesyoku = 31        '欠食
+        gaihaku = 32        '外泊止め
+        kinsyoku = 33       '禁食
+    End Enum
     '帳票列定義
     Protected Enum c_list
         row_start_header = 1

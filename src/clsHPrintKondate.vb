@@ -854,7 +854,7 @@ Public Class clsHPrintKondate
                     Call subDataItemSet(c_list_col.hitorig + intColPos, _
                                         pro_intRowCnt, _
                                         printInfo.dblHitoriBunG, _
-                                        clsEnum.e_clr.none)
+                                        xlColor.Automatic)
 
                     If printInfo.intTaniCd > 0 Then
                         Call subDataItemSet(c_list_col.tani + intColPos, _
@@ -889,7 +889,7 @@ Public Class clsHPrintKondate
                             Call subDataItemSet(intColPos + c_list_col.eiyo_start + idx, _
                                                 pro_intRowCnt, _
                                                 eiyoSetData(idx), _
-                                                clsEnum.e_clr.none)
+                                                xlColor.Automatic)
                         Next
 
                     End If
@@ -989,7 +989,7 @@ Public Class clsHPrintKondate
             Call subDataItemSet(c_list_col.hitorig + prm_intColPos, _
                                pro_intRowCnt, _
                                dblHitoriBunG, _
-                               clsEnum.e_clr.none)
+                               xlColor.Automatic)
 
             '栄養価データ出力
             For idx = 0 To pro_intEiyoMax - 1
@@ -997,7 +997,7 @@ Public Class clsHPrintKondate
                 Call subDataItemSet(prm_intColPos + c_list_col.eiyo_start + idx, _
                                     pro_intRowCnt, _
                                     eiyoSetData(idx), _
-                                    clsEnum.e_clr.none)
+                                    xlColor.Automatic)
 
             Next
 

@@ -57,6 +57,7 @@ Public Class clsHPrintKyuushokuNisshi
 
     Protected pro_clsHPrintFunc As clsHPrintFunc
     Protected Const pro_conTimekbnMax As Integer = 7
+    Protected Const pro_conColorBlack As AdvanceSoftware.VBReport7.xlColor = AdvanceSoftware.VBReport7.xlColor.Black
 
 #Region "クラス構造体（コンストラクタ）"
 

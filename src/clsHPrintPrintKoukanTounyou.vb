@@ -7,6 +7,11 @@ Partial Public Class clsHPrintPrintKoukanTounyou
     Inherits clsBasePrint
 
     Protected pro_clsHPrintFunc As clsHPrintFunc
+    Private Const pro_GRID_LINE_COLOR As AdvanceSoftware.VBReport7.xlColor = AdvanceSoftware.VBReport7.xlColor.Black    '罫線色
+
+    Private Enum e_line
+        continuous = AdvanceSoftware.VBReport7.BorderStyle.Thin     '実線
+    End Enum
 
     ''' <summary>
     ''' 指定範囲内の開始行(base(0)の為、1行目指定は"0"）

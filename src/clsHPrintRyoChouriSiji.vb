@@ -1363,6 +1363,7 @@ Public Class clsHPrintRyoChouriSiji
 
     Protected pro_clsHPrintFunc As clsHPrintFunc
     Protected Const pro_conTimekbnMax As Integer = 7
+    Private Const c_Line_Col As xlColor = xlColor.Black     '罫線色
     Protected pro_srtCdtn As srtCdtn 'イベント一覧・印刷抽出条件
     ''' <summary>
     ''' One srtPrintInfo per time slot of the date being built; cleared after each date is printed.

@@ -96,6 +96,8 @@ Public Class clsHPrintShuukanKon
     'シート名
     Private Const pri_conSheet1 = "栄養価表示あり"
     Private Const pri_conSheet2 = "栄養価表示なし"
+    Protected Const pro_intColorBlack As AdvanceSoftware.VBReport7.xlColor = AdvanceSoftware.VBReport7.xlColor.Black
+    Protected Const pro_intColorWhite As AdvanceSoftware.VBReport7.xlColor = AdvanceSoftware.VBReport7.xlColor.RGB_WHITE
 
     '印刷条件
     Private pri_srtCdtn As srtCdtn

@@ -110,6 +110,23 @@ Public Class clsHPrintTokuteiEiyouHoukoku
         sst
         hsp
     End Enum
+    ''' <summary>栄養価番号</summary>
+    Private Enum e_incolKm
+        _1青野菜野菜類緑黄色 = 1
+        _3野菜類その他 = 3
+        _7果実類その他 = 7
+        _8海草類 = 8
+        _11魚介類生 = 11
+        _13卵類鶏卵 = 13
+        _15し好飲料類 = 15
+        _18砂糖及び甘味類 = 18
+        _31油脂類 = 31
+        _38脱穀精麦類米 = 38
+        _39脱穀精麦類小麦 = 39
+        _46豆類 = 46
+        _53乳類全脂粉乳 = 53
+        _54乳類普通牛乳 = 54
+    End Enum
 
     '-------------------------------------------------------------------------------
     ' 機能      : 初期処理
@@ -273,7 +290,7 @@ Public Class clsHPrintTokuteiEiyouHoukoku
                                                       pri_srtCdtn.srtDate.strE,
                                                       pri_srtCdtn.srtShokushu.intNo,
                                                       pri_srtCdtn.srtEda.intNo,
-                                                      Nothing)
+                                                      -1)
             ' Planned menus are limited to rows with lot number 0.
             If pri_srtCdtn.intKonKind = e_kon_kind.yotei Then
                 strSql &= " AND (" & kon_tbl_mei & ".ロット番号 = 0)" & Environment.NewLine

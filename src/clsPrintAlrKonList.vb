@@ -73,6 +73,10 @@ Public Class clsPrintAlrKonList
         shn_ksi = 3
     End Enum
 
+    Protected Enum e_border_style As Integer
+        thin = &H1000000    '細線
+    End Enum
+
     Public Sub New(ByVal prm_form As frmBasePrintOrg)
 
         MyBase.New(prm_form)

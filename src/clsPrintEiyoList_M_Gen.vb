@@ -250,7 +250,7 @@ Public Class clsPrintEiyoList_M_Gen
                             ' Characters 6–7 of the yyyyMMdd text are the day of month, so
                             ' only the day number is printed in column 1.
                             Call subDataItemSet(1, pro_intRowCnt, _
-                                                Integer.Parse(strDateWk.Substring(6, 2)), clsEnum.e_lineColor.noLines)
+                                                Integer.Parse(strDateWk.Substring(6, 2)), AdvanceSoftware.VBReport7.xlColor.Automatic)
 
                             ' ParseExact throws on anything but 8-digit yyyyMMdd text, and the
                             ' error is wrapped like any other.
@@ -260,7 +260,7 @@ Public Class clsPrintEiyoList_M_Gen
                                                False, clsEnum.e_lineColor.noLines, clsEnum.e_lineColor.noLines)
                         Else
                             '一覧が献立番号毎の場合、献立番号を表示
-                            Call subDataItemSet(1, pro_intRowCnt, intCurKonNo, clsEnum.e_lineColor.noLines)
+                            Call subDataItemSet(1, pro_intRowCnt, intCurKonNo, AdvanceSoftware.VBReport7.xlColor.Automatic)
                         End If
 
                         '献立数を１つUPする
@@ -286,7 +286,7 @@ Public Class clsPrintEiyoList_M_Gen
                         dblEiyoSisitu = Me.fncGetEiyo(fncGetSisituInfo(), intCurKonNo, pro_sys_inf.netu, 0, dblTotalSisituEiyo, 0)
 
                         'グラム数の表示
-                        Call subDataItemSet(7, pro_intRowCnt + 1, dblHitoriBunG, clsEnum.e_lineColor.noLines)
+                        Call subDataItemSet(7, pro_intRowCnt + 1, dblHitoriBunG, AdvanceSoftware.VBReport7.xlColor.Automatic)
 
                         '栄養素量の表示
                         For intEiyoCnt = 0 To pro_intEiyoMax - 1
@@ -299,12 +299,12 @@ Public Class clsPrintEiyoList_M_Gen
                                     ' Nutrient columns start at 8, so nutrient i goes in
                                     ' column 8 + i.
                                     Call subDataItemSet(8 + intEiyoCnt, pro_intRowCnt, _
-                                                        dblEiyoNetu(intEiyoCnt), clsEnum.e_lineColor.noLines)
+                                                        dblEiyoNetu(intEiyoCnt), AdvanceSoftware.VBReport7.xlColor.Automatic)
                                 End If
                             End If
 
                             Call subDataItemSet(8 + intEiyoCnt, pro_intRowCnt + 1, _
-                                                dblEiyo(intEiyoCnt), clsEnum.e_lineColor.noLines)
+                                                dblEiyo(intEiyoCnt), AdvanceSoftware.VBReport7.xlColor.Automatic)
                         Next
 
                         '料理名の表示

@@ -27,6 +27,16 @@ Public Class clsPrintForm
 
     Private memoryImage As Bitmap
 
+    ''' <summary>帳票の文字色</summary>
+    Public Class enumFontColor
+        Public Const BlackColor As AdvanceSoftware.VBReport7.xlColor = AdvanceSoftware.VBReport7.xlColor.Black
+    End Class
+
+    ''' <summary>帳票の背景色</summary>
+    Public Class enumFillColor
+        Public Const WhiteColor As AdvanceSoftware.VBReport7.xlColor = AdvanceSoftware.VBReport7.xlColor.RGB_WHITE
+    End Class
+
 #Region "フォームをまるごとプリントする..."
 
     Public Sub PrintForm(ByVal frm As System.Windows.Forms.Form)

@@ -33,6 +33,7 @@ Public Class clsPrintMasList
     Private Const pri_SizuB4_Mongon As String = "B4"
     Private Const pri_NetuTrue_Mongon As String = "熱損耗を加味する"
     Private Const pri_NetuFalse_Mongon As String = "熱損耗を加味しない"
+    Private Const FORECOLOR_NOCHANGE As AdvanceSoftware.VBReport7.xlColor = AdvanceSoftware.VBReport7.xlColor.Automatic   '色変更なし
     Private pri_strWhere As String = ""
     ''' <summary>
     ''' Unit printed beside the per-person amount; the percent sign below is printed beside P, F and

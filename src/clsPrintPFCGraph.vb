@@ -869,9 +869,9 @@ Public Class clsPrintPFCGraph
                     subDataItemSet(4 + 15, intRow, .dblJisseki)
 
                     '充足率(基準値)
-                    Dim intColor As AdvanceSoftware.VBReport7.xlColor = COLOR.clrBlack
+                    Dim intColor As AdvanceSoftware.VBReport7.xlColor = AdvanceSoftware.VBReport7.xlColor.Black
                     ' Uses the threshold read from the radar graph's maximum in fncOvrInitBefore.
-                    If .dblRation >= pri_intSesshuRed Then intColor = COLOR.clrRed
+                    If .dblRation >= pri_intSesshuRed Then intColor = RGB(255, 0, 0)
                     subDataItemSet(4 + 18, intRow, .dblRation, intColor)
                 End With
                 intRow = intRow + 1

@@ -32,8 +32,8 @@ Partial Public Class frmBaseEditKonAdjJsk
 
         '表示列
         no
-        zan_ryo_no
-        ryo_ico
+        zan_ryo_no = e_col_no.zan_ryo_no
+        ryo_ico = e_col_no.ryo_ico
         shn_ico
         ryo_no
         name
@@ -77,6 +77,24 @@ Partial Public Class frmBaseEditKonAdjJsk
 
         eiyoka_hitori
         eiyoka_start    'split ? 顧客栄養素分割数
+
+        '新版の列範囲名(subOvrInitPkg のタブ振分け)：spdList(e_col_no)の列を指す
+        nyuten_ondo = e_col_no.ryo_ico              '納品・使用量：読込アイコン
+        esu_btm_ondo = e_col_no.shn_ico
+        netu_renzoku_jkn = e_col_no.netusonn        '納品：熱損耗
+        netu_ondo = e_col_no.netusonn
+        ondo_flg_u = e_col_no.gyo_cd                '納品：業者・単価
+        ondo_flg_d = e_col_no.tanka_tani
+        mos_ondo_u = e_col_no.htu_start             '納品・使用量：発注量
+        mos_ondo_d = e_col_no.htu_start + 1
+        rst_ys_sry = e_col_no.biko                  '納品：納品量～備考
+        rst_hs_tm = e_col_no.tyouri_siji_txt        '納品・使用量：調理指示
+        rst_hs_tn = e_col_no.tyouri_siji_btn
+        shoki_kion = e_col_no.kozuke                '使用量：個付～切り方
+        totatu_ondo = e_col_no.cut_name
+        zan_ryo_sry = e_col_no.deki_jyor_ryo        '残食：出来上がり重量～残食率
+        zan_ryo_rt = e_col_no.zan_ryo_rt
+        eiyou_atai = e_col_no.eiyoka_hitori         '栄養価
 
     End Enum
 

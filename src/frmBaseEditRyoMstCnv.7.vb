@@ -38,6 +38,39 @@ Partial Public Class frmBaseEditRyoMstCnv
         hitori_b                '27:一人分量
         hitori_tani             '28:一人分量単位
         hitori_g                '29:一人分量g相当
+        '旧版の列名(同じ列を指す)
+        selsect = chk
+        kanago = sort_dai
+        kanaed = sort_sho
+        kanaed2 = sort_ryo_no
+        kanaed3 = sort_mei_no
+        ryonm_dsp = upd_ryo_name
+        ryokana_dsp = upd_ryo_kana
+        bunruicode = upd_key_shn
+        shokurui = shn_tani_name
+        shncd = shn_kanzan
+        shndsp = shn_tanka
+        gun = kozuke_flg
+        suu = hitori_b
+        tani_code = hitori_tani
+        gun_jud = hitori_g
+    End Enum
+
+    ' 旧版の列名(e_col_no の同じ列を指す)
+    Private Enum spd_List_Col
+        shnsz_tani = e_col_no.shn_tani_name
+        shnsz_tani_kei = e_col_no.shn_kanzan
+        shnsz_tani_tani = e_col_no.shn_tanka
+        flagGetId = e_col_no.kozuke_flg
+        flg_update = e_col_no.chk
+        tani = e_col_no.chgnm
+        daihyoTani = e_col_no.hitori_b
+        btn_tani = e_col_no.hitori_tani
+    End Enum
+
+    ' 一人分量単位の選択値(0:単位なし)
+    Private Enum enumHitoriTaniSelect
+        FlagOff = 0
     End Enum
 
     ' 料理明細更新キー値定義

@@ -3,7 +3,7 @@
 -- Work tables that the code creates itself (CREATE TABLE + ALTER TABLE ... PRIMARY KEY) are not here.
 CREATE TABLE [M_アレルギー項目] (
     [アレルギー項目名] nvarchar(100) DEFAULT '', [アレルギー項目コード] smallint DEFAULT 0 NOT NULL, [表示フラグ] smallint DEFAULT 0,
-    [表示色] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    [表示色] nvarchar(100) DEFAULT '', [表示記号] nvarchar(2) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_アレルギー項目] PRIMARY KEY ([アレルギー項目コード])
 )
 GO
@@ -266,8 +266,16 @@ CREATE TABLE [M_棟] (
     CONSTRAINT [PK_M_棟] PRIMARY KEY ([施設番号], [棟番号], [部屋番号])
 )
 GO
+CREATE TABLE [M_検収項目] (
+    [検収項目コード] smallint DEFAULT 0 NOT NULL, [検収項目名] nvarchar(100) DEFAULT '', [明細固定文字] nvarchar(100) DEFAULT '',
+    [固定文字配置位置区分] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    CONSTRAINT [PK_M_検収項目] PRIMARY KEY ([検収項目コード])
+)
+GO
 CREATE TABLE [M_検食項目] (
-    [行番号] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
+    [行番号] smallint DEFAULT 0 NOT NULL, [料理区分] smallint DEFAULT 0, [検食項目] nvarchar(100) DEFAULT '',
+    [検食内容1] nvarchar(100) DEFAULT '', [検食内容2] nvarchar(100) DEFAULT '', [検食内容3] nvarchar(100) DEFAULT '',
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_検食項目] PRIMARY KEY ([行番号])
 )
 GO
 CREATE TABLE [M_業者] (
@@ -310,6 +318,16 @@ CREATE TABLE [M_疾病] (
     [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_疾病] PRIMARY KEY ([疾病番号])
 )
 GO
+CREATE TABLE [M_熱損耗] (
+    [熱損耗番号] smallint DEFAULT 0 NOT NULL, [熱損耗名] nvarchar(100) DEFAULT '', [熱損耗率] money DEFAULT 0,
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_熱損耗] PRIMARY KEY ([熱損耗番号])
+)
+GO
+CREATE TABLE [M_特記事項] (
+    [特記事項番号] smallint DEFAULT 0 NOT NULL, [特記事項名] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    CONSTRAINT [PK_M_特記事項] PRIMARY KEY ([特記事項番号])
+)
+GO
 CREATE TABLE [M_発注グループ設定] (
     [発注グループ番号] smallint DEFAULT 0 NOT NULL, [基準食数] smallint DEFAULT 0, [納品日範囲設定] smallint DEFAULT 0,
     [納品日指定] smallint DEFAULT 0, [在庫締日] nvarchar(8) DEFAULT '', [個人主食加味] smallint DEFAULT 0,
@@ -338,7 +356,7 @@ CREATE TABLE [M_調理形態] (
 )
 GO
 CREATE TABLE [M_調理形状] (
-    [調理形状番号] smallint DEFAULT 0 NOT NULL, [調理形状名] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '',
+    [調理形状番号] smallint DEFAULT 0 NOT NULL, [調理形状名] nvarchar(100) DEFAULT '', [調理形状略称] nvarchar(20) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '',
     [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_調理形状] PRIMARY KEY ([調理形状番号])
 )
 GO
@@ -369,6 +387,11 @@ CREATE TABLE [M_食品] (
     [納品時刻分] smallint DEFAULT 0, [在庫区分] smallint DEFAULT 0, [糖尿区分] smallint DEFAULT 0, [腎臓区分] smallint DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', [納品日時刻時] smallint DEFAULT 0,
     [納品日時刻分] smallint DEFAULT 0, CONSTRAINT [PK_M_食品] PRIMARY KEY ([食品群], [食品コード], [食品枝番])
+)
+GO
+CREATE TABLE [M_食品群] (
+    [食品群] smallint DEFAULT 0 NOT NULL, [食品群名] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    CONSTRAINT [PK_M_食品群] PRIMARY KEY ([食品群])
 )
 GO
 CREATE TABLE [M_食品成分] (
