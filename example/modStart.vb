@@ -29,7 +29,7 @@ Public Module modStart
                 intStart = 2
             End If
             '画面に渡すキー項目（項目名=値）と印刷の抽出条件
-            Dim boxKey As Object = key
+            Dim boxKey As ValueType = key
             For i As Integer = intStart To prm_args.Length - 1
                 Dim intEq As Integer = prm_args(i).IndexOf("="c)
                 Dim fld = If(intEq > 0, GetType(clsShard.srtPrmKey).GetField(prm_args(i).Substring(0, intEq)), Nothing)

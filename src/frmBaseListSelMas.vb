@@ -192,7 +192,7 @@ Public Class frmBaseListSelMas : Inherits frmBaseListSelOrg
                 Me.pri_FormInfo.sqlwhere = ""
             End If
 
-            Using dt As DataTable = Me.pro_clsDb.fncGetTblData(Me.pri_FormInfo.data_kind, "", Me.pri_FormInfo.sqlwhere, "", "", "", clsEnum.e_db_kind.sqlsvr)
+            Using dt As DataTable = Me.pro_clsDb.fncGetTblData(Me.pri_FormInfo.data_kind, "", Me.pri_FormInfo.sqlwhere, "", "", "", clsEnum.e_db_kind.main)
 
                 ' The grid is sized to the full row count before filling, and lastcol_no decides
                 ' its column count.

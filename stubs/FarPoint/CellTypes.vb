@@ -58,13 +58,120 @@ Namespace FarPoint.Win
     End Class
 
     ''' <summary>コンボボックスセルの編集コントロール</summary>
+    ''' <summary>
+    ''' コンボボックスセルの編集コントロール。文字セルと同じ編集欄（GeneralEditor）に一覧を付けたもの。
+    ''' 上下キーまたは一覧のクリックで選ぶ。
+    ''' </summary>
     Public Class FpCombo
-        Inherits ComboBox
+        Inherits Spread.CellType.GeneralEditor
+        Private ReadOnly pri_list As New DropList(Me)
+        Private pri_index As Integer = -1
 
-        ''' <summary>Enter・Tab・Esc はグリッドの移動に使うため入力キーとして受ける</summary>
-        Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
-            Return Spread.CellType.GeneralEditor.fncGridKey(keyData) OrElse MyBase.IsInputKey(keyData)
-        End Function
+        Public Event SelectedIndexChanged As EventHandler
+
+        Public ReadOnly Property Items As New List(Of String)
+
+        ''' <summary>False なら一覧にない文字は入力できない</summary>
+        Public Property Editable As Boolean
+            Get
+                Return Not [ReadOnly]
+            End Get
+            Set(ByVal value As Boolean)
+                [ReadOnly] = Not value
+                BackColor = SystemColors.Window
+            End Set
+        End Property
+
+        Public Property SelectedIndex As Integer
+            Get
+                Return pri_index
+            End Get
+            Set(ByVal value As Integer)
+                If value < -1 OrElse value >= Items.Count OrElse value = pri_index Then Return
+                pri_index = value
+                Text = If(value < 0, "", Items(value))
+                SelectAll()
+                pri_list.Invalidate()
+                RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        ''' <summary>一覧を編集欄の下（入らなければ上）に出す</summary>
+        Public Property DroppedDown As Boolean
+            Get
+                Return pri_list.Visible
+            End Get
+            Set(ByVal value As Boolean)
+                If value AndAlso Parent IsNot Nothing AndAlso Items.Count > 0 Then
+                    Dim h As Integer = Math.Min(8, Items.Count) * pri_list.pro_item_h + 2
+                    Dim y As Integer = If(Bottom + h > Parent.ClientSize.Height AndAlso Top - h >= 0, Top - h, Bottom + 2)
+                    pri_list.Bounds = New Rectangle(Left, y, Math.Max(Width, 80), h)
+                    If pri_list.Parent IsNot Parent Then Parent.Controls.Add(pri_list)
+                    pri_list.BringToFront()
+                End If
+                pri_list.Visible = value AndAlso Items.Count > 0
+            End Set
+        End Property
+
+        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+            Select Case e.KeyCode
+                Case Keys.Up, Keys.Down
+                    SelectedIndex = Math.Max(0, Math.Min(Items.Count - 1, pri_index + If(e.KeyCode = Keys.Up, -1, 1)))
+                    e.Handled = True
+                Case Keys.F4
+                    DroppedDown = Not DroppedDown
+                    e.Handled = True
+            End Select
+            MyBase.OnKeyDown(e)
+        End Sub
+
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Not Visible Then DroppedDown = False
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then pri_list.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
+        ''' <summary>一覧（フォーカスを取らないので、クリックしても編集は終わらない）</summary>
+        Private Class DropList
+            Inherits Control
+            Private ReadOnly pri_owner As FpCombo
+
+            Public Sub New(ByVal prm_owner As FpCombo)
+                pri_owner = prm_owner
+                SetStyle(ControlStyles.Selectable, False)
+                SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint, True)
+                Visible = False
+                BackColor = SystemColors.Window
+            End Sub
+
+            Friend ReadOnly Property pro_item_h As Integer
+                Get
+                    Return pri_owner.Font.Height + 2
+                End Get
+            End Property
+
+            Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+                e.Graphics.DrawRectangle(Pens.Gray, 0, 0, Width - 1, Height - 1)
+                For i As Integer = 0 To pri_owner.Items.Count - 1
+                    Dim r As New Rectangle(1, 1 + i * pro_item_h, Width - 2, pro_item_h)
+                    If i = pri_owner.SelectedIndex Then e.Graphics.FillRectangle(SystemBrushes.Highlight, r)
+                    TextRenderer.DrawText(e.Graphics, pri_owner.Items(i), pri_owner.Font, r, If(i = pri_owner.SelectedIndex, SystemColors.HighlightText, SystemColors.WindowText), TextFormatFlags.Left Or TextFormatFlags.VerticalCenter)
+                Next
+            End Sub
+
+            Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+                MyBase.OnMouseDown(e)
+                Dim idx As Integer = (e.Y - 1) \ pro_item_h
+                If idx >= 0 AndAlso idx < pri_owner.Items.Count Then
+                    Visible = False
+                    pri_owner.SelectedIndex = idx
+                End If
+            End Sub
+        End Class
     End Class
 End Namespace
 
@@ -135,6 +242,11 @@ Namespace FarPoint.Win.Spread.CellType
                 Return CellHorizontalAlignment.Right
             End Get
         End Property
+
+        ''' <summary>数値の入力に使える文字（数字・符号・小数点・桁区切り）</summary>
+        Friend Shared Function fncNumChar(ByVal prm_char As Char) As Boolean
+            Return Char.IsDigit(prm_char) OrElse "-+.,".IndexOf(prm_char) >= 0
+        End Function
     End Class
 
     Public Class CheckBoxCellType
@@ -227,7 +339,7 @@ Namespace FarPoint.Win.Spread.CellType
     End Class
 
     Public Class MultiColumnComboBoxCellType
-        Inherits ComboBoxCellType
+        Inherits CellTypeBase
     End Class
 
     Public Enum DateTimeFormat

@@ -689,6 +689,7 @@ Namespace FarPoint.Win.Spread
             If e.Handled OrElse Char.IsControl(e.KeyChar) OrElse pri_editor IsNot Nothing OrElse ActiveSheet Is Nothing Then Return
             Dim ct As ICellType = ActiveSheet.GetCellType(ActiveSheet.ActiveRowIndex, ActiveSheet.ActiveColumnIndex)
             If TypeOf ct Is CheckBoxCellType OrElse TypeOf ct Is ButtonCellType Then Return
+            If TypeOf ct Is NumberCellType AndAlso Not NumberCellType.fncNumChar(e.KeyChar) Then Return
             e.Handled = True
             subStartEdit(e.KeyChar.ToString(), False)
         End Sub
@@ -765,9 +766,10 @@ Namespace FarPoint.Win.Spread
             Dim ed As Control
             If TypeOf ct Is ComboBoxCellType Then
                 Dim cb As ComboBoxCellType = DirectCast(ct, ComboBoxCellType)
-                Dim combo As New FpCombo With {.DropDownStyle = If(cb.Editable, ComboBoxStyle.DropDown, ComboBoxStyle.DropDownList), .Font = fnt}
+                Dim combo As New FpCombo With {.BorderStyle = BorderStyle.None, .Font = fnt, .Editable = cb.Editable}
                 combo.Items.AddRange(cb.Items)
                 combo.SelectedIndex = Math.Min(cb.fncIndexOf(s.GetValue(r, c)), cb.Items.Length - 1)
+                If combo.SelectedIndex < 0 AndAlso cb.Editable Then combo.Text = s.GetText(r, c)
                 AddHandler combo.SelectedIndexChanged, Sub() RaiseEvent ComboSelChange(Me, New EditorNotifyEventArgs(pri_view, combo, r, c))
                 ed = combo
             Else
@@ -779,7 +781,10 @@ Namespace FarPoint.Win.Spread
                 End If
                 If v Is Nothing AndAlso prm_text Is Nothing AndAlso TypeOf ct Is DateTimeCellType Then prm_text = DirectCast(ct, DateTimeCellType).fncFormat(DirectCast(ct, DateTimeCellType).DefaultDateTime)
                 tb.Text = If(prm_text, If(TypeOf ct Is NumberCellType AndAlso IsNumeric(v), CDbl(v).ToString(), s.GetText(r, c)))
-                tb.TextAlign = If(TypeOf ct Is NumberCellType, HorizontalAlignment.Right, HorizontalAlignment.Left)
+                If TypeOf ct Is NumberCellType Then
+                    tb.TextAlign = HorizontalAlignment.Right
+                    AddHandler tb.KeyPress, Sub(o, ke) ke.Handled = Not (Char.IsControl(ke.KeyChar) OrElse NumberCellType.fncNumChar(ke.KeyChar))
+                End If
                 AddHandler tb.TextChanged, Sub() RaiseEvent EditChange(Me, New EditorNotifyEventArgs(pri_view, tb, r, c))
                 ed = tb
             End If
@@ -790,12 +795,9 @@ Namespace FarPoint.Win.Spread
             subPlaceEditor()
             Controls.Add(ed)
             ed.Focus()
-            If TypeOf ed Is GeneralEditor Then
-                Dim tb As GeneralEditor = DirectCast(ed, GeneralEditor)
-                If prm_select_all Then tb.SelectAll() Else tb.Select(tb.TextLength, 0)
-            Else
-                DirectCast(ed, FpCombo).DroppedDown = True
-            End If
+            Dim tb As GeneralEditor = DirectCast(ed, GeneralEditor)
+            If prm_select_all OrElse TypeOf ed Is FpCombo Then tb.SelectAll() Else tb.Select(tb.TextLength, 0)
+            If TypeOf ed Is FpCombo Then DirectCast(ed, FpCombo).DroppedDown = True
             RaiseEvent EditModeOn(Me, EventArgs.Empty)
             Invalidate()
         End Sub
@@ -824,7 +826,7 @@ Namespace FarPoint.Win.Spread
             pri_editor.Visible = Not rc.IsEmpty
             If rc.IsEmpty Then Return
             rc.Inflate(-2, -2)
-            If TypeOf pri_editor Is GeneralEditor AndAlso Not DirectCast(pri_editor, GeneralEditor).Multiline Then
+            If Not DirectCast(pri_editor, GeneralEditor).Multiline Then
                 Dim h As Integer = pri_editor.PreferredSize.Height
                 rc = New Rectangle(rc.X, rc.Y + Math.Max(0, (rc.Height - h) \ 2), rc.Width, Math.Min(rc.Height, h))
             End If
