@@ -47,7 +47,7 @@ Public Module modStart
                 clsCom.subShowNextForm(frmMenu, strScreen, key, False)
             End Using
         Catch ex As clsShard.ThrowException
-            Console.Error.WriteLine(ex.strClassName & "." & ex.strMethodName & ": " & ex.Message)
+            Console.Error.WriteLine(ex.strClassName & "." & ex.strMethodName & ": " & ex.Message & Environment.NewLine & ex.strKeiro & Environment.NewLine & ex.GetBaseException.ToString)
             Environment.ExitCode = 1
         End Try
     End Sub
@@ -83,6 +83,8 @@ Public Module modStart
         subMakeDb(clsDb, key.data_dir & pub_conTempDbName, False)
         subMakeDb(clsDb, key.data_dir & pub_conDbName, True)
         clsShard.pub_CnStr = clsDb.fncGetConStr(clsEnum.e_db_kind.sqlcpt, key.data_dir & pub_conDbName, clsShard.pub_PkgInfo.pkg_db_password, clsEnum.e_con_kind.local_compact, key, True)
+        '処理概要 : システム情報（用紙・税率など）を読み込む
+        Call New clsCommon().subSetSystemInf(key)
         Return key
     End Function
 

@@ -78,6 +78,23 @@ Public Class clsDbSqlGen
                 strSql = strSql & "ORDER BY KBR.献立年月, KBR.時間区分, KBR.食種区分, KBR.献立枝番, KBR.献立番号, KBR.料理番号"
                 strSql = String.Format(strSql, TableName, strWhere)
 
+            Case clsEnum.e_data_kind.k_gen2
+                '原案料理別栄養価 Tbl:基本料理<TAB>基本食品 Flg:個付番号<TAB>換算率(一人分量gに掛ける)
+                Dim strKozuke As String = If(arrFlg(0).Length > 0, " WHERE 個付フラグ = 0 OR 個付番号 = " & arrFlg(0), "")
+                Dim strKanzan As String = If(arrFlg.Length > 1 AndAlso arrFlg(1).Length > 0, arrFlg(1), "1")
+                strSql = "SELECT KBR.料理番号 {0} "
+                strSql = strSql & ", SUM(KBS.単価) [単価] "
+                strSql = strSql & "FROM {1} KBR "
+                strSql = strSql & "INNER JOIN (SELECT 献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 食品群, 食品コード, 食品枝番 "
+                strSql = strSql & "  , 熱損耗フラグ, 単価, 一人分量g1 * {3} [一人分量g1] FROM {2}{4}) KBS "
+                strSql = strSql & " ON KBS.献立原案番号 = KBR.献立原案番号 AND KBS.献立年月 = KBR.献立年月 AND KBS.時間区分 = KBR.時間区分 AND KBS.食種区分 = KBR.食種区分 "
+                strSql = strSql & " AND KBS.献立枝番 = KBR.献立枝番 AND KBS.献立番号 = KBR.献立番号 AND KBS.料理番号 = KBR.料理番号 "
+                strSql = strSql & "LEFT JOIN M_食品 SH ON KBS.食品群 = SH.食品群 AND KBS.食品コード = SH.食品コード AND KBS.食品枝番 = SH.食品枝番 "
+                strSql = strSql & "LEFT JOIN M_食品成分 SS ON SS.食品成分群 = SH.食品成分群 AND SS.食品成分コード = SH.食品成分コード AND SS.食品成分枝番 = SH.食品成分枝番 "
+                strSql = strSql & "{5} "
+                strSql = strSql & "GROUP BY KBR.献立原案番号, KBR.献立年月, KBR.時間区分, KBR.食種区分, KBR.献立枝番, KBR.献立番号, KBR.料理番号"
+                strSql = String.Format(strSql, arrSelect(0), arrTblNm(0), arrTblNm(1), strKanzan, strKozuke, strWhere)
+
             Case clsEnum.e_data_kind.k_gen3
 
                 '食品成分を除き、同一の食品の考え方を使用しない

@@ -60,7 +60,7 @@ Public Class clsDbSqlKon
 
         Select Case prm_data_kind
 
-            Case clsEnum.e_data_kind.k_kon
+            Case clsEnum.e_data_kind.k_kon, clsEnum.e_data_kind.k_kon1
                 Dim strTNm As String = "T_献立予定"
                 If strTblNm(0).Length > 0 Then
                     strTNm = strTblNm(0)
@@ -77,6 +77,58 @@ Public Class clsDbSqlKon
                 strReturnSql = "SELECT KR.* FROM " & strTblNm(0) & " KR " & Environment.NewLine & _
                                strWhere.Replace(strTblNm(0) & ".", "KR.") & Environment.NewLine & _
                                "ORDER BY KR.献立日, KR.施設番号, KR.時間区分, KR.食種区分, KR.献立枝番, KR.料理番号"
+            Case clsEnum.e_data_kind.k_yot, clsEnum.e_data_kind.k_jis
+                '献立(存在確認) Tbl:T_献立予定/T_献立実績
+                strReturnSql = "SELECT KT.* FROM " & If(prm_data_kind = clsEnum.e_data_kind.k_yot, "T_献立予定", "T_献立実績") & " KT " & Environment.NewLine & _
+                               strWhere.Replace("T_献立実績", "KT") & Environment.NewLine & _
+                               "ORDER BY KT.施設番号, KT.時間区分, KT.食種区分, KT.献立枝番, KT.献立日"
+            Case clsEnum.e_data_kind.k_kon8
+                '行事メモ
+                strReturnSql = "SELECT * FROM T_献立メモ " & strWhere & " ORDER BY 施設番号, 時間区分, 食種区分, 献立枝番, 献立日"
+            Case clsEnum.e_data_kind.k_kon22
+                '料理別栄養価(予定) k_jsk22(実績)と同じSQLを予定テーブル(Tbl:料理<TAB>食品)で作る
+                strReturnSql = New clsDbSqlJsk().fncGetSqlString(clsEnum.e_data_kind.k_jsk22, prm_strSelect, prm_strWhere.Replace("T_献立予定", "T_献立実績"), prm_strTblNm, prm_strFlg)
+            Case clsEnum.e_data_kind.k_data_ren
+                '原案料理別栄養価 k_gen2と同じ
+                strReturnSql = New clsDbSqlGen().fncGetSqlString(clsEnum.e_data_kind.k_gen2, prm_strSelect, prm_strWhere, prm_strTblNm, prm_strFlg)
+            Case clsEnum.e_data_kind.k_kon3, clsEnum.e_data_kind.j_kon3, clsEnum.e_data_kind.k_yotei3, clsEnum.e_data_kind.k_jyis3
+                '献立選択(料理・食品・栄養価) k_kon3,k_yotei3:予定 j_kon3,k_jyis3:実績
+                Dim blnYti As Boolean = (prm_data_kind = clsEnum.e_data_kind.k_kon3 OrElse prm_data_kind = clsEnum.e_data_kind.k_yotei3)
+                strReturnSql = "SELECT KR.料理番号, KS.連番, KS.個付番号, KT.料理数, KR.明細数, KR.調理形態大分類, KR.調理形態小分類 " & Environment.NewLine
+                strReturnSql &= ", KR.料理名, KR.料理名かな, KR.調理指示, KS.一人分量単位, KS.使用量単位, KS.使用量単位 [実績使用量単位] " & Environment.NewLine
+                strReturnSql &= ", KS.一人分量1, KS.一人分量g1, KS.使用量1, KS.一人分量2, KS.一人分量g2, KS.使用量2, KS.使用量単価 [単価] " & Environment.NewLine
+                strReturnSql &= ", KS.熱損耗フラグ, KS.料理内表示番号, KS.個付フラグ, KS.個付内容量, KS.食品群, KS.食品コード, KS.食品枝番, KS.切り方コード, KS.産地コード " & Environment.NewLine
+                strReturnSql &= If(blnYti, ", KS.発注業者コード [業者コード], KS.ステータス ", ", KS.納品業者コード [業者コード], 0 [ステータス] ") & Environment.NewLine
+                strReturnSql &= ", CASE WHEN G.業者略称 IS NULL THEN '' ELSE G.業者略称 END [業者略称] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN K.切り方名 IS NULL THEN '' ELSE K.切り方名 END [切り方名] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN SH.呼び名 IS NULL THEN '' ELSE SH.呼び名 END [呼び名] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN SH.廃棄率 IS NULL THEN 0 ELSE SH.廃棄率 END [廃棄率] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN SH.課税区分 IS NULL THEN 0 ELSE SH.課税区分 END [課税区分] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN SH.消費税率区分 IS NULL THEN 0 ELSE SH.消費税率区分 END [消費税率区分] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN SH.発注業者コード IS NULL THEN 0 ELSE SH.発注業者コード END [食品発注業者コード] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN HG.業者略称 IS NULL THEN '' ELSE HG.業者略称 END [食品発注業者略称] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN EXISTS(SELECT AL.アレルギー項目コード FROM M_アレルギー食品 AL " & Environment.NewLine
+                strReturnSql &= "   INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード=AL.アレルギー項目コード AND AK.表示フラグ=1 " & Environment.NewLine
+                strReturnSql &= "   WHERE SH.食品群 = AL.食品群 AND SH.食品コード = AL.食品コード AND SH.食品枝番 = AL.食品枝番) THEN '1' ELSE '0' END [アレルギーフラグ] " & Environment.NewLine
+                strReturnSql &= ", CASE WHEN EXISTS(SELECT AL.アレルギー項目コード FROM M_複合食品 FS " & Environment.NewLine
+                strReturnSql &= "   INNER JOIN M_アレルギー食品 AL ON AL.食品群=FS.構成食品群 AND AL.食品コード=FS.構成食品コード AND AL.食品枝番=FS.構成食品枝番 " & Environment.NewLine
+                strReturnSql &= "   INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード=AL.アレルギー項目コード AND AK.表示フラグ=1 " & Environment.NewLine
+                strReturnSql &= "   WHERE SH.食品群 = FS.食品群 AND SH.食品コード = FS.食品コード AND SH.食品枝番 = FS.食品枝番) THEN '1' ELSE '0' END [複合食品アレルギーフラグ] " & Environment.NewLine
+                For iCnt = 1 To 4
+                    strReturnSql &= String.Format(", CASE WHEN SH.単位{0} IS NULL THEN '' ELSE SH.単位{0} END [単位{0}], CASE WHEN SH.換算{0} IS NULL THEN 0 ELSE SH.換算{0} END [換算{0}], CASE WHEN SH.単価{0} IS NULL THEN 0 ELSE SH.単価{0} END [単価{0}] ", iCnt) & Environment.NewLine
+                Next
+                strReturnSql &= "{1} " & Environment.NewLine
+                strReturnSql &= "FROM {2} KT " & Environment.NewLine
+                strReturnSql &= "INNER JOIN (SELECT 施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 調理形態大分類, 調理形態小分類, 料理名, 料理名かな, 調理指示 FROM {2}料理) KR ON KR.施設番号 = KT.施設番号 AND KR.時間区分 = KT.時間区分 AND KR.食種区分 = KT.食種区分 AND KR.献立枝番 = KT.献立枝番 AND KR.献立日 = KT.献立日 " & Environment.NewLine
+                strReturnSql &= "INNER JOIN {2}食品 KS ON KS.施設番号 = KR.施設番号 AND KS.時間区分 = KR.時間区分 AND KS.食種区分 = KR.食種区分 AND KS.献立枝番 = KR.献立枝番 AND KS.献立日 = KR.献立日 AND KS.料理番号 = KR.料理番号 " & Environment.NewLine
+                strReturnSql &= "LEFT JOIN M_食品 SH ON KS.食品群 = SH.食品群 AND KS.食品コード = SH.食品コード AND KS.食品枝番 = SH.食品枝番 " & Environment.NewLine
+                strReturnSql &= "LEFT JOIN M_食品成分 SS ON SS.食品成分群 = SH.食品成分群 AND SS.食品成分コード = SH.食品成分コード AND SS.食品成分枝番 = SH.食品成分枝番 " & Environment.NewLine
+                strReturnSql &= "LEFT JOIN M_業者 G ON G.業者コード = " & If(blnYti, "KS.発注業者コード ", "KS.納品業者コード ") & Environment.NewLine
+                strReturnSql &= "LEFT JOIN M_業者 HG ON HG.業者コード = SH.発注業者コード " & Environment.NewLine
+                strReturnSql &= "LEFT JOIN M_切り方 K ON K.切り方コード = KS.切り方コード " & Environment.NewLine
+                strReturnSql &= "{0} " & Environment.NewLine
+                strReturnSql &= "ORDER BY KR.料理番号, KS.料理内表示番号, KS.個付番号, KS.連番"
+                strReturnSql = String.Format(strReturnSql, strWhere.Replace("T_献立実績料理", "KR"), strSelect(0), If(blnYti, "T_献立予定", "T_献立実績"))
             Case clsEnum.e_data_kind.k_kon_data_shokuzai
 
                 strReturnSql = "SELECT KR.料理番号, KS.連番, KS.個付番号 " '連番追加2012/04/06

@@ -3044,6 +3044,73 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
+            Case clsEnum.e_data_kind.p_Print11
+                ' Constituents of one composite food, in detail-number order.
+                strRet = "SELECT * FROM M_複合食品 {0} ORDER BY 構成明細番号" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print12
+                ' Inspection items for the inspection sheet, in row order.
+                strRet = "SELECT * FROM M_検食項目 {0} ORDER BY 行番号" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print14
+                ' Facilities with their facility-class name; SS is the facility alias.
+                strRet = "SELECT SS.* " + Environment.NewLine
+                strRet += ", CASE WHEN SK.施設区分名 IS NULL THEN '' ELSE SK.施設区分名 END [施設区分名] " + Environment.NewLine
+                strRet += "FROM M_施設 SS LEFT JOIN M_施設区分 SK ON SK.施設区分 = SS.施設区分 " + Environment.NewLine
+                strRet += "{0} ORDER BY SS.施設番号" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where.Replace("M_施設.", "SS."))
+
+            Case clsEnum.e_data_kind.p_Print26, clsEnum.e_data_kind.p_Print28
+                ' Remarks of the matching planned foods; a non-empty remark comes first.
+                strRet = "SELECT KS.備考 FROM T_献立予定食品 KS {0} ORDER BY KS.備考 DESC" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print106_khn
+                ' The base-menu name (献立名) of a draft number; KBT is M_献立原案番号 here.
+                strRet = "SELECT KBT.*, KBT.献立原案名 [献立名] FROM M_献立原案番号 KBT {0} ORDER BY KBT.献立原案番号" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print109_yti
+                ' Meal types of the facilities in an order group that serve the given time slots.
+                strRet = "SELECT DISTINCT M_施設食種.食種区分, M_施設食種.食種名 FROM M_施設 " + Environment.NewLine
+                strRet += "INNER JOIN M_施設時間 ON M_施設時間.施設番号 = M_施設.施設番号 " + Environment.NewLine
+                strRet += "INNER JOIN M_施設食種 ON M_施設食種.施設番号 = M_施設.施設番号 " + Environment.NewLine
+                strRet += "{0} ORDER BY M_施設食種.食種区分" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print141
+                ' History changes of one day with the resident and master names; JR is T_個人履歴.
+                strRet = "SELECT JR.*, JJ.個人ID [個人情報_個人ID], JJ.氏名, JS.処理名, JS.処理種別, MJ.時間区分名 " + Environment.NewLine
+                strRet += ", CASE WHEN SY.食種区分 IS NULL THEN '' ELSE SY.食種名 END [食種名] " + Environment.NewLine
+                strRet += ", CASE WHEN TK.調理形状番号 IS NULL THEN '' ELSE TK.調理形状名 END [調理形状名] " + Environment.NewLine
+                strRet += ", CASE WHEN NY.入所者区分 IS NULL THEN '' ELSE NY.入所者区分名 END [入所者区分名] " + Environment.NewLine
+                strRet += ", CASE WHEN NY.入所者区分 IS NULL THEN '' ELSE NY.入所者区分名 END [入所区分名] " + Environment.NewLine
+                strRet += ", CASE WHEN TT.名称 IS NULL THEN '' ELSE TT.名称 END [棟名] " + Environment.NewLine
+                strRet += ", CASE WHEN TH.名称 IS NULL THEN '' ELSE TH.名称 END [部屋名] " + Environment.NewLine
+                strRet += ", CASE WHEN SP.疾病番号 IS NULL THEN '' ELSE SP.疾病名 END [疾病名] " + Environment.NewLine
+                strRet += ", CASE WHEN MNGS.料理名 IS NULL THEN '' ELSE MNGS.料理名 END [主食朝] " + Environment.NewLine
+                strRet += ", CASE WHEN LNCS.料理名 IS NULL THEN '' ELSE LNCS.料理名 END [主食昼] " + Environment.NewLine
+                strRet += ", CASE WHEN DNRS.料理名 IS NULL THEN '' ELSE DNRS.料理名 END [主食夕] " + Environment.NewLine
+                strRet += ", CASE JR.献立枝番 WHEN 0 THEN '基本ﾒﾆｭｰ' WHEN 1 THEN '選択１' WHEN 2 THEN '選択２' WHEN 3 THEN '選択３' WHEN 4 THEN '選択４' END [選択メニュー] " + Environment.NewLine
+                strRet += ", CASE JR.身体活動レベル WHEN 0 THEN '' WHEN 1 THEN '低い' WHEN 2 THEN '普通' WHEN 3 THEN '高い' END [身体活動レベル名] " + Environment.NewLine
+                strRet += "FROM T_個人履歴 JR " + Environment.NewLine
+                strRet += "INNER JOIN M_個人情報 JJ ON JJ.施設番号 = JR.施設番号 AND JJ.個人コード = JR.個人コード " + Environment.NewLine
+                strRet += "INNER JOIN M_個人処理区分 JS ON JS.個人処理区分 = JR.個人処理区分 " + Environment.NewLine
+                strRet += "INNER JOIN M_時間区分 MJ ON MJ.時間区分 = JR.時間区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食種 SY ON SY.食種区分 = JR.食種区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_調理形状 TK ON TK.調理形状番号 = JR.調理形状番号 " + Environment.NewLine
+                strRet += "LEFT JOIN M_入所者区分 NY ON NY.入所者区分 = JR.入所者区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_棟 TT ON TT.棟番号 = JR.棟番号 AND TT.部屋番号 = 0 " + Environment.NewLine
+                strRet += "LEFT JOIN M_棟 TH ON TH.棟番号 = JR.棟番号 AND TH.部屋番号 = JR.部屋番号 " + Environment.NewLine
+                strRet += "LEFT JOIN M_疾病 SP ON SP.疾病番号 = JR.疾病番号 " + Environment.NewLine
+                strRet += "LEFT JOIN M_料理 MNGS ON MNGS.調理形態大分類 = JR.調理形態大分類朝 AND MNGS.調理形態小分類 = JR.調理形態小分類朝 AND MNGS.食種区分 = 0 AND MNGS.代替番号 = 0 AND MNGS.料理番号 = JR.料理番号朝 " + Environment.NewLine
+                strRet += "LEFT JOIN M_料理 LNCS ON LNCS.調理形態大分類 = JR.調理形態大分類昼 AND LNCS.調理形態小分類 = JR.調理形態小分類昼 AND LNCS.食種区分 = 0 AND LNCS.代替番号 = 0 AND LNCS.料理番号 = JR.料理番号昼 " + Environment.NewLine
+                strRet += "LEFT JOIN M_料理 DNRS ON DNRS.調理形態大分類 = JR.調理形態大分類夕 AND DNRS.調理形態小分類 = JR.調理形態小分類夕 AND DNRS.食種区分 = 0 AND DNRS.代替番号 = 0 AND DNRS.料理番号 = JR.料理番号夕 " + Environment.NewLine
+                strRet += "{0} ORDER BY JR.施設番号, JR.時間区分, JR.棟番号, JR.部屋番号, JJ.フリガナ, JR.個人コード, JR.個人処理区分" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where.Replace("T_個人履歴.", "JR."))
+
             Case Else
 
                 ' The sisetsu edition passes every other kind, with the already split and

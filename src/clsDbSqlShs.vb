@@ -135,7 +135,7 @@ Public Class clsDbSqlShs
                 strSQL = String.Format(strSQL, strWhere)
 
                 '　   食数設定用スライド
-            Case clsEnum.e_data_kind.s_shs6
+            Case clsEnum.e_data_kind.s_shs6, clsEnum.e_data_kind.t_yotei_ninzu
                 strSQL &= "SELECT GC.施設番号, GC.時間区分, GC.食種番号, GC.献立枝番, GC.献立日, GC.学年番号, GC.クラス番号, GC.設定区分 " & Environment.NewLine
                 strSQL &= ", CASE WHEN SB.性別       IS NOT NULL THEN SB.性別 ELSE 0 END [性別] " & Environment.NewLine
                 strSQL &= ", CASE WHEN SY.牛乳のみ   IS NOT NULL THEN SY.牛乳のみ ELSE CASE WHEN SB.牛乳のみ IS NOT NULL THEN SB.牛乳のみ ELSE 0 END END AS [牛乳のみ] " & Environment.NewLine
@@ -176,7 +176,7 @@ Public Class clsDbSqlShs
                 strSQL = String.Format(strSQL, strWhere, strPrmSelect(0), strPrmSelect(1), strPrmSelect(2), strPrmSelect(3), strPrmSelect(4))
 
                 '　   実食数設定用スライド
-            Case clsEnum.e_data_kind.s_shs7
+            Case clsEnum.e_data_kind.s_shs7, clsEnum.e_data_kind.t_jitu_ninzu
                 Dim SqlWk1 As String = fncGetSqlString(clsEnum.e_data_kind.s_shs6, prm_strSelect, prm_strWhere, "", "1")
                 strSQL = "SELECT WSY.* " & Environment.NewLine
                 strSQL &= ", WSY.予定人数 + CASE WHEN SJ.人数 IS NULL THEN 0 ELSE SJ.人数 END AS [実績人数] " & Environment.NewLine
@@ -339,7 +339,7 @@ Public Class clsDbSqlShs
                 strSQL = String.Format(strSQL, strWhere)
 
                 '   施設用 食数データ用　[2:施設food]　
-            Case clsEnum.e_data_kind.s_shs26
+            Case clsEnum.e_data_kind.s_shs26, clsEnum.e_data_kind.y_sisetu_shs_syo
                 Dim dtbWk As DataTable
                 Dim strWk As String
                 Dim strday As String
@@ -413,7 +413,7 @@ n_continue:
                 strSQL = String.Format(strSQL, strPrmSelect(0), strPrmSelect(1), strPrmSelect(2), strPrmSelect(3), strPrmSelect(4), strday)
 
                 '　   実食数設定用スライド
-            Case clsEnum.e_data_kind.s_shs27
+            Case clsEnum.e_data_kind.s_shs27, clsEnum.e_data_kind.j_sisetu_shs_syo
                 Dim SqlWk1 As String = fncGetSqlSisetu(clsEnum.e_data_kind.s_shs26, strPrmSelect, strPrmWhere, strPrmTblNm, strPrmFlg, prm_work_where)
                 strSQL = "SELECT WSY.* " & Environment.NewLine
                 strSQL &= ", CASE WHEN SJ.人数 IS NULL THEN 0 ELSE SJ.人数 END AS [実績人数]  " & Environment.NewLine

@@ -17,7 +17,7 @@ Public Class nudNumericUpDown
         Me.TextAlign = HorizontalAlignment.Right '0.00が右に移動するので表示を右寄せにする　2013/05/22
 
         '初期値処理 2013/05/10
-        Me.ImeModeBase = System.Windows.Forms.ImeMode.Disable '日本語入力を無効にする
+        Me.ImeMode = System.Windows.Forms.ImeMode.Disable '日本語入力を無効にする
 
         ' Set through the Prp_ properties so the base NumericUpDown properties get the same
         ' values. These values must match the DefaultValue constants below.

@@ -693,7 +693,7 @@ CREATE TABLE [T_食数基本] (
     [献立枝番] smallint DEFAULT 0 NOT NULL, [適応開始日] nvarchar(8) DEFAULT '' NOT NULL, [学年番号] smallint DEFAULT 0 NOT NULL,
     [クラス番号] smallint DEFAULT 0 NOT NULL, [設定区分] smallint DEFAULT 0 NOT NULL, [曜日区分] smallint DEFAULT 0 NOT NULL,
     [人数] smallint DEFAULT 0, [食種番号] smallint DEFAULT 0, [性別] smallint DEFAULT 0, [年月日] nvarchar(8) DEFAULT '',
-    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    [牛乳のみ] smallint DEFAULT 0, [牛乳なし] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_T_食数基本] PRIMARY KEY ([施設番号], [適応開始日], [時間区分], [食種区分], [献立枝番], [設定区分], [曜日区分], [学年番号], [クラス番号])
 )
 GO

@@ -1,7 +1,7 @@
 -- Rows the program needs in a new database before anyone has entered data (statements separated by GO lines).
 -- M_システム: the single system row. M_バージョン: version 1.0.0 and the table registry (テーブル番号 = clsEnum.e_tblId).
 INSERT INTO M_システム (シリアルNO, 栄養士名, IDNO, 所有者名, 所属名, 都道府県コード, 所在地, 消費税率, 消費税率2, 軽減税率, 軽減税率2, 熱損耗有無, 金額まるめ, 金額まるめ桁, 牛乳有無, 画像表示, 最大料理数, 最大献立明細数, 用紙サイズ, 用紙縮小率, プリンター名, 牛乳料理番号, 原案グループ有無, アレルギー表示, 更新ユーザー名, 更新日付)
-VALUES ('', '', '', '', '', 0, '', 10, 8, 0, 1, 0, 0, 0, 0, 0, 10, 30, 9, '100', '', 0, 0, 0, '', '')
+VALUES ('', '', '', '', '', 0, '', 10, 8, 0, 1, 0, 0, 0, 0, 0, 10, 30, 1, '100', '', 0, 0, 0, '', '')
 GO
 INSERT INTO M_バージョン (テーブル番号, Version, Minor, Revision, テーブル名, 保存種別, 保存条件, コメント, 更新ユーザー名, 日付)
 SELECT 0, 1, 0, 0, 'M_バージョン', 0, '', '', '', ''

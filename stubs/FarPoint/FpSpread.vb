@@ -795,8 +795,8 @@ Namespace FarPoint.Win.Spread
             subPlaceEditor()
             Controls.Add(ed)
             ed.Focus()
-            Dim tb As GeneralEditor = DirectCast(ed, GeneralEditor)
-            If prm_select_all OrElse TypeOf ed Is FpCombo Then tb.SelectAll() Else tb.Select(tb.TextLength, 0)
+            Dim edt As GeneralEditor = DirectCast(ed, GeneralEditor)
+            If prm_select_all OrElse TypeOf ed Is FpCombo Then edt.SelectAll() Else edt.Select(edt.TextLength, 0)
             If TypeOf ed Is FpCombo Then DirectCast(ed, FpCombo).DroppedDown = True
             RaiseEvent EditModeOn(Me, EventArgs.Empty)
             Invalidate()
@@ -843,7 +843,7 @@ Namespace FarPoint.Win.Spread
                 Dim ct As ICellType = s.GetCellType(pri_edit_row, pri_edit_col)
                 Dim v As Object
                 If TypeOf ed Is FpCombo Then
-                    v = DirectCast(ct, ComboBoxCellType).fncValueAt(DirectCast(ed, FpCombo).SelectedIndex, ed.Text)
+                    v = DirectCast(ct, ComboBoxCellType).fncValueAt(DirectCast(ed, FpCombo).Items.IndexOf(ed.Text), ed.Text)
                 Else
                     v = s.fncParse(pri_edit_row, pri_edit_col, ed.Text)
                 End If

@@ -61,7 +61,6 @@ Namespace FarPoint.Win.Spread.Chart
 
     ''' <summary>シートに置くグラフ。RenderImage でモデルを画像にする</summary>
     Public Class SpreadChart
-        Friend pri_sheet As SheetView
         Private Shared ReadOnly pri_palette As Color() = {Color.RoyalBlue, Color.OrangeRed, Color.SeaGreen, Color.Goldenrod, Color.MediumPurple}
 
         Public Property Model As ChartModel = New ChartModel()
@@ -313,7 +312,6 @@ Namespace FarPoint.Win.Spread.Chart
         End Sub
 
         Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As SpreadChart)
-            item.pri_sheet = pri_sheet
             MyBase.InsertItem(index, item)
             pri_sheet.subRepaint()
         End Sub
