@@ -1,0 +1,44 @@
+Imports System.Windows.Forms
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' ホストと同じく clsCommon.subShowNextForm で画面を開くテスト
+''' </summary>
+Public Class ScreenTests
+
+    ''' <summary>
+    ''' 画面を名前で（モードレスで）開き、開いたフォームを返す
+    ''' </summary>
+    Friend Shared Function fncOpen(Of T As Form)(ByVal prm_strName As String, ByVal prm_key As clsShard.srtPrmKey) As T
+        Dim clsCom As New clsCommon
+        clsCom.subShowNextForm(New Form, prm_strName, prm_key, False, False)
+        Application.DoEvents()
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    ''' <summary>
+    ''' 画面上のコントロールを名前で探す
+    ''' </summary>
+    Friend Shared Function fncFind(Of T As Control)(ByVal prm_frm As Control, ByVal prm_strName As String) As T
+        Return CType(prm_frm.Controls.Find(prm_strName, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub MasterListShowsTheRowsOfTheDatabase()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード = 901", "INSERT INTO M_業者 (業者略称, 業者名, 業者コード) VALUES ('試験', '試験業者', 901)"})
+        key.gmn_prt_no = clsEnum.e_gmn_prt_no.m_gyousha
+
+        Dim frm = fncOpen(Of frmBaseListSelMas)("frmListSelMas", key)
+        Try
+            Dim lst = fncFind(Of uscComList)(frm, "spdList")
+            Dim rows = Enumerable.Range(0, 50).Select(Function(r) String.Join("|", Enumerable.Range(0, 4).Select(Function(c) lst.fncGetText(r, c)))).ToList()
+            Assert.Contains(rows, Function(s) s.Contains("901") AndAlso s.Contains("試験業者"))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+End Class
