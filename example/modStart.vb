@@ -9,6 +9,7 @@ Public Module modStart
 
     Public Const pub_conDbName As String = "CAL7SCHOOL.sdf"
     Public Const pub_conTempDbName As String = "CAL7SCHOOL_TEMP.sdf"
+    Public Const pub_conPicDbName As String = "CAL7PIC.sdf"
     Public pub_strPrintClass As String = ""
     Public pub_strConditions As New List(Of String)
 
@@ -67,6 +68,8 @@ Public Module modStart
     ''' </summary>
     Public Function fncInitKey() As clsShard.srtPrmKey
         Dim key As New clsShard.srtPrmKey
+        '日本の和暦・日付書式で動かす（ホストは日本語環境で動く）
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
         Dim sep As String = IO.Path.DirectorySeparatorChar
         key.exec_dir = AppDomain.CurrentDomain.BaseDirectory
         If Not key.exec_dir.EndsWith(sep) Then key.exec_dir &= sep
@@ -75,6 +78,7 @@ Public Module modStart
         key.pic_dir = key.data_dir & "pic" & sep
         key.excel_dir = key.exec_dir & "Templates" & sep
         key.db_name = pub_conDbName
+        key.db_name_pic = pub_conPicDbName
         key.user_nm = Environment.UserName
         IO.Directory.CreateDirectory(key.pic_dir)
 
@@ -82,9 +86,12 @@ Public Module modStart
         clsShard.pub_DbKind = clsEnum.e_db_kind.sqlcpt
         subMakeDb(clsDb, key.data_dir & pub_conTempDbName, False)
         subMakeDb(clsDb, key.data_dir & pub_conDbName, True)
+        subMakeDb(clsDb, key.data_dir & pub_conPicDbName, False)
         clsShard.pub_CnStr = clsDb.fncGetConStr(clsEnum.e_db_kind.sqlcpt, key.data_dir & pub_conDbName, clsShard.pub_PkgInfo.pkg_db_password, clsEnum.e_con_kind.local_compact, key, True)
         '処理概要 : システム情報（用紙・税率など）を読み込む
         Call New clsCommon().subSetSystemInf(key)
+        key.db_version = New clsCommon().fncGetNowVersion(clsEnum.e_now_ver_kind.db, clsShard.pub_CnStr)
+        clsShard.pub_CnStrPic = clsDb.fncGetConStr(clsEnum.e_db_kind.sqlcpt, key.data_dir & pub_conPicDbName, clsShard.pub_PkgInfo.pkg_db_password, clsEnum.e_con_kind.local_compact, key, True)
         Return key
     End Function
 

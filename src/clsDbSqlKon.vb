@@ -480,6 +480,9 @@ Public Class clsDbSqlKon
         strWork_where = prm_work_where
         'データ集計方法の自由度を上げるためにデータ種類を分けています
         Select Case prm_data_kind
+            Case clsEnum.e_data_kind.k_kon29
+                '献立検索画面(予定) k_jsk29(実績)と同じSQLを予定の料理テーブル(Tbl)で作る
+                strSelect = New clsDbSqlJsk().fncGetSqlString(clsEnum.e_data_kind.k_jsk29, "", strPrmWhere(0).Replace("T_献立予定料理", "T_献立実績料理"), strPrmTblNm(0), "")
             Case clsEnum.e_data_kind.k_kon_shokuzei_menu
                 Dim blnChkTax As Boolean = False
                 Dim str消費税率区分_where As String

@@ -111,10 +111,10 @@ Public Class clsDbSqlMaster
                     strSel = "M_基準値.*"
                     strFrom = "M_基準値 INNER JOIN M_施設 ON M_基準値.施設区分 = M_施設.施設区分"
                     strOrder = "M_基準値.施設番号 DESC, M_基準値.食種区分 DESC"
-                Case clsEnum.e_data_kind.m_shokuhingun, clsEnum.e_data_kind.m_shokuhingun2  '食品群
-                    strSel = "食品群, 食品群名"
-                    strFrom = "M_食品群"
-                    strOrder = "食品群"
+                Case clsEnum.e_data_kind.m_shokuhingun, clsEnum.e_data_kind.m_shokuhingun2  '食品群(条件は別名Aで書かれる)
+                    strSel = "A.食品群, A.食品群名"
+                    strFrom = "M_食品群 A"
+                    strOrder = "A.食品群"
                 Case clsEnum.e_data_kind.m_shnkenshu        '検収項目
                     strFrom = "M_検収項目"
                     strOrder = "検収項目コード"

@@ -74,7 +74,7 @@ Partial Public Class clsDbSqlPri
         ' a placeholder to it.
         Select Case emGyoumuKind
 
-            Case clsEnum.e_data_kind.Plan_Syokuzi
+            Case clsEnum.e_data_kind.Plan_Syokuzi, clsEnum.e_data_kind.p_Print2_yti
                 Dim strInnerT As String = ""
                 'インナージョイン句　択一指定
                 If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
@@ -347,7 +347,7 @@ Partial Public Class clsDbSqlPri
                 ' prefix and {3} the sisetsu-only join. This template contains no {0}.
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strFromr(0), strInnerT)
 
-            Case clsEnum.e_data_kind.Jissi_Syokuzi
+            Case clsEnum.e_data_kind.Jissi_Syokuzi, clsEnum.e_data_kind.p_Print2_jsk
                 Dim strInnerT As String = ""
                 'インナージョイン句　択一指定
                 If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
@@ -583,7 +583,7 @@ Partial Public Class clsDbSqlPri
                 ' records.
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strFromr(0), strInnerT)
 
-            Case clsEnum.e_data_kind.Kihon_Syokuzi
+            Case clsEnum.e_data_kind.Kihon_Syokuzi, clsEnum.e_data_kind.p_Print2_gen
                 strRet = "SELECT KBT.献立原案番号 " + Environment.NewLine
                 strRet += ", KBT.献立年月 " + Environment.NewLine
                 strRet += ", KBT.時間区分 " + Environment.NewLine
@@ -756,7 +756,7 @@ Partial Public Class clsDbSqlPri
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strFromr(0))
 
 
-            Case clsEnum.e_data_kind.Plan_sisyoku
+            Case clsEnum.e_data_kind.Plan_sisyoku, clsEnum.e_data_kind.p_Print3_yti
                 strRet = "SELECT KT.施設番号 " + Environment.NewLine
                 strRet += ", KT.時間区分 " + Environment.NewLine
                 strRet += ", KT.食種区分 " + Environment.NewLine
@@ -801,7 +801,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strFromr(0))
 
-            Case clsEnum.e_data_kind.Jissi_sisyoku
+            Case clsEnum.e_data_kind.Jissi_sisyoku, clsEnum.e_data_kind.p_Print3_jsk
 
                 ' Only "T_献立実績" is rewritten in the second where field, and it is not run through
                 ' the common replacements above. Other table names in that field must already use
@@ -893,7 +893,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strWhere02, strFromr(0))
 
-            Case clsEnum.e_data_kind.Kihon_Sisyoku
+            Case clsEnum.e_data_kind.Kihon_Sisyoku, clsEnum.e_data_kind.p_Print3_gen
                 strRet = "SELECT KBT.献立原案番号 " + Environment.NewLine
                 strRet += ", KBT.献立年月 " + Environment.NewLine
                 strRet += ", KBT.時間区分 " + Environment.NewLine
@@ -959,7 +959,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strFromr(0))
 
-            Case clsEnum.e_data_kind.PlanKikanMemo
+            Case clsEnum.e_data_kind.PlanKikanMemo, clsEnum.e_data_kind.p_Print4_yti
                 strRet = "SELECT KT.施設番号 " + Environment.NewLine
                 strRet += ", KT.献立枝番 " + Environment.NewLine
                 strRet += ", KT.献立日 " + Environment.NewLine
@@ -1001,7 +1001,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.Plan_Kokurui
+            Case clsEnum.e_data_kind.Plan_Kokurui, clsEnum.e_data_kind.p_Print5_yti
                 Dim strWhereKS As String = ""
                 ' The grain subquery reads only KS, so conditions the caller wrote against KR are
                 ' redirected to KS for the inner where. The outer query still uses the original
@@ -1078,7 +1078,7 @@ Partial Public Class clsDbSqlPri
                 strWhereKS += String.Format(" AND KS.ステータス IN ({0},{1}) ", Integer.Parse(clsEnum.e_Sakusei_kbn.wait), Integer.Parse(clsEnum.e_Sakusei_kbn.decision))
                 strRet = String.Format(strRet, strSelectr(0), strWhereKS, strpub_Where)
 
-            Case clsEnum.e_data_kind.Jissi_Kokurui
+            Case clsEnum.e_data_kind.Jissi_Kokurui, clsEnum.e_data_kind.p_Print5_jsk
                 Dim strWhereKS As String = ""
                 strWhereKS = Replace(strpub_Where, "KR.", "KS.")
 
@@ -1151,7 +1151,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strWhereKS, strpub_Where)
 
-            Case clsEnum.e_data_kind.Kihon_sisyou
+            Case clsEnum.e_data_kind.Kihon_sisyou, clsEnum.e_data_kind.p_Print6
                 strRet = "SELECT KBT.献立原案番号 " + Environment.NewLine
                 strRet += ", KBT.献立年月 " + Environment.NewLine
                 strRet += ", KBT.時間区分 " + Environment.NewLine
@@ -1180,7 +1180,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strFromr(0))
 
-            Case clsEnum.e_data_kind.Kihon_kaihi
+            Case clsEnum.e_data_kind.Kihon_kaihi, clsEnum.e_data_kind.p_Print7
                 strRet = "SELECT " + Environment.NewLine
 
                 ' The first select field is the entire column list, so it must not be empty. These
@@ -1200,7 +1200,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
-            Case clsEnum.e_data_kind.Plan_kaihi
+            Case clsEnum.e_data_kind.Plan_kaihi, clsEnum.e_data_kind.p_Print8_yti
                 strRet = "SELECT " + Environment.NewLine
 
                 strRet += " {0} "
@@ -1217,7 +1217,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
-            Case clsEnum.e_data_kind.Jissi_kaihi
+            Case clsEnum.e_data_kind.Jissi_kaihi, clsEnum.e_data_kind.p_Print8_jsk
                 strRet = "SELECT " + Environment.NewLine
 
                 strRet += " {0} "
@@ -1234,7 +1234,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
-            Case clsEnum.e_data_kind.HukugouSyokuhin
+            Case clsEnum.e_data_kind.HukugouSyokuhin, clsEnum.e_data_kind.p_Print11
                 ' The table name in the where is rewritten to the MF alias used by this query.
                 strpub_Where = strpub_Where.Replace("M_複合食品", "MF")
 
@@ -1253,7 +1253,7 @@ Partial Public Class clsDbSqlPri
                 strRet = String.Format(strRet, strpub_Where)
 
 
-            Case clsEnum.e_data_kind.Kei_kouKmk
+            Case clsEnum.e_data_kind.Kei_kouKmk, clsEnum.e_data_kind.p_Print12
                 ' KK is the alias, and items are returned in row-number order.
                 strpub_Where = strpub_Where.Replace("M_検食項目", "KK")
 
@@ -1265,7 +1265,7 @@ Partial Public Class clsDbSqlPri
                 strRet = String.Format(strRet, strpub_Where)
 
 
-            Case clsEnum.e_data_kind.Sisetu
+            Case clsEnum.e_data_kind.Sisetu, clsEnum.e_data_kind.p_Print14
 
                 ' SS is the facility alias in this query only; in other branches SS is the
                 ' food-component table.
@@ -1285,7 +1285,7 @@ Partial Public Class clsDbSqlPri
                 strRet = String.Format(strRet, strpub_Where)
 
 
-            Case clsEnum.e_data_kind.Kihon_sisyou_syoku
+            Case clsEnum.e_data_kind.Kihon_sisyou_syoku, clsEnum.e_data_kind.p_Print15
 
                 strRet = "SELECT KBT.献立原案番号 " + Environment.NewLine
                 strRet += ", KBT.献立年月 " + Environment.NewLine
@@ -1350,7 +1350,7 @@ Partial Public Class clsDbSqlPri
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strFromr(0))
 
 
-            Case clsEnum.e_data_kind.Januzu_syokuhin
+            Case clsEnum.e_data_kind.Januzu_syokuhin, clsEnum.e_data_kind.p_Print16
                 ' Only M_複合食品 is rewritten in the first flag field. Plan and actual table names in
                 ' that field are not converted, so its conditions must already use the query's
                 ' aliases.
@@ -1534,7 +1534,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where, strArrFlg(0))
 
-            Case clsEnum.e_data_kind.SisetuSize_syokuhin
+            Case clsEnum.e_data_kind.SisetuSize_syokuhin, clsEnum.e_data_kind.p_Print17_yti
                 strpub_Where = strpub_Where.Replace("M_食品", "SM")
 
                 strRet = "SELECT KS.施設番号 " + Environment.NewLine
@@ -1641,7 +1641,7 @@ Partial Public Class clsDbSqlPri
                 strpub_Where += String.Format(" AND KS.ステータス IN ({0},{1}) ", Integer.Parse(clsEnum.e_Sakusei_kbn.wait), Integer.Parse(clsEnum.e_Sakusei_kbn.decision))
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
-            Case clsEnum.e_data_kind.SisetuSize_sisyoku
+            Case clsEnum.e_data_kind.SisetuSize_sisyoku, clsEnum.e_data_kind.p_Print17_jsk
                 strpub_Where = strpub_Where.Replace("M_食品", "SM")
 
                 strRet = "SELECT KS.施設番号 " + Environment.NewLine
@@ -1746,7 +1746,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
-            Case clsEnum.e_data_kind.KobetuSize_sisyoku
+            Case clsEnum.e_data_kind.KobetuSize_sisyoku, clsEnum.e_data_kind.p_Print18_yti
                 strpub_Where = strpub_Where.Replace("M_食品", "SM")
 
                 strRet = "SELECT KS.施設番号 " + Environment.NewLine
@@ -1826,7 +1826,7 @@ Partial Public Class clsDbSqlPri
                 strpub_Where += String.Format(" AND KS.ステータス IN ({0},{1}) ", Integer.Parse(clsEnum.e_Sakusei_kbn.wait), Integer.Parse(clsEnum.e_Sakusei_kbn.decision))
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
-            Case clsEnum.e_data_kind.KobetuSize_sisyokuTyuuBun
+            Case clsEnum.e_data_kind.KobetuSize_sisyokuTyuuBun, clsEnum.e_data_kind.p_Print19
                 strpub_Where = strpub_Where.Replace("M_複合食品", "FS")
                 ' trWhere holds the shared FROM and join block. Every UNION branch below receives
                 ' it as {0} and the caller's where as {1}.
@@ -2042,7 +2042,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, trWhere, strpub_Where)
 
-            Case clsEnum.e_data_kind.Kobetu_ryouSisyoku
+            Case clsEnum.e_data_kind.Kobetu_ryouSisyoku, clsEnum.e_data_kind.p_Print20
 
                 ' Only names followed by a dot are rewritten. "M_料理明細." does not match inside
                 ' "M_料理明細2.", because the character after 明細 there is 2, so the order of these two
@@ -2105,7 +2105,7 @@ Partial Public Class clsDbSqlPri
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strWhere03, strArrFlg(0))
 
 
-            Case clsEnum.e_data_kind.SisetsuSize_taika_syuukei
+            Case clsEnum.e_data_kind.SisetsuSize_taika_syuukei, clsEnum.e_data_kind.p_Print21_jsk
                 Dim strNouhinRyou_Arari As Boolean
                 ' Any first flag field other than "0", including an empty one, adds 献立枝番 to the
                 ' grouping and sort, so totals are split per branch.
@@ -2229,7 +2229,7 @@ Partial Public Class clsDbSqlPri
                 ' {0} is the tax rate from the first select field and {1} the where.
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
-            Case clsEnum.e_data_kind.SisetuSize_taikaiKikan_syuukei
+            Case clsEnum.e_data_kind.SisetuSize_taikaiKikan_syuukei, clsEnum.e_data_kind.p_Print21_yti
                 Dim strNouhinRyou_Arari As Boolean
                 If strArrFlg(0) = "0" Then
                     strNouhinRyou_Arari = False
@@ -2347,7 +2347,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
-            Case clsEnum.e_data_kind.Kobetu_ryouSisyokuMeisai
+            Case clsEnum.e_data_kind.Kobetu_ryouSisyokuMeisai, clsEnum.e_data_kind.p_Print22
 
                 ' Same alias rewrites as Kobetu_ryouSisyoku, minus RD2, because the select text is
                 ' not rewritten in this branch.
@@ -2408,7 +2408,7 @@ Partial Public Class clsDbSqlPri
                 strRet += " ORDER BY RI.表示順,RM.料理番号,明細番号 " + Environment.NewLine
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strWhere04, strArrFlg(0))
 
-            Case clsEnum.e_data_kind.HukugouSyokuhinList
+            Case clsEnum.e_data_kind.HukugouSyokuhinList, clsEnum.e_data_kind.p_Print23
                 strpub_Where = strpub_Where.Replace("M_複合食品", "FS")
 
                 ' Each composite produces a header row (種別 1), taken from its detail number 1 and
@@ -2454,7 +2454,7 @@ Partial Public Class clsDbSqlPri
                 ' The same where text filters both halves.
                 strRet = String.Format(strRet, strpub_Where, strpub_Where)
 
-            Case clsEnum.e_data_kind.Hattyu_syuukei
+            Case clsEnum.e_data_kind.Hattyu_syuukei, clsEnum.e_data_kind.p_Print25
                 Dim blnSyuukei As Boolean
                 If strArrFlg(0) = "0" Then
                     blnSyuukei = False
@@ -2602,7 +2602,7 @@ Partial Public Class clsDbSqlPri
                 ' {0} is the where and {1} the extra columns taken from the second flag field.
                 strRet = String.Format(strRet, strpub_Where, strSelectAdd)
 
-            Case clsEnum.e_data_kind.Hattyu_syuukeiBikou
+            Case clsEnum.e_data_kind.Hattyu_syuukeiBikou, clsEnum.e_data_kind.p_Print26
                 ' After grouping, TOP(1) returns the remark of the first group in the ORDER BY
                 ' order, or no row at all when nothing matches.
                 strRet = "SELECT TOP(1) KS.備考 " + Environment.NewLine
@@ -2629,7 +2629,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.Hattyu_ichiran
+            Case clsEnum.e_data_kind.Hattyu_ichiran, clsEnum.e_data_kind.p_Print27
                 ' Dates are not grouped, so 初回使用日 is the earliest menu date and the quantity sum
                 ' covers the whole where range.
                 strRet = "SELECT MIN(KS.献立日) [初回使用日] " + Environment.NewLine
@@ -2704,7 +2704,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.Hattyu_ichiranBikou
+            Case clsEnum.e_data_kind.Hattyu_ichiranBikou, clsEnum.e_data_kind.p_Print28
                 ' Same single-remark lookup as Hattyu_syuukeiBikou, without the supplier join.
                 strRet = "SELECT TOP(1) KS.備考 " + Environment.NewLine
                 strRet += " FROM T_献立予定食品 KS " + Environment.NewLine
@@ -2728,7 +2728,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.Nouhin_syuukei
+            Case clsEnum.e_data_kind.Nouhin_syuukei, clsEnum.e_data_kind.p_Print29
                 ' Same "0" rule as Hattyu_syuukei, but the sort option comes from the second flag
                 ' field here, not the third, so at least two fields are required.
                 Dim blnSyuukei As Boolean
@@ -2846,7 +2846,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.SisetuSyokuzaiLot
+            Case clsEnum.e_data_kind.SisetuSyokuzaiLot, clsEnum.e_data_kind.p_Print30
                 ' The flag sums 1000 per milk row and 1 per other row, so 1 milk row and 2 others
                 ' give 1002. With no matching rows SUM returns NULL, not 0.
                 strRet = String.Format("SELECT SUM(CASE WHEN 食品群={0} AND 食品コード={1} THEN 1000 ELSE 1 END) [食品牛乳フラグ] ", _
@@ -2861,7 +2861,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.Plan_kaihiSyokuzaiLot
+            Case clsEnum.e_data_kind.Plan_kaihiSyokuzaiLot, clsEnum.e_data_kind.p_Print31_yti
                 strRet = "SELECT KS.施設番号 " + Environment.NewLine
                 strRet += ", KS.時間区分 " + Environment.NewLine
                 strRet += ", KS.食種区分 " + Environment.NewLine
@@ -2927,7 +2927,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.Jissi_kaihiSyokuzaiLot
+            Case clsEnum.e_data_kind.Jissi_kaihiSyokuzaiLot, clsEnum.e_data_kind.p_Print31_jsk
                 strRet = "SELECT KS.施設番号 " + Environment.NewLine
                 strRet += ", KS.時間区分 " + Environment.NewLine
                 strRet += ", KS.食種区分 " + Environment.NewLine
@@ -2985,7 +2985,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.KaihiKikanMemo
+            Case clsEnum.e_data_kind.KaihiKikanMemo, clsEnum.e_data_kind.p_Print32_yti
                 ' Unlike PlanKikanMemo this does not join the dishes, so headers without any dish
                 ' are returned as well.
                 strRet = "SELECT * "
@@ -2998,7 +2998,7 @@ Partial Public Class clsDbSqlPri
                 End If
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.JissiKikanMemo
+            Case clsEnum.e_data_kind.JissiKikanMemo, clsEnum.e_data_kind.p_Print4_jsk
                 ' Same as PlanKikanMemo but on actual records, with 献立区分 included in both the
                 ' grouping and the sort.
                 strRet = "SELECT KT.施設番号 " + Environment.NewLine
@@ -3044,29 +3044,6 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.p_Print11
-                ' Constituents of one composite food, in detail-number order.
-                strRet = "SELECT * FROM M_複合食品 {0} ORDER BY 構成明細番号" + Environment.NewLine
-                strRet = String.Format(strRet, strpub_Where)
-
-            Case clsEnum.e_data_kind.p_Print12
-                ' Inspection items for the inspection sheet, in row order.
-                strRet = "SELECT * FROM M_検食項目 {0} ORDER BY 行番号" + Environment.NewLine
-                strRet = String.Format(strRet, strpub_Where)
-
-            Case clsEnum.e_data_kind.p_Print14
-                ' Facilities with their facility-class name; SS is the facility alias.
-                strRet = "SELECT SS.* " + Environment.NewLine
-                strRet += ", CASE WHEN SK.施設区分名 IS NULL THEN '' ELSE SK.施設区分名 END [施設区分名] " + Environment.NewLine
-                strRet += "FROM M_施設 SS LEFT JOIN M_施設区分 SK ON SK.施設区分 = SS.施設区分 " + Environment.NewLine
-                strRet += "{0} ORDER BY SS.施設番号" + Environment.NewLine
-                strRet = String.Format(strRet, strpub_Where.Replace("M_施設.", "SS."))
-
-            Case clsEnum.e_data_kind.p_Print26, clsEnum.e_data_kind.p_Print28
-                ' Remarks of the matching planned foods; a non-empty remark comes first.
-                strRet = "SELECT KS.備考 FROM T_献立予定食品 KS {0} ORDER BY KS.備考 DESC" + Environment.NewLine
-                strRet = String.Format(strRet, strpub_Where)
-
             Case clsEnum.e_data_kind.p_Print106_khn
                 ' The base-menu name (献立名) of a draft number; KBT is M_献立原案番号 here.
                 strRet = "SELECT KBT.*, KBT.献立原案名 [献立名] FROM M_献立原案番号 KBT {0} ORDER BY KBT.献立原案番号" + Environment.NewLine
@@ -3110,6 +3087,88 @@ Partial Public Class clsDbSqlPri
                 strRet += "LEFT JOIN M_料理 DNRS ON DNRS.調理形態大分類 = JR.調理形態大分類夕 AND DNRS.調理形態小分類 = JR.調理形態小分類夕 AND DNRS.食種区分 = 0 AND DNRS.代替番号 = 0 AND DNRS.料理番号 = JR.料理番号夕 " + Environment.NewLine
                 strRet += "{0} ORDER BY JR.施設番号, JR.時間区分, JR.棟番号, JR.部屋番号, JJ.フリガナ, JR.個人コード, JR.個人処理区分" + Environment.NewLine
                 strRet = String.Format(strRet, strpub_Where.Replace("T_個人履歴.", "JR."))
+
+            Case clsEnum.e_data_kind.p_Print101_yti
+                ' The (time class, branch) pairs of the planned menus; rows of one pair arrive together.
+                strRet = "SELECT KT.時間区分, KT.献立枝番, KT.献立日 FROM T_献立予定 KT {0} ORDER BY KT.時間区分, KT.献立枝番, KT.献立日" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print102_yti
+                ' Planned dishes with the time and branch names, grouped by time class, branch and date.
+                strRet = "SELECT KR.献立日, KR.時間区分, KR.献立枝番, KR.料理番号, KR.料理名, JKN.時間区分略称, ED.献立枝番名 " + Environment.NewLine
+                strRet += "FROM T_献立予定料理 KR " + Environment.NewLine
+                strRet += "LEFT JOIN M_時間区分 JKN ON JKN.時間区分 = KR.時間区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_献立枝番 ED ON ED.献立枝番 = KR.献立枝番 " + Environment.NewLine
+                strRet += "{0} ORDER BY KR.時間区分, KR.献立枝番, KR.献立日, KR.料理番号" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print103_yti, clsEnum.e_data_kind.p_Print103_jsk
+                ' Foods per day and time class with the composition code of the group in the first
+                ' flag field and the total amount used over the five classes.
+                strRet = "SELECT KS.献立日, KS.時間区分, KS.食品群, KS.食品コード, KS.食品枝番, KS.一人分量g1 [一人分量g], KS.使用量単価 " + Environment.NewLine
+                strRet += ", KS.使用量1 + KS.使用量2 + KS.使用量3 + KS.使用量4 + KS.使用量5 [合計使用量] " + Environment.NewLine
+                strRet += ", CASE WHEN SKW.食品構成コード IS NULL THEN -1 ELSE SKW.食品構成コード END [食品構成コード] " + Environment.NewLine
+                strRet += ", CASE WHEN SM.戻し率 IS NULL THEN 1 ELSE SM.戻し率 END [戻し率] " + Environment.NewLine
+                strRet += ", CASE WHEN SM.課税区分 IS NULL THEN 0 ELSE SM.課税区分 END [課税区分] " + Environment.NewLine
+                strRet += ", CASE WHEN SM.消費税率区分 IS NULL THEN 0 ELSE SM.消費税率区分 END [消費税率区分] " + Environment.NewLine
+                strRet += ", CASE WHEN EXISTS(SELECT FS.食品群 FROM M_複合食品 FS WHERE KS.食品群 = FS.食品群 AND KS.食品コード = FS.食品コード AND KS.食品枝番 = FS.食品枝番) THEN '1' ELSE '0' END [複合食品存在フラグ] " + Environment.NewLine
+                strRet += "FROM {1} KS " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品 SM ON KS.食品群 = SM.食品群 AND KS.食品コード = SM.食品コード AND KS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品構成割当 SKW ON KS.食品群 = SKW.食品群 AND KS.食品コード = SKW.食品コード AND KS.食品枝番 = SKW.食品枝番 AND SKW.食品構成グループコード = {2} " + Environment.NewLine
+                strRet += "{0} ORDER BY KS.献立日, KS.時間区分, KS.食種区分, KS.料理番号, KS.連番" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print103_jsk, "T_献立実績食品", "T_献立予定食品"), Val(strArrFlg(0)))
+
+            Case clsEnum.e_data_kind.p_Print104_yti, clsEnum.e_data_kind.p_Print104_jsk
+                ' Meal-count rows of the facility's meal types; the caller only tests for any row.
+                strRet = "SELECT {1}.献立日, {1}.時間区分 FROM {2} {1} " + Environment.NewLine
+                strRet += "INNER JOIN M_施設食種 ON M_施設食種.施設番号 = {1}.施設番号 AND M_施設食種.食種区分 = {1}.食種区分 {0}" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print104_jsk, "SJ", "SY"), IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print104_jsk, "T_食数実績", "T_食数予定"))
+
+            Case clsEnum.e_data_kind.p_Print105_khn
+                ' Base-menu foods with the dish, food and meal-type names.
+                strRet = "SELECT KBS.*, KBR.料理名, SM.呼び名, SKS.食種名 FROM T_献立基本食品 KBS " + Environment.NewLine
+                strRet += "INNER JOIN T_献立基本料理 KBR ON KBR.献立原案番号 = KBS.献立原案番号 AND KBR.献立年月 = KBS.献立年月 AND KBR.時間区分 = KBS.時間区分 AND KBR.食種区分 = KBS.食種区分 AND KBR.献立枝番 = KBS.献立枝番 AND KBR.献立番号 = KBS.献立番号 AND KBR.料理番号 = KBS.料理番号 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品 SM ON KBS.食品群 = SM.食品群 AND KBS.食品コード = SM.食品コード AND KBS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食種 SKS ON SKS.食種区分 = KBS.食種区分 " + Environment.NewLine
+                strRet += "{0} ORDER BY KBS.献立番号, KBS.食種区分, KBS.時間区分, KBS.献立枝番, KBS.料理番号, KBS.料理内表示番号, KBS.連番" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print112_yti
+                ' Deliveries per supplier and date of the facilities in an order group; MS is M_施設.
+                strRet = "SELECT KS.納品日, KS.納品業者コード, GYO.業者名, SM.呼び名 [食品名], KS.食品群, KS.食品コード, KS.食品枝番 " + Environment.NewLine
+                strRet += ", KS.納品量, KS.納品量2, KS.納品量3, KS.納品量4, KS.納品量5, KS.納品量単位, KS.納品単価, SM.課税区分, SM.消費税率区分 " + Environment.NewLine
+                strRet += ", CASE KS.納品量単位 WHEN 1 THEN SM.単位1 WHEN 2 THEN SM.単位2 WHEN 3 THEN SM.単位3 WHEN 4 THEN SM.単位4 ELSE '' END [納品量単位名] " + Environment.NewLine
+                strRet += ", CASE KS.納品量単位 WHEN 1 THEN SM.換算1 WHEN 2 THEN SM.換算2 WHEN 3 THEN SM.換算3 WHEN 4 THEN SM.換算4 ELSE 0 END [納品量換算] " + Environment.NewLine
+                strRet += "FROM T_献立予定食品 KS INNER JOIN M_施設 MS ON MS.施設番号 = KS.施設番号 " + Environment.NewLine
+                strRet += "INNER JOIN M_食品 SM ON KS.食品群 = SM.食品群 AND KS.食品コード = SM.食品コード AND KS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_業者 GYO ON GYO.業者コード = KS.納品業者コード " + Environment.NewLine
+                strRet += "{0} ORDER BY KS.納品業者コード, KS.納品日, KS.食品群, KS.食品コード, KS.食品枝番" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print127
+                ' Carry-over (day 00) and stocktake (day 99) rows of T_在庫 with the daily movements of
+                ' the work table between them, per food in date order.
+                strRet = "SELECT Z.*, SM.呼び名, SM.単位1, SM.単位2, SM.単位3, SM.単位4, SM.換算1, SM.換算2, SM.換算3, SM.換算4 " + Environment.NewLine
+                strRet += ", SM.単価1, SM.単価2, SM.単価3, SM.単価4, SM.ロット単位1, SM.ロット単位2, SM.ロット単位3, SM.ロット単位4 FROM ( " + Environment.NewLine
+                strRet += "SELECT T_在庫.食品群, T_在庫.食品コード, T_在庫.食品枝番, T_在庫.年月日, T_在庫.在庫単位, T_在庫.在庫量g [在庫調整量g] " + Environment.NewLine
+                strRet += ", 0 [購入量g_入所者], 0 [購入量g_職員], 0 [払出量g_入所者], 0 [払出量g_職員] FROM T_在庫 {0} " + Environment.NewLine
+                strRet += "UNION ALL SELECT 食品群, 食品コード, 食品枝番, 年月日, 在庫単位, 在庫調整量, 購入量g_入所者, 購入量g_職員, 払出量g_入所者, 払出量g_職員 FROM {1}W_在庫集計 " + Environment.NewLine
+                strRet += ") Z INNER JOIN M_食品 SM ON Z.食品群 = SM.食品群 AND Z.食品コード = SM.食品コード AND Z.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "ORDER BY Z.食品群, Z.食品コード, Z.食品枝番, Z.年月日" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, clsShard.pub_strWkPlace)
+
+            Case clsEnum.e_data_kind.p_Print147
+                ' Cooking counts per resident class of one facility for every cooking form
+                ' (小分類 <> 0), with the major and minor form names; a form without a row counts 0.
+                strRet = "SELECT CK.調理形態大分類, CK.調理形態小分類, CK.表示順, CKD.調理形態表示名 [大分類名], CK.調理形態表示名 [小分類名] " + Environment.NewLine
+                For intNo As Integer = 1 To 5
+                    strRet += ", CASE WHEN SC.食数" & intNo & " IS NULL THEN 0 ELSE SC.食数" & intNo & " END [食数" & intNo & "] " + Environment.NewLine
+                Next
+                strRet += "FROM M_調理形態 CK " + Environment.NewLine
+                strRet += "LEFT JOIN M_調理形態 CKD ON CKD.調理形態大分類 = CK.調理形態大分類 AND CKD.調理形態小分類 = 0 " + Environment.NewLine
+                strRet += "LEFT JOIN M_施設調理食数 SC ON SC.調理形態大分類 = CK.調理形態大分類 AND SC.調理形態小分類 = CK.調理形態小分類 AND SC.{0} " + Environment.NewLine
+                strRet += "WHERE CK.調理形態小分類 <> 0 ORDER BY CK.表示順, CK.調理形態大分類, CK.調理形態小分類" + Environment.NewLine
+                strRet = String.Format(strRet, strWhejor(0).Trim)
 
             Case Else
 

@@ -401,7 +401,7 @@ Public Class clsHPrintSokuteiList
                         sng_ptn = c_list.row_max_all + c_list.row_max * (int_loop - 1)
                     End If
 
-                    Call subSetLineBottom(c_header_col.shisetsu, c_list.col_Max, sng_ptn, CType(&H3000000, BorderStyle), xlColor.xlBlack, False)
+                    Call subSetLineBottom(c_header_col.shisetsu, c_list.col_Max, sng_ptn, BorderStyle.Dash, xlColor.xlBlack, False)
 
                 Next int_loop
 

@@ -288,7 +288,7 @@ Dim pri_blnLoadFlg As Boolean = True
                 Next
                 Call subSetDataSource(strIdNm, strNm, dt_todofuken)
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Day Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Day OrElse cmbKind = clsEnum.e_cmb_kind.nouhin_shitei Then
                 Dim dtDay As New DataTable
                 Dim aryName() As String = New String() {"当日", "１日前", "２日前", "３日前", "４日前", "５日前", "６日前", "７日前", "その他"}
                 ' Values are days before, except "その他", which is -1. They are not list
@@ -301,14 +301,14 @@ Dim pri_blnLoadFlg As Boolean = True
                     dtDay.Rows.Add(aryValue(intCnt), aryName(intCnt))
                 Next
                 Call subSetDataSource(strIdNm, strNm, dtDay)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Zeikbn Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Zeikbn OrElse cmbKind = clsEnum.e_cmb_kind.kazei_kbn Then
                 ' These kinds use plain items without a value member. SelectedValue stays
                 ' Nothing and the item index is the only usable value.
                 Me.Items.Add("外税")
                 Me.Items.Add("内税")
                 Me.Items.Add("非課税")
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Shouhinkbn Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Shouhinkbn OrElse cmbKind = clsEnum.e_cmb_kind.hachu_kbn Then
                 Me.Items.Add("一般物資")
                 Me.Items.Add("一括物資")
                 Me.Items.Add("発注なし")

@@ -49,6 +49,7 @@ Public Class frmBaseDkSaveData
             ' and restores the cursor.
             blnRtn = subGetFullPathTo(pro_strDbFileNmCopyTo, strDirNm)
             If blnRtn = False Then
+                pro_strDbFileNmCopyTo = ""
                 Exit Sub
             End If
 

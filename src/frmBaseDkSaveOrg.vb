@@ -167,7 +167,7 @@ Public Class frmBaseDkSaveOrg
             End If
 
             If pro_JikkouKind <> Integer.Parse(CStr(60)) Then
-                If Me.fncDbFileExistsCheck(pro_DbFileNm, True, "テンプレート") = False Then
+                If Me.fncDbFileExistsCheck(pro_strTempDbFileNm, True, "テンプレート") = False Then
                     Exit Sub
                 End If
             End If
@@ -204,6 +204,8 @@ Public Class frmBaseDkSaveOrg
 
             ' 本処理実行
             subOverExec()
+            ' A run that saved nothing (no data, overwrite declined) leaves no path to report.
+            If pro_strDbFileNmCopyTo = "" Then Exit Sub
 
             clsShard.fncShowMessage(clsEnum.e_msg_no.any, pro_strGmnNm, _
                                      "処理が完了しました。" & System.Environment.NewLine _
@@ -270,6 +272,7 @@ Public Class frmBaseDkSaveOrg
                 If Me.subGetFullPathTo(pro_strDbFileNmCopyTo) = False Then 'ビルド先取得
                     ' Returning here still runs the Finally block, so the controls are enabled
                     ' again and the progress bar is closed.
+                    pro_strDbFileNmCopyTo = ""
                     Exit Sub
                 End If
 
@@ -296,6 +299,7 @@ Public Class frmBaseDkSaveOrg
                     clsShard.fncShowMessage(clsEnum.e_msg_no.any, pro_strGmnNm, "保存対象のデータが存在しません。", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", False)
                     ' Exit Sub still runs the Finally block. Because blnAggree is False there, the
                     ' work copy made above is deleted.
+                    pro_strDbFileNmCopyTo = ""
                     Exit Sub
                 End If
                 ' テンポラリＤＢをビルド先へコピー

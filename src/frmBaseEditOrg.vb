@@ -34,7 +34,7 @@ Public Class frmBaseEditOrg
         f_read2 = 170       '献立読込
         f_recycle = 180     '献立再利用
         f_recycle2 = 181    '献立再利用
-        f_result = 171      '実績
+        f_result = f_save   '登録（結果の保存）
         e_stat_exec = 150   '変換
         e_prj_open = f_read '読込
         e_prj_save = f_save '登録

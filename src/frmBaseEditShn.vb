@@ -4,8 +4,9 @@ Partial Public Class frmBaseEditShn
     Inherits frmBaseEditOrg
 
     Private pri_strGmnNm As String
-    Private strItems_sixshn() As String
-    Private strItemData_sixshn() As String
+    Private strItems_sixshn() As String = {"その他", "(赤)魚・肉・卵・大豆", "(赤)乳製品・小魚", "(黄)穀類・いも・砂糖", "(黄)油脂・種実類",
+                                            "(緑)緑黄色野菜", "(緑)淡色野菜・果実"}
+    Private strItemData_sixshn() As String = {0, 1, 2, 3, 4, 5, 6}
     Private pri_blnSeibunShn As Boolean
 
     Protected WithEvents uscShnNameYobina As ComCalLib.uscComText

@@ -214,7 +214,7 @@ Public Class frmHListSelRyo
 
             ' The mode is read from prm_ary_key(0) before the key is cleared below. Moving the
             ' clear above this line would always give sel.
-            uscRyoriSel.Prp_RyoriSelMode = IIf(IsNothing(pro_srtPrmkey.prm_ary_key), clsEnum.e_ryo_sel_mode.sel, pro_srtPrmkey.prm_ary_key(0))
+            uscRyoriSel.Prp_RyoriSelMode = If(IsNothing(pro_srtPrmkey.prm_ary_key), clsEnum.e_ryo_sel_mode.sel, pro_srtPrmkey.prm_ary_key(0))
             ' Saved so that unchecking continuous picking returns to the mode the caller asked
             ' for.
             pri_ryo_sel_mode_sv = uscRyoriSel.Prp_RyoriSelMode

@@ -9,8 +9,11 @@ Public Class prgProgressBar
 
     Protected Overrides Sub OnHandleCreated(e As EventArgs)
         ' Empty theme names drop the visual style. This is redone on every new handle because
-        ' the style belongs to the window.
-        SetWindowTheme(MyBase.Handle, "", "")
+        ' the style belongs to the window. Without uxtheme.dll (Mono) the bar keeps its style.
+        Try
+            SetWindowTheme(MyBase.Handle, "", "")
+        Catch ex As DllNotFoundException
+        End Try
         MyBase.OnHandleCreated(e)
     End Sub
 

@@ -29,7 +29,7 @@ CREATE TABLE [M_バージョン] (
     [テーブル番号] smallint DEFAULT 0 NOT NULL, [Version] smallint DEFAULT 0 NOT NULL, [Minor] smallint DEFAULT 0 NOT NULL,
     [Revision] smallint DEFAULT 0 NOT NULL, [テーブル名] nvarchar(100) DEFAULT '', [保存種別] smallint DEFAULT 0,
     [保存条件] nvarchar(1000) DEFAULT '', [コメント] nvarchar(1000) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '',
-    [日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_バージョン] PRIMARY KEY ([テーブル番号], [Version], [Minor], [Revision])
+    [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_バージョン] PRIMARY KEY ([テーブル番号], [Version], [Minor], [Revision])
 )
 GO
 CREATE TABLE [M_ユーザー] (
@@ -84,7 +84,7 @@ GO
 CREATE TABLE [M_個付設定] (
     [個付番号] smallint DEFAULT 0 NOT NULL, [施設区分] smallint DEFAULT 0, [個付表示名] nvarchar(100) DEFAULT '',
     [職員個付番号] smallint DEFAULT 0, [学年名] nvarchar(100) DEFAULT '', [換算率] money DEFAULT 0,
-    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_個付設定] PRIMARY KEY ([個付番号])
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', [施設番号] smallint DEFAULT 0, CONSTRAINT [PK_M_個付設定] PRIMARY KEY ([個付番号])
 )
 GO
 CREATE TABLE [M_入所者区分] (
@@ -216,6 +216,13 @@ CREATE TABLE [M_施設調理日設定] (
     CONSTRAINT [PK_M_施設調理日設定] PRIMARY KEY ([施設番号], [時間区分], [曜日区分], [適用開始日])
 )
 GO
+CREATE TABLE [M_施設調理食数] (
+    [施設番号] smallint DEFAULT 0 NOT NULL, [調理形態大分類] smallint DEFAULT 0 NOT NULL, [調理形態小分類] smallint DEFAULT 0 NOT NULL,
+    [食数1] smallint DEFAULT 0, [食数2] smallint DEFAULT 0, [食数3] smallint DEFAULT 0, [食数4] smallint DEFAULT 0, [食数5] smallint DEFAULT 0,
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    CONSTRAINT [PK_M_施設調理食数] PRIMARY KEY ([施設番号], [調理形態大分類], [調理形態小分類])
+)
+GO
 CREATE TABLE [M_施設食種] (
     [施設番号] smallint DEFAULT 0 NOT NULL, [食種区分] smallint DEFAULT 0 NOT NULL, [献立日] nvarchar(8) DEFAULT '',
     [表示順] smallint DEFAULT 0, [食種名] nvarchar(100) DEFAULT '', [換算率] money DEFAULT 0, [治療食] smallint DEFAULT 0,
@@ -280,9 +287,11 @@ CREATE TABLE [M_検食項目] (
 GO
 CREATE TABLE [M_業者] (
     [業者略称] nvarchar(100) DEFAULT '', [業者名] nvarchar(100) DEFAULT '', [業者コード] smallint DEFAULT 0 NOT NULL,
-    [電話番号] smallint DEFAULT 0, [FAX番号] smallint DEFAULT 0, [日] smallint DEFAULT 0, [月] nvarchar(100) DEFAULT '',
-    [火] nvarchar(100) DEFAULT '', [水] nvarchar(100) DEFAULT '', [木] nvarchar(100) DEFAULT '',
-    [金] nvarchar(100) DEFAULT '', [土] nvarchar(100) DEFAULT '', [休] nvarchar(100) DEFAULT '',
+    [月] smallint DEFAULT 0, [火] smallint DEFAULT 0, [水] smallint DEFAULT 0, [木] smallint DEFAULT 0,
+    [金] smallint DEFAULT 0, [土] smallint DEFAULT 0, [日] smallint DEFAULT 0, [休] smallint DEFAULT 0,
+    [電話番号] nvarchar(15) DEFAULT '', [FAX番号] nvarchar(15) DEFAULT '', [郵便番号] nvarchar(8) DEFAULT '',
+    [住所] nvarchar(100) DEFAULT '', [担当者名] nvarchar(40) DEFAULT '', [メールアドレス] nvarchar(100) DEFAULT '',
+    [備考] nvarchar(40) DEFAULT '',
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_業者] PRIMARY KEY ([業者コード])
 )
 GO

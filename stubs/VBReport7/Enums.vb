@@ -33,6 +33,7 @@ Namespace AdvanceSoftware.VBReport7
         ThinHorizontal = &H1000000
         SingleHorizontal = &H1000000
         Medium = &H2000000
+        Dash = &H3000000
         Dot = &H4000000
         [Double] = &H6000000
         DoubleBorder = &H6000000

@@ -310,6 +310,13 @@ Namespace AdvanceSoftware.VBReport7.Xls
         End Function
 
         Friend Shared Function fncBorder(ByVal prm_style As BorderStyle) As NPOI.SS.UserModel.BorderStyle
+            ' clsEnum.e_BorderStyle を渡す帳票もある（Excel の線種番号：1 実線, 4 一点鎖線, 9 二重線, -4138 中線）
+            Select Case CInt(prm_style)
+                Case 1 : Return NPOI.SS.UserModel.BorderStyle.Thin
+                Case 4 : Return NPOI.SS.UserModel.BorderStyle.DashDot
+                Case 9 : Return NPOI.SS.UserModel.BorderStyle.Double
+                Case -4138 : Return NPOI.SS.UserModel.BorderStyle.Medium
+            End Select
             Select Case (CInt(prm_style) >> 24) And &HFF
                 Case 0 : Return NPOI.SS.UserModel.BorderStyle.None
                 Case 1 : Return NPOI.SS.UserModel.BorderStyle.Thin

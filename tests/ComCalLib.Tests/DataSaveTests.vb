@@ -1,0 +1,81 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' データ保守（保存・再利用）のテスト：ホストと同じく画面を名前で開き、ボタンから実行する
+''' </summary>
+Public Class DataSaveTests
+
+    ''' <summary>表示されたメッセージ（本文）</summary>
+    Private pri_msgs As New List(Of String)
+    ''' <summary>ファイル選択ダイアログに入れるファイル</summary>
+    Private pri_strFile As String = ""
+    Private pri_dlg As OpenFileDialog
+
+    ''' <summary>
+    ''' 開いたメッセージには先頭のボタン（はい／OK）で、ファイル選択には pri_strFile を入れて答える
+    ''' </summary>
+    Private Sub subAnswer(sender As Object, e As EventArgs)
+        Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
+                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
+                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            ElseIf frm.GetType().Name = "DialogForm" AndAlso frm.Visible Then
+                CType(GetType(FileDialog).GetField("fileNameComboBox", flg).GetValue(pri_dlg), ComboBox).Text = pri_strFile
+                CType(GetType(FileDialog).GetField("openSaveButton", flg).GetValue(pri_dlg), Button).PerformClick()
+            End If
+        Next
+    End Sub
+
+    ''' <summary>ボタンを押す（その間に出るメッセージ・ダイアログには subAnswer で答える）</summary>
+    Private Sub subClick(ByVal prm_frm As Form, ByVal prm_strBtn As String)
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            ScreenTests.fncFind(Of Button)(prm_frm, prm_strBtn).PerformClick()
+            Application.DoEvents()
+        End Using
+    End Sub
+
+    Private Function fncGyoCount(ByVal db As clsDbMain) As Integer
+        Return db.fncGetQueryData("SELECT * FROM M_業者 WHERE 業者コード = 951").Rows.Count
+    End Function
+
+    <Fact>
+    Public Sub SavedMasterFileBringsADeletedRowBack()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        key.db_version = New clsCommon().fncGetNowVersion(clsEnum.e_now_ver_kind.db, clsShard.pub_CnStr)
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード = 951", "INSERT INTO M_業者 (業者略称, 業者名, 業者コード) VALUES ('保存', '保存試験業者', 951)"})
+        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "dksave" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(strDir)
+
+        '保存（保存先はフォルダ選択ダイアログが入れる欄に入れる）
+        Dim frmSave = ScreenTests.fncOpen(Of frmBaseDkSaveMst)("frmDkSaveMst", key)
+        Try
+            ScreenTests.fncFind(Of uscComText)(frmSave, "uscSavePlace").Prp_Text = strDir
+            subClick(frmSave, "btnExec")
+        Finally
+            frmSave.Close()
+        End Try
+        Dim strFiles() As String = IO.Directory.GetFiles(strDir, "*.calmst")
+        Assert.True(strFiles.Length = 1, String.Join(" / ", pri_msgs))
+
+        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード = 951"})
+        Assert.Equal(0, fncGyoCount(db))
+
+        '再利用
+        Dim frmRecl = ScreenTests.fncOpen(Of frmBaseDkReclMst)("frmDkReclMst", key)
+        Try
+            pri_dlg = CType(GetType(frmBaseDkReclOrg).GetProperty("OpenFileDialog1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frmRecl), OpenFileDialog)
+            pri_strFile = strFiles(0)
+            subClick(frmRecl, "btnRecl")
+            subClick(frmRecl, "btnExec")
+        Finally
+            frmRecl.Close()
+        End Try
+        Assert.True(fncGyoCount(db) = 1, String.Join(" / ", pri_msgs))
+    End Sub
+
+End Class

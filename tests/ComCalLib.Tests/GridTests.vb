@@ -1,0 +1,174 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports FarPoint.Win.Spread
+
+''' <summary>
+''' 一覧（uscComList）へのマウス・キー操作、グラフの描画、画像設定ボタンのテスト。
+''' 操作はコントロールのウィンドウメッセージとして送る（利用者の操作と同じ経路）
+''' </summary>
+Public Class GridTests
+
+    Private Const WM_KEYDOWN As Integer = &H100
+    Private Const WM_CHAR As Integer = &H102
+    Private Const WM_LBUTTONDOWN As Integer = &H201
+    Private Const WM_LBUTTONUP As Integer = &H202
+
+    ''' <summary>コントロールへウィンドウメッセージを送る</summary>
+    Private Shared Sub subSend(ByVal prm_ctl As Control, ByVal prm_msg As Integer, ByVal prm_wp As Integer, ByVal prm_lp As Integer)
+        Dim m As Message = Message.Create(prm_ctl.Handle, prm_msg, New IntPtr(prm_wp), New IntPtr(prm_lp))
+        prm_ctl.WindowTarget.OnMessage(m)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>セルの中央を左クリックする</summary>
+    Private Shared Sub subClick(ByVal prm_spd As FpSpread, ByVal prm_row As Integer, ByVal prm_col As Integer)
+        Dim rc As Rectangle = prm_spd.GetCellRectangle(0, 0, prm_row, prm_col)
+        Dim lp As Integer = ((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2)
+        subSend(prm_spd, WM_LBUTTONDOWN, 1, lp)
+        ' 押した時点で画面が閉じることがある
+        If Not prm_spd.IsDisposed Then subSend(prm_spd, WM_LBUTTONUP, 0, lp)
+    End Sub
+
+    ''' <summary>編集できる文字列列 2 列・3 行の一覧を載せたフォーム</summary>
+    Private Shared Function fncEditList(ByRef prm_frm As Form) As uscComList
+        prm_frm = New Form With {.Size = New Size(400, 300)}
+        Dim lst As New uscComList With {.Dock = DockStyle.Fill}
+        prm_frm.Controls.Add(lst)
+        prm_frm.Show()
+        lst.subSetInit(clsEnum.e_spd_op_mode.nomal)
+        lst.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "名称", 120, False)
+        lst.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "備考", 120, False)
+        lst.subSetListDataInit(3)
+        Application.DoEvents()
+        Return lst
+    End Function
+
+    <Fact>
+    Public Sub ClickOnARowOfTheMasterListSelectsItIntoTheKey()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード IN (911, 912)",
+                      "INSERT INTO M_業者 (業者略称, 業者名, 業者コード) VALUES ('一', '試験業者一', 911)",
+                      "INSERT INTO M_業者 (業者略称, 業者名, 業者コード) VALUES ('二', '試験業者二', 912)"})
+        key.gmn_prt_no = clsEnum.e_gmn_prt_no.m_gyousha
+
+        ' 一覧が開いたら 912 の行の名称をクリックする（閉じなければ次の間隔で閉じて失敗させる）
+        Dim intTry As Integer = 0
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                                 Dim frm = Application.OpenForms.OfType(Of frmBaseListSelMas)().FirstOrDefault()
+                                 If frm Is Nothing OrElse Not frm.Visible Then Return
+                                 intTry += 1
+                                 If intTry > 1 Then
+                                     tmr.Stop()
+                                     frm.Close()
+                                     Return
+                                 End If
+                                 Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
+                                 Dim intRow = Enumerable.Range(0, lst.Prp_RowCnt).First(Function(r) lst.fncGetText(r, 1) = "912")
+                                 subClick(ScreenTests.fncFind(Of FpSpread)(lst, "spdList"), intRow, 2)
+                             End Sub
+        tmr.Start()
+        Dim clsCom As New clsCommon
+        clsCom.subShowNextForm(New Form, "frmListSelMas", key, False, True)
+        tmr.Dispose()
+
+        Assert.Equal(1, intTry)
+        Assert.True(key.selected)
+        Assert.Equal({"912", "試験業者二", "二"}, key.select_inf)
+    End Sub
+
+    <Fact>
+    Public Sub TextTypedIntoACellReachesTheListValueAndItsChangeEvent()
+        Dim frm As Form = Nothing
+        Dim lst As uscComList = fncEditList(frm)
+        Try
+            Dim changed As New List(Of String)
+            AddHandler lst.evtChange, Sub(r, c) changed.Add(r & "," & c & "=" & lst.fncGetText(r, c))
+            Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+
+            ' 2 行目の備考をクリックし、文字を打って Enter で確定する
+            subClick(spd, 1, 1)
+            subSend(spd, WM_CHAR, AscW("A"c), 0)
+            Assert.NotNull(spd.EditingControl)
+            For Each ch As Char In "BC"
+                subSend(spd.EditingControl, WM_CHAR, AscW(ch), 0)
+            Next
+            subSend(spd.EditingControl, WM_KEYDOWN, Keys.Enter, 0)
+
+            Assert.Null(spd.EditingControl)
+            Assert.Equal("ABC", lst.fncGetText(1, 1))
+            Assert.Equal({"1,1=ABC"}, changed)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KeyPressedInTheGridReachesKeyDownBeforeThenKeyDown()
+        Dim frm As Form = Nothing
+        Dim lst As uscComList = fncEditList(frm)
+        Try
+            Dim seen As New List(Of String)
+            AddHandler lst.evtKeyDownBefore, Sub(e) seen.Add("before " & e.KeyCode.ToString())
+            AddHandler lst.evtKeyDown, Sub(e)
+                                           seen.Add("down " & e.KeyCode.ToString())
+                                           e.Handled = True
+                                       End Sub
+            Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+
+            ' 画面が Handled にしたキーでは、グリッドはアクティブセルを動かさない
+            subClick(spd, 0, 0)
+            subSend(spd, WM_KEYDOWN, Keys.Down, 0)
+
+            Assert.Equal({"before Down", "down Down"}, seen)
+            Assert.Equal(0, spd.ActiveSheet.ActiveRowIndex)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BarGraphImageHasBarsAsHighAsTheValues()
+        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "GridTests_bar.png")
+        Dim graph As New uscGraphImgBar
+        graph.subSetInit({"少", "多"}, {40D, 160D}, strFile)
+        graph.subSetDataCnt(1)
+        graph.fncCreateImg()
+
+        ' 1 本目（40）は LimeGreen、2 本目（160）は Orange で塗られる
+        Using bmp As New Bitmap(strFile)
+            Dim fncHeight = Function(c As Color) Enumerable.Range(0, bmp.Width).Max(Function(x) Enumerable.Range(0, bmp.Height).Count(Function(y) bmp.GetPixel(x, y).ToArgb() = c.ToArgb()))
+            Dim intLow As Integer = fncHeight(Color.LimeGreen)
+            Dim intHigh As Integer = fncHeight(Color.Orange)
+            Assert.True(intLow > 10, "bar 1: " & intLow)
+            Assert.InRange(intHigh / intLow, 3.6, 4.4)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PicSetButtonRunsItsHandler()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjJsk)("frmEditKonAdjJsk", key)
+        Try
+            ' 画像設定画面はホストのもの。ここでは見つからずにエラー表示になるので、その表示を閉じて内容を見る
+            Dim strMsg As String = Nothing
+            Dim tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, Sub()
+                                     Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                     If box Is Nothing Then Return
+                                     tmr.Stop()
+                                     strMsg = String.Join(vbLf, box.Controls.Cast(Of Control)().Select(Function(c) c.Text))
+                                     box.Close()
+                                 End Sub
+            tmr.Start()
+            Dim btn = ScreenTests.fncFind(Of Button)(frm, "btnPicSet")
+            btn.PerformClick()
+            tmr.Dispose()
+            Assert.Contains("subShowNextForm", strMsg)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+End Class
