@@ -154,7 +154,7 @@ Public Class clsDbSqlMaster
                 Case clsEnum.e_data_kind.m_ryo_mei3         '料理一覧(料理ごとの食品行と栄養価) Select:栄養価式 Flg:基準個付番号
                     strSql = "SELECT CAST(RM.調理形態大分類 AS NVARCHAR(5)) + '_' + CAST(RM.調理形態小分類 AS NVARCHAR(5)) + '_' + CAST(RM.食種区分 AS NVARCHAR(5))" & _
                              " + '_' + CAST(RM.代替番号 AS NVARCHAR(5)) + '_' + CAST(RM.料理番号 AS NVARCHAR(5)) AS BRAKE_KEY" & Environment.NewLine & _
-                             ", RM.*, RM.イメージファイル AS イメージファイル名" & Environment.NewLine & _
+                             ", RM.*" & Environment.NewLine & _
                              ", (SELECT MAX(CK.調理形態表示名) FROM M_調理形態 CK WHERE CK.調理形態大分類 = RM.調理形態大分類 AND CK.調理形態小分類 = RM.調理形態小分類) AS 調理形態表示名" & Environment.NewLine & _
                              ", CASE WHEN RD.個付番号 IS NULL THEN 0 ELSE RD.個付番号 END AS 個付番号, RD.明細番号" & Environment.NewLine & _
                              ", CASE WHEN SH.呼び名 IS NULL THEN '' ELSE SH.呼び名 END AS 呼び名" & Environment.NewLine & _

@@ -3133,7 +3133,7 @@ Partial Public Class clsDbSqlPri
                 strRet += "{0} ORDER BY KBS.献立番号, KBS.食種区分, KBS.時間区分, KBS.献立枝番, KBS.料理番号, KBS.料理内表示番号, KBS.連番" + Environment.NewLine
                 strRet = String.Format(strRet, strpub_Where)
 
-            Case clsEnum.e_data_kind.p_Print112_yti
+            Case clsEnum.e_data_kind.p_Print112_yti, clsEnum.e_data_kind.p_Print133
                 ' Deliveries per supplier and date of the facilities in an order group; MS is M_施設.
                 strRet = "SELECT KS.納品日, KS.納品業者コード, GYO.業者名, SM.呼び名 [食品名], KS.食品群, KS.食品コード, KS.食品枝番 " + Environment.NewLine
                 strRet += ", KS.納品量, KS.納品量2, KS.納品量3, KS.納品量4, KS.納品量5, KS.納品量単位, KS.納品単価, SM.課税区分, SM.消費税率区分 " + Environment.NewLine
@@ -3170,6 +3170,239 @@ Partial Public Class clsDbSqlPri
                 strRet += "WHERE CK.調理形態小分類 <> 0 ORDER BY CK.表示順, CK.調理形態大分類, CK.調理形態小分類" + Environment.NewLine
                 strRet = String.Format(strRet, strWhejor(0).Trim)
 
+            Case clsEnum.e_data_kind.p_Print113_yti, clsEnum.e_data_kind.p_Print113_jsk, clsEnum.e_data_kind.p_Print132_yti, clsEnum.e_data_kind.p_Print132_jsk
+                ' Cost (使用量n × 使用量単価) per resident class n, per day, time, meal type and tax class.
+                ' For 113, 食種 is 0 for every meal type but the one in the first flag field.
+                strRet = "SELECT KS.献立日, KS.献立枝番, KS.時間区分, {1} [食種], SM.課税区分, SM.消費税率区分 " + Environment.NewLine
+                For intNo As Integer = 1 To 5
+                    strRet += ", SUM(ROUND(KS.使用量" & intNo & " * KS.使用量単価, 2)) [使用量集計" & intNo & "] " + Environment.NewLine
+                Next
+                strRet += "FROM {2} KS INNER JOIN M_食品 SM ON KS.食品群 = SM.食品群 AND KS.食品コード = SM.食品コード AND KS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "{0} GROUP BY KS.献立日, KS.献立枝番, KS.時間区分, KS.食種区分, SM.課税区分, SM.消費税率区分 ORDER BY KS.献立日, KS.食種区分" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, _
+                    IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print113_yti OrElse emGyoumuKind = clsEnum.e_data_kind.p_Print113_jsk, "CASE WHEN KS.食種区分 = " & Val(strArrFlg(0)) & " THEN KS.食種区分 ELSE 0 END", "KS.食種区分"), _
+                    IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print113_jsk OrElse emGyoumuKind = clsEnum.e_data_kind.p_Print132_jsk, "T_献立実績食品", "T_献立予定食品"))
+
+            Case clsEnum.e_data_kind.p_Print116_yti, clsEnum.e_data_kind.p_Print116_jsk
+                ' Food rows per day and time with the usage and cost (使用量計算n) of each resident class.
+                strRet = "SELECT KS.献立日, KS.時間区分, KS.食種区分, KS.食品群, KS.食品コード, KS.食品枝番, KS.使用量単位, SM.呼び名, SM.課税区分, SM.消費税率区分 " + Environment.NewLine
+                strRet += ", " + fncTaniCase("KS.使用量単位", "単位", "''") + " [使用量単位名] " + Environment.NewLine
+                For intNo As Integer = 1 To 5
+                    strRet += ", KS.使用量" & intNo & ", ROUND(KS.使用量" & intNo & " * KS.使用量単価, 2) [使用量計算" & intNo & "] " + Environment.NewLine
+                Next
+                strRet += "FROM {1} KS INNER JOIN M_食品 SM ON KS.食品群 = SM.食品群 AND KS.食品コード = SM.食品コード AND KS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "{0} ORDER BY KS.献立日, KS.時間区分, KS.食種区分, KS.料理番号, KS.連番" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print116_jsk, "T_献立実績食品", "T_献立予定食品"))
+
+            Case clsEnum.e_data_kind.p_Print131_yti, clsEnum.e_data_kind.p_Print131_jsk
+                ' Total usage per food, usage unit and unit price over the period; the plan where
+                ' names the food table UC, the actual one T_献立実績食品 (KS here).
+                strRet = "SELECT U.*, SM.呼び名 [食品名], SM.規格, SM.廃棄率, " + fncTaniCase("U.使用量単位", "単位", "''") + " [使用量単位名] " + Environment.NewLine
+                strRet += ", " + fncTaniCase("U.使用量単位", "換算", "0") + " [内容量] FROM ( " + Environment.NewLine
+                strRet += "SELECT {2}.食品群, {2}.食品コード, {2}.食品枝番, {2}.使用量単位, {2}.使用量単価 " + Environment.NewLine
+                strRet += ", SUM({2}.使用量1 + {2}.使用量2 + {2}.使用量3 + {2}.使用量4 + {2}.使用量5) [合計使用量] FROM {1} {2} {0} " + Environment.NewLine
+                strRet += "GROUP BY {2}.食品群, {2}.食品コード, {2}.食品枝番, {2}.使用量単位, {2}.使用量単価) U " + Environment.NewLine
+                strRet += "INNER JOIN M_食品 SM ON U.食品群 = SM.食品群 AND U.食品コード = SM.食品コード AND U.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "ORDER BY U.食品群, U.食品コード, U.食品枝番, U.使用量単位" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print131_jsk, "T_献立実績食品", "T_献立予定食品"), _
+                                       IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print131_jsk, "KS", "UC"))
+
+            Case clsEnum.e_data_kind.p_Print138, clsEnum.e_data_kind.p_Print140
+                ' One resident's meals from the day work table (WK) with the names of building,
+                ' room, meal type, staple dish and allergy items.
+                strRet = "SELECT WK.献立日, WK.時間区分, WK.食種区分, WK.棟番号, WK.部屋番号, WK.主食特記事項, CASE WHEN SY.表示順 IS NULL THEN 0 ELSE SY.表示順 END [食種表示順] " + Environment.NewLine
+                strRet += ", CASE WHEN TT.名称 IS NULL THEN '' ELSE TT.名称 END [棟名], CASE WHEN TH.名称 IS NULL THEN '' ELSE TH.名称 END [部屋名] " + Environment.NewLine
+                strRet += ", CASE WHEN SY.食種名 IS NULL THEN '' ELSE SY.食種名 END [食種名], CASE WHEN RM.料理名 IS NULL THEN '' ELSE RM.料理名 END [主食料理名] " + Environment.NewLine
+                For intNo As Integer = 1 To 6
+                    strRet += ", WK.特記事項" & intNo & ", CASE WHEN A" & intNo & ".アレルギー項目名 IS NULL THEN '' ELSE A" & intNo & ".アレルギー項目名 END [アレルギー項目" & intNo & "] " + Environment.NewLine
+                Next
+                strRet += "FROM [{1}W_個人献立] WK " + Environment.NewLine
+                strRet += "LEFT JOIN M_棟 TT ON TT.施設番号 = WK.施設番号 AND TT.棟番号 = WK.棟番号 AND TT.部屋番号 = 0 " + Environment.NewLine
+                strRet += "LEFT JOIN M_棟 TH ON TH.施設番号 = WK.施設番号 AND TH.棟番号 = WK.棟番号 AND TH.部屋番号 = WK.部屋番号 " + Environment.NewLine
+                strRet += "LEFT JOIN M_施設食種 SY ON SY.施設番号 = WK.施設番号 AND SY.食種区分 = WK.食種区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_料理 RM ON RM.調理形態大分類 = WK.調理形態大分類 AND RM.調理形態小分類 = WK.調理形態小分類 AND RM.食種区分 = 0 AND RM.代替番号 = 0 AND RM.料理番号 = WK.料理番号 " + Environment.NewLine
+                For intNo As Integer = 1 To 6
+                    strRet += "LEFT JOIN M_アレルギー項目 A" & intNo & " ON A" & intNo & ".アレルギー項目コード = WK.アレルギー項目コード" & intNo & " " + Environment.NewLine
+                Next
+                strRet += "{0} ORDER BY WK.献立日, WK.時間区分" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, clsShard.pub_strWkPlace)
+
+            Case clsEnum.e_data_kind.p_Print136
+                ' Height and weight of one resident by date; the where fields (resident, months) are
+                ' joined with AND.
+                strRet = "SELECT A.* FROM M_個人測定結果 A WHERE {0} ORDER BY A.年月日" + Environment.NewLine
+                strRet = String.Format(strRet, String.Join(" AND ", Array.FindAll(strWhejor, Function(w) w.Trim <> "")))
+
+            Case clsEnum.e_data_kind.p_Print146_yti
+                ' Planned foods (pack base rows) with dish, food and meal-type names and allergy flags.
+                strRet = "SELECT KS.献立日, KS.時間区分, KS.食種区分, KS.料理番号, KR.料理名, SM.呼び名, KS.一人分量1 [一人分量], KS.一人分量g1 [一人分量g] " + Environment.NewLine
+                strRet += ", CASE WHEN SKS.食種名 IS NULL THEN '' ELSE SKS.食種名 END [食種名] " + Environment.NewLine
+                strRet += ", CASE WHEN KS.個付フラグ = 1 THEN (CASE WHEN KZT.個付単位名 IS NULL THEN '' ELSE KZT.個付単位名 END) ELSE " + fncTaniCase("KS.一人分量単位", "単位", "''") + " END [一人分量単位名] " + Environment.NewLine
+                strRet += ", CASE WHEN EXISTS(SELECT MA.アレルギー項目コード FROM M_アレルギー食品 MA INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード = MA.アレルギー項目コード AND AK.表示フラグ = 1 " + Environment.NewLine
+                strRet += "  WHERE KS.食品群 = MA.食品群 AND KS.食品コード = MA.食品コード AND KS.食品枝番 = MA.食品枝番) THEN '1' ELSE '0' END [アレルギーフラグ] " + Environment.NewLine
+                strRet += ", CASE WHEN EXISTS(SELECT MA.アレルギー項目コード FROM M_複合食品 FS INNER JOIN M_アレルギー食品 MA ON MA.食品群 = FS.構成食品群 AND MA.食品コード = FS.構成食品コード AND MA.食品枝番 = FS.構成食品枝番 " + Environment.NewLine
+                strRet += "  INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード = MA.アレルギー項目コード AND AK.表示フラグ = 1 " + Environment.NewLine
+                strRet += "  WHERE KS.食品群 = FS.食品群 AND KS.食品コード = FS.食品コード AND KS.食品枝番 = FS.食品枝番) THEN '1' ELSE '0' END [複合食品アレルギーフラグ] " + Environment.NewLine
+                strRet += "FROM T_献立予定食品 KS " + Environment.NewLine
+                strRet += "INNER JOIN T_献立予定料理 KR ON KR.施設番号 = KS.施設番号 AND KR.時間区分 = KS.時間区分 AND KR.食種区分 = KS.食種区分 AND KR.献立枝番 = KS.献立枝番 AND KR.献立日 = KS.献立日 AND KR.料理番号 = KS.料理番号 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品 SM ON KS.食品群 = SM.食品群 AND KS.食品コード = SM.食品コード AND KS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食種 SKS ON SKS.食種区分 = KS.食種区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_個付単位 KZT ON KZT.個付単位コード = KS.一人分量単位 " + Environment.NewLine
+                strRet += "{0} AND KS.個付番号 = 0 ORDER BY KS.献立日, KS.食種区分, KS.時間区分, KS.料理番号, KS.料理内表示番号, KS.連番" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print148_yti, clsEnum.e_data_kind.p_Print149_yti
+                ' Planned menus (148) or dishes (149) with the facility's meal-type order; the first
+                ' flag field "order:食種区分" sorts by meal type first, anything else by time class.
+                Dim strTbl As String = IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print148_yti, "KT", "KR")
+                strRet = "SELECT {1}.*, CASE WHEN SSY.表示順 IS NULL THEN 0 ELSE SSY.表示順 END [表示順] " + Environment.NewLine
+                If strTbl = "KT" Then
+                    strRet += "FROM T_献立予定 KT " + Environment.NewLine
+                Else
+                    strRet += ", CASE WHEN SSY.食種名 IS NULL THEN '' ELSE SSY.食種名 END [食種名], JKN.時間区分略称, JKN.時間区分名正式, ED.献立枝番名 FROM T_献立予定料理 KR " + Environment.NewLine
+                    strRet += "LEFT JOIN M_時間区分 JKN ON JKN.時間区分 = KR.時間区分 LEFT JOIN M_献立枝番 ED ON ED.献立枝番 = KR.献立枝番 " + Environment.NewLine
+                End If
+                strRet += "LEFT JOIN M_施設食種 SSY ON SSY.施設番号 = {1}.施設番号 AND SSY.食種区分 = {1}.食種区分 " + Environment.NewLine
+                strRet += "{0} ORDER BY {2}, {1}.献立枝番, {1}.献立日" + IIf(strTbl = "KR", ", KR.料理番号", "") + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, strTbl, String.Format(IIf(strArrFlg(0) = "order:食種区分", "SSY.表示順, {0}.食種区分, {0}.時間区分", "{0}.時間区分, SSY.表示順, {0}.食種区分"), strTbl))
+
+            Case clsEnum.e_data_kind.p_Print150_yti
+                ' Planned servings per dish and day, summed over the resident classes listed in the
+                ' flag fields, with the display name of the major cooking form.
+                Dim strSks As String = ""
+                For Each strNo As String In strArrFlg
+                    If Val(strNo) >= 1 AndAlso Val(strNo) <= 5 Then strSks += " + KR.食数" & Val(strNo)
+                Next
+                strRet = "SELECT KR.献立日, KR.調理形態大分類, KR.調理形態小分類, KR.料理名, MAX(CKD.調理形態表示名) [調理形態表示名], SUM(0{1}) [食数] " + Environment.NewLine
+                strRet += "FROM T_献立予定料理 KR LEFT JOIN M_調理形態 CKD ON CKD.調理形態大分類 = KR.調理形態大分類 AND CKD.調理形態小分類 = 0 " + Environment.NewLine
+                strRet += "{0} GROUP BY KR.献立日, KR.調理形態大分類, KR.調理形態小分類, KR.料理名 ORDER BY KR.調理形態大分類, KR.調理形態小分類, KR.料理名, KR.献立日" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, strSks)
+
+            Case clsEnum.e_data_kind.p_Print119_khn
+                ' Base-menu foods per menu number with the composition code of the group in the
+                ' first flag field.
+                strRet = "SELECT KBS.献立番号, KBS.食品群, KBS.食品コード, KBS.食品枝番, KBS.一人分量g1 [一人分量g] " + Environment.NewLine
+                strRet += ", CASE WHEN SKW.食品構成コード IS NULL THEN -1 ELSE SKW.食品構成コード END [食品構成コード], CASE WHEN SM.戻し率 IS NULL THEN 1 ELSE SM.戻し率 END [戻し率] " + Environment.NewLine
+                strRet += ", CASE WHEN EXISTS(SELECT FS.食品群 FROM M_複合食品 FS WHERE KBS.食品群 = FS.食品群 AND KBS.食品コード = FS.食品コード AND KBS.食品枝番 = FS.食品枝番) THEN '1' ELSE '0' END [複合食品存在フラグ] " + Environment.NewLine
+                strRet += "FROM T_献立基本食品 KBS " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品 SM ON KBS.食品群 = SM.食品群 AND KBS.食品コード = SM.食品コード AND KBS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品構成割当 SKW ON KBS.食品群 = SKW.食品群 AND KBS.食品コード = SKW.食品コード AND KBS.食品枝番 = SKW.食品枝番 AND SKW.食品構成グループコード = {1} " + Environment.NewLine
+                strRet += "{0} ORDER BY KBS.献立番号, KBS.時間区分, KBS.料理番号, KBS.連番" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, Val(strArrFlg(0)))
+
+            Case clsEnum.e_data_kind.p_Print120_khn
+                ' The base-menu numbers that have dishes.
+                strRet = "SELECT DISTINCT KBR.献立番号 FROM T_献立基本料理 KBR {0} ORDER BY KBR.献立番号" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print121
+                ' Foods of the dishes with energy (栄養価1) and diabetic exchange units (80 kcal
+                ' each). Flags: the date range after 献立日, the dish table, the food table.
+                strRet = "SELECT KR.施設番号, KR.献立日, KR.時間区分, KR.食種区分, KR.献立枝番, KR.料理番号, KR.料理名, JKN.時間区分名正式, SM.呼び名, SM.糖尿区分 " + Environment.NewLine
+                strRet += ", ROUND(KS.一人分量g1, 2) [ROUND一人分量g1], ROUND(KS.一人分量g1, 1) [ROUND一人分量g1表] " + Environment.NewLine
+                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01 * {4}, 0) [ROUNDエネルギーkcal] " + Environment.NewLine
+                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01 * {4} / 80, 1) [ROUNDエネルギーkcal表] " + Environment.NewLine
+                strRet += ", CASE WHEN EXISTS(SELECT MA.アレルギー項目コード FROM M_アレルギー食品 MA INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード = MA.アレルギー項目コード AND AK.表示フラグ = 1 " + Environment.NewLine
+                strRet += "  WHERE KS.食品群 = MA.食品群 AND KS.食品コード = MA.食品コード AND KS.食品枝番 = MA.食品枝番) THEN '1' ELSE '0' END [アレルギーフラグ] " + Environment.NewLine
+                strRet += ", CASE WHEN EXISTS(SELECT MA.アレルギー項目コード FROM M_複合食品 FS INNER JOIN M_アレルギー食品 MA ON MA.食品群 = FS.構成食品群 AND MA.食品コード = FS.構成食品コード AND MA.食品枝番 = FS.構成食品枝番 " + Environment.NewLine
+                strRet += "  INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード = MA.アレルギー項目コード AND AK.表示フラグ = 1 " + Environment.NewLine
+                strRet += "  WHERE KS.食品群 = FS.食品群 AND KS.食品コード = FS.食品コード AND KS.食品枝番 = FS.食品枝番) THEN '1' ELSE '0' END [複合食品アレルギーフラグ] " + Environment.NewLine
+                strRet += "FROM {2} KR INNER JOIN {3} KS ON KS.施設番号 = KR.施設番号 AND KS.時間区分 = KR.時間区分 AND KS.食種区分 = KR.食種区分 AND KS.献立枝番 = KR.献立枝番 AND KS.献立日 = KR.献立日 AND KS.料理番号 = KR.料理番号 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品 SM ON KS.食品群 = SM.食品群 AND KS.食品コード = SM.食品コード AND KS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品成分 SS ON SS.食品成分群 = SM.食品成分群 AND SS.食品成分コード = SM.食品成分コード AND SS.食品成分枝番 = SM.食品成分枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_時間区分 JKN ON JKN.時間区分 = KR.時間区分 " + Environment.NewLine
+                strRet += "{0} AND KR.献立日 {1} AND KS.個付番号 = 0 ORDER BY KR.献立日, KR.時間区分, KR.料理番号, KS.料理内表示番号, KS.連番" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, strArrFlg(0), strArrFlg(1).Trim, strArrFlg(2).Trim, Val(clsShard.pub_strKj))
+
+            Case clsEnum.e_data_kind.p_Print137
+                ' One resident's planned foods from the day work table (WK), with the staple dish
+                ' and, per allergy item n of the resident, アレルギー有無n = 1 when the food or a
+                ' component of it carries that item. Callers cut the text at "ORDER".
+                strRet = "SELECT WK.施設番号, WK.献立日, WK.時間区分, WK.食種区分, WK.献立枝番, KR.料理番号 [献立料理番号], KR.料理名, SM.呼び名 " + Environment.NewLine
+                strRet += ", KS.食品群, KS.食品コード, KS.食品枝番, KS.一人分量1 [一人分量], KS.一人分量g1 [一人分量g], KS.一人分量単位, " + fncTaniCase("KS.一人分量単位", "単位", "''") + " [一人分量単位名] " + Environment.NewLine
+                strRet += ", JKN.時間区分略称, JKN.時間区分名正式, ED.献立枝番名, SKS.食種名, SKS.食種略称, CASE WHEN RM.料理名 IS NULL THEN '' ELSE RM.料理名 END [主食料理名] " + Environment.NewLine
+                For intNo As Integer = 1 To 6
+                    strRet += ", CASE WHEN EXISTS(SELECT MA.食品群 FROM M_アレルギー食品 MA WHERE MA.アレルギー項目コード = WK.アレルギー項目コード" & intNo & " AND ((MA.食品群 = KS.食品群 AND MA.食品コード = KS.食品コード AND MA.食品枝番 = KS.食品枝番) " + Environment.NewLine
+                    strRet += "  OR EXISTS(SELECT FS.食品群 FROM M_複合食品 FS WHERE FS.食品群 = KS.食品群 AND FS.食品コード = KS.食品コード AND FS.食品枝番 = KS.食品枝番 AND FS.構成食品群 = MA.食品群 AND FS.構成食品コード = MA.食品コード AND FS.構成食品枝番 = MA.食品枝番))) THEN 1 ELSE 0 END [アレルギー有無" & intNo & "] " + Environment.NewLine
+                Next
+                strRet += "FROM [{1}W_個人献立] WK " + Environment.NewLine
+                strRet += "INNER JOIN T_献立予定料理 KR ON KR.施設番号 = WK.施設番号 AND KR.時間区分 = WK.時間区分 AND KR.食種区分 = WK.食種区分 AND KR.献立枝番 = WK.献立枝番 AND KR.献立日 = WK.献立日 " + Environment.NewLine
+                strRet += "INNER JOIN T_献立予定食品 KS ON KS.施設番号 = KR.施設番号 AND KS.時間区分 = KR.時間区分 AND KS.食種区分 = KR.食種区分 AND KS.献立枝番 = KR.献立枝番 AND KS.献立日 = KR.献立日 AND KS.料理番号 = KR.料理番号 AND KS.個付番号 = 0 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食品 SM ON KS.食品群 = SM.食品群 AND KS.食品コード = SM.食品コード AND KS.食品枝番 = SM.食品枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_時間区分 JKN ON JKN.時間区分 = WK.時間区分 LEFT JOIN M_献立枝番 ED ON ED.献立枝番 = WK.献立枝番 LEFT JOIN M_食種 SKS ON SKS.食種区分 = WK.食種区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_料理 RM ON RM.調理形態大分類 = WK.調理形態大分類 AND RM.調理形態小分類 = WK.調理形態小分類 AND RM.食種区分 = 0 AND RM.代替番号 = 0 AND RM.料理番号 = WK.料理番号 " + Environment.NewLine
+                strRet += "{0} ORDER BY WK.献立日, WK.時間区分, KR.料理番号, KS.料理内表示番号" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where, clsShard.pub_strWkPlace)
+
+            Case clsEnum.e_data_kind.p_Print117
+                ' Residents (M_個人情報) with their history rows (JR) in the period and those of the last
+                ' change date before it, or one row without 変更日 when none. The header columns come
+                ' from the latest admission or change (LH), admission (NY) and measurement (SK) up to
+                ' the last day. Flags: " BETWEEN 's' AND 'e' " after 変更日, and " 's' ".
+                Dim strUpTo As String = "({0}.{1} " & strArrFlg(0) & " OR {0}.{1} < " & strArrFlg(1) & ")"
+                strRet = "SELECT M_個人情報.施設番号, M_個人情報.個人コード, M_個人情報.個人ID, M_個人情報.氏名, M_個人情報.生年月日, NY.入所日 " + Environment.NewLine
+                strRet += ", CASE M_個人情報.性別 WHEN 1 THEN '男性' WHEN 2 THEN '女性' ELSE '' END [性別名], CASE WHEN SK.身長 IS NULL THEN 0 ELSE SK.身長 END [測定身長], CASE WHEN SK.体重 IS NULL THEN 0 ELSE SK.体重 END [測定体重] " + Environment.NewLine
+                strRet += ", LTT.名称 [棟名0], LTH.名称 [部屋名0], LNY.入所者区分名 [入所者区分名0], LTK.調理形状名, CASE LH.身体活動レベル WHEN 1 THEN '低い' WHEN 2 THEN '普通' WHEN 3 THEN '高い' ELSE '' END [身体活動レベル] " + Environment.NewLine
+                strRet += ", CASE WHEN LH.給食曜日 = '1111111' THEN '毎日' ELSE '' END [給食時間毎], JR.変更日, JR.個人処理区分, MJ.時間区分略称, JS.処理名, JS.処理種別, ED.献立枝番名 " + Environment.NewLine
+                strRet += ", JNY.入所者区分名, SY.食種名, TT.名称 [棟名], TH.名称 [部屋名], JR.特記事項1, JR.特記事項2, JR.特記事項3, JR.特記事項4, JR.特記事項5, JR.特記事項6 " + Environment.NewLine
+                For intNo As Integer = 1 To 7
+                    strRet += String.Format(", CASE WHEN SUBSTRING(LH.給食曜日, {0}, 1) = '1' THEN '{1}' ELSE '' END [給食時間{1}], CASE WHEN SUBSTRING(JR.給食時間, {0}, 1) = '1' THEN '{2}' ELSE '' END [給食時間{2}] ", intNo, "日月火水木金土".Substring(intNo - 1, 1), Split("朝,10,昼,３,夕,軽,そ", ",")(intNo - 1)) + Environment.NewLine
+                Next
+                For intNo As Integer = 1 To 6
+                    strRet += ", A" & intNo & ".アレルギー項目名 [アレルギー項目名" & intNo & "]"
+                Next
+                For Each strTm As String In New String() {"朝", "昼", "夕"}
+                    strRet += ", R" & strTm & ".料理名 [主食" & strTm & "], JR.特記事項" & strTm
+                Next
+                strRet += Environment.NewLine + "FROM M_個人情報 LEFT JOIN (SELECT N.施設番号, N.個人コード, MAX(N.変更日) [入所日] FROM T_個人履歴 N WHERE N.個人処理区分 = 1 AND " + String.Format(strUpTo, "N", "変更日") + " GROUP BY N.施設番号, N.個人コード) NY " + Environment.NewLine
+                strRet += "  ON NY.施設番号 = M_個人情報.施設番号 AND NY.個人コード = M_個人情報.個人コード " + Environment.NewLine
+                strRet += "LEFT JOIN (SELECT M.施設番号, M.個人コード, MAX(M.年月日) [年月日] FROM M_個人測定結果 M WHERE " + String.Format(strUpTo, "M", "年月日") + " GROUP BY M.施設番号, M.個人コード) SKD " + Environment.NewLine
+                strRet += "  ON SKD.施設番号 = M_個人情報.施設番号 AND SKD.個人コード = M_個人情報.個人コード " + Environment.NewLine
+                strRet += "LEFT JOIN M_個人測定結果 SK ON SK.施設番号 = SKD.施設番号 AND SK.個人コード = SKD.個人コード AND SK.年月日 = SKD.年月日 " + Environment.NewLine
+                strRet += "LEFT JOIN (SELECT N.* FROM T_個人履歴 N WHERE N.個人処理区分 IN (1, 2) AND " + String.Format(strUpTo, "N", "変更日") + Environment.NewLine
+                strRet += "  AND NOT EXISTS(SELECT P.個人コード FROM T_個人履歴 P WHERE P.施設番号 = N.施設番号 AND P.個人コード = N.個人コード AND P.個人処理区分 IN (1, 2) AND " + String.Format(strUpTo, "P", "変更日") + Environment.NewLine
+                strRet += "  AND (P.変更日 > N.変更日 OR (P.変更日 = N.変更日 AND (P.時間区分 > N.時間区分 OR (P.時間区分 = N.時間区分 AND P.個人処理区分 > N.個人処理区分)))))) LH " + Environment.NewLine
+                strRet += "  ON LH.施設番号 = M_個人情報.施設番号 AND LH.個人コード = M_個人情報.個人コード " + Environment.NewLine
+                strRet += "LEFT JOIN M_棟 LTT ON LTT.施設番号 = LH.施設番号 AND LTT.棟番号 = LH.棟番号 AND LTT.部屋番号 = 0 LEFT JOIN M_棟 LTH ON LTH.施設番号 = LH.施設番号 AND LTH.棟番号 = LH.棟番号 AND LTH.部屋番号 = LH.部屋番号 " + Environment.NewLine
+                strRet += "LEFT JOIN M_入所者区分 LNY ON LNY.入所者区分 = LH.入所者区分 LEFT JOIN M_調理形状 LTK ON LTK.調理形状番号 = LH.調理形状番号 " + Environment.NewLine
+                strRet += "LEFT JOIN (SELECT N.* FROM T_個人履歴 N WHERE N.変更日 " + strArrFlg(0) + " OR N.変更日 = (SELECT MAX(P.変更日) FROM T_個人履歴 P WHERE P.施設番号 = N.施設番号 AND P.個人コード = N.個人コード AND P.変更日 < " + strArrFlg(1) + ")) JR " + Environment.NewLine
+                strRet += "  ON JR.施設番号 = M_個人情報.施設番号 AND JR.個人コード = M_個人情報.個人コード " + Environment.NewLine
+                strRet += "LEFT JOIN M_個人処理区分 JS ON JS.個人処理区分 = JR.個人処理区分 LEFT JOIN M_時間区分 MJ ON MJ.時間区分 = JR.時間区分 LEFT JOIN M_献立枝番 ED ON ED.献立枝番 = JR.献立枝番 " + Environment.NewLine
+                strRet += "LEFT JOIN M_入所者区分 JNY ON JNY.入所者区分 = JR.入所者区分 LEFT JOIN M_食種 SY ON SY.食種区分 = JR.食種区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_棟 TT ON TT.施設番号 = JR.施設番号 AND TT.棟番号 = JR.棟番号 AND TT.部屋番号 = 0 LEFT JOIN M_棟 TH ON TH.施設番号 = JR.施設番号 AND TH.棟番号 = JR.棟番号 AND TH.部屋番号 = JR.部屋番号 " + Environment.NewLine
+                For intNo As Integer = 1 To 6
+                    strRet += "LEFT JOIN M_アレルギー項目 A" & intNo & " ON A" & intNo & ".アレルギー項目コード = JR.アレルギー項目コード" & intNo & " "
+                Next
+                For Each strTm As String In New String() {"朝", "昼", "夕"}
+                    strRet += Environment.NewLine + String.Format("LEFT JOIN M_料理 R{0} ON R{0}.調理形態大分類 = JR.調理形態大分類{0} AND R{0}.調理形態小分類 = JR.調理形態小分類{0} AND R{0}.食種区分 = 0 AND R{0}.代替番号 = 0 AND R{0}.料理番号 = JR.料理番号{0} ", strTm)
+                Next
+                strRet += Environment.NewLine + "{0} ORDER BY M_個人情報.個人コード, JR.変更日, JR.時間区分, JR.個人処理区分" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
+            Case clsEnum.e_data_kind.p_Print118, clsEnum.e_data_kind.p_Print139, clsEnum.e_data_kind.p_Print144
+                ' Residents (M_個人情報) with their history rows (JH) up to the last day, or one row with
+                ' 履歴存在フラグ 0 when none; 範囲外 is 1 before the first day. Where fields: resident
+                ' condition, the same again, first day, last day, 入所者区分 clause. Flag: the ORDER BY.
+                strRet = "SELECT JR.* FROM (SELECT M_個人情報.施設番号, M_個人情報.個人コード [個人情報_個人コード], M_個人情報.個人ID [個人情報_個人ID], M_個人情報.氏名, M_個人情報.フリガナ, M_個人情報.性別 " + Environment.NewLine
+                strRet += ", CASE WHEN M_個人情報.生年月日 = '' THEN 0 ELSE (CAST('{1}' AS int) - CAST(M_個人情報.生年月日 AS int)) / 10000 END [年齢] " + Environment.NewLine
+                strRet += ", CASE WHEN JH.個人コード IS NULL THEN 0 ELSE 1 END [履歴存在フラグ], CASE WHEN JH.変更日 < '{1}' THEN 1 ELSE 0 END [範囲外] " + Environment.NewLine
+                strRet += ", JH.変更日, JH.時間区分, JH.食種区分, JH.献立枝番, JH.給食曜日, JH.給食時間, JS.処理名, SY.食種名, SY.食種略称, TK.調理形状名 " + Environment.NewLine
+                strRet += ", CASE WHEN JH.個人処理区分 IS NULL THEN 0 ELSE JH.個人処理区分 END [個人処理区分], CASE WHEN JH.調理形状番号 IS NULL THEN 0 ELSE JH.調理形状番号 END [調理形状番号], CASE WHEN SY.治療食 IS NULL THEN 0 ELSE SY.治療食 END [治療食] " + Environment.NewLine
+                strRet += ", R朝.料理名 [料理名朝], R昼.料理名 [料理名昼], R夕.料理名 [料理名夕] " + Environment.NewLine
+                strRet += "FROM M_個人情報 LEFT JOIN (SELECT * FROM T_個人履歴 WHERE 変更日 <= '{2}' AND {3}) JH ON JH.施設番号 = M_個人情報.施設番号 AND JH.個人コード = M_個人情報.個人コード " + Environment.NewLine
+                strRet += "LEFT JOIN M_個人処理区分 JS ON JS.個人処理区分 = JH.個人処理区分 LEFT JOIN M_食種 SY ON SY.食種区分 = JH.食種区分 LEFT JOIN M_調理形状 TK ON TK.調理形状番号 = JH.調理形状番号 "
+                For Each strTm As String In New String() {"朝", "昼", "夕"}
+                    strRet += Environment.NewLine + String.Format("LEFT JOIN M_料理 R{0} ON R{0}.調理形態大分類 = JH.調理形態大分類{0} AND R{0}.調理形態小分類 = JH.調理形態小分類{0} AND R{0}.食種区分 = 0 AND R{0}.代替番号 = 0 AND R{0}.料理番号 = JH.料理番号{0} ", strTm)
+                Next
+                strRet += Environment.NewLine + "WHERE {0}) JR {4}" + Environment.NewLine
+                strRet = String.Format(strRet, strWhejor(0).Replace("T_個人履歴.", "JH."), strWhejor(2), strWhejor(3), strWhejor(4).Trim, _
+                                       IIf(strArrFlg(0).Trim = "", "ORDER BY JR.個人情報_個人コード, JR.変更日, JR.時間区分", strArrFlg(0)))
+
+            Case clsEnum.e_data_kind.p_Print143
+                ' Planned dishes by date and menu branch; 大分類No is the major cooking form (1 = staple).
+                strRet = "SELECT KR.献立日, KR.献立枝番, KR.料理番号, KR.料理名, KR.調理形態大分類 [大分類No] FROM T_献立予定料理 KR {0} ORDER BY KR.献立日, KR.献立枝番, KR.料理番号" + Environment.NewLine
+                strRet = String.Format(strRet, strpub_Where)
+
             Case Else
 
                 ' The sisetsu edition passes every other kind, with the already split and
@@ -3181,6 +3414,13 @@ Partial Public Class clsDbSqlPri
 
         End Select
         Return strRet
+    End Function
+
+    ''' <summary>
+    ''' 単位別項目の CASE 式（使用量単位などの値 1～4 で M_食品 SM の 単位n・換算n などを選ぶ）
+    ''' </summary>
+    Private Function fncTaniCase(ByVal prm_strTani As String, ByVal prm_strCol As String, ByVal prm_strElse As String) As String
+        Return String.Format("CASE {0} WHEN 1 THEN SM.{1}1 WHEN 2 THEN SM.{1}2 WHEN 3 THEN SM.{1}3 WHEN 4 THEN SM.{1}4 ELSE {2} END", prm_strTani, prm_strCol, prm_strElse)
     End Function
 
     ''' <summary>

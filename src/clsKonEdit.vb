@@ -526,7 +526,7 @@ Partial Public Class clsKonEdit
 
             ' The pick-list stays visible when focus moves into it, so a unit can still be picked
             ' after the grid loses focus.
-            If pro_owner_form.ActiveControl.Name <> "spdTani" Then
+            If pro_owner_form.ActiveControl Is Nothing OrElse pro_owner_form.ActiveControl.Name <> "spdTani" Then
                 spdTani.Visible = False
             End If
 

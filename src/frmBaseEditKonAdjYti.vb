@@ -309,7 +309,7 @@ Public Class frmBaseEditKonAdjYti
         Try
             ' The grid that has focus commits its current cell before the menu action runs, so the
             ' action sees the typed value.
-            Select Case Me.ActiveControl.Name
+            Select Case If(Me.ActiveControl Is Nothing, "", Me.ActiveControl.Name)
                 Case "spdList"
                     If spdList.fncGetEditMode = True Then
                         spdList.Focus()

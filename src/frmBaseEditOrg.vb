@@ -1116,6 +1116,7 @@ Public Class frmBaseEditOrg
     ''' <remarks></remarks>
     Protected Function fncGetMenuInfo(ByVal prm_intMenuId As Object) As srtMenu
         fncGetMenuInfo = Nothing
+        fncGetMenuInfo.menu_name = ""
         Try
             Dim min As Integer = 0
             Dim chckFlg As Boolean = False

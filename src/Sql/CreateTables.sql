@@ -2,7 +2,7 @@
 -- Column order matters where the code inserts with INSERT INTO t SELECT ... (no column list).
 -- Work tables that the code creates itself (CREATE TABLE + ALTER TABLE ... PRIMARY KEY) are not here.
 CREATE TABLE [M_アレルギー項目] (
-    [アレルギー項目名] nvarchar(100) DEFAULT '', [アレルギー項目コード] smallint DEFAULT 0 NOT NULL, [表示フラグ] smallint DEFAULT 0,
+    [アレルギー項目名] nvarchar(100) DEFAULT '', [アレルギー項目コード] smallint DEFAULT 0 NOT NULL, [表示フラグ] bit DEFAULT 0,
     [表示色] nvarchar(100) DEFAULT '', [表示記号] nvarchar(2) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_アレルギー項目] PRIMARY KEY ([アレルギー項目コード])
 )
@@ -72,7 +72,7 @@ CREATE TABLE [M_個人情報] (
 GO
 CREATE TABLE [M_個人測定結果] (
     [施設番号] smallint DEFAULT 0 NOT NULL, [個人コード] smallint DEFAULT 0 NOT NULL, [年月日] nvarchar(8) DEFAULT '' NOT NULL,
-    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    [身長] money DEFAULT 0, [体重] money DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_個人測定結果] PRIMARY KEY ([施設番号], [個人コード], [年月日])
 )
 GO
@@ -151,7 +151,7 @@ CREATE TABLE [M_料理] (
     [調理形態大分類] smallint DEFAULT 0 NOT NULL, [調理形態小分類] smallint DEFAULT 0 NOT NULL, [食種区分] smallint DEFAULT 0 NOT NULL,
     [代替番号] smallint DEFAULT 0 NOT NULL, [料理番号] smallint DEFAULT 0 NOT NULL, [材料区分] smallint DEFAULT 0,
     [料理区分] smallint DEFAULT 0, [料理名] nvarchar(50) DEFAULT '', [明細数] smallint DEFAULT 0,
-    [料理名かな] nvarchar(100) DEFAULT '', [調理指示] nvarchar(1000) DEFAULT '', [イメージファイル] nvarchar(100) DEFAULT '',
+    [料理名かな] nvarchar(100) DEFAULT '', [調理指示] nvarchar(1000) DEFAULT '', [イメージファイル名] nvarchar(100) DEFAULT '',
     [メモ] nvarchar(1000) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_料理] PRIMARY KEY ([食種区分], [調理形態大分類], [調理形態小分類], [料理番号], [代替番号])
 )
@@ -354,13 +354,8 @@ CREATE TABLE [M_複合食品] (
 )
 GO
 CREATE TABLE [M_調理形態] (
-    [料理番号] smallint DEFAULT 0, [食品群] smallint DEFAULT 0, [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT '',
     [調理形態大分類] smallint DEFAULT 0 NOT NULL, [調理形態小分類] smallint DEFAULT 0 NOT NULL, [表示順] smallint DEFAULT 0,
-    [調理形態表示名] nvarchar(100) DEFAULT '', [調理形態名] nvarchar(100) DEFAULT '', [料理名] nvarchar(50) DEFAULT '',
-    [イメージファイル名] nvarchar(100) DEFAULT '', [料理名かな] nvarchar(100) DEFAULT '', [料理区分名] nvarchar(100) DEFAULT '',
-    [管理コード] smallint DEFAULT 0, [呼び名] nvarchar(100) DEFAULT '', [個付フラグ] bit DEFAULT 0, [個付一人分量g] money DEFAULT 0,
-    [一人分量g1] money DEFAULT 0, [切り方名] nvarchar(100) DEFAULT '', [熱損耗フラグ] bit DEFAULT 0,
-    [材料名] nvarchar(100) DEFAULT '', [使用量単位名] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '',
+    [調理形態表示名] nvarchar(100) DEFAULT '', [調理形態名] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '',
     [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_調理形態] PRIMARY KEY ([調理形態大分類], [調理形態小分類])
 )
 GO
@@ -729,9 +724,14 @@ CREATE TABLE [W_使用量計算] (
 GO
 CREATE TABLE [W_個人献立] (
     [施設番号] smallint DEFAULT 0, [時間区分] smallint DEFAULT 0, [食種区分] smallint DEFAULT 0, [献立枝番] smallint DEFAULT 0,
-    [献立日] nvarchar(8) DEFAULT '', [料理番号] smallint DEFAULT 0, [調理形態大分類] smallint DEFAULT 0,
-    [調理形態小分類] smallint DEFAULT 0, [個人コード] smallint DEFAULT 0, [入所者区分] smallint DEFAULT 0,
-    [調理形状番号] smallint DEFAULT 0
+    [献立日] nvarchar(8) DEFAULT '', [個人コード] smallint DEFAULT 0, [棟番号] smallint DEFAULT 0, [部屋番号] smallint DEFAULT 0,
+    [入所者区分] smallint DEFAULT 0, [身体活動レベル] smallint DEFAULT 0, [調理形状番号] smallint DEFAULT 0,
+    [調理形態大分類] smallint DEFAULT 0, [調理形態小分類] smallint DEFAULT 0, [料理番号] smallint DEFAULT 0,
+    [主食特記事項] nvarchar(36) DEFAULT '', [特記事項1] nvarchar(36) DEFAULT '', [特記事項2] nvarchar(36) DEFAULT '',
+    [特記事項3] nvarchar(36) DEFAULT '', [特記事項4] nvarchar(36) DEFAULT '', [特記事項5] nvarchar(36) DEFAULT '',
+    [特記事項6] nvarchar(36) DEFAULT '', [アレルギー項目コード1] smallint DEFAULT 0, [アレルギー項目コード2] smallint DEFAULT 0,
+    [アレルギー項目コード3] smallint DEFAULT 0, [アレルギー項目コード4] smallint DEFAULT 0, [アレルギー項目コード5] smallint DEFAULT 0,
+    [アレルギー項目コード6] smallint DEFAULT 0
 )
 GO
 CREATE TABLE [W_在庫集計] (

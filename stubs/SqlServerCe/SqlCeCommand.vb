@@ -145,14 +145,6 @@ Namespace System.Data.SqlServerCe
         End Sub
 
         ''' <summary>
-        '''     空のデータベースファイルを作ります（既にあればエラー）。</summary>
-        Public Sub CreateDatabase()
-            Dim strPath As String = SqlCeConnection.fncGetPath(pri_conStr)
-            If File.Exists(strPath) Then Throw New IOException("データベースファイルが既に存在します。" & strPath)
-            File.Create(strPath).Dispose()
-        End Sub
-
-        ''' <summary>
         '''     空き領域を詰めます。</summary>
         Public Sub Shrink()
             subVacuum("VACUUM")

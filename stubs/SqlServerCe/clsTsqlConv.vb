@@ -160,6 +160,10 @@ Namespace System.Data.SqlServerCe
             Return t IsNot Nothing AndAlso t.K = "p"c AndAlso Array.IndexOf(prm_ops, t.T) >= 0
         End Function
 
+        Private Shared Function fncIsSetOp(ByVal t As clsTk) As Boolean
+            Return fncIsW(t, "UNION") OrElse fncIsW(t, "ALL") OrElse fncIsW(t, "EXCEPT") OrElse fncIsW(t, "INTERSECT")
+        End Function
+
         Private Shared Function fncAt(ByVal lst As List(Of clsTk), ByVal i As Integer) As clsTk
             Return If(i >= 0 AndAlso i < lst.Count, lst(i), Nothing)
         End Function
@@ -173,6 +177,13 @@ Namespace System.Data.SqlServerCe
         Private Shared Sub subConvLevel(ByVal lst As List(Of clsTk))
             Dim tkLimit As clsTk = Nothing
             Dim i As Integer
+
+            ' (SELECT …) UNION (SELECT …) → SELECT * FROM (SELECT …) UNION …（SQLite は括弧で囲んだ複合選択の項を受けない）
+            For i = lst.Count - 1 To 0 Step -1
+                If lst(i).K = "g"c AndAlso fncIsW(fncAt(lst(i).C, 0), "SELECT") AndAlso (fncIsSetOp(fncAt(lst, i - 1)) OrElse fncIsSetOp(fncAt(lst, i + 1))) Then
+                    lst.InsertRange(i, {New clsTk("w"c, "SELECT"), New clsTk("p"c, "*"), New clsTk("w"c, "FROM")})
+                End If
+            Next
 
             ' CASE ～ END を 1 つの項にまとめる
             i = 0

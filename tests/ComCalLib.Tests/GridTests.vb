@@ -44,7 +44,7 @@ Public Class GridTests
     End Function
 
     <Fact>
-    Public Sub ClickOnARowOfTheMasterListSelectsItIntoTheKey()
+    Public Sub ClickOnARowOfTheMasterListHandsItToTheCallerAndCloses()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         Dim db As New clsDbMain
         db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード IN (911, 912)",
@@ -52,30 +52,18 @@ Public Class GridTests
                       "INSERT INTO M_業者 (業者略称, 業者名, 業者コード) VALUES ('二', '試験業者二', 912)"})
         key.gmn_prt_no = clsEnum.e_gmn_prt_no.m_gyousha
 
-        ' 一覧が開いたら 912 の行の名称をクリックする（閉じなければ次の間隔で閉じて失敗させる）
-        Dim intTry As Integer = 0
-        Dim tmr As New Timer With {.Interval = 300}
-        AddHandler tmr.Tick, Sub()
-                                 Dim frm = Application.OpenForms.OfType(Of frmBaseListSelMas)().FirstOrDefault()
-                                 If frm Is Nothing OrElse Not frm.Visible Then Return
-                                 intTry += 1
-                                 If intTry > 1 Then
-                                     tmr.Stop()
-                                     frm.Close()
-                                     Return
-                                 End If
-                                 Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
-                                 Dim intRow = Enumerable.Range(0, lst.Prp_RowCnt).First(Function(r) lst.fncGetText(r, 1) = "912")
-                                 subClick(ScreenTests.fncFind(Of FpSpread)(lst, "spdList"), intRow, 2)
-                             End Sub
-        tmr.Start()
-        Dim clsCom As New clsCommon
-        clsCom.subShowNextForm(New Form, "frmListSelMas", key, False, True)
-        tmr.Dispose()
+        ' 献立の画面と同じく、呼び元へのコールバック付きでモードレスに開く
+        Dim calls As New List(Of String)
+        Dim frm As New frmBaseListSelMas(Sub(k, strCode, strEtc) calls.Add(CInt(k) & ":" & strCode & ":" & strEtc), True)
+        frm.subShowForm(New Form, key, False, False)
+        Application.DoEvents()
+        Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
+        Dim intRow = Enumerable.Range(0, lst.Prp_RowCnt).First(Function(r) lst.fncGetText(r, 1) = "912")
 
-        Assert.Equal(1, intTry)
-        Assert.True(key.selected)
-        Assert.Equal({"912", "試験業者二", "二"}, key.select_inf)
+        subClick(ScreenTests.fncFind(Of FpSpread)(lst, "spdList"), intRow, 2)
+
+        Assert.Equal(CInt(clsEnum.e_callback.sel) & ":912:二", calls.First())
+        Assert.True(frm.IsDisposed)
     End Sub
 
     <Fact>
@@ -149,25 +137,26 @@ Public Class GridTests
     <Fact>
     Public Sub PicSetButtonRunsItsHandler()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
-        Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjJsk)("frmEditKonAdjJsk", key)
-        Try
-            ' 画像設定画面はホストのもの。ここでは見つからずにエラー表示になるので、その表示を閉じて内容を見る
-            Dim strMsg As String = Nothing
-            Dim tmr As New Timer With {.Interval = 300}
-            AddHandler tmr.Tick, Sub()
-                                     Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
-                                     If box Is Nothing Then Return
-                                     tmr.Stop()
-                                     strMsg = String.Join(vbLf, box.Controls.Cast(Of Control)().Select(Function(c) c.Text))
+        ' 画像設定画面はホストのもの（ここには無い）。その失敗やエラーの表示は閉じて進める
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub()
+                                 For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
                                      box.Close()
-                                 End Sub
-            tmr.Start()
+                                 Next
+                             End Sub
+        tmr.Start()
+        Try
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjJsk)("frmEditKonAdjJsk", key)
             Dim btn = ScreenTests.fncFind(Of Button)(frm, "btnPicSet")
             btn.PerformClick()
-            tmr.Dispose()
-            Assert.Contains("subShowNextForm", strMsg)
-        Finally
+
+            ' 画像設定画面へ渡すキー（種別 K、表示名は日付、初回、現在の画像）を処理が作った
+            Dim fld = GetType(frmBaseOrg).GetField("pro_srtPrmkey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim prm() As Object = CType(fld.GetValue(frm), clsShard.srtPrmKey).prm_ary_key
+            Assert.Equal("K", prm(0))
             frm.Close()
+        Finally
+            tmr.Dispose()
         End Try
     End Sub
 

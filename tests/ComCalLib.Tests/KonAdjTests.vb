@@ -1,0 +1,70 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports FarPoint.Win.Spread
+
+''' <summary>
+''' 献立調整（予定）のテスト：ホストと同じく画面を名前で開き、データベースの献立を表示し、分量を変えて保存する
+''' </summary>
+Public Class KonAdjTests
+
+    ''' <summary>表示されたメッセージ（本文）</summary>
+    Private pri_msgs As New List(Of String)
+
+    ''' <summary>開いたメッセージには先頭のボタン（はい／OK）で答える</summary>
+    Private Sub subAnswer(sender As Object, e As EventArgs)
+        Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
+                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
+                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub PlannedMenuShowsTheDatabaseRowsAndSavesAChangedAmount()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "施設番号 = 961"
+        db.fncDbExec({"DELETE FROM M_施設 WHERE " & strKey, "INSERT INTO M_施設 (施設番号, 施設名) VALUES (961, '調整試験施設')",
+                      "DELETE FROM M_献立枝番 WHERE 献立枝番 = 961", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (961, '試験枝')",
+                      "DELETE FROM M_食種 WHERE 食種区分 = 961", "INSERT INTO M_食種 (食種区分, 食種名, 食種番号) VALUES (961, '試験食', 961)",
+                      "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = 961",
+                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, 961, '', 96, 961, '試験にんじん', 'g', 1, 0.5)",
+                      "DELETE FROM T_献立予定 WHERE " & strKey, "DELETE FROM T_献立予定料理 WHERE " & strKey, "DELETE FROM T_献立予定食品 WHERE " & strKey,
+                      "INSERT INTO T_献立予定 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (961, 2, 961, 961, '20240401', 1)",
+                      "INSERT INTO T_献立予定料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (961, 2, 961, 961, '20240401', 1, 1, '試験きんぴら')",
+                      "INSERT INTO T_献立予定食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, ロット番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 使用量1, 使用量単価, 料理内表示番号) " &
+                      "VALUES (961, 2, 961, 961, '20240401', 1, 0, 0, 1, 96, 961, '', 1, 1, 30, 30, 30, 0.5, 1)"})
+        key.sisetu = "961" : key.time_div = 2 : key.shokusyu_kbn = 961 : key.eda = "961" : key.kon_day = "20240401" : key.kon_kind = clsEnum.e_kon_kind.yotei
+
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjYti)("frmEditKonAdjYti", key)
+            Try
+                Assert.Empty(pri_msgs)
+                Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                Dim rows = Enumerable.Range(0, 4).Select(Function(r) String.Join("|", Enumerable.Range(0, 21).Select(Function(c) lst.fncGetText(r, c)))).ToList()
+                Assert.Contains(rows, Function(s) s.Contains("試験きんぴら"))
+                Dim intRow As Integer = rows.FindIndex(Function(s) s.Contains("試験にんじん") AndAlso s.Contains("30.00"))
+                Assert.True(intRow > 0)
+
+                '利用者が入力できる一人分量（g）の欄を 45 に書き換え、保存する
+                Dim intCol As Integer = Enumerable.Range(0, 21).First(Function(c) lst.fncGetText(intRow, c) = "30.00" AndAlso Not lst.fncGetCellLock(intRow, c))
+                Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+                lst.subSetActiveCell(intRow, intCol)
+                lst.subSetCellEditing(True)
+                spd.EditingControl.Text = "45"
+                lst.subSetCellEditing(False)
+                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
+                Application.DoEvents()
+
+                Assert.Equal(45D, CDec(db.fncGetQueryData("SELECT 一人分量g1 FROM T_献立予定食品 WHERE " & strKey).Rows(0)(0)))
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
+End Class
