@@ -306,6 +306,7 @@ Public Class clsDbSqlShn
                 strSQL += ", CASE WHEN SB.週報分類名 IS NULL THEN '' ELSE SB.週報分類名 END [週報分類名] " & Environment.NewLine
                 strSQL += ", CASE WHEN KS.食品構成名 IS NULL THEN '' ELSE KS.食品構成名 END [食品構成名] " & Environment.NewLine
                 strSQL += ", CASE WHEN SC.産地名 IS NULL THEN '' ELSE SC.産地名 END [産地名] " & Environment.NewLine
+                strSQL += ", CASE WHEN SC.産地略称 IS NULL THEN '' ELSE SC.産地略称 END [産地略称] " & Environment.NewLine
                 strSQL += ", CASE WHEN SP.支払分類名 IS NULL THEN '' ELSE SP.支払分類名 END [支払分類名] " & Environment.NewLine
                 strSQL += ", M_食品.発注業者コード [業者コード] " & Environment.NewLine
                 strSQL += ", CASE WHEN GY.業者名 IS NULL THEN '' ELSE GY.業者名 END [業者名] " & Environment.NewLine
@@ -313,6 +314,7 @@ Public Class clsDbSqlShn
                 strSQL += ", CASE WHEN EXISTS (SELECT * FROM M_アレルギー食品 AL WHERE AL.食品群 = M_食品.食品群 AND AL.食品コード = M_食品.食品コード AND AL.食品枝番 = M_食品.食品枝番) THEN 1 ELSE 0 END [アレルギーフラグ] " & Environment.NewLine
                 strSQL += ", CASE WHEN EXISTS (SELECT * FROM M_複合食品 FK INNER JOIN M_アレルギー食品 AL ON AL.食品群 = FK.構成食品群 AND AL.食品コード = FK.構成食品コード AND AL.食品枝番 = FK.構成食品枝番 "
                 strSQL += "WHERE FK.食品群 = M_食品.食品群 AND FK.食品コード = M_食品.食品コード AND FK.食品枝番 = M_食品.食品枝番) THEN 1 ELSE 0 END [複合食品アレルギーフラグ] " & Environment.NewLine
+                strSQL += ", CASE WHEN EXISTS (SELECT * FROM M_複合食品 FK WHERE FK.食品群 = M_食品.食品群 AND FK.食品コード = M_食品.食品コード AND FK.食品枝番 = M_食品.食品枝番) THEN 1 ELSE 0 END [複合フラグ] " & Environment.NewLine
                 strSQL += w_strSelect(0) & Environment.NewLine
                 strSQL += "FROM M_食品 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_食品成分 SE ON SE.食品成分群 = M_食品.食品成分群 AND SE.食品成分コード = M_食品.食品成分コード AND SE.食品成分枝番 = M_食品.食品成分枝番 " & Environment.NewLine
@@ -324,21 +326,24 @@ Public Class clsDbSqlShn
                 strSQL += w_strSQLWhere
                 strSQL += "ORDER BY M_食品.食品群, M_食品.食品コード, M_食品.食品枝番 "
             Case clsEnum.e_data_kind.m_shnMst6
-                '食品アレルギー
-                strSQL = "SELECT * FROM M_アレルギー食品 " & Environment.NewLine & w_strSQLWhere
-                strSQL += "ORDER BY 食品群, 食品コード, 食品枝番, アレルギー項目コード "
+                '食品アレルギー(Where:M_食品の範囲 アレルギーのない食品はアレルギー項目コードがNULL)
+                strSQL = "SELECT M_食品.食品群, M_食品.食品コード, M_食品.食品枝番, M_食品.呼び名, AL.アレルギー項目コード, AL.アレルギー区分 " & Environment.NewLine
+                strSQL += "FROM M_食品 LEFT JOIN M_アレルギー食品 AL ON AL.食品群 = M_食品.食品群 AND AL.食品コード = M_食品.食品コード AND AL.食品枝番 = M_食品.食品枝番 " & Environment.NewLine
+                strSQL += w_strSQLWhere & "ORDER BY M_食品.食品群, M_食品.食品コード, M_食品.食品枝番, AL.アレルギー項目コード "
             Case clsEnum.e_data_kind.m_shnMst8
-                '食品構成割当(食品構成名付き)
-                strSQL = "SELECT M_食品構成割当.*, KS.食品構成名 FROM M_食品構成割当 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_食品構成 KS ON KS.食品構成グループコード = M_食品構成割当.食品構成グループコード AND KS.食品構成コード = M_食品構成割当.食品構成コード " & Environment.NewLine
+                '食品構成割当SW(呼び名・食品構成名付き Where:M_食品の範囲とSW.の条件)
+                strSQL = "SELECT SW.*, M_食品.呼び名, KS.食品構成名 FROM M_食品構成割当 SW " & Environment.NewLine
+                strSQL += "INNER JOIN M_食品 ON M_食品.食品群 = SW.食品群 AND M_食品.食品コード = SW.食品コード AND M_食品.食品枝番 = SW.食品枝番 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_食品構成 KS ON KS.食品構成グループコード = SW.食品構成グループコード AND KS.食品構成コード = SW.食品構成コード " & Environment.NewLine
                 strSQL += w_strSQLWhere
-                strSQL += "ORDER BY M_食品構成割当.食品群, M_食品構成割当.食品コード, M_食品構成割当.食品枝番, M_食品構成割当.食品構成グループコード "
+                strSQL += "ORDER BY SW.食品群, SW.食品コード, SW.食品枝番, SW.食品構成グループコード "
             Case clsEnum.e_data_kind.m_shnMst9
-                '食品業者割当(業者略称付き)
-                strSQL = "SELECT M_食品業者割当.*, GY.業者略称 FROM M_食品業者割当 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_業者 GY ON GY.業者コード = M_食品業者割当.業者コード " & Environment.NewLine
+                '食品業者割当SW(呼び名・業者略称付き Where:M_食品の範囲とSW.の条件)
+                strSQL = "SELECT SW.*, M_食品.呼び名, GY.業者略称 FROM M_食品業者割当 SW " & Environment.NewLine
+                strSQL += "INNER JOIN M_食品 ON M_食品.食品群 = SW.食品群 AND M_食品.食品コード = SW.食品コード AND M_食品.食品枝番 = SW.食品枝番 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_業者 GY ON GY.業者コード = SW.業者コード " & Environment.NewLine
                 strSQL += w_strSQLWhere
-                strSQL += "ORDER BY M_食品業者割当.食品群, M_食品業者割当.食品コード, M_食品業者割当.食品枝番, M_食品業者割当.発注グループ番号 "
+                strSQL += "ORDER BY SW.食品群, SW.食品コード, SW.食品枝番, SW.発注グループ番号 "
         End Select
 
         Return strSQL

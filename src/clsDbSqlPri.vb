@@ -74,7 +74,13 @@ Partial Public Class clsDbSqlPri
         ' a placeholder to it.
         Select Case emGyoumuKind
 
-            Case clsEnum.e_data_kind.Plan_Syokuzi, clsEnum.e_data_kind.p_Print2_yti
+            Case clsEnum.e_data_kind.p_Print2_yti, clsEnum.e_data_kind.p_Print3_jsk
+                '帳票 p_Print2_yti:Plan_Syokuzi p_Print3_jsk:Jissi_sisyokuと同じSQL。Whereは共通名(T_献立食品/T_献立料理)でも来るので予定/実績の名前にする
+                Dim strKbn As String = If(emGyoumuKind = clsEnum.e_data_kind.p_Print2_yti, "予定", "実績")
+                strRet = fncGetSqlString(If(emGyoumuKind = clsEnum.e_data_kind.p_Print2_yti, clsEnum.e_data_kind.Plan_Syokuzi, clsEnum.e_data_kind.Jissi_sisyoku), prm_strSelect, _
+                                         prm_strWhere.Replace("T_献立食品", "T_献立" & strKbn & "食品").Replace("T_献立料理", "T_献立" & strKbn & "料理"), prm_strTblNm, prm_strFlg)
+
+            Case clsEnum.e_data_kind.Plan_Syokuzi
                 Dim strInnerT As String = ""
                 'インナージョイン句　択一指定
                 If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
@@ -801,7 +807,7 @@ Partial Public Class clsDbSqlPri
 
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where, strFromr(0))
 
-            Case clsEnum.e_data_kind.Jissi_sisyoku, clsEnum.e_data_kind.p_Print3_jsk
+            Case clsEnum.e_data_kind.Jissi_sisyoku
 
                 ' Only "T_献立実績" is rewritten in the second where field, and it is not run through
                 ' the common replacements above. Other table names in that field must already use
@@ -3125,11 +3131,16 @@ Partial Public Class clsDbSqlPri
                 strRet = String.Format(strRet, strpub_Where, IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print104_jsk, "SJ", "SY"), IIf(emGyoumuKind = clsEnum.e_data_kind.p_Print104_jsk, "T_食数実績", "T_食数予定"))
 
             Case clsEnum.e_data_kind.p_Print105_khn
-                ' Base-menu foods with the dish, food and meal-type names.
-                strRet = "SELECT KBS.*, KBR.料理名, SM.呼び名, SKS.食種名 FROM T_献立基本食品 KBS " + Environment.NewLine
+                ' Base-menu foods with the dish, food and meal-type names, the first portion and its unit name and the allergy flags.
+                strRet = "SELECT KBS.*, KBR.料理名, SM.呼び名, SKS.食種名, KBS.一人分量1 [一人分量], KBS.一人分量g1 [一人分量g] " + Environment.NewLine
+                strRet += ", CASE WHEN KBS.個付フラグ = 1 THEN KZT.個付単位名 WHEN KBS.一人分量単位 = 1 THEN SM.単位1 WHEN KBS.一人分量単位 = 2 THEN SM.単位2 " + Environment.NewLine
+                strRet += "  WHEN KBS.一人分量単位 = 3 THEN SM.単位3 WHEN KBS.一人分量単位 = 4 THEN SM.単位4 END [一人分量単位名] " + Environment.NewLine
+                strRet += ", CASE WHEN EXISTS (SELECT * FROM M_アレルギー食品 AL WHERE AL.食品群 = KBS.食品群 AND AL.食品コード = KBS.食品コード AND AL.食品枝番 = KBS.食品枝番) THEN '1' ELSE '0' END [アレルギーフラグ] " + Environment.NewLine
+                strRet += ", CASE WHEN EXISTS (SELECT * FROM M_複合食品 FS INNER JOIN M_アレルギー食品 AL ON AL.食品群 = FS.構成食品群 AND AL.食品コード = FS.構成食品コード AND AL.食品枝番 = FS.構成食品枝番 " + Environment.NewLine
+                strRet += "  WHERE FS.食品群 = KBS.食品群 AND FS.食品コード = KBS.食品コード AND FS.食品枝番 = KBS.食品枝番) THEN '1' ELSE '0' END [複合食品アレルギーフラグ] FROM T_献立基本食品 KBS " + Environment.NewLine
                 strRet += "INNER JOIN T_献立基本料理 KBR ON KBR.献立原案番号 = KBS.献立原案番号 AND KBR.献立年月 = KBS.献立年月 AND KBR.時間区分 = KBS.時間区分 AND KBR.食種区分 = KBS.食種区分 AND KBR.献立枝番 = KBS.献立枝番 AND KBR.献立番号 = KBS.献立番号 AND KBR.料理番号 = KBS.料理番号 " + Environment.NewLine
                 strRet += "LEFT JOIN M_食品 SM ON KBS.食品群 = SM.食品群 AND KBS.食品コード = SM.食品コード AND KBS.食品枝番 = SM.食品枝番 " + Environment.NewLine
-                strRet += "LEFT JOIN M_食種 SKS ON SKS.食種区分 = KBS.食種区分 " + Environment.NewLine
+                strRet += "LEFT JOIN M_食種 SKS ON SKS.食種区分 = KBS.食種区分 LEFT JOIN M_個付単位 KZT ON KZT.個付単位コード = KBS.一人分量単位 " + Environment.NewLine
                 strRet += "{0} ORDER BY KBS.献立番号, KBS.食種区分, KBS.時間区分, KBS.献立枝番, KBS.料理番号, KBS.料理内表示番号, KBS.連番" + Environment.NewLine
                 strRet = String.Format(strRet, strpub_Where)
 

@@ -109,10 +109,9 @@ Public Class clsHPrintGekkanKon_2
     ''' </history>
     Protected Overrides Function fncOvrGetTimeKbn() As Integer()
         Try
-            ReDim fncOvrGetTimeKbn(0)
             ' Only the meal time chosen in the conditions is returned, so the sheet holds a
             ' single meal time.
-            fncOvrGetTimeKbn(0) = pro_srtCdtn.srtTimeKbn.intNo
+            Return New Integer() {pro_srtCdtn.srtTimeKbn.intNo}
 
         Catch exth As clsShard.ThrowException
             exth.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name)

@@ -225,7 +225,7 @@ Dim pri_blnLoadFlg As Boolean = True
         pri_blnLoadFlg = True
 
         Dim cmbKind As clsEnum.e_cmb_kind = Prp_CmbKind
-        If cmbKind = clsEnum.e_cmb_kind.Jisseki_shisetu Then
+        If cmbKind = clsEnum.e_cmb_kind.Jisseki_shisetu OrElse cmbKind = clsEnum.e_cmb_kind.sisetu_nm Then
             Call fncSetSelectCmb(clsEnum.e_data_kind.n_sisetu, "施設名", prm_strSelectKey, "施設番号", , prm_strAllDisp)
 
         ElseIf cmbKind = clsEnum.e_cmb_kind.Hatyu_sisetu Then
@@ -235,7 +235,7 @@ Dim pri_blnLoadFlg As Boolean = True
             Call fncSetSelectCmb(clsEnum.e_data_kind.n_sisetu, "施設名", prm_strSelectKey, "施設番号", strWhere, prm_strAllDisp)
 
         Else
-            If cmbKind = clsEnum.e_cmb_kind.Jisseki_edaban Then
+            If cmbKind = clsEnum.e_cmb_kind.Jisseki_edaban OrElse cmbKind = clsEnum.e_cmb_kind.eda Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_eda, "枝番名", prm_strSelectKey, ,, prm_strAllDisp)
 
             ElseIf cmbKind = clsEnum.e_cmb_kind.Yoteikanri_genkbn Then

@@ -290,8 +290,8 @@ Partial Public Class uscComList
 
     '----------------------------------------------------------------------------------
     '　処理概要　：テキスト型の列・行・セル情報を設定する
-    '　パラメータ：prm_intRow           ：行（列追加時は-1）
-    '　　　　　　：prm_intCol           ：列（列追加時は-1）
+    '　パラメータ：prm_intCol           ：列（列追加時は-1）
+    '　　　　　　：prm_intRow           ：行（列追加時は-1）
     '　　　　　　：prm_act              ：列追加・列設定・行追加・行設定・セル設定
     '　　　　　　：prm_strHead          ：列見出し（vbTab区切りで見出し行ごと）
     '　　　　　　：prm_width            ：列幅
@@ -310,7 +310,7 @@ Partial Public Class uscComList
     '　　　　　　：prm_multi_line       ：複数行
     '　　　　　　：prm_ime              ：IMEモード
     '----------------------------------------------------------------------------------
-    Public Sub subSetInfText(Optional ByVal prm_intRow As Integer = -1, Optional ByVal prm_intCol As Integer = -1, _
+    Public Sub subSetInfText(Optional ByVal prm_intCol As Integer = -1, Optional ByVal prm_intRow As Integer = -1, _
                              Optional ByVal prm_act As clsEnum.e_spd_inf_act = clsEnum.e_spd_inf_act.column_add, _
                              Optional ByVal prm_strHead As String = "", Optional ByVal prm_width As Single = -1, _
                              Optional ByVal prm_lock As Boolean = True, Optional ByVal prm_visible As Boolean = True, _
@@ -339,7 +339,7 @@ Partial Public Class uscComList
     '　　　　　　：prm_increment    ：スピンの増分
     '　　　　　　：prm_null_display ：値が無い時の表示
     '----------------------------------------------------------------------------------
-    Public Sub subSetInfNumber(Optional ByVal prm_intRow As Integer = -1, Optional ByVal prm_intCol As Integer = -1, _
+    Public Sub subSetInfNumber(Optional ByVal prm_intCol As Integer = -1, Optional ByVal prm_intRow As Integer = -1, _
                                Optional ByVal prm_act As clsEnum.e_spd_inf_act = clsEnum.e_spd_inf_act.column_add, _
                                Optional ByVal prm_strHead As String = "", Optional ByVal prm_width As Single = -1, _
                                Optional ByVal prm_lock As Boolean = True, Optional ByVal prm_visible As Boolean = True, _
@@ -366,7 +366,7 @@ Partial Public Class uscComList
     '----------------------------------------------------------------------------------
     '　処理概要　：チェックボックス型の列・行・セル情報を設定する（prm_three_state：3状態）
     '----------------------------------------------------------------------------------
-    Public Sub subSetInfCheck(Optional ByVal prm_intRow As Integer = -1, Optional ByVal prm_intCol As Integer = -1, _
+    Public Sub subSetInfCheck(Optional ByVal prm_intCol As Integer = -1, Optional ByVal prm_intRow As Integer = -1, _
                               Optional ByVal prm_act As clsEnum.e_spd_inf_act = clsEnum.e_spd_inf_act.column_add, _
                               Optional ByVal prm_strHead As String = "", Optional ByVal prm_width As Single = -1, _
                               Optional ByVal prm_lock As Boolean = False, Optional ByVal prm_visible As Boolean = True, _
@@ -387,7 +387,7 @@ Partial Public Class uscComList
     '----------------------------------------------------------------------------------
     '　処理概要　：ボタン型の列・行・セル情報を設定する（ボタンの文字はsubSetCellTextで設定）
     '----------------------------------------------------------------------------------
-    Public Sub subSetInfBtn(Optional ByVal prm_intRow As Integer = -1, Optional ByVal prm_intCol As Integer = -1, _
+    Public Sub subSetInfBtn(Optional ByVal prm_intCol As Integer = -1, Optional ByVal prm_intRow As Integer = -1, _
                             Optional ByVal prm_act As clsEnum.e_spd_inf_act = clsEnum.e_spd_inf_act.column_add, _
                             Optional ByVal prm_strHead As String = "", Optional ByVal prm_width As Single = -1, _
                             Optional ByVal prm_lock As Boolean = False, Optional ByVal prm_visible As Boolean = True, _
@@ -407,7 +407,7 @@ Partial Public Class uscComList
     '　処理概要　：画像ボタン型の列・行・セル情報を設定する（クリックでevtButtonClicked）
     '　パラメータ：prm_image ：ボタンの画像
     '----------------------------------------------------------------------------------
-    Public Sub subSetInfImage(Optional ByVal prm_intRow As Integer = -1, Optional ByVal prm_intCol As Integer = -1, _
+    Public Sub subSetInfImage(Optional ByVal prm_intCol As Integer = -1, Optional ByVal prm_intRow As Integer = -1, _
                               Optional ByVal prm_act As clsEnum.e_spd_inf_act = clsEnum.e_spd_inf_act.column_add, _
                               Optional ByVal prm_strHead As String = "", Optional ByVal prm_width As Single = -1, _
                               Optional ByVal prm_lock As Boolean = False, Optional ByVal prm_visible As Boolean = True, _
@@ -429,7 +429,7 @@ Partial Public Class uscComList
     '　パラメータ：prm_items     ：表示項目
     '　　　　　　：prm_item_data ：項目データ
     '----------------------------------------------------------------------------------
-    Public Sub subSetInfCombo(Optional ByVal prm_intRow As Integer = -1, Optional ByVal prm_intCol As Integer = -1, _
+    Public Sub subSetInfCombo(Optional ByVal prm_intCol As Integer = -1, Optional ByVal prm_intRow As Integer = -1, _
                               Optional ByVal prm_act As clsEnum.e_spd_inf_act = clsEnum.e_spd_inf_act.column_add, _
                               Optional ByVal prm_strHead As String = "", Optional ByVal prm_width As Single = -1, _
                               Optional ByVal prm_lock As Boolean = False, Optional ByVal prm_visible As Boolean = True, _
@@ -458,7 +458,7 @@ Partial Public Class uscComList
     '　　　　　　：prm_spin           ：スピンボタン
     '　　　　　　：prm_strMinDate, prm_strMaxDate ：日付範囲（""は設定なし）
     '----------------------------------------------------------------------------------
-    Public Sub subSetInfDate(Optional ByVal prm_intRow As Integer = -1, Optional ByVal prm_intCol As Integer = -1, _
+    Public Sub subSetInfDate(Optional ByVal prm_intCol As Integer = -1, Optional ByVal prm_intRow As Integer = -1, _
                              Optional ByVal prm_act As clsEnum.e_spd_inf_act = clsEnum.e_spd_inf_act.column_add, _
                              Optional ByVal prm_strHead As String = "", Optional ByVal prm_width As Single = -1, _
                              Optional ByVal prm_lock As Boolean = False, Optional ByVal prm_visible As Boolean = True, _
@@ -809,7 +809,7 @@ Partial Public Class uscComList
         Dim strText As String = spdList_Sheet1.GetText(If(prm_intRow < 0, spdList_Sheet1.ActiveRowIndex, prm_intRow), _
                                                        If(prm_intCol < 0, spdList_Sheet1.ActiveColumnIndex, prm_intCol))
         If IsNothing(strText) Then Return ""
-        Return If(prm_trim, strText.Trim, strText)
+        Return If(prm_trim, Trim(strText), strText)
     End Function
 
     ''' <summary>ボタンセルはボタンの文字、他はfncGetTextと同じ</summary>
@@ -828,7 +828,7 @@ Partial Public Class uscComList
     Public Function fncGetValue(ByVal prm_intRow As Integer, ByVal prm_intCol As Integer, _
                                 Optional ByVal prm_trim As Boolean = True) As Object
         Dim objValue As Object = spdList_Sheet1.Cells(prm_intRow, prm_intCol).Value
-        If prm_trim AndAlso TypeOf objValue Is String Then Return CStr(objValue).Trim
+        If prm_trim AndAlso TypeOf objValue Is String Then Return Trim(CStr(objValue))
         Return objValue
     End Function
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Panel with an intake radar chart and table and a PFC chart and table; set values with the
-''' subSet..._All or _Sel calls first, then call the matching Draw method to show them.
+''' Panel with an intake radar chart and table and a PFC chart and table; call subSetInit once,
+''' set values with the subSet..._All or _Sel calls, then call the matching Draw method to show them.
 ''' </summary>
 Public Class uscPFCGraph
     Inherits uscBaseOrgPnl
@@ -89,6 +89,69 @@ Public Class uscPFCGraph
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
 
+    End Sub
+
+    ''' <summary>
+    ''' 初期設定（摂取量の項目を栄養価マスタから読み、ＰＦＣと合わせて表とグラフを作る）
+    ''' </summary>
+    ''' <param name="prm_Key">主キー情報</param>
+    ''' <param name="prm_intEiyoNoList">摂取量に出す栄養価番号（表示順）</param>
+    ''' <remarks></remarks>
+    Public Sub subSetInit(ByVal prm_Key As clsShard.srtPrmKey, ByVal prm_intEiyoNoList() As Integer)
+
+        Try
+            Me.subSetExecFlg(True)
+
+            '摂取量の項目（名称・単位・小数桁）
+            Me.pri_SesshuData = New srtListData(prm_intEiyoNoList.Length)
+            Me.pri_SesshuData.intCol_EiyoTani = e_col_no_s.eiyo_tani
+            Using tbl As DataTable = New clsDbMain().fncGetTblData(clsEnum.e_data_kind.m_eiyoka)
+                For Idx As Integer = 0 To Me.pri_SesshuData.intCnt - 1
+                    Dim row As DataRow = tbl.Select("栄養価番号 = " & prm_intEiyoNoList(Idx))(0)
+                    Me.pri_SesshuData.strName(Idx) = StrConv(row("名称").ToString.Replace(" ", ""), VbStrConv.Wide)
+                    Me.pri_SesshuData.strTani(Idx) = row("表示単位").ToString
+                    Me.pri_SesshuData.intKeta(Idx) = CInt(row("小数桁"))
+                Next
+            End Using
+
+            'ＰＦＣ（単位の列は無い）
+            Me.pri_PFCData = New srtListData(3)
+            Me.pri_PFCData.strName = New String() {"たんぱく質", "脂質", "炭水化物"}
+            Me.pri_PFCData.intCol_EiyoTani = -1
+
+            '充足率の赤表示基準はグラフの最大値
+            Me.pri_intSesshuRed = Me.uscGraph_Sesshu.fncGetGraphMax()
+
+            ' 表示だけの一覧：ロック列でも文字は黒
+            With Me.spdList_Sesshu
+                .subSetInit(clsEnum.e_spd_op_mode.read_only, prm_row_cnt:=Me.pri_SesshuData.intCnt, prm_row_height:=18, prm_cur_row_color:=False, prm_hzn_scroll:=False, prm_focus_line:=False)
+                .subSetInfText(prm_strHead:="栄養価", prm_width:=100, prm_fore_color:=Color.Black)
+                .subSetInfText(prm_strHead:="単位", prm_width:=44, prm_fore_color:=Color.Black)
+                .subSetInfText(prm_strHead:="基準値", prm_width:=64, prm_hzn:=clsEnum.e_alm_hzn.right)
+                .subSetInfText(prm_strHead:="摂取量", prm_width:=64, prm_hzn:=clsEnum.e_alm_hzn.right)
+                .subSetInfText(prm_strHead:="充足率", prm_width:=52, prm_hzn:=clsEnum.e_alm_hzn.right)
+            End With
+            With Me.spdList_PFC
+                .subSetInit(clsEnum.e_spd_op_mode.read_only, prm_row_cnt:=Me.pri_PFCData.intCnt, prm_row_height:=18, prm_cur_row_color:=False, prm_hzn_scroll:=False, prm_vcl_scroll:=False, prm_focus_line:=False)
+                .subSetInfText(prm_strHead:="", prm_width:=100, prm_fore_color:=Color.Black)
+                .subSetInfText(prm_strHead:="基準", prm_width:=80, prm_hzn:=clsEnum.e_alm_hzn.right, prm_fore_color:=Color.Black)
+                .subSetInfText(prm_strHead:="摂取", prm_width:=80, prm_hzn:=clsEnum.e_alm_hzn.right, prm_fore_color:=Color.Black)
+            End With
+
+            Me.subSetInitGraph(2, Me.pri_SesshuData, Me.uscGraph_Sesshu, Me.spdList_Sesshu)
+            Me.subSetInitGraph(1, Me.pri_PFCData, Me.uscGraph_PFC, Me.spdList_PFC)
+
+        Catch ec As clsShard.ThrowException
+            ec.subAddKeiro(Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, _
+                          Reflection.MethodBase.GetCurrentMethod.Name)
+            Throw
+        Catch ex As Exception
+            Throw New clsShard.ThrowException(ex.Message, ex, _
+                                              Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, _
+                                              Reflection.MethodBase.GetCurrentMethod.Name, "")
+        Finally
+            Me.subSetExecFlg(False)
+        End Try
     End Sub
 
     ''' <summary>

@@ -88,7 +88,7 @@ CREATE TABLE [M_個付設定] (
 )
 GO
 CREATE TABLE [M_入所者区分] (
-    [入所者区分] smallint DEFAULT 0 NOT NULL, [入所者区分名] nvarchar(100) DEFAULT '', [職員フラグ] bit DEFAULT 0,
+    [入所者区分] smallint DEFAULT 0 NOT NULL, [入所者区分名] nvarchar(100) DEFAULT '', [入所者区分略称] nvarchar(100) DEFAULT '', [職員フラグ] bit DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_入所者区分] PRIMARY KEY ([入所者区分])
 )
 GO
@@ -121,7 +121,21 @@ GO
 CREATE TABLE [M_基準値] (
     [施設番号] smallint DEFAULT 0, [食種区分] smallint DEFAULT 0, [施設区分] smallint DEFAULT 0, [一人分量] money DEFAULT 0,
     [P基準値] money DEFAULT 0, [F基準値] money DEFAULT 0, [C基準値] money DEFAULT 0, [棟番号] smallint DEFAULT 0,
-    [名称] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
+    [名称] nvarchar(100) DEFAULT '',
+    [栄養価1] money DEFAULT 0, [栄養価2] money DEFAULT 0, [栄養価3] money DEFAULT 0, [栄養価4] money DEFAULT 0,
+    [栄養価5] money DEFAULT 0, [栄養価6] money DEFAULT 0, [栄養価7] money DEFAULT 0, [栄養価8] money DEFAULT 0,
+    [栄養価9] money DEFAULT 0, [栄養価10] money DEFAULT 0, [栄養価11] money DEFAULT 0, [栄養価12] money DEFAULT 0,
+    [栄養価13] money DEFAULT 0, [栄養価14] money DEFAULT 0, [栄養価15] money DEFAULT 0, [栄養価16] money DEFAULT 0,
+    [栄養価17] money DEFAULT 0, [栄養価18] money DEFAULT 0, [栄養価19] money DEFAULT 0, [栄養価20] money DEFAULT 0,
+    [栄養価21] money DEFAULT 0, [栄養価22] money DEFAULT 0, [栄養価23] money DEFAULT 0, [栄養価24] money DEFAULT 0,
+    [栄養価25] money DEFAULT 0, [栄養価26] money DEFAULT 0, [栄養価27] money DEFAULT 0, [栄養価28] money DEFAULT 0,
+    [栄養価29] money DEFAULT 0, [栄養価30] money DEFAULT 0, [栄養価31] money DEFAULT 0, [栄養価32] money DEFAULT 0,
+    [栄養価33] money DEFAULT 0, [栄養価34] money DEFAULT 0, [栄養価35] money DEFAULT 0, [栄養価36] money DEFAULT 0,
+    [栄養価37] money DEFAULT 0, [栄養価38] money DEFAULT 0, [栄養価39] money DEFAULT 0, [栄養価40] money DEFAULT 0,
+    [栄養価41] money DEFAULT 0, [栄養価42] money DEFAULT 0, [栄養価43] money DEFAULT 0, [栄養価44] money DEFAULT 0,
+    [栄養価45] money DEFAULT 0, [栄養価46] money DEFAULT 0, [栄養価47] money DEFAULT 0, [栄養価48] money DEFAULT 0,
+    [栄養価49] money DEFAULT 0, [栄養価50] money DEFAULT 0,
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
 )
 GO
 CREATE TABLE [M_学年クラス] (
@@ -182,7 +196,9 @@ CREATE TABLE [M_施設] (
     [発注グループ番号] smallint DEFAULT 0, [予算基本フラグ] smallint DEFAULT 0, [基準学年] smallint DEFAULT 0,
     [施設名] nvarchar(100) DEFAULT '', [施設略称] nvarchar(100) DEFAULT '', [施設区分] smallint DEFAULT 0,
     [担任食数換算区分] smallint DEFAULT 0, [作業開始時間] nvarchar(100) DEFAULT '', [登録ﾌﾗｸﾞ] smallint DEFAULT 0,
-    [施設長名] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    [施設長名] nvarchar(100) DEFAULT '', [表示順] smallint DEFAULT 0, [納品日範囲設定] smallint DEFAULT 0,
+    [納品日指定] smallint DEFAULT 0, [個人主食加味] smallint DEFAULT 0, [基準食数] smallint DEFAULT 0, [在庫締日] smallint DEFAULT 0,
+    [規定食品構成グループ番号] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_施設] PRIMARY KEY ([施設番号])
 )
 GO
@@ -366,8 +382,8 @@ CREATE TABLE [M_調理形状] (
 GO
 CREATE TABLE [M_週報分類] (
     [週報分類名] nvarchar(100) DEFAULT '', [食品構成コード] smallint DEFAULT 0, [週報分類コード] smallint DEFAULT 0 NOT NULL,
-    [パン麺フラグ] smallint DEFAULT 0, [小麦粉製品フラグ] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '',
-    [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_週報分類] PRIMARY KEY ([週報分類コード])
+    [パン麺フラグ] smallint DEFAULT 0, [小麦粉製品フラグ] smallint DEFAULT 0, [基準値1] money DEFAULT 0, [基準値2] money DEFAULT 0,
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_週報分類] PRIMARY KEY ([週報分類コード])
 )
 GO
 CREATE TABLE [M_食品] (
@@ -426,7 +442,9 @@ CREATE TABLE [M_食品業者割当] (
 GO
 CREATE TABLE [M_食品構成] (
     [食品構成名] nvarchar(100) DEFAULT '', [食品構成グループコード] smallint DEFAULT 0 NOT NULL,
-    [食品構成コード] smallint DEFAULT 0 NOT NULL, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    [食品構成コード] smallint DEFAULT 0 NOT NULL, [基準値1] money DEFAULT 0, [基準値2] money DEFAULT 0, [基準値3] money DEFAULT 0,
+    [基準値4] money DEFAULT 0, [基準値5] money DEFAULT 0, [基準値6] money DEFAULT 0, [基準値7] money DEFAULT 0,
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_食品構成] PRIMARY KEY ([食品構成グループコード], [食品構成コード])
 )
 GO
@@ -718,8 +736,22 @@ CREATE TABLE [W_使用量計算] (
     [使用量g5] money DEFAULT 0, [人数1] smallint DEFAULT 0, [人数2] smallint DEFAULT 0, [人数3] smallint DEFAULT 0,
     [人数4] smallint DEFAULT 0, [人数5] smallint DEFAULT 0, [個人主食料理番号] smallint DEFAULT 0, [料理内表示番号] smallint DEFAULT 0,
     [発注登録区分] smallint DEFAULT 0, [献立料理番号] smallint DEFAULT 0, [使用日] nvarchar(8) DEFAULT '',
-    [使用時間区分] smallint DEFAULT 0, [熱損耗フラグ] bit DEFAULT 0, [切り方コード] smallint DEFAULT 0, [一人分量1] money DEFAULT 0,
-    [一人分量g1] money DEFAULT 0, [調理日] nvarchar(8) DEFAULT '', [調理時間区分] smallint DEFAULT 0
+    [使用時間区分] smallint DEFAULT 0, [熱損耗フラグ] bit DEFAULT 0, [切り方コード] smallint DEFAULT 0
+)
+GO
+CREATE TABLE [W_使用量計算２] (
+    [施設番号] smallint DEFAULT 0, [時間区分] smallint DEFAULT 0, [食種区分] smallint DEFAULT 0, [献立枝番] smallint DEFAULT 0,
+    [献立日] nvarchar(8) DEFAULT '', [連番] smallint DEFAULT 0, [調理形態大分類] smallint DEFAULT 0,
+    [調理形態小分類] smallint DEFAULT 0, [料理番号] smallint DEFAULT 0, [料理名] nvarchar(50) DEFAULT '', [食品群] smallint DEFAULT 0,
+    [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT '', [一人分量単位] smallint DEFAULT 0, [一人分量] money DEFAULT 0,
+    [一人分量g] money DEFAULT 0, [使用量単位] smallint DEFAULT 0, [合計使用量] money DEFAULT 0, [合計使用量g] money DEFAULT 0,
+    [使用量g1] money DEFAULT 0, [使用量g2] money DEFAULT 0, [使用量g3] money DEFAULT 0, [使用量g4] money DEFAULT 0,
+    [使用量g5] money DEFAULT 0, [人数1] smallint DEFAULT 0, [人数2] smallint DEFAULT 0, [人数3] smallint DEFAULT 0,
+    [人数4] smallint DEFAULT 0, [人数5] smallint DEFAULT 0, [個人主食料理番号] smallint DEFAULT 0, [料理内表示番号] smallint DEFAULT 0,
+    [発注登録区分] smallint DEFAULT 0, [献立料理番号] smallint DEFAULT 0, [使用日] nvarchar(8) DEFAULT '',
+    [使用時間区分] smallint DEFAULT 0, [熱損耗フラグ] bit DEFAULT 0, [切り方コード] smallint DEFAULT 0,
+    [集計用連番] smallint DEFAULT 0, [調理形態表示順] smallint DEFAULT 0,
+    CONSTRAINT [PK_W_使用量計算２] PRIMARY KEY ([施設番号], [時間区分], [食種区分], [献立枝番], [献立日], [連番])
 )
 GO
 CREATE TABLE [W_個人献立] (

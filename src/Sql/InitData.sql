@@ -86,3 +86,17 @@ UNION ALL SELECT 117, 1, 0, 0, 'T_個人履歴', 0, '', '', '', ''
 UNION ALL SELECT 118, 1, 0, 0, 'T_在庫', 0, '', '', '', ''
 UNION ALL SELECT 119, 1, 0, 0, 'T_献立基本基準食数リンク', 0, '', '', '', ''
 GO
+-- M_食品群: the food groups of the standard food composition table (the food list's tree).
+INSERT INTO M_食品群 (食品群, 食品群名)
+SELECT 1, '穀類' UNION ALL SELECT 2, 'いも及びでん粉類' UNION ALL SELECT 3, '砂糖及び甘味類' UNION ALL SELECT 4, '豆類'
+UNION ALL SELECT 5, '種実類' UNION ALL SELECT 6, '野菜類' UNION ALL SELECT 7, '果実類' UNION ALL SELECT 8, 'きのこ類'
+UNION ALL SELECT 9, '藻類' UNION ALL SELECT 10, '魚介類' UNION ALL SELECT 11, '肉類' UNION ALL SELECT 12, '卵類'
+UNION ALL SELECT 13, '乳類' UNION ALL SELECT 14, '油脂類' UNION ALL SELECT 15, '菓子類' UNION ALL SELECT 16, 'し好飲料類'
+UNION ALL SELECT 17, '調味料及び香辛料類' UNION ALL SELECT 18, '調理加工食品類'
+GO
+-- M_栄養価: the nutrient items (栄養価1 is energy in kcal, as clsDbMain's kJ conversion implies).
+INSERT INTO M_栄養価 (栄養価番号, 小数桁, 名称, 表示単位, 略称, 成分表番号)
+SELECT 1, 0, 'エネルギー', 'kcal', 'ｴﾈﾙｷﾞｰ', 1 UNION ALL SELECT 2, 1, 'たんぱく質', 'g', 'たんぱく', 2
+UNION ALL SELECT 3, 1, '脂質', 'g', '脂質', 3 UNION ALL SELECT 4, 1, '炭水化物', 'g', '炭水化物', 4
+UNION ALL SELECT 5, 1, '食塩相当量', 'g', '食塩', 5
+GO

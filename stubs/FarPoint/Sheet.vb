@@ -507,20 +507,22 @@ Namespace FarPoint.Win.Spread
 
         Public Property ColumnSpan As Integer
             Get
-                Dim s As CellRange = pri_sheet.GetSpanCell(pri_r1, pri_c1)
+                Dim s As CellRange = If(pri_is_data, pri_sheet.GetSpanCell(pri_r1, pri_c1), pri_sheet.ColumnHeader.pri_spans.FirstOrDefault(Function(x) x.Row = pri_r1 AndAlso x.Column = pri_c1))
                 Return If(s Is Nothing, 1, s.ColumnCount)
             End Get
             Set(ByVal value As Integer)
+                If Not pri_is_data Then pri_sheet.AddColumnHeaderSpanCell(pri_r1, pri_c1, RowSpan, value) : Return
                 pri_sheet.AddSpanCell(pri_r1, pri_c1, RowSpan, value)
             End Set
         End Property
 
         Public Property RowSpan As Integer
             Get
-                Dim s As CellRange = pri_sheet.GetSpanCell(pri_r1, pri_c1)
+                Dim s As CellRange = If(pri_is_data, pri_sheet.GetSpanCell(pri_r1, pri_c1), pri_sheet.ColumnHeader.pri_spans.FirstOrDefault(Function(x) x.Row = pri_r1 AndAlso x.Column = pri_c1))
                 Return If(s Is Nothing, 1, s.RowCount)
             End Get
             Set(ByVal value As Integer)
+                If Not pri_is_data Then pri_sheet.AddColumnHeaderSpanCell(pri_r1, pri_c1, value, ColumnSpan) : Return
                 pri_sheet.AddSpanCell(pri_r1, pri_c1, value, ColumnSpan)
             End Set
         End Property
