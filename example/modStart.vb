@@ -30,22 +30,27 @@ Public Module modStart
                 intStart = 2
             End If
             '画面に渡すキー項目（項目名=値）と印刷の抽出条件
+            '（パッケージ情報の項目 pkg_shohin_kind なども同じ形で指定できる）
             Dim boxKey As ValueType = key
+            Dim boxPkg As ValueType = clsShard.pub_PkgInfo
             For i As Integer = intStart To prm_args.Length - 1
                 Dim intEq As Integer = prm_args(i).IndexOf("="c)
-                Dim fld = If(intEq > 0, GetType(clsShard.srtPrmKey).GetField(prm_args(i).Substring(0, intEq)), Nothing)
-                If fld Is Nothing Then
+                Dim strName As String = If(intEq > 0, prm_args(i).Substring(0, intEq), "")
+                Dim fld = If(GetType(clsShard.srtPrmKey).GetField(strName), GetType(clsShard.srtPkgInfo).GetField(strName))
+                If intEq <= 0 OrElse fld Is Nothing Then
                     pub_strConditions.Add(prm_args(i))
                 Else
-                    fld.SetValue(boxKey, fncConvert(prm_args(i).Substring(intEq + 1), fld.FieldType))
+                    fld.SetValue(If(fld.DeclaringType Is GetType(clsShard.srtPrmKey), boxKey, boxPkg), fncConvert(prm_args(i).Substring(intEq + 1), fld.FieldType))
                 End If
             Next
             key = CType(boxKey, clsShard.srtPrmKey)
+            clsShard.pub_PkgInfo = CType(boxPkg, clsShard.srtPkgInfo)
 
             Using frmMenu As New Form
                 frmMenu.Text = "ComCalHost"
                 Dim clsCom As New clsCommon
-                clsCom.subShowNextForm(frmMenu, strScreen, key, False)
+                'ライブラリに同名のクラスがある画面（frmH* など）は名前を変えずに開く
+                clsCom.subShowNextForm(frmMenu, strScreen, key, False, True, True, GetType(clsCommon).Assembly.GetType("ComCalLib." & strScreen) Is Nothing)
             End Using
         Catch ex As clsShard.ThrowException
             Console.Error.WriteLine(ex.strClassName & "." & ex.strMethodName & ": " & ex.Message & Environment.NewLine & ex.strKeiro & Environment.NewLine & ex.GetBaseException.ToString)

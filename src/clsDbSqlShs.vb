@@ -350,7 +350,7 @@ Public Class clsDbSqlShs
                 Dim cmd As clsDbMain = New clsDbMain
 
                 '   データ集合を取得 
-                dtbWk = cmd.fncGetQueryData(strWk, "", clsEnum.e_db_kind.sqlserver)
+                dtbWk = cmd.fncGetQueryData(strWk, "", clsEnum.e_db_kind.main)
 
                 Try
                     If dtbWk.Rows.Count > 0 Then

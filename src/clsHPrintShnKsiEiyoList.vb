@@ -196,7 +196,7 @@ Public Class clsHPrintShnKsiEiyoList
                                                             , "" _
                                                             , "" _
                                                             , "" _
-                                                            , clsEnum.e_db_kind.sqlserver)
+                                                            , clsEnum.e_db_kind.main)
 
                 '-------------------------------------------------------------------------
                 '栄養価情報をSql用文字列に変換
@@ -292,7 +292,7 @@ Public Class clsHPrintShnKsiEiyoList
                                              , "" _
                                              , strJoin _
                                              , "" _
-                                             , clsEnum.e_db_kind.sqlserver)
+                                             , clsEnum.e_db_kind.main)
 
 
         Catch ex As clsShard.ThrowException
