@@ -113,9 +113,9 @@ Public Class clsEnum
         any = 0
         sqlexp = 5          'SQLサーバー Express(SqlClient)
         PostGreSQL = 6
-        sqlserver = 1       'sqlsvrと同じ
-        sqlsrv = 1
-        sql_server = 1
+        sqlserver = 0       '別版の「本体のデータベース」（mainと同じ：共通の種類で判定）
+        sqlsrv = 0
+        sql_server = 0
         compact = 2         'sqlcptと同じ
         sqlce = 2
         '以下は接続先の呼び名。接続文字列と種類は共通設定(pub_CnStr/pub_DbKind)による

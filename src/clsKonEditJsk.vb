@@ -2146,8 +2146,8 @@ Public Class clsKonEditJsk
 
             Next
 
-            ' The per-person price is computed only when jitu_nin is positive.
-            If Me.pro_srtPrmkey.shs_inf(0).jitu_nin > 0 Then
+            ' The per-person price is computed only when there is a meal count with a positive jitu_nin.
+            If Me.pro_srtPrmkey.shs_inf IsNot Nothing AndAlso Me.pro_srtPrmkey.shs_inf(0).jitu_nin > 0 Then
                 dec_shn_tanka = dec_sum_money / Me.pro_srtPrmkey.shs_inf(0).jitu_nin
                 dec_shn_tanka = Me.pro_clsCom.fncHasuShori(e_hasu_mode.sisyagonyu, dec_shn_tanka)
             End If

@@ -8,6 +8,57 @@ Partial Public Class frmBaseEditKonAdjJsk
 
     Private pri_img As System.Drawing.Image
 
+    ''' <summary>
+    ''' 実績用の献立編集クラスを作成してから一覧の列を作成します(列番号は subSetColNo で渡す)。
+    ''' 一人分量は2組(一人分量・単位・g、予定使用量・単位、実績使用量・単位)で、発注量・納品量は組の外の列。
+    ''' </summary>
+    Protected Overrides Sub subOvrInitFirst()
+        '施設・枝番の指定が無いときは 0 として開く(数値で検索するため)
+        pro_srtPrmkey.subSetKey(Nothing, CStr(Val(pro_srtPrmkey.sisetu)), Nothing, Nothing, Nothing, CStr(Val(pro_srtPrmkey.eda)))
+        pro_SetTaniCnt = 2
+        pro_JskUseColCnt = 2
+        pro_clsKonEditJsk = New clsKonEditJsk(Me, spdList, spdTani, spdListTotal, uscEiyokaMain, pro_srtPrmkey, e_kon_edit_mode.jisseki, pro_DefRowCnt, pro_SetTaniCnt, _
+                                              pro_HitoribunColCnt, pro_UseColCnt, pro_JskUseColCnt, 0, 0, lblHitorigTtl, lblHitoriTanka, lblTtlPlice, lblTtlPliceTax)
+        pro_clsKonEditOrg = pro_clsKonEditJsk
+        MyBase.subOvrInitFirst()
+    End Sub
+
+    ''' <summary>
+    ''' 検索条件・単位欄・合計欄・栄養価列を設定し、実績献立を読み込みます。
+    ''' </summary>
+    Protected Overrides Sub subOvrInitBefore()
+        Try
+            uscSisetuCmb.subSetInit(pro_srtPrmkey, pro_srtPrmkey.sisetu)
+            uscEdaCmb.subSetInit(pro_srtPrmkey, pro_srtPrmkey.eda)
+            uscKonKbn.subSetInit(pro_srtPrmkey)
+            uscDate.subSetInit(pro_srtPrmkey, pro_srtPrmkey.kon_day)
+            pro_clsCom.subGetShsKbn(pro_srtPrmkey.sisetu, pro_srtPrmkey.time_div, pro_srtPrmkey.shokusyu_kbn, pro_srtPrmkey.eda, pro_srtPrmkey.kon_day, _
+                                     pro_srtPrmkey.shs_inf, pro_srtPrmkey.shs_koduke_inf, e_kon_kind.jisseki)
+            pro_clsKonEditJsk.subSetParamKey(pro_srtPrmkey)
+            '一覧・単位欄をタブの前へ
+            spdList.BringToFront()
+            lblLine.BringToFront()
+            spdTani.BringToFront()
+
+            spdTani.subSetInit(e_spd_op_mode.row_single_row, False, 0, True, False, -1, -1, -1.0, 0, 20.0)
+            spdTani.subSetInfText(-1, -1, e_spd_inf_act.column_add, "No", 25, True, False, Nothing, e_alm_hzn.left, e_alm_vcl.center)
+            spdTani.subSetInfText(-1, -1, e_spd_inf_act.column_add, "単位", 25, True, True, clsShard.fncGetColor(e_color.tani_back_jsk), e_alm_hzn.center, e_alm_vcl.center)
+            spdTani.subSetInfText(-1, -1, e_spd_inf_act.column_add, "換算", 100, True, True, clsShard.fncGetColor(e_color.tani_back_jsk), e_alm_hzn.left, e_alm_vcl.center)
+            spdTani.subSetInfText(-1, -1, e_spd_inf_act.column_add, "単価", 102, True, True, clsShard.fncGetColor(e_color.tani_back_jsk), e_alm_hzn.left, e_alm_vcl.center)
+            spdListTotal.subSetInit(e_spd_op_mode.read_only, False, 0, True, False, -1, -1, -1.0, 0, 20.0, True)
+            spdListTotal.subSetListDataInit(1)
+
+            pro_EiyokaCnt = pro_clsKonEditJsk.fncAddColEiyoka(False)
+            spdList.subSetFrozonCol(e_col_no.eiyoka_hitori)
+            subOvrRead()
+        Catch ex As clsShard.ThrowException
+            ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name)
+            Throw
+        Catch ex As Exception
+            Throw New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+        End Try
+    End Sub
+
     Protected Overrides Sub subOvrInitPkg()
         Try
             ' Columns below index 9 are never styled here. Each column index is read as an
@@ -185,9 +236,8 @@ Partial Public Class frmBaseEditKonAdjJsk
                 intRow = 1 '、表示開始行
                 intRowNo = 0 '′表示開始オフセット
                 intMeiCnt = 0 '、明細数
-                ' With no dish rows, Rows(0) raises here, the outer handler wraps the error, and
-                ' the environment fields below are not loaded.
-                uscKonKbn.Prp_SelectedValue = dtKon.Rows(0).Item("献立区分")
+                ' A day with no dish rows keeps the menu category as it is.
+                If dtKon.Rows.Count > 0 Then uscKonKbn.Prp_SelectedValue = dtKon.Rows(0).Item("献立区分")
                 '料理順変換テーブルから順番に取得する
                 Do While dtKon.Rows.Count >= intRowNo + 1
                     rowKon = dtKon.Rows(intRowNo)

@@ -565,13 +565,12 @@ Partial Public Class frmBaseEditKonAdjJsk
                             Optional ByVal prm_zan_zanshoku_ritu As Integer = -99)
         Dim intCnt As Integer
 
-        ' There are five per-person groups, each five columns wide, and the use column sits three
-        ' columns into its group. With h_bun1_start = 10, the groups start at 10, 15, 20, 25 and
-        ' 30, and the use columns at 13, 18, 23, 28 and 33. Both arrays need at least five
-        ' elements.
-        For intCnt = 0 To 4
-            pro_intHitoriColStart(intCnt) = e_col_no.h_bun1_start + 5 * intCnt
+        ' Each per-person group is seven columns wide, as in clsKonEditJsk: per-person amount,
+        ' unit and grams, then planned use and its unit, then actual use and its unit.
+        For intCnt = 0 To pro_SetTaniCnt - 1
+            pro_intHitoriColStart(intCnt) = e_col_no.h_bun1_start + (5 + pro_JskUseColCnt) * intCnt
             pro_intUseColStart(intCnt) = pro_intHitoriColStart(intCnt) + 3
+            pro_intJskUseColStart(intCnt) = pro_intUseColStart(intCnt) + 2
         Next
 
         '料理実績用

@@ -573,7 +573,7 @@ Partial Public Class frmBaseEditKonAdjJsk
                         Else
 
                             '単価
-                            For i As Integer = 0 To 4
+                            For i As Integer = 0 To pro_SetTaniCnt - 1
                                 ' h_bun is read at each group's start column and h_g two columns
                                 ' further on.
                                 .hitori(i).h_bun = spdList.fncGetValue(intLastCol, pro_intHitoriColStart(i), True)

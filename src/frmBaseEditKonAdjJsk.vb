@@ -80,7 +80,7 @@ Partial Public Class frmBaseEditKonAdjJsk
     '　引数　　：prm_Cancel   キャンセル
     '　戻り値　：なし
     '-------------------------------------------------------------------------------
-    Private Sub uscSerch_BeforeChanged(ByRef prm_Cancel As Boolean) Handles uscSisetuCmb.evtBeforeSelectedIndexChanged
+    Private Sub uscSerch_BeforeChanged(ByRef prm_Cancel As Boolean) Handles uscSisetuCmb.evtBeforeSelectedIndexChanged, uscEdaCmb.evtBeforeSelectedIndexChanged, uscDate.evtBeforeYmdChanged
         Try
             ' Skipped while the screen is busy or while the combo is being set from code, as in
             ' uscDate_evtSelected.
@@ -126,7 +126,7 @@ Partial Public Class frmBaseEditKonAdjJsk
     '　引数　　：なし
     '　戻り値　：なし
     '-------------------------------------------------------------------------------
-    Private Sub uscSerch_Changed() Handles uscSisetuCmb.evtSelectedIndexChanged
+    Private Sub uscSerch_Changed() Handles uscSisetuCmb.evtSelectedIndexChanged, uscEdaCmb.evtSelectedIndexChanged, uscDate.evtYmdChanged
         Try
             If pro_blnExecFlg = False AndAlso pro_blnSerchListFlg = False Then
                 'キーセット
@@ -166,7 +166,7 @@ Partial Public Class frmBaseEditKonAdjJsk
     '　　　　　：prm_Cancel  キャンセル
     '　戻り値　：なし
     '-------------------------------------------------------------------------------
-    Private Sub uscDate_evtBtnClick(ByVal fromTo As e_from_to, ByRef prmkey As srtPrmKey, ByRef prm_Cancel As Boolean)
+    Private Sub uscDate_evtBtnClick(ByVal fromTo As e_from_to, ByRef prmkey As srtPrmKey, ByRef prm_Cancel As Boolean) Handles uscDate.evtBtnClick
         Try
             '変更ありメッセージ表示
             If fncOvrGetEditFlg() = True Then
@@ -208,7 +208,7 @@ Partial Public Class frmBaseEditKonAdjJsk
     '　　　　　：prmkey  選択されたキー
     '　戻り値　：なし
     '-------------------------------------------------------------------------------
-    Private Sub uscDate_evtSelected(ByVal fromTo As e_from_to, ByVal prmkey As srtPrmKey)
+    Private Sub uscDate_evtSelected(ByVal fromTo As e_from_to, ByVal prmkey As srtPrmKey) Handles uscDate.evtSelected
         Dim strDate As String
         Try
             Me.Invalidate()

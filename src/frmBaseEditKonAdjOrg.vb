@@ -8,8 +8,8 @@ Public Class frmBaseEditKonAdjOrg
 
 #Region "列挙体"
     ''' <summary>
-    ''' spdList の列番号。h_bun1_start から一人分量グループを5列(一人分量・単位・g・使用量・使用量単位)ずつ
-    ''' 5グループ分確保します。eiyoka_hitori 以降は fncAddColEiyoka が追加します。
+    ''' spdList の列番号。h_bun1_start から一人分量グループを5列(一人分量・単位・g・使用量・使用量単位、
+    ''' 実績画面は実績使用量・単位を加えた7列)ずつ25列確保します。eiyoka_hitori 以降は fncAddColEiyoka が追加します。
     ''' </summary>
     Protected Enum e_col_no
         key = 0
@@ -113,6 +113,7 @@ Public Class frmBaseEditKonAdjOrg
     Protected pro_SetTaniCnt As Integer = 5             '一人分量グループ数
     Protected pro_HitoribunColCnt As Integer = 3        '一人分量の列数
     Protected pro_UseColCnt As Integer = 2              '使用量の列数
+    Protected pro_JskUseColCnt As Integer = 0           '実績使用量の列数(実績画面)
     Protected pro_EiyokaCnt As Integer = 0
     Protected pro_EiyoSelectSql As String = ""
     Protected pro_max_mei_no As Integer = 0
@@ -183,14 +184,15 @@ Public Class frmBaseEditKonAdjOrg
                 Case e_col_no.name : strHead = "料理名・食品名" : intWidth = 240 : blnLock = False
                 Case e_col_no.haiki : strHead = "廃棄" & vbTab & "率" : intWidth = 45 : intDeci = 0
                 Case e_col_no.h_bun1_start To e_col_no.cut_cd - 1
-                    Dim intGrp As Integer = (prm_col - e_col_no.h_bun1_start) \ 5
+                    Dim intGrp As Integer = (prm_col - e_col_no.h_bun1_start) \ (5 + pro_JskUseColCnt)
                     Dim strNo As String = If(intGrp = 0, "", CStr(intGrp + 1))
-                    Select Case (prm_col - e_col_no.h_bun1_start) Mod 5
+                    Select Case (prm_col - e_col_no.h_bun1_start) Mod (5 + pro_JskUseColCnt)
                         Case 0 : strHead = "一人分量" & strNo : intWidth = 70 : intDeci = 2 : blnLock = False
                         Case 1 : strHead = "単位" : intWidth = 50
                         Case 2 : strHead = "一人分量" & vbTab & "ｇ" & strNo : intWidth = 70 : intDeci = 2 : blnLock = False
                         Case 3 : strHead = "使用量" & strNo : intWidth = 70 : intDeci = 2 : blnLock = False
-                        Case 4 : strHead = "単位" : intWidth = 50
+                        Case 4, 6 : strHead = "単位" : intWidth = 50
+                        Case 5 : strHead = "実績" & vbTab & "使用量" & strNo : intWidth = 70 : intDeci = 2 : blnLock = False
                     End Select
                 Case e_col_no.cut_cd : strHead = "切方" : intWidth = 40 : intDeci = 0 : blnLock = False
                 Case e_col_no.cut_name : strHead = "切り方" : intWidth = 100

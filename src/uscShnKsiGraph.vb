@@ -50,6 +50,46 @@ Public Class uscShnKsiGraph
 
     '''------------------------------------------------------------------------------------------------------------------------
     ''' <summary>
+    ''' 初期設定（主キー情報の食品構成グループの項目を食品構成マスタから読み、ラベルと２つのグラフを作る）
+    ''' </summary>
+    ''' <param name="prm_Key">主キー情報（shnksi_grp：食品構成グループコード、無ければ 0）</param>
+    ''' <remarks></remarks>
+    '''------------------------------------------------------------------------------------------------------------------------
+    Public Sub subSetInit(ByVal prm_Key As clsShard.srtPrmKey)
+        Try
+            Me.subSetExecFlg(True)
+
+            '食品構成の名称（コード順）
+            Using tbl As DataTable = New clsDbMain().fncGetTblData(clsEnum.e_data_kind.m_shnksi, , "食品構成グループコード = " & CInt(Val(prm_Key.shnksi_grp)))
+                pri_ShnKsiData = New srtListData(tbl.Rows.Count)
+                For Idx As Integer = 0 To pri_ShnKsiData.intCnt - 1
+                    pri_ShnKsiData.strName(Idx) = tbl.Rows(Idx)("食品構成名").ToString
+                Next
+            End Using
+
+            'バーの数、ラベル、グラフ（項目が無ければ何も描かない）
+            pri_intBarCnt = fncGetBarCnt()
+            If pri_intBarCnt = 0 Then Exit Sub
+            subSetLabel()
+            For intGraph As Integer = 0 To c_graph.cnt - 1
+                subSetInitGraph(fncGetTargetData(intGraph), pri_uscGraph(intGraph))
+            Next
+
+        Catch exTrns As clsShard.ThrowException
+            exTrns.subAddKeiro(MethodBase.GetCurrentMethod.DeclaringType.ToString, _
+                               MethodBase.GetCurrentMethod.Name)
+            Throw
+        Catch ex As Exception
+            Throw New clsShard.ThrowException(ex.Message, ex, _
+                                     MethodBase.GetCurrentMethod.DeclaringType.ToString, _
+                                     MethodBase.GetCurrentMethod.Name, "")
+        Finally
+            Me.subSetExecFlg(False)
+        End Try
+    End Sub
+
+    '''------------------------------------------------------------------------------------------------------------------------
+    ''' <summary>
     ''' ラベルの位置調整
     ''' </summary>
     ''' <remarks></remarks>
@@ -525,8 +565,7 @@ Public Class uscShnKsiGraph
     Private pri_intBarCnt As Integer                                                        ' バーの数
 
     ''' <summary>
-    ''' Only the arrays are assigned by subSetValue_All and subSetValue_Sel. intCnt and strName are
-    ''' not set there, yet fncGetBarCnt and fncGetTargetData read them.
+    ''' intCnt and strName are set by subSetInit; subSetValue_All and subSetValue_Sel set the arrays.
     ''' </summary>
     Private pri_ShnKsiData As srtListData
 

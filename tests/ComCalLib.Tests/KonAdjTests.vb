@@ -67,4 +67,35 @@ Public Class KonAdjTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ServedMenuShowsTheDatabaseRows()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "施設番号 = 962"
+        db.fncDbExec({"DELETE FROM M_施設 WHERE " & strKey, "INSERT INTO M_施設 (施設番号, 施設名) VALUES (962, '実績試験施設')",
+                      "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = 962",
+                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, 962, '', 96, 962, '実績ごぼう', 'g', 1, 0.5)",
+                      "DELETE FROM T_献立実績 WHERE " & strKey, "DELETE FROM T_献立実績料理 WHERE " & strKey, "DELETE FROM T_献立実績食品 WHERE " & strKey,
+                      "INSERT INTO T_献立実績 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (962, 2, 962, 962, '20240402', 1)",
+                      "INSERT INTO T_献立実績料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (962, 2, 962, 962, '20240402', 1, 1, '実績きんぴら')",
+                      "INSERT INTO T_献立実績食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) " &
+                      "VALUES (962, 2, 962, 962, '20240402', 1, 0, 1, 96, 962, '', 1, 1, 35, 35, 1)"})
+        key.sisetu = "962" : key.time_div = 2 : key.shokusyu_kbn = 962 : key.eda = "962" : key.kon_day = "20240402" : key.kon_kind = clsEnum.e_kon_kind.jisseki
+
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjJsk)("frmEditKonAdjJsk", key)
+            Try
+                Assert.Empty(pri_msgs)
+                Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                Dim rows = Enumerable.Range(0, 4).Select(Function(r) String.Join("|", Enumerable.Range(0, 25).Select(Function(c) lst.fncGetText(r, c)))).ToList()
+                Assert.Contains(rows, Function(s) s.Contains("実績きんぴら"))
+                Assert.Contains(rows, Function(s) s.Contains("実績ごぼう") AndAlso s.Contains("35.00"))
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
 End Class
