@@ -174,7 +174,7 @@ Public Class clsDbSqlMaster
                     strFrom = "M_食品構成"
                     strOrder = "食品構成グループコード, 食品構成コード"
                 Case clsEnum.e_data_kind.m_sisetu_shokusyu  '施設食種(Flg:並び順)
-                    strSel = "SSY.施設番号, SSY.食種区分, SSY.献立日, SSY.表示順, SSY.換算率" & _
+                    strSel = "SSY.施設番号, SSY.食種区分, SSY.表示順, SSY.換算率" & _
                              ", CASE WHEN SSY.食種名 IS NULL OR SSY.食種名 = '' THEN SY.食種名 ELSE SSY.食種名 END AS 食種名" & _
                              ", SY.食種略称, SY.治療食, SY.食種番号"
                     strFrom = "M_施設食種 SSY LEFT JOIN M_食種 SY ON SY.食種区分 = SSY.食種区分"
@@ -233,7 +233,7 @@ Public Class clsDbSqlMaster
                     strWhere = strWhere.Replace("M_施設時間.", "ST.")
                     strOrder = "ST.施設番号, ST.時間区分"
                 Case clsEnum.e_data_kind.m_sisetu_nyuusyosya '施設入所者(入所者区分名付き)
-                    strSel = "SNY.施設番号, SNY.献立枝番, SNY.入所者区分, SNY.入所者1, SNY.入所者2, SNY.入所者3, SNY.入所者4, SNY.入所者5" & _
+                    strSel = "SNY.施設番号, SNY.入所者区分, SNY.入所者1, SNY.入所者2, SNY.入所者3, SNY.入所者4, SNY.入所者5" & _
                              ", SNY.換算率, SNY.対象, NK.職員フラグ" & _
                              ", CASE WHEN SNY.入所者区分名 IS NULL OR SNY.入所者区分名 = '' THEN NK.入所者区分名 ELSE SNY.入所者区分名 END AS 入所者区分名"
                     strFrom = "M_施設入所者 SNY INNER JOIN M_入所者区分 NK ON NK.入所者区分 = SNY.入所者区分"

@@ -3446,6 +3446,23 @@ Partial Public Class clsDbSqlPri
     ''' <param name="prm_work_where">別名置換済みの共通Where句</param>
     Protected Overridable Function fncGetSqlSisetu(ByVal prm_data_kind As clsEnum.e_data_kind, ByVal strPrmSelect() As String, ByVal strPrmWhere() As String, _
                                                    ByVal strPrmTblNm() As String, ByVal strPrmFlg() As String, ByVal prm_work_where As String) As String
+        Select Case prm_data_kind
+            Case clsEnum.e_data_kind.p_Print125, clsEnum.e_data_kind.t_eiyou
+                '年齢別摂取平均(9098はclsHPrintNenreibetuSessyuAvg_1が渡す値) フラグ(0)=栄養価列(先頭カンマ、8列目から読む) フラグ(1)=並び順
+                Return "SELECT M_栄養所要量.施設番号, M_栄養所要量.食種区分, M_栄養所要量.身体活動レベル, M_栄養所要量.登録日, M_栄養所要量.年齢区分, M_栄養所要量.性別, M_栄養所要量.年齢名, M_栄養所要量.人数" & Environment.NewLine & _
+                       strPrmFlg(0) & ", M_栄養所要量.栄養価1 [栄養価1_KCAL], M_栄養所要量.基準値区分 FROM M_栄養所要量 " & prm_work_where & "ORDER BY " & strPrmFlg(1)
+            Case clsEnum.e_data_kind.vw_List_ksn_eiyoka_keisan_sub_menu, clsEnum.e_data_kind.vw_List_ksn_eiyoka_keisan_sub_subGr_menu, clsEnum.e_data_kind.v_shokuji_keisiki_m, clsEnum.e_data_kind.v_shokuji_keisiki_s
+                '食品構成(献立:荷重平均の栄養価を4列目から/構成食品:割当食品の成分を可食量比率付きで9列目から) Where(0)はWHERE付き フラグ(0)=栄養価列 フラグ(1)=基準値の結合条件
+                Dim blnSub As Boolean = (prm_data_kind = clsEnum.e_data_kind.vw_List_ksn_eiyoka_keisan_sub_subGr_menu OrElse prm_data_kind = clsEnum.e_data_kind.v_shokuji_keisiki_s)
+                Return "SELECT M_食品構成.食品構成グループコード, M_食品構成.食品構成コード, M_食品構成.食品構成名, CASE WHEN M_食品構成基準値.基準値 IS NULL THEN 0 ELSE M_食品構成基準値.基準値 END [基準値]" & _
+                       If(blnSub, ", KW.食品群, KW.食品コード, KW.食品枝番, SH.献立表用食品名 [食品名], KW.可食量比率", "") & Environment.NewLine & strPrmFlg(0) & _
+                       "FROM M_食品構成 LEFT JOIN M_食品構成基準値 ON M_食品構成基準値.食品構成グループコード = M_食品構成.食品構成グループコード AND M_食品構成基準値.食品構成コード = M_食品構成.食品構成コード " & strPrmFlg(1) & Environment.NewLine & _
+                       If(blnSub, "INNER JOIN M_食品構成割当 KW ON KW.食品構成グループコード = M_食品構成.食品構成グループコード AND KW.食品構成コード = M_食品構成.食品構成コード " & _
+                                  "LEFT JOIN M_食品 SH ON SH.食品群 = KW.食品群 AND SH.食品コード = KW.食品コード AND SH.食品枝番 = KW.食品枝番 " & _
+                                  "LEFT JOIN M_食品成分 M_食品構成荷重平均基本マスタ ON M_食品構成荷重平均基本マスタ.食品成分群 = SH.食品成分群 AND M_食品構成荷重平均基本マスタ.食品成分コード = SH.食品成分コード AND M_食品構成荷重平均基本マスタ.食品成分枝番 = SH.食品成分枝番 ", _
+                                  "LEFT JOIN M_食品構成荷重平均基本マスタ ON M_食品構成荷重平均基本マスタ.施設番号 = M_食品構成基準値.施設番号 AND M_食品構成荷重平均基本マスタ.食品構成グループコード = M_食品構成.食品構成グループコード AND M_食品構成荷重平均基本マスタ.食品構成コード = M_食品構成.食品構成コード ") & _
+                       Environment.NewLine & strPrmWhere(0) & " ORDER BY M_食品構成.食品構成グループコード, M_食品構成.食品構成コード"
+        End Select
         If strPrmTblNm(0) = "" Then Return ""
         Return "SELECT " & If(strPrmSelect(0) = "", "*", strPrmSelect(0)) & " FROM " & strPrmTblNm(0) & Environment.NewLine & _
                If(strPrmWhere(0) = "", "", "WHERE " & strPrmWhere(0) & Environment.NewLine)

@@ -203,7 +203,7 @@ CREATE TABLE [M_施設] (
 )
 GO
 CREATE TABLE [M_施設入所者] (
-    [施設番号] smallint DEFAULT 0 NOT NULL, [献立枝番] smallint DEFAULT 0, [入所者区分] smallint DEFAULT 0 NOT NULL,
+    [施設番号] smallint DEFAULT 0 NOT NULL, [入所者区分] smallint DEFAULT 0 NOT NULL,
     [入所者1] smallint DEFAULT 0, [入所者2] smallint DEFAULT 0, [入所者3] smallint DEFAULT 0, [入所者4] smallint DEFAULT 0,
     [入所者5] smallint DEFAULT 0, [換算率] money DEFAULT 0, [入所者区分名] nvarchar(100) DEFAULT '', [対象] smallint DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
@@ -240,7 +240,7 @@ CREATE TABLE [M_施設調理食数] (
 )
 GO
 CREATE TABLE [M_施設食種] (
-    [施設番号] smallint DEFAULT 0 NOT NULL, [食種区分] smallint DEFAULT 0 NOT NULL, [献立日] nvarchar(8) DEFAULT '',
+    [施設番号] smallint DEFAULT 0 NOT NULL, [食種区分] smallint DEFAULT 0 NOT NULL,
     [表示順] smallint DEFAULT 0, [食種名] nvarchar(100) DEFAULT '', [換算率] money DEFAULT 0, [治療食] smallint DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_施設食種] PRIMARY KEY ([施設番号], [食種区分])
@@ -265,7 +265,7 @@ CREATE TABLE [M_栄養価] (
 )
 GO
 CREATE TABLE [M_栄養所要量] (
-    [施設番号] smallint DEFAULT 0, [食種区分] smallint DEFAULT 0, [身体活動レベル] smallint DEFAULT 0, [登録日] smallint DEFAULT 0,
+    [施設番号] smallint DEFAULT 0, [食種区分] smallint DEFAULT 0, [身体活動レベル] smallint DEFAULT 0, [登録日] nvarchar(8) DEFAULT '',
     [年齢区分] smallint DEFAULT 0, [性別] smallint DEFAULT 0, [栄養価1] money DEFAULT 0, [栄養価2] money DEFAULT 0,
     [栄養価3] money DEFAULT 0, [栄養価4] money DEFAULT 0, [栄養価5] money DEFAULT 0, [栄養価6] money DEFAULT 0,
     [栄養価7] money DEFAULT 0, [栄養価8] money DEFAULT 0, [栄養価9] money DEFAULT 0, [栄養価10] money DEFAULT 0,
@@ -279,6 +279,7 @@ CREATE TABLE [M_栄養所要量] (
     [栄養価39] money DEFAULT 0, [栄養価40] money DEFAULT 0, [栄養価41] money DEFAULT 0, [栄養価42] money DEFAULT 0,
     [栄養価43] money DEFAULT 0, [栄養価44] money DEFAULT 0, [栄養価45] money DEFAULT 0, [栄養価46] money DEFAULT 0,
     [栄養価47] money DEFAULT 0, [栄養価48] money DEFAULT 0, [栄養価49] money DEFAULT 0, [栄養価50] money DEFAULT 0,
+    [年齢名] nvarchar(100) DEFAULT '', [人数] smallint DEFAULT 0, [基準値区分] smallint DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
 )
 GO
@@ -461,8 +462,8 @@ CREATE TABLE [M_食品構成分類] (
 GO
 CREATE TABLE [M_食品構成割当] (
     [食品群] smallint DEFAULT 0 NOT NULL, [食品コード] smallint DEFAULT 0 NOT NULL, [食品枝番] nvarchar(1) DEFAULT '' NOT NULL,
-    [食品構成グループコード] smallint DEFAULT 0 NOT NULL, [食品構成コード] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '',
-    [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_食品構成割当] PRIMARY KEY ([食品構成グループコード], [食品群], [食品コード], [食品枝番])
+    [食品構成グループコード] smallint DEFAULT 0 NOT NULL, [食品構成コード] smallint DEFAULT 0, [可食量比率] money DEFAULT 0,
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_食品構成割当] PRIMARY KEY ([食品構成グループコード], [食品群], [食品コード], [食品枝番])
 )
 GO
 CREATE TABLE [M_食品構成基準値] (
