@@ -359,10 +359,10 @@ Dim pri_blnLoadFlg As Boolean = True
                 strWhere = String.Format(strWhere, prm_Key.prm_ary_key(0))
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_chori_sho, "調理形態表示名", prm_strSelectKey, , strWhere, prm_strAllDisp)
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Chori_dai_hyoujimei_teirei Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Chori_dai_hyoujimei_teirei OrElse cmbKind = clsEnum.e_cmb_kind.chori_dai2 Then
                 strWhere = "調理形態小分類=0"
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_chourikeitai, "調理形態表示名", prm_strSelectKey, "表示順", strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Chori_sho_hyoujimei_teirei Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Chori_sho_hyoujimei_teirei OrElse cmbKind = clsEnum.e_cmb_kind.chori_sho2 Then
                 strWhere = "調理形態大分類={0} AND 調理形態小分類<>0"
                 strWhere = String.Format(strWhere, prm_Key.prm_ary_key(0))
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_chourikeitai, "調理形態表示名", prm_strSelectKey, "表示順", strWhere, prm_strAllDisp)

@@ -203,7 +203,7 @@ Public Class frmBaseEditKonAdjGen
             uscEdaCmb.subSetInit(pro_srtPrmkey, pro_srtPrmkey.eda)
             uscDate.subSetInit(pro_srtPrmkey, pro_srtPrmkey.kon_day & "01")
             ' Created before any call below that goes through pro_clsKonEditOrg.
-            pro_clsKonEditOrg = New clsKonEdit(Me, spdList, spdTani, spdListTotal, uscEiyokaMain, pro_srtPrmkey, e_kon_edit_mode.edit, pro_DefRowCnt, pro_SetTaniCnt, pro_HitoribunColCnt, pro_UseColCnt, lblHitorigTtl, lblHitoriTanka, , , False)
+            pro_clsKonEditOrg = New clsKonEdit(Me, spdList, spdTani, spdListTotal, uscEiyokaMain, pro_srtPrmkey, e_kon_edit_mode.genan, pro_DefRowCnt, pro_SetTaniCnt, pro_HitoribunColCnt, pro_UseColCnt, lblHitorigTtl, lblHitoriTanka, , , False)
 
             uscKonNo.Prp_Value = pro_srtPrmkey.kon_no
             '数量欄とデータグリッドの前後関係を逆転
@@ -233,7 +233,7 @@ Public Class frmBaseEditKonAdjGen
 
             '献立合計欄の初期化
             spdListTotal.subSetInit(e_spd_op_mode.read_only, False, 0, True, False, -1, -1, -1.0, 0, 20.0, True)
-            spdListTotal.subSetListDataInit()
+            spdListTotal.subSetListDataInit(1)
 
             ' Number of nutrient columns added, which subOvrInitPkg uses as the end of the
             ' nutrition range.

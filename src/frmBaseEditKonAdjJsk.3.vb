@@ -11,6 +11,20 @@ Partial Public Class frmBaseEditKonAdjJsk
     Inherits ComCalLib.frmBaseEditKonAdjOrg
 
     ''' <summary>
+    ''' 保存前に一覧の料理を pro_srtPrmkey.kon へ移します。
+    ''' </summary>
+    Protected Overrides Sub subOvrUpdateBefore()
+        Try
+            subSetKonMem()
+        Catch oExp As clsShard.ThrowException
+            oExp.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name)
+            Throw
+        Catch oExp As System.Exception
+            Throw New clsShard.ThrowException(oExp.Message, oExp, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Saves the screen as the actual menu record. It builds one batch that deletes the header,
     ''' dish and food rows for the key and inserts fresh ones. It then replaces the stored image if
     ''' its ID changed, and reloads.
@@ -239,7 +253,7 @@ Partial Public Class frmBaseEditKonAdjJsk
                     ' expect exactly that many at that position.
                     For intHitRcdCnt = 0 To 1
                         strHitField(intHitRcdCnt) = String.Format(strMoji, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).hitori(intHitRcdCnt).h_bun, _
-                                            pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).hitori(intHitRcdCnt).h_g, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).hitori(intHitRcdCnt).jsk_use_vol)
+                                            pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).hitori(intHitRcdCnt).h_g, Val(pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).hitori(intHitRcdCnt).jsk_use_vol))
                     Next
 
                     intKeyRcdCnt += 1
@@ -274,7 +288,7 @@ Partial Public Class frmBaseEditKonAdjJsk
                                         pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).shnGun, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).shnCode, pro_clsDb.fncStzSql(pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).shnEda), pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).jsk_h_tani, _
                                         pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).jsk_u_tani, strHitField(0) & strHitField(1), _
                                         pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).netu, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).cut_cd, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).sanchi_cd, _
-                                        pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).nhn_vol, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).nhn_tani, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).tanka, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).gyo_cd, _
+                                        Val(pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).nhn_vol), pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).nhn_tani, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).tanka, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).gyo_cd, _
                                         pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).yti_mei_no, pro_srtPrmkey.kon(intCnt).shn(intMeiRcdCnt).disp_no, _
                                         pro_clsDb.fncStzSql(pro_srtPrmkey.user_nm), strTime)
                 Next

@@ -546,6 +546,9 @@ Partial Public Class frmBaseEditKonAdjJsk
                         'uscJskUseVol.subOvrSetCellMemo()の引数prm_use_tani_noにアクセスしている
                         '20150916 「JSK項目メモ化時使用単位の不具合」
                         .u_tani = spdList.fncGetTag(intLastCol, pro_intJskUseColStart(0) + 1)
+                        .jsk_h_tani = .h_tani
+                        .jsk_u_tani = .u_tani
+                        .yti_mei_no = Val("" & spdList.fncGetTag(intLastCol, e_col_no.key))
 
                         aryKoduke = fncOvrGetKodukeInf(intLastCol)
 
@@ -581,6 +584,7 @@ Partial Public Class frmBaseEditKonAdjJsk
                                 If pro_UseColCnt > 0 Then
                                     .hitori(i).u_vol = spdList.fncGetValue(intLastCol, pro_intUseColStart(i), True)
                                 End If
+                                .hitori(i).jsk_use_vol = "" & spdList.fncGetValue(intLastCol, pro_intJskUseColStart(i), True)
                             Next
                             .tanka = spdList.fncGetValue(intLastCol, e_col_no.tanka, True)
                         End If
@@ -593,6 +597,11 @@ Partial Public Class frmBaseEditKonAdjJsk
 
                         strValue = spdList.fncGetText(intLastCol, e_col_no.gyo_cd, True)
                         .gyo_cd = If(strValue.Length = 0, 0, Integer.Parse(strValue))
+
+                        strValue = spdList.fncGetText(intLastCol, e_col_no.sanchi_cd, True)
+                        .sanchi_cd = If(strValue.Length = 0, 0, Integer.Parse(strValue))
+                        .nhn_vol = "" & spdList.fncGetValue(intLastCol, e_col_no.nhn_start, True)
+                        .nhn_tani = Val("" & spdList.fncGetTag(intLastCol, e_col_no.nhn_start + 1))
 
                         If Not IsNothing(aryKoduke) Then
 
@@ -630,6 +639,11 @@ Partial Public Class frmBaseEditKonAdjJsk
                                         'uscJskUseVol.subOvrSetCellMemo()の引数prm_use_tani_noにアクセスしている
                                         '20150916 「JSK項目メモ化時使用単位の不具合」
                                         .u_tani = ryo_data.shn(k).u_tani
+                                        .jsk_h_tani = ryo_data.shn(k).jsk_h_tani
+                                        .jsk_u_tani = ryo_data.shn(k).jsk_u_tani
+                                        .nhn_tani = ryo_data.shn(k).nhn_tani
+                                        .sanchi_cd = ryo_data.shn(k).sanchi_cd
+                                        .yti_mei_no = ryo_data.shn(k).yti_mei_no
 
                                         .koduke_flg = 1
                                         .koduke_no = aryKoduke(j).koduke_no

@@ -221,7 +221,7 @@ Public Class frmBaseEditKonAdjOrg
                 .subSetInfText(-1, -1, e_spd_inf_act.column_add, strHead, intWidth, blnLock, True, Nothing, e_alm_hzn.left, e_alm_vcl.center)
             Else
                 .subSetInfNumber(-1, -1, e_spd_inf_act.column_add, strHead, intWidth, blnLock, True, Nothing, e_alm_hzn.right, e_alm_vcl.center, _
-                                 0, "", False, 0, False, Nothing, intDeci, 9999999.99, 0, False, 1, "0")
+                                 0, "", False, 0, False, Nothing, intDeci, 9999999.99, 0, False, 1, "")
             End If
         End With
     End Sub

@@ -597,8 +597,7 @@ CREATE TABLE [T_献立予定食品] (
     [発注量g4] money DEFAULT 0, [発注量g5] money DEFAULT 0, [発注量2] money DEFAULT 0, [発注量3] money DEFAULT 0,
     [発注量4] money DEFAULT 0, [発注量5] money DEFAULT 0, [納品単価] money DEFAULT 0, [納品業者コード] smallint DEFAULT 0,
     [納品産地コード] smallint DEFAULT 0, [使用量3] money DEFAULT 0, [使用量4] money DEFAULT 0, [使用量5] money DEFAULT 0,
-    [在庫使用量] money DEFAULT 0, [使用時間区分] smallint DEFAULT 0, [構成食品群] smallint DEFAULT 0, [構成食品コード] smallint DEFAULT 0,
-    [構成食品枝番] nvarchar(1) DEFAULT '',
+    [在庫使用量] money DEFAULT 0, [使用時間区分] smallint DEFAULT 0,
     CONSTRAINT [PK_T_献立予定食品] PRIMARY KEY ([施設番号], [時間区分], [食種区分], [献立枝番], [献立日], [連番], [個付番号], [ロット番号])
 )
 GO
@@ -630,24 +629,22 @@ CREATE TABLE [T_献立基本料理] (
     [食種区分] smallint DEFAULT 0 NOT NULL, [献立枝番] smallint DEFAULT 0 NOT NULL, [献立番号] smallint DEFAULT 0 NOT NULL,
     [料理番号] smallint DEFAULT 0 NOT NULL, [明細数] smallint DEFAULT 0, [調理形態大分類] smallint DEFAULT 0,
     [調理形態小分類] smallint DEFAULT 0, [料理名] nvarchar(50) DEFAULT '', [料理名かな] nvarchar(100) DEFAULT '',
-    [調理指示] nvarchar(1000) DEFAULT '', [食数1] smallint DEFAULT 0, [食数2] smallint DEFAULT 0, [食数3] smallint DEFAULT 0,
+    [調理指示] nvarchar(1000) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    [食数1] smallint DEFAULT 0, [食数2] smallint DEFAULT 0, [食数3] smallint DEFAULT 0,
     [食数4] smallint DEFAULT 0, [食数5] smallint DEFAULT 0, [料理毎食数設定フラグ] smallint DEFAULT 0,
-    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_T_献立基本料理] PRIMARY KEY ([献立原案番号], [献立年月], [時間区分], [食種区分], [献立枝番], [献立番号], [料理番号])
 )
 GO
 CREATE TABLE [T_献立基本食品] (
     [献立原案番号] smallint DEFAULT 0 NOT NULL, [献立年月] nvarchar(6) DEFAULT '' NOT NULL, [時間区分] smallint DEFAULT 0 NOT NULL,
     [食種区分] smallint DEFAULT 0 NOT NULL, [献立枝番] smallint DEFAULT 0 NOT NULL, [献立番号] smallint DEFAULT 0 NOT NULL,
-    [料理番号] smallint DEFAULT 0, [連番] smallint DEFAULT 0 NOT NULL, [食品群] smallint DEFAULT 0,
-    [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT '', [個付番号] smallint DEFAULT 0,
-    [一人分量単位] smallint DEFAULT 0, [一人分量1] money DEFAULT 0, [一人分量g1] money DEFAULT 0, [一人分量2] money DEFAULT 0,
-    [一人分量g2] money DEFAULT 0, [一人分量3] money DEFAULT 0, [一人分量g3] money DEFAULT 0, [一人分量4] money DEFAULT 0,
-    [一人分量g4] money DEFAULT 0, [一人分量5] money DEFAULT 0, [一人分量g5] money DEFAULT 0, [使用量単位] smallint DEFAULT 0,
-    [単価] money DEFAULT 0, [熱損耗フラグ] bit DEFAULT 0, [料理内表示番号] smallint DEFAULT 0, [個付フラグ] bit DEFAULT 0,
-    [個付内容量] money DEFAULT 0, [業者コード] smallint DEFAULT 0, [切り方コード] smallint DEFAULT 0, [構成食品群] smallint DEFAULT 0,
-    [構成食品コード] smallint DEFAULT 0, [構成食品枝番] nvarchar(1) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '',
-    [更新日付] nvarchar(14) DEFAULT '',
+    [連番] smallint DEFAULT 0 NOT NULL, [個付番号] smallint DEFAULT 0, [料理番号] smallint DEFAULT 0, [個付フラグ] bit DEFAULT 0,
+    [個付内容量] money DEFAULT 0, [食品群] smallint DEFAULT 0, [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT '',
+    [一人分量単位] smallint DEFAULT 0, [使用量単位] smallint DEFAULT 0, [一人分量1] money DEFAULT 0, [一人分量g1] money DEFAULT 0,
+    [一人分量2] money DEFAULT 0, [一人分量g2] money DEFAULT 0, [一人分量3] money DEFAULT 0, [一人分量g3] money DEFAULT 0,
+    [一人分量4] money DEFAULT 0, [一人分量g4] money DEFAULT 0, [一人分量5] money DEFAULT 0, [一人分量g5] money DEFAULT 0,
+    [単価] money DEFAULT 0, [業者コード] smallint DEFAULT 0, [熱損耗フラグ] bit DEFAULT 0, [切り方コード] smallint DEFAULT 0,
+    [料理内表示番号] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_T_献立基本食品] PRIMARY KEY ([献立原案番号], [献立年月], [時間区分], [食種区分], [献立枝番], [献立番号], [連番])
 )
 GO
@@ -685,9 +682,9 @@ CREATE TABLE [T_献立実績食品] (
     [一人分量単位] smallint DEFAULT 0, [使用量単位] smallint DEFAULT 0, [一人分量1] money DEFAULT 0, [一人分量g1] money DEFAULT 0,
     [使用量1] money DEFAULT 0, [一人分量2] money DEFAULT 0, [一人分量g2] money DEFAULT 0, [使用量2] money DEFAULT 0,
     [熱損耗フラグ] bit DEFAULT 0, [切り方コード] smallint DEFAULT 0, [産地コード] smallint DEFAULT 0, [納品量] money DEFAULT 0,
-    [納品量単位] smallint DEFAULT 0, [納品量単価] money DEFAULT 0, [納品業者コード] smallint DEFAULT 0,
+    [納品量単位] smallint DEFAULT 0, [納品単価] money DEFAULT 0, [納品業者コード] smallint DEFAULT 0,
     [予定連番] nvarchar(100) DEFAULT '', [料理内表示番号] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '',
-    [更新日付] nvarchar(14) DEFAULT '', [明細番号] smallint DEFAULT 0, [納品単価] money DEFAULT 0, [使用量3] money DEFAULT 0,
+    [更新日付] nvarchar(14) DEFAULT '', [明細番号] smallint DEFAULT 0, [使用量3] money DEFAULT 0,
     [使用量4] money DEFAULT 0, [使用量5] money DEFAULT 0, [使用量単価] money DEFAULT 0, [料理数] smallint DEFAULT 0,
     [明細数] smallint DEFAULT 0, [調理形態大分類] smallint DEFAULT 0, [調理形態小分類] smallint DEFAULT 0,
     CONSTRAINT [PK_T_献立実績食品] PRIMARY KEY ([施設番号], [時間区分], [食種区分], [献立枝番], [献立日], [連番], [個付番号])
@@ -831,6 +828,29 @@ CREATE TABLE [W_発注グループ] (
 GO
 CREATE TABLE [W_複合食品アレルギー] (
     [食品群] smallint DEFAULT 0, [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT ''
+)
+GO
+CREATE TABLE [W_食品] (
+    [食品群] smallint DEFAULT 0 NOT NULL, [食品コード] smallint DEFAULT 0 NOT NULL, [食品枝番] nvarchar(1) DEFAULT '' NOT NULL,
+    [食品成分群] smallint DEFAULT 0, [食品成分コード] smallint DEFAULT 0, [食品成分枝番] nvarchar(1) DEFAULT '',
+    [週報用食品名] nvarchar(100) DEFAULT '', [献立表用食品名] nvarchar(100) DEFAULT '', [呼び名] nvarchar(100) DEFAULT '',
+    [ひらがな] nvarchar(100) DEFAULT '', [規格] nvarchar(100) DEFAULT '', [管理コード] nvarchar(20) DEFAULT '',
+    [週報分類コード] smallint DEFAULT 0, [食品構成コード] smallint DEFAULT 0, [支払分類コード] smallint DEFAULT 0,
+    [6つの基礎食品] smallint DEFAULT 0, [産地コード] smallint DEFAULT 0, [単位1] nvarchar(10) DEFAULT '',
+    [単位2] nvarchar(10) DEFAULT '', [単位3] nvarchar(10) DEFAULT '', [単位4] nvarchar(10) DEFAULT '',
+    [換算1] money DEFAULT 0, [換算2] money DEFAULT 0, [換算3] money DEFAULT 0, [換算4] money DEFAULT 0,
+    [単価1] money DEFAULT 0, [単価2] money DEFAULT 0, [単価3] money DEFAULT 0, [単価4] money DEFAULT 0,
+    [ロット単位1] nvarchar(10) DEFAULT '', [ロット単位2] nvarchar(10) DEFAULT '', [ロット単位3] nvarchar(10) DEFAULT '',
+    [ロット単位4] nvarchar(10) DEFAULT '', [ロット換算1] money DEFAULT 0, [ロット換算2] money DEFAULT 0, [ロット換算3] money DEFAULT 0,
+    [ロット換算4] money DEFAULT 0, [ロット単価1] money DEFAULT 0, [ロット単価2] money DEFAULT 0, [ロット単価3] money DEFAULT 0,
+    [ロット単価4] money DEFAULT 0, [発注業者コード] smallint DEFAULT 0, [発注業者グループ] smallint DEFAULT 0, [発注単位] smallint DEFAULT 0,
+    [発注まるめ] smallint DEFAULT 0, [発注まるめ桁] smallint DEFAULT 0, [発注区分] smallint DEFAULT 0, [課税区分] smallint DEFAULT 0,
+    [消費税率区分] smallint DEFAULT 0, [納品日指定] smallint DEFAULT 0, [納品日区分] smallint DEFAULT 0, [納品時刻区分] smallint DEFAULT 0,
+    [納品時刻時] smallint DEFAULT 0, [小麦粉フラグ] smallint DEFAULT 0, [穀類フラグ] smallint DEFAULT 0,
+    [保存食日誌フラグ] smallint DEFAULT 0, [お気に入りフラグ] smallint DEFAULT 0, [廃棄率] money DEFAULT 0, [戻し率] money DEFAULT 0,
+    [納品時刻分] smallint DEFAULT 0, [在庫区分] smallint DEFAULT 0, [糖尿区分] smallint DEFAULT 0, [腎臓区分] smallint DEFAULT 0,
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', [納品日時刻時] smallint DEFAULT 0,
+    [納品日時刻分] smallint DEFAULT 0, CONSTRAINT [PK_W_食品] PRIMARY KEY ([食品群], [食品コード], [食品枝番])
 )
 GO
 CREATE TABLE [W_食品アレルギー] (

@@ -78,4 +78,41 @@ Public Class DataSaveTests
         Assert.True(fncGyoCount(db) = 1, String.Join(" / ", pri_msgs))
     End Sub
 
+    ''' <summary>食品の再利用は作業テーブルを通る（全ての食品を保存し、消した食品が戻る）</summary>
+    <Fact>
+    Public Sub SavedFoodFileBringsADeletedFoodBack()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        key.db_version = New clsCommon().fncGetNowVersion(clsEnum.e_now_ver_kind.db, clsShard.pub_CnStr)
+        Dim db As New clsDbMain
+        Dim strDel() As String = {"DELETE FROM M_食品 WHERE 食品群 = 18 AND 食品コード = 951", "DELETE FROM M_食品成分 WHERE 食品成分群 = 18 AND 食品成分コード = 951"}
+        db.fncDbExec(strDel.Concat({"INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 食品成分枝番, 呼び名) VALUES (18, 951, '', 18, 951, '', '保存試験食品')",
+                                    "INSERT INTO M_食品成分 (食品成分群, 食品成分コード, 食品成分枝番, 食品名, 栄養価1) VALUES (18, 951, '', '保存試験食品', 12.5)"}).ToArray())
+        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "dksave" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(strDir)
+
+        Dim frmSave = ScreenTests.fncOpen(Of frmBaseDkSaveShn)("frmDkSaveShn", key)
+        Try
+            ScreenTests.fncFind(Of uscComText)(frmSave, "uscSavePlace").Prp_Text = strDir
+            ScreenTests.fncFind(Of uscRadioGrpEx)(frmSave, "uscSaveSitei").Prp_BtnSelectedIdx = 2
+            subClick(frmSave, "btnExec")
+        Finally
+            frmSave.Close()
+        End Try
+        Dim strFiles() As String = IO.Directory.GetFiles(strDir, "*.calshn")
+        Assert.True(strFiles.Length = 1, String.Join(" / ", pri_msgs))
+        db.fncDbExec(strDel)
+
+        Dim frmRecl = ScreenTests.fncOpen(Of frmBaseDkReclShn)("frmDkReclShn", key)
+        Try
+            pri_dlg = CType(GetType(frmBaseDkReclOrg).GetProperty("OpenFileDialog1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frmRecl), OpenFileDialog)
+            pri_strFile = strFiles(0)
+            subClick(frmRecl, "btnRecl")
+            subClick(frmRecl, "btnExec")
+        Finally
+            frmRecl.Close()
+        End Try
+        Assert.True(db.fncGetQueryData("SELECT * FROM M_食品成分 WHERE 食品成分群 = 18 AND 食品成分コード = 951 AND 栄養価1 = 12.5").Rows.Count = 1, String.Join(" / ", pri_msgs))
+        Assert.Equal(1, db.fncGetQueryData("SELECT * FROM M_食品 WHERE 食品群 = 18 AND 食品コード = 951").Rows.Count)
+    End Sub
+
 End Class

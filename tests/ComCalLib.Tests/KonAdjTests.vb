@@ -73,13 +73,15 @@ Public Class KonAdjTests
         Dim db As New clsDbMain
         Const strKey As String = "施設番号 = 962"
         db.fncDbExec({"DELETE FROM M_施設 WHERE " & strKey, "INSERT INTO M_施設 (施設番号, 施設名) VALUES (962, '実績試験施設')",
+                      "DELETE FROM M_献立枝番 WHERE 献立枝番 = 962", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (962, '実績枝')",
+                      "DELETE FROM M_食種 WHERE 食種区分 = 962", "INSERT INTO M_食種 (食種区分, 食種名, 食種番号) VALUES (962, '実績食', 962)",
                       "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = 962",
                       "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, 962, '', 96, 962, '実績ごぼう', 'g', 1, 0.5)",
                       "DELETE FROM T_献立実績 WHERE " & strKey, "DELETE FROM T_献立実績料理 WHERE " & strKey, "DELETE FROM T_献立実績食品 WHERE " & strKey,
                       "INSERT INTO T_献立実績 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (962, 2, 962, 962, '20240402', 1)",
                       "INSERT INTO T_献立実績料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (962, 2, 962, 962, '20240402', 1, 1, '実績きんぴら')",
-                      "INSERT INTO T_献立実績食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) " &
-                      "VALUES (962, 2, 962, 962, '20240402', 1, 0, 1, 96, 962, '', 1, 1, 35, 35, 1)"})
+                      "INSERT INTO T_献立実績食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 使用量1, 料理内表示番号) " &
+                      "VALUES (962, 2, 962, 962, '20240402', 1, 0, 1, 96, 962, '', 1, 1, 35, 35, 7, 1)"})
         key.sisetu = "962" : key.time_div = 2 : key.shokusyu_kbn = 962 : key.eda = "962" : key.kon_day = "20240402" : key.kon_kind = clsEnum.e_kon_kind.jisseki
 
         Using tmr As New Timer With {.Interval = 300}
@@ -91,7 +93,54 @@ Public Class KonAdjTests
                 Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
                 Dim rows = Enumerable.Range(0, 4).Select(Function(r) String.Join("|", Enumerable.Range(0, 25).Select(Function(c) lst.fncGetText(r, c)))).ToList()
                 Assert.Contains(rows, Function(s) s.Contains("実績きんぴら"))
-                Assert.Contains(rows, Function(s) s.Contains("実績ごぼう") AndAlso s.Contains("35.00"))
+                Dim intRow As Integer = rows.FindIndex(Function(s) s.Contains("実績ごぼう") AndAlso s.Contains("35.00"))
+                Assert.True(intRow > 0)
+
+                '実績使用量の欄を 9 に書き換え、保存する
+                Dim intCol As Integer = Enumerable.Range(0, 25).First(Function(c) lst.fncGetText(intRow, c) = "7.00" AndAlso Not lst.fncGetCellLock(intRow, c))
+                Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+                lst.subSetActiveCell(intRow, intCol)
+                lst.subSetCellEditing(True)
+                spd.EditingControl.Text = "9"
+                lst.subSetCellEditing(False)
+                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
+                Application.DoEvents()
+
+                Assert.Equal({"保存します。よろしいですか？"}, pri_msgs)
+                Assert.Equal(9D, CDec(db.fncGetQueryData("SELECT 使用量1 FROM T_献立実績食品 WHERE " & strKey).Rows(0)(0)))
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DraftMenuShowsADraftDishFromTheDatabase()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "献立原案番号 = 963"
+        db.fncDbExec({"DELETE FROM M_献立原案番号 WHERE " & strKey, "INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES (963, '試験原案')",
+                      "DELETE FROM M_献立枝番 WHERE 献立枝番 = 963", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (963, '原案枝')",
+                      "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = 963",
+                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, 963, '', 96, 963, '原案れんこん', 'g', 1, 0.5)",
+                      "DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey,
+                      "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数) VALUES (963, '202404', 2, 963, 963, 1, 1)",
+                      "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名) VALUES (963, '202404', 2, 963, 963, 1, 1, 1, '原案きんぴら')",
+                      "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) " &
+                      "VALUES (963, '202404', 2, 963, 963, 1, 1, 1, 96, 963, '', 1, 1, 25, 25, 1)"})
+        key.kon_gen_no = 963 : key.kon_day = "202404" : key.time_div = 2 : key.shokusyu_kbn = 963 : key.eda = "963" : key.kon_no = 1 : key.kon_kind = clsEnum.e_kon_kind.genan
+
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjGen)("frmEditKonAdjGen", key)
+            Try
+                Assert.Empty(pri_msgs)
+                Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                Dim rows = Enumerable.Range(0, 4).Select(Function(r) String.Join("|", Enumerable.Range(0, 21).Select(Function(c) lst.fncGetText(r, c)))).ToList()
+                Assert.Contains(rows, Function(s) s.Contains("原案きんぴら"))
+                Assert.Contains(rows, Function(s) s.Contains("原案れんこん") AndAlso s.Contains("25.00"))
+
             Finally
                 frm.Close()
             End Try
