@@ -10,6 +10,8 @@ Public Module modStart
     Public Const pub_conDbName As String = "CAL7SCHOOL.sdf"
     Public Const pub_conTempDbName As String = "CAL7SCHOOL_TEMP.sdf"
     Public Const pub_conPicDbName As String = "CAL7PIC.sdf"
+    '作業場所：作業テーブル名の頭に付ける文字（ライブラリは作業テーブルを clsShard.pub_strWkPlace & テーブル名 で使う）
+    Public Const pub_conWkPlace As String = "WK_"
     Public pub_strPrintClass As String = ""
     Public pub_strConditions As New List(Of String)
 
@@ -89,6 +91,7 @@ Public Module modStart
 
         Dim clsDb As New clsDbMain
         clsShard.pub_DbKind = clsEnum.e_db_kind.sqlcpt
+        clsShard.pub_strWkPlace = pub_conWkPlace
         subMakeDb(clsDb, key.data_dir & pub_conTempDbName, False)
         subMakeDb(clsDb, key.data_dir & pub_conDbName, True)
         subMakeDb(clsDb, key.data_dir & pub_conPicDbName, False)
@@ -108,10 +111,13 @@ Public Module modStart
         IO.File.Create(prm_path).Dispose()
         Dim strSqlDir As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sql")
         Dim strFiles As New List(Of String) From {"CreateTables.sql"}
-        If prm_blnData Then strFiles.AddRange({"InitData.sql", "InitReport.sql"})
+        If prm_blnData Then strFiles.AddRange({"InitData.sql", "InitReport.sql", "WorkPlace"})
         Dim strCnStr As String = clsDb.fncGetConStr(clsEnum.e_db_kind.sqlcpt, prm_path, clsShard.pub_PkgInfo.pkg_db_password, clsEnum.e_con_kind.local_compact, Nothing, True)
         For Each strFile As String In strFiles
-            Dim strSql() As String = Text.RegularExpressions.Regex.Split(IO.File.ReadAllText(IO.Path.Combine(strSqlDir, strFile)), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline).
+            '作業場所のテーブルは、スキーマのテーブルを作業場所の名前で作ったもの
+            Dim strText As String = If(strFile = "WorkPlace", IO.File.ReadAllText(IO.Path.Combine(strSqlDir, "CreateTables.sql")).Replace("CREATE TABLE [", "CREATE TABLE [" & pub_conWkPlace),
+                                       IO.File.ReadAllText(IO.Path.Combine(strSqlDir, strFile)))
+            Dim strSql() As String = Text.RegularExpressions.Regex.Split(strText, "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline).
                 Where(Function(s) s.Trim <> "").ToArray
             clsDb.fncDbExec(strSql, strCnStr, Nothing, 1, 10, clsEnum.e_db_kind.sqlcpt)
         Next

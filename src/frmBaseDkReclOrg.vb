@@ -168,9 +168,8 @@ Public Class frmBaseDkReclOrg
             ' source.
             pro_strMySerialNo = pro_srtPrmkey.sys_inf.serial_no
             ' Every method that builds SQL against the work table uses this name, so it must be
-            ' set before subWkTblClear or any of them runs. The prefix may be empty, so the name
-            ' must not be M_食品 itself: W_食品 has M_食品's columns in the same order.
-            pro_strMShnWkTblNm = clsShard.pub_strWkPlace & "W_食品"
+            ' set before subWkTblClear or any of them runs.
+            pro_strMShnWkTblNm = clsShard.pub_strWkPlace & "M_食品"
 
         Catch ex As clsShard.ThrowException
             ' Known exceptions get this method added to their route and are rethrown; any other

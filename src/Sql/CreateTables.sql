@@ -830,29 +830,6 @@ CREATE TABLE [W_複合食品アレルギー] (
     [食品群] smallint DEFAULT 0, [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT ''
 )
 GO
-CREATE TABLE [W_食品] (
-    [食品群] smallint DEFAULT 0 NOT NULL, [食品コード] smallint DEFAULT 0 NOT NULL, [食品枝番] nvarchar(1) DEFAULT '' NOT NULL,
-    [食品成分群] smallint DEFAULT 0, [食品成分コード] smallint DEFAULT 0, [食品成分枝番] nvarchar(1) DEFAULT '',
-    [週報用食品名] nvarchar(100) DEFAULT '', [献立表用食品名] nvarchar(100) DEFAULT '', [呼び名] nvarchar(100) DEFAULT '',
-    [ひらがな] nvarchar(100) DEFAULT '', [規格] nvarchar(100) DEFAULT '', [管理コード] nvarchar(20) DEFAULT '',
-    [週報分類コード] smallint DEFAULT 0, [食品構成コード] smallint DEFAULT 0, [支払分類コード] smallint DEFAULT 0,
-    [6つの基礎食品] smallint DEFAULT 0, [産地コード] smallint DEFAULT 0, [単位1] nvarchar(10) DEFAULT '',
-    [単位2] nvarchar(10) DEFAULT '', [単位3] nvarchar(10) DEFAULT '', [単位4] nvarchar(10) DEFAULT '',
-    [換算1] money DEFAULT 0, [換算2] money DEFAULT 0, [換算3] money DEFAULT 0, [換算4] money DEFAULT 0,
-    [単価1] money DEFAULT 0, [単価2] money DEFAULT 0, [単価3] money DEFAULT 0, [単価4] money DEFAULT 0,
-    [ロット単位1] nvarchar(10) DEFAULT '', [ロット単位2] nvarchar(10) DEFAULT '', [ロット単位3] nvarchar(10) DEFAULT '',
-    [ロット単位4] nvarchar(10) DEFAULT '', [ロット換算1] money DEFAULT 0, [ロット換算2] money DEFAULT 0, [ロット換算3] money DEFAULT 0,
-    [ロット換算4] money DEFAULT 0, [ロット単価1] money DEFAULT 0, [ロット単価2] money DEFAULT 0, [ロット単価3] money DEFAULT 0,
-    [ロット単価4] money DEFAULT 0, [発注業者コード] smallint DEFAULT 0, [発注業者グループ] smallint DEFAULT 0, [発注単位] smallint DEFAULT 0,
-    [発注まるめ] smallint DEFAULT 0, [発注まるめ桁] smallint DEFAULT 0, [発注区分] smallint DEFAULT 0, [課税区分] smallint DEFAULT 0,
-    [消費税率区分] smallint DEFAULT 0, [納品日指定] smallint DEFAULT 0, [納品日区分] smallint DEFAULT 0, [納品時刻区分] smallint DEFAULT 0,
-    [納品時刻時] smallint DEFAULT 0, [小麦粉フラグ] smallint DEFAULT 0, [穀類フラグ] smallint DEFAULT 0,
-    [保存食日誌フラグ] smallint DEFAULT 0, [お気に入りフラグ] smallint DEFAULT 0, [廃棄率] money DEFAULT 0, [戻し率] money DEFAULT 0,
-    [納品時刻分] smallint DEFAULT 0, [在庫区分] smallint DEFAULT 0, [糖尿区分] smallint DEFAULT 0, [腎臓区分] smallint DEFAULT 0,
-    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', [納品日時刻時] smallint DEFAULT 0,
-    [納品日時刻分] smallint DEFAULT 0, CONSTRAINT [PK_W_食品] PRIMARY KEY ([食品群], [食品コード], [食品枝番])
-)
-GO
 CREATE TABLE [W_食品アレルギー] (
     [食品群] smallint DEFAULT 0, [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT ''
 )

@@ -1,4 +1,4 @@
-Imports System.Reflection
+﻿Imports System.Reflection
 Imports System.Windows.Forms
 Imports FarPoint.Win.Spread
 
@@ -60,7 +60,8 @@ Public Class KonAdjTests
                 frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
                 Application.DoEvents()
 
-                Assert.Equal(45D, CDec(db.fncGetQueryData("SELECT 一人分量g1 FROM T_献立予定食品 WHERE " & strKey).Rows(0)(0)))
+                '予定献立は作業場所のテーブルに書かれ、ホストの保存画面（frmEditKonSave）に渡される
+                Assert.Equal(45D, CDec(db.fncGetQueryData("SELECT 一人分量g1 FROM " & clsShard.pub_strWkPlace & "T_献立予定食品 WHERE " & strKey).Rows(0)(0)))
             Finally
                 frm.Close()
             End Try
