@@ -298,9 +298,9 @@ Public Class clsShard
 
     ''' <summary>料理の食品の一人分情報</summary>
     Public Structure srtRyoriHitori
-        Public h_bun As Integer         '一人分
-        Public h_g As Integer           '一人分(g)
-        Public u_vol As Integer         '使用量
+        Public h_bun As Decimal         '一人分
+        Public h_g As Decimal           '一人分(g)
+        Public u_vol As Decimal         '使用量
         Public jsk_use_vol As String    '実績使用量
     End Structure
 
@@ -322,12 +322,12 @@ Public Class clsShard
         Public nhn_vol As String        '納品量
         Public koduke_no As Integer     '個付番号
         Public koduke_flg As Integer    '個付フラグ
-        Public koduke_naiyo As Integer  '個付内容量
+        Public koduke_naiyo As Decimal  '個付内容量
         Public netu As Integer          '熱損耗フラグ
         Public cut_cd As Integer        '切り方コード
         Public sanchi_cd As Integer     '産地コード
         Public gyo_cd As Integer        '業者コード
-        Public tanka As Integer         '単価
+        Public tanka As Decimal         '単価
         Public hitori As srtRyoriHitori()
     End Structure
 

@@ -50,18 +50,18 @@ Public Class KonAdjTests
                 Dim intRow As Integer = rows.FindIndex(Function(s) s.Contains("試験にんじん") AndAlso s.Contains("30.00"))
                 Assert.True(intRow > 0)
 
-                '利用者が入力できる一人分量（g）の欄を 45 に書き換え、保存する
+                '利用者が入力できる一人分量（g）の欄を 45.5 に書き換え、保存する（小数も丸めずに保存される）
                 Dim intCol As Integer = Enumerable.Range(0, 21).First(Function(c) lst.fncGetText(intRow, c) = "30.00" AndAlso Not lst.fncGetCellLock(intRow, c))
                 Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
                 lst.subSetActiveCell(intRow, intCol)
                 lst.subSetCellEditing(True)
-                spd.EditingControl.Text = "45"
+                spd.EditingControl.Text = "45.5"
                 lst.subSetCellEditing(False)
                 frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
                 Application.DoEvents()
 
                 '予定献立は作業場所のテーブルに書かれ、ホストの保存画面（frmEditKonSave）に渡される
-                Assert.Equal(45D, CDec(db.fncGetQueryData("SELECT 一人分量g1 FROM " & clsShard.pub_strWkPlace & "T_献立予定食品 WHERE " & strKey).Rows(0)(0)))
+                Assert.Equal(45.5D, CDec(db.fncGetQueryData("SELECT 一人分量g1 FROM " & clsShard.pub_strWkPlace & "T_献立予定食品 WHERE " & strKey).Rows(0)(0)))
             Finally
                 frm.Close()
             End Try
@@ -97,18 +97,18 @@ Public Class KonAdjTests
                 Dim intRow As Integer = rows.FindIndex(Function(s) s.Contains("実績ごぼう") AndAlso s.Contains("35.00"))
                 Assert.True(intRow > 0)
 
-                '実績使用量の欄を 9 に書き換え、保存する
+                '実績使用量の欄を 9.5 に書き換え、保存する（小数も切り捨てずに保存される）
                 Dim intCol As Integer = Enumerable.Range(0, 25).First(Function(c) lst.fncGetText(intRow, c) = "7.00" AndAlso Not lst.fncGetCellLock(intRow, c))
                 Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
                 lst.subSetActiveCell(intRow, intCol)
                 lst.subSetCellEditing(True)
-                spd.EditingControl.Text = "9"
+                spd.EditingControl.Text = "9.5"
                 lst.subSetCellEditing(False)
                 frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
                 Application.DoEvents()
 
                 Assert.Equal({"保存します。よろしいですか？"}, pri_msgs)
-                Assert.Equal(9D, CDec(db.fncGetQueryData("SELECT 使用量1 FROM T_献立実績食品 WHERE " & strKey).Rows(0)(0)))
+                Assert.Equal(9.5D, CDec(db.fncGetQueryData("SELECT 使用量1 FROM T_献立実績食品 WHERE " & strKey).Rows(0)(0)))
             Finally
                 frm.Close()
             End Try
