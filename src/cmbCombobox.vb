@@ -83,7 +83,13 @@ Dim pri_blnLoadFlg As Boolean = True
             Return _Prp_SelectedValue
         End Get
         Set(ByVal Value As Integer)
-            SelectedValue = Value
+            ' 値列はキー列の型（smallint 等）なので、その型にしてから選択する（Mono は Equals で比べる）
+            Dim dt As DataTable = TryCast(DataSource, DataTable)
+            If dt IsNot Nothing AndAlso dt.Columns.Contains(ValueMember) Then
+                SelectedValue = Convert.ChangeType(Value, dt.Columns(ValueMember).DataType)
+            Else
+                SelectedValue = Value
+            End If
             _Prp_SelectedValue = Value
             Invalidate()
         End Set
@@ -225,7 +231,7 @@ Dim pri_blnLoadFlg As Boolean = True
         pri_blnLoadFlg = True
 
         Dim cmbKind As clsEnum.e_cmb_kind = Prp_CmbKind
-        If cmbKind = clsEnum.e_cmb_kind.Jisseki_shisetu OrElse cmbKind = clsEnum.e_cmb_kind.sisetu_nm Then
+        If cmbKind = clsEnum.e_cmb_kind.Jisseki_shisetu OrElse cmbKind = clsEnum.e_cmb_kind.sisetu_nm OrElse cmbKind = clsEnum.e_cmb_kind.sisetu_nm2 Then
             Call fncSetSelectCmb(clsEnum.e_data_kind.n_sisetu, "施設名", prm_strSelectKey, "施設番号", , prm_strAllDisp)
 
         ElseIf cmbKind = clsEnum.e_cmb_kind.Hatyu_sisetu Then
@@ -238,10 +244,10 @@ Dim pri_blnLoadFlg As Boolean = True
             If cmbKind = clsEnum.e_cmb_kind.Jisseki_edaban OrElse cmbKind = clsEnum.e_cmb_kind.eda Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_eda, "枝番名", prm_strSelectKey, ,, prm_strAllDisp)
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Yoteikanri_genkbn Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Yoteikanri_genkbn OrElse cmbKind = clsEnum.e_cmb_kind.kon_gen_no Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_genkbn, "献立原案名", prm_strSelectKey, ,, prm_strAllDisp)
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Jisseki_shokusyu Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Jisseki_shokusyu OrElse cmbKind = clsEnum.e_cmb_kind.shokusyu Then
                 ' With a facility number of 0 or less, no filter is applied and every meal
                 ' type is listed.
                 If prm_Key.sisetu > 0 Then
@@ -257,13 +263,13 @@ Dim pri_blnLoadFlg As Boolean = True
                     strWhere = String.Format(strWhere, prm_Key.sisetu)
                 End If
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_shokusyu_hatyu, "食種名", prm_strSelectKey, , strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Timekbn Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Timekbn OrElse cmbKind = clsEnum.e_cmb_kind.time_kbn Then
                 ' Unlike the meal-type kinds, this filter is always applied, so a facility
                 ' number of 0 becomes 施設番号=0.
                 strWhere = "M_施設時間.施設番号={0}"
                 strWhere = String.Format(strWhere, prm_Key.sisetu)
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_timekbn, "時間区分名", prm_strSelectKey, , strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Time Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Time OrElse cmbKind = clsEnum.e_cmb_kind.time_select Then
                 'コンボボックス初期設定（時間）
                 Dim ary_time As String() = clsShard.pub_time_sel_items
                 Dim dt_time As New DataTable
@@ -327,31 +333,33 @@ Dim pri_blnLoadFlg As Boolean = True
                 strWhere = "施設番号={0}  AND クラス番号={1} "
                 strWhere = String.Format(strWhere, prm_Key.sisetu, 1)
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_gakunen, "学年名", prm_strSelectKey, , strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Gyousya_rnm Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Gyousya_rnm OrElse cmbKind = clsEnum.e_cmb_kind.gyousha Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_gyousha, "業者名", prm_strSelectKey, ,, prm_strAllDisp, prm_strSelectKey2, prm_strAllDisp2)
             ElseIf cmbKind = clsEnum.e_cmb_kind.Gyousha_rnm_rireki Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_gyousha_rnm, "業者名", prm_strSelectKey, ,, prm_strAllDisp, prm_strSelectKey2, prm_strAllDisp2)
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Sisetu_rnm Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Sisetu_rnm OrElse cmbKind = clsEnum.e_cmb_kind.sisetu_rnm2 Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_sisetu_rnm, "施設略称", prm_strSelectKey, ,, prm_strAllDisp)
 
             ElseIf cmbKind = clsEnum.e_cmb_kind.Hatyu_sisetu_rnm Then
                 strWhere = String.Format("発注グループ番号 in (select 発注グループ番号 from M_発注グループ設定 where 基準食数={0})", Integer.Parse(If(IsNothing(prm_Key.kijun_syokusuu) = False AndAlso prm_Key.kijun_syokusuu = clsEnum.e_kijun_shokusuu.ryouri, 1, 0)))
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_sisetu_rnm, "施設略称", prm_strSelectKey, , strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Kdskeiseirui Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Kdskeiseirui OrElse cmbKind = clsEnum.e_cmb_kind.shnkousei Then
                 strWhere = "食品構成グループコード=" & 0
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_shnksi, "食品構成名", prm_strSelectKey, , strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Siharaibun Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Siharaibun OrElse cmbKind = clsEnum.e_cmb_kind.shiharaibun Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_siharaibun, "支払分類名", prm_strSelectKey, ,, prm_strAllDisp)
+            ElseIf cmbKind = clsEnum.e_cmb_kind.sisetu_kbn Then
+                Call fncSetSelectCmb(clsEnum.e_data_kind.n_sisetukbn, "施設区分名", prm_strSelectKey, ,, prm_strAllDisp)
 
             ElseIf cmbKind = clsEnum.e_cmb_kind.Chourikeitai Then
                 strWhere = "調理形態小分類<>0"
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_chourikeitai, "調理形態名", prm_strSelectKey, , strWhere, prm_strAllDisp)
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Chori_dai_hyoujimei Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Chori_dai_hyoujimei OrElse cmbKind = clsEnum.e_cmb_kind.chori_dai Then
                 strWhere = "調理形態小分類=0"
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_chori_dai, "調理形態表示名", prm_strSelectKey, , strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Chori_sho_hyoujimei Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Chori_sho_hyoujimei OrElse cmbKind = clsEnum.e_cmb_kind.chori_sho Then
                 strWhere = "調理形態大分類={0} AND 調理形態小分類<>0"
                 ' This kind and the cooking-style kinds below need prm_ary_key with at least
                 ' one element, and Ryouri and Ryouri2 need two. An absent array or a missing
@@ -391,7 +399,7 @@ Dim pri_blnLoadFlg As Boolean = True
                 strWhere = "施設区分={0}"
                 strWhere = String.Format(strWhere, prm_Key.prm_ary_key(0))
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_koduke_settei, "個付表示名", prm_strSelectKey, , strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Konkbn_mst Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Konkbn_mst OrElse cmbKind = clsEnum.e_cmb_kind.kon_kbn Then
                 Dim ary_konkbn As String() = cls_com.fncGetKonKbnList
                 Dim dt_konkbn As New DataTable
                 dt_konkbn.Columns.Add(strIdNm, GetType(Integer))
@@ -411,19 +419,19 @@ Dim pri_blnLoadFlg As Boolean = True
                 strWhere = String.Format(strWhere, prm_Key.prm_ary_key(0), prm_Key.prm_ary_key(1))
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_ryouri2, "料理名", prm_strSelectKey, , strWhere, prm_strAllDisp)
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Hatuyu_name_sisetu Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Hatuyu_name_sisetu OrElse cmbKind = clsEnum.e_cmb_kind.hattyu_grp_no Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_hatyu_grp_name, "名称", prm_strSelectKey, ,, prm_strAllDisp)
             ElseIf cmbKind = clsEnum.e_cmb_kind.Shnksi_grp Then
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_shnksi_grp, "食品構成グループ名", prm_strSelectKey, "施設番号")
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Nyushosyakbn Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Nyushosyakbn OrElse cmbKind = clsEnum.e_cmb_kind.nyushosya_nm Then
                 strWhere = "M_施設入所者.施設番号={0}"
                 strWhere = String.Format(strWhere, prm_Key.sisetu)
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_nyushosyakbn, "名称", prm_strSelectKey, , strWhere, prm_strAllDisp, prm_strSelectKey2, prm_strAllDisp2)
 
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Byoutou Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Byoutou OrElse cmbKind = clsEnum.e_cmb_kind.byoutou_byo Then
                 strWhere = "部屋番号=0"
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_byoutou_byou, "名称", prm_strSelectKey, , strWhere, prm_strAllDisp)
-            ElseIf cmbKind = clsEnum.e_cmb_kind.Byoutoubetu_heyabangou Then
+            ElseIf cmbKind = clsEnum.e_cmb_kind.Byoutoubetu_heyabangou OrElse cmbKind = clsEnum.e_cmb_kind.byoutou_heya Then
                 ' A building number of 0 or Nothing gives a filter that no room matches.
                 If IsNothing(prm_Key.prm_ary_key(0)) OrElse prm_Key.prm_ary_key(0) = 0 Then
                     '棟番号が設定されていない時は「表示対象なし」の部屋を設定

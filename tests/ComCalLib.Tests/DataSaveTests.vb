@@ -7,10 +7,10 @@ Imports System.Windows.Forms
 Public Class DataSaveTests
 
     ''' <summary>表示されたメッセージ（本文）</summary>
-    Private pri_msgs As New List(Of String)
+    Friend pri_msgs As New List(Of String)
     ''' <summary>ファイル選択ダイアログに入れるファイル</summary>
-    Private pri_strFile As String = ""
-    Private pri_dlg As OpenFileDialog
+    Friend pri_strFile As String = ""
+    Friend pri_dlg As OpenFileDialog
 
     ''' <summary>
     ''' 開いたメッセージには先頭のボタン（はい／OK）で、ファイル選択には pri_strFile を入れて答える
@@ -29,7 +29,7 @@ Public Class DataSaveTests
     End Sub
 
     ''' <summary>ボタンを押す（その間に出るメッセージ・ダイアログには subAnswer で答える）</summary>
-    Private Sub subClick(ByVal prm_frm As Form, ByVal prm_strBtn As String)
+    Friend Sub subClick(ByVal prm_frm As Form, ByVal prm_strBtn As String)
         Using tmr As New Timer With {.Interval = 300}
             AddHandler tmr.Tick, AddressOf subAnswer
             tmr.Start()
