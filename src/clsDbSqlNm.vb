@@ -248,7 +248,7 @@ Public Class clsDbSqlNm
                         If intGrpNum <> dtData.Rows(i)("発注グループ番号") Then
                             If strFclNames.Length > 0 Then
                                 ReDim Preserve arrGrps(intGrpsNum)
-                                arrGrps(intGrpsNum) = intGrpNum.ToString + vbCrLf + strFclNames
+                                arrGrps(intGrpsNum) = intGrpNum.ToString + vbCr + strFclNames
                                 intGrpsNum = intGrpsNum + 1
                             End If
                             intGrpNum = dtData.Rows(i)("発注グループ番号")
@@ -259,7 +259,7 @@ Public Class clsDbSqlNm
                     Next
 
                     ReDim Preserve arrGrps(intGrpsNum)
-                    arrGrps(intGrpsNum) = intGrpNum.ToString + vbCrLf + strFclNames
+                    arrGrps(intGrpsNum) = intGrpNum.ToString + vbCr + strFclNames
                     intGrpsNum = intGrpsNum + 1
 
                     '作成されたKEY1及び名称の配列からSQL文作成
