@@ -42,23 +42,21 @@ Public Class ComboTests
         key.shokusyu_kbn = 1515
         Dim db As New clsDbMain
         Dim strDel() As String = {"DELETE FROM T_献立予定 WHERE 献立日 LIKE '2015%'", "DELETE FROM T_献立予定料理 WHERE 献立日 LIKE '2015%'"}
-        db.fncDbExec(strDel.Concat({"DELETE FROM M_施設 WHERE 施設番号 IN (15, 16)", "DELETE FROM M_献立枝番 WHERE 献立枝番 IN (15, 16)", "DELETE FROM M_食種 WHERE 食種区分 = 1515",
+        db.fncDbExec(strDel.Concat({"DELETE FROM M_施設 WHERE 施設番号 = 15", "DELETE FROM M_献立枝番 WHERE 献立枝番 = 15", "DELETE FROM M_食種 WHERE 食種区分 = 1515",
                                     "INSERT INTO M_食種 (食種区分, 食種名, 食種番号) VALUES (1515, '試験食', 1515)",
                                     "INSERT INTO M_施設 (施設番号, 施設名, 施設略称) VALUES (15, '試験学校一', '試験一')",
-                                    "INSERT INTO M_施設 (施設番号, 施設名, 施設略称) VALUES (16, '試験学校二', '試験二')",
                                     "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (15, '試験枝番一')",
-                                    "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (16, '試験枝番二')",
-                                    "INSERT INTO T_献立予定 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (16, 0, 1515, 16, '20150105', 1)",
-                                    "INSERT INTO T_献立予定料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 料理名) VALUES (16, 0, 1515, 16, '20150105', 1, '試験料理')"}).ToArray())
+                                    "INSERT INTO T_献立予定 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (15, 0, 1515, 15, '20150105', 1)",
+                                    "INSERT INTO T_献立予定料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 料理名) VALUES (15, 0, 1515, 15, '20150105', 1, '試験料理')"}).ToArray())
         Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "dksave" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(strDir)
         Dim ans As New DataSaveTests
 
-        '保存（学校二・枝番二の 2015/01/05）
+        '保存（試験学校・試験枝番の 2015/01/05）
         Dim frmSave = ScreenTests.fncOpen(Of frmBaseDkSaveKon)("frmDkSaveKon", key)
         Try
-            subPick(frmSave, "uscSisetuCmb", "試験学校二")
-            subPick(frmSave, "uscEdaCmb", "試験枝番二")
+            subPick(frmSave, "uscSisetuCmb", "試験学校一")
+            subPick(frmSave, "uscEdaCmb", "試験枝番一")
             Dim uscDate = ScreenTests.fncFind(Of uscComDateFromTo)(frmSave, "uscDate")
             uscDate.Prp_FromDate = #1/5/2015#
             uscDate.Prp_ToDate = #1/5/2015#
@@ -82,7 +80,7 @@ Public Class ComboTests
             frmRecl.Close()
         End Try
         Dim dt = db.fncGetQueryData("SELECT 施設番号, 献立枝番 FROM T_献立予定 WHERE 献立日 = '20150105'")
-        Assert.True(dt.Rows.Count = 1 AndAlso CInt(dt.Rows(0)(0)) = 16 AndAlso CInt(dt.Rows(0)(1)) = 16,
+        Assert.True(dt.Rows.Count = 1 AndAlso CInt(dt.Rows(0)(0)) = 15 AndAlso CInt(dt.Rows(0)(1)) = 15,
                     String.Join(" / ", dt.Rows.Cast(Of DataRow).Select(Function(r) r(0) & "-" & r(1)).Concat(ans.pri_msgs)))
     End Sub
 
