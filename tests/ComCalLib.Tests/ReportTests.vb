@@ -56,6 +56,11 @@ Public Class ReportTests
                     Application.DoEvents()
                     Threading.Thread.Sleep(10)
                 End While
+                '印刷スレッドの後に続くメッセージも受ける
+                dtmLimit = Date.Now.AddMilliseconds(500)
+                While Date.Now < dtmLimit
+                    Application.DoEvents()
+                End While
             Finally
                 frm.Close()
             End Try
