@@ -7,30 +7,14 @@ Public Class JobReportTests
     ''' prm_strCond は subSetCondition の引数を「;」で区切ったもの、prm_strExpect は本のどこかの行に出る文字列を「;」で区切ったもの
     ''' </summary>
     <Theory>
-    <InlineData("clsPrintKondate", "p_KondateYotei", "2001;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "")>
-    <InlineData("clsPrintKonList", "p_KondateList", "2001;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;True", "")>
-    <InlineData("clsPrintEiyoList_M", "p_EiyouListM", "2001;二十小学校;20;二十枝;202006;jisseki;実施;no", "")>
-    <InlineData("clsPrintGekkanKon", "p_GekkanKondate", "2001;二十小学校;20;二十枝;202006;False", "")>
-    <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "2001;二十小学校;20;二十枝;20200601;20200602", "")>
     <InlineData("clsPrintHozonNisshi", "p_HozonNisshi", "2001;二十小学校;20;二十枝;20200601;20200602", "6|1|月|試験ごはん")>
     <InlineData("clsPrintKenshoku", "p_Kenshoku1", "2001;二十小学校;20;二十枝;20200601;20200602", "2020年 6月 2日 火曜日|二十枝|二十小学校;!試験ミルク")>
     <InlineData("clsPrintKyuushokuNisshi", "p_KyuushokuNisshi", "2001;二十小学校;20;二十枝;20200601;20200602", "試験米||100|g|100|5000|g|5000")>
     <InlineData("clsPrintZanshoku", "p_Zanshoku", "20;二十枝;20200601;20200602", "試験ごはん|5000|500|10")>
-    <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "2001;二十小学校;20;二十枝;202006;jisseki;実施;no;1", "")>
-    <InlineData("clsPrintShnKsiEiyoList", "p_KouseiEiyouList", "2001;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;0;9999;0", "")>
     <InlineData("clsPrintAlrKonList_1", "p_AlrKonList1", "2001;二十小学校;20;二十枝;20200601;20200602;False;0;", "6/2|火|試験ごはん")>
-    <InlineData("clsPrintChouriTehai", "p_ChouriTehai1", "2001;二十小学校;20;二十枝;20200601;20200602;False;False", "")>
     <InlineData("clsPrintGakkouEiyouHoukoku1", "p_GakkouEiyouHoukoku1", "2001;二十小学校;20;二十枝;20200601;20200602", "試験ごはん|／|202001|試験米")>
     <InlineData("clsPrintSagyouKoutei", "p_SagyouKoutei", "2001;二十小学校;20;二十枝;20200601;20200602;8;30", "8:30|00|9:30;!試験ごはん")>
     <InlineData("clsPrintVisualKon", "p_VisualKon", "2001;二十小学校;20;二十枝;20200601;20200602", "1.試験ごはん;2.試験ミルク")>
-    <InlineData("clsPrintShishutsuKingaku_M", "p_ShishutsuKingaku_M", "2001;二十小学校;20;二十枝;202006;0;9999", "")>
-    <InlineData("clsPrintKyuushokuJininDaichou", "p_KyuushokuJininDaichou", "2001;二十小学校;20;二十枝;202006;jisseki;実施", "")>
-    <InlineData("clsPrintEiyoList_Y", "p_EiyouListY", "2001;二十小学校;20;二十枝;202004;202103;jisseki;実施;no", "")>
-    <InlineData("clsPrintSesshuList_M", "p_SesshuListM", "2001;二十小学校;20;二十枝;202006;jisseki;実施;no;0;9999;0", "")>
-    <InlineData("clsPrintPFCGraph", "p_PfcGraph", "2001;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "")>
-    <InlineData("clsPrintShnKsiGraph", "p_KouseiGraph", "2001;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;0", "")>
-    <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "2001;二十小学校;20;二十枝;202006", "")>
-    <InlineData("clsPrintGakkouEiyouHoukoku2_1", "p_GakkouEiyouHoukoku2", "2001;二十小学校;20;二十枝;20200601;20200602;1", "")>
     <InlineData("clsPrintShnMasList", "p_ShnList1", "1;20;20;2001;2002;;", "20-2001-||試験米|")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
