@@ -86,6 +86,8 @@ Public Class clsPrintGyoShiharaiKei_M
 		pro_srtCdtn.intGyoCdE = prm_intGyoCdE
 		pro_srtCdtn.intKonKind = prm_intKonKind
 		pro_srtCdtn.blnMarume = False
+		'見出しの年月は開始日の年月
+		pro_srtCdtn.strDate = prm_strDateS.Substring(0, 6)
 	End Sub
 
 	Public Sub subSetCondition(ByVal prm_intSchoolNo As Integer, _
@@ -111,10 +113,6 @@ Public Class clsPrintGyoShiharaiKei_M
 			prm_intGyoCdS, _
 			prm_intGyoCdE, _
 			prm_intKonKind)
-
-		' Set after the call because the inner overload never sets strDate. The header date is
-		' printed from this value.
-		pro_srtCdtn.strDate = prm_strDate
 	End Sub
 
 	Protected Overrides Function fncOvrInitBefore() As Boolean
@@ -240,7 +238,7 @@ Public Class clsPrintGyoShiharaiKei_M
 
 			For intCnt = 0 To prm_dt.Rows.Count - 1
 				dr = prm_dt.Rows(intCnt)
-				intGyoCd = Integer.Parse(CStr(dr("納品業者コード")))
+				intGyoCd = fncGetGyoCd(dr)
 
 				' Rows must arrive grouped by supplier code, because a new summary starts only
 				' when the code changes. A code that reappears after another code would be added
@@ -289,7 +287,7 @@ Public Class clsPrintGyoShiharaiKei_M
 		Try
 			Dim srtPrintInfo As New srtPrintInfo
 
-			srtPrintInfo.intGyoCd = Integer.Parse(CStr(prm_dtRow("納品業者コード")))
+			srtPrintInfo.intGyoCd = fncGetGyoCd(prm_dtRow)
 			srtPrintInfo.strGyoNm = prm_dtRow("業者名").ToString
             srtPrintInfo.strTel = prm_dtRow("電話番号").ToString
             srtPrintInfo.strFax = prm_dtRow("FAX番号").ToString
@@ -302,6 +300,11 @@ Public Class clsPrintGyoShiharaiKei_M
 		Catch ex As Exception
 			Throw New clsShard.ThrowException(ex.Message, ex, GetCurrentMethod.DeclaringType.ToString, GetCurrentMethod.Name, "")
 		End Try
+	End Function
+
+	'業者コード（実績は納品業者、予定は発注業者）
+	Protected Function fncGetGyoCd(ByVal prm_dtRow As DataRow) As Integer
+		Return Integer.Parse(CStr(prm_dtRow(If(pro_srtCdtn.intKonKind = clsEnum.e_kon_kind.jisseki, "納品業者コード", "発注業者コード"))))
 	End Function
 
 	Private Sub subAddPrintInfo(ByVal prm_intIdx As Integer, _

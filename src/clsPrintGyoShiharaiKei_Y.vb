@@ -78,9 +78,8 @@ Public Class clsPrintGyoShiharaiKei_Y
         '終了月の末日
         strDateE = CStr(pro_clsDate.fncGetMonthLastDay(prm_strDateE, clsEnum.e_date_type.text, "yyyyMMdd"))
 
-        ' The base overload takes the end date as a number, so the yyyyMMdd last day is converted
-        ' with CInt.
-        Call subSetCondition(prm_intSchoolNo, prm_strSchoolNm, prm_intEdaNo, prm_strEdaNm, strDateS, CInt(strDateE), prm_intGyoCdS, CType(prm_intGyoCdE, clsEnum.e_kon_kind))
+        '期間指定の条件設定（支払は実績の納品で集計）
+        Call subSetCondition(prm_intSchoolNo, prm_strSchoolNm, prm_intEdaNo, prm_strEdaNm, strDateS, strDateE, prm_intGyoCdS, prm_intGyoCdE, clsEnum.e_kon_kind.jisseki)
 
         ' These are set after the base call, so the yyyyMM bounds here are what fncOvrInitBefore
         ' and the header title read.
@@ -170,7 +169,7 @@ Public Class clsPrintGyoShiharaiKei_Y
 
             With srtRet
                 '業者コード
-                .intGyoCd = Integer.Parse(CStr(prm_dtRow.Item("納品業者コード")))
+                .intGyoCd = fncGetGyoCd(prm_dtRow)
                 '業者名
                 .strGyoNm = prm_dtRow.Item("業者名").ToString
 
