@@ -599,8 +599,8 @@ Public Class clsPrintShiyouSuii_Y
         Try
             Dim decReturn As Decimal = 0
 
-            '「献立種類」が　1.実施　の場合：単価＝実績献立食品．使用量単価
-            '「献立種類」が　2.予定　の場合：納品量換算＝納品量換算0である場合　納品単価/1000
+            '「献立種類」が　2.予定　の場合：単価＝予定献立食品．使用量単価
+            '「献立種類」が　1.実施　の場合：納品量換算＝納品量換算0である場合　納品単価/1000
             '
             '　　　　　　　　　　　　　　　　個付けの場合：　SQLで取得した納品単価をそのまま採用
             '　　　　　　　　　　　　　　　　単品の場合：　　SQLで取得した納品単価
@@ -609,12 +609,12 @@ Public Class clsPrintShiyouSuii_Y
 
             'クライテリアを使用した切り分け
             Select Case pri_srtCdtn.intKonKind
-                Case e_kon_kind.jisseki '実施時（１）
-                    ' 使用量単価 is taken as it stands for actual menus.
+                Case e_kon_kind.yotei   '予定時（２）
+                    ' 使用量単価 is taken as it stands for planned menus.
                     decReturn = Decimal.Parse(prm_dtRow("使用量単価"))
 
-                Case e_kon_kind.yotei   '予定時（２）
-                    ' For planned menus, individually packed rows keep 納品単価 unchanged; other rows
+                Case e_kon_kind.jisseki '実施時（１）
+                    ' For actual menus, individually packed rows keep 納品単価 unchanged; other rows
                     ' are converted with 使用量換算 and 納品量換算. Any other menu kind returns 0, so its
                     ' cost is 0.
                     decReturn = Decimal.Parse(prm_dtRow("納品単価"))

@@ -149,9 +149,12 @@ Public Class clsPrintShnKsiEiyoList
             Dim strSQLWhere As String = ""
             Dim dtRtn As DataTable = Nothing
 
+            '献立種類の食品テーブル名
+            Dim strTblShn As String = If(pri_srtCdtn.intKonKind = e_kon_kind.jisseki, "T_献立実績食品", "T_献立予定食品")
+
             'データセット作成
             strSQLWhere = pro_clsPrintFunc.fncGetSqlWhere( _
-                            "T_献立食品", _
+                            strTblShn, _
                             pri_srtCdtn.srtSchool.intNo, _
                             pri_srtCdtn.srtEda.intNo, _
                             pri_srtCdtn.srtDate.strS, _
@@ -161,7 +164,7 @@ Public Class clsPrintShnKsiEiyoList
             ' pri_intBaseKozukeNo. This class sets that field only through the fncGetShnKsiInfo
             ' call in fncOvrInitBefore, so that call must run first.
             strSQLWhere = strSQLWhere & _
-                      "AND (T_献立食品.個付フラグ = 0 OR (T_献立食品.個付フラグ = 1 AND T_献立食品.個付番号 = " & pri_intBaseKozukeNo & "))" & System.Environment.NewLine
+                      "AND (" & strTblShn & ".個付フラグ = 0 OR (" & strTblShn & ".個付フラグ = 1 AND " & strTblShn & ".個付番号 = " & pri_intBaseKozukeNo & "))" & System.Environment.NewLine
 
             Dim intDesignId As e_data_kind
             ' The actual-menu kind reads the p_print2_jsk design; every other kind reads

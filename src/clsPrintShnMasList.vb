@@ -710,7 +710,7 @@ Public Class clsPrintShnMasList
                         intAlrBun = 0
                         ' A null or zero item code means this row carries no allergen, and no mark
                         ' is written.
-                        If IsDBNull(prm_dt.Rows(intDtRow)("アレルギー項目コード")) Or prm_dt.Rows(intDtRow)("アレルギー項目コード") = 0 Then
+                        If IsDBNull(prm_dt.Rows(intDtRow)("アレルギー項目コード")) OrElse prm_dt.Rows(intDtRow)("アレルギー項目コード") = 0 Then
                         Else
                             ' The mark column is the position of the code in pri_intAlrCdList. The
                             ' header uses the same list in the same order, so each mark lines up
