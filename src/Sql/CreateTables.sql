@@ -107,6 +107,7 @@ CREATE TABLE [M_出力栄養価設定] (
 )
 GO
 CREATE TABLE [M_出力調理形態設定] (
+    [施設番号] smallint DEFAULT 0, [調理形態番号] smallint DEFAULT 0,
     [時間区分] smallint DEFAULT 0, [食種区分] smallint DEFAULT 0, [献立枝番] smallint DEFAULT 0, [献立日] nvarchar(8) DEFAULT '',
     [設定番号] smallint DEFAULT 0, [調理形態大分類] smallint DEFAULT 0, [調理形態小分類] smallint DEFAULT 0,
     [料理名] nvarchar(50) DEFAULT '', [表示順] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '',
@@ -135,6 +136,7 @@ CREATE TABLE [M_基準値] (
     [栄養価41] money DEFAULT 0, [栄養価42] money DEFAULT 0, [栄養価43] money DEFAULT 0, [栄養価44] money DEFAULT 0,
     [栄養価45] money DEFAULT 0, [栄養価46] money DEFAULT 0, [栄養価47] money DEFAULT 0, [栄養価48] money DEFAULT 0,
     [栄養価49] money DEFAULT 0, [栄養価50] money DEFAULT 0,
+    [栄養価51] money DEFAULT 0, [栄養価52] money DEFAULT 0, [栄養価53] money DEFAULT 0, [栄養価54] money DEFAULT 0, [栄養価55] money DEFAULT 0, [栄養価56] money DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
 )
 GO
@@ -279,6 +281,7 @@ CREATE TABLE [M_栄養所要量] (
     [栄養価39] money DEFAULT 0, [栄養価40] money DEFAULT 0, [栄養価41] money DEFAULT 0, [栄養価42] money DEFAULT 0,
     [栄養価43] money DEFAULT 0, [栄養価44] money DEFAULT 0, [栄養価45] money DEFAULT 0, [栄養価46] money DEFAULT 0,
     [栄養価47] money DEFAULT 0, [栄養価48] money DEFAULT 0, [栄養価49] money DEFAULT 0, [栄養価50] money DEFAULT 0,
+    [栄養価51] money DEFAULT 0, [栄養価52] money DEFAULT 0, [栄養価53] money DEFAULT 0, [栄養価54] money DEFAULT 0, [栄養価55] money DEFAULT 0, [栄養価56] money DEFAULT 0,
     [年齢名] nvarchar(100) DEFAULT '', [人数] smallint DEFAULT 0, [基準値区分] smallint DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
 )
@@ -432,6 +435,8 @@ CREATE TABLE [M_食品成分] (
     [栄養価45] money DEFAULT 0, [栄養価46] money DEFAULT 0, [栄養価47] money DEFAULT 0, [栄養価48] money DEFAULT 0,
     [栄養価49] money DEFAULT 0, [栄養価50] money DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '',
     [更新日付] nvarchar(14) DEFAULT '', [小分類コード] smallint DEFAULT 0,
+    [栄養価51] money DEFAULT 0, [栄養価52] money DEFAULT 0, [栄養価53] money DEFAULT 0, [栄養価54] money DEFAULT 0,
+    [栄養価55] money DEFAULT 0, [栄養価56] money DEFAULT 0,
     CONSTRAINT [PK_M_食品成分] PRIMARY KEY ([食品成分群], [食品成分コード], [食品成分枝番])
 )
 GO
@@ -492,6 +497,7 @@ CREATE TABLE [M_食品構成荷重平均基本マスタ] (
     [栄養価40] money DEFAULT 0, [栄養価41] money DEFAULT 0, [栄養価42] money DEFAULT 0, [栄養価43] money DEFAULT 0,
     [栄養価44] money DEFAULT 0, [栄養価45] money DEFAULT 0, [栄養価46] money DEFAULT 0, [栄養価47] money DEFAULT 0,
     [栄養価48] money DEFAULT 0, [栄養価49] money DEFAULT 0, [栄養価50] money DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '',
+    [栄養価51] money DEFAULT 0, [栄養価52] money DEFAULT 0, [栄養価53] money DEFAULT 0, [栄養価54] money DEFAULT 0, [栄養価55] money DEFAULT 0, [栄養価56] money DEFAULT 0,
     [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_食品構成荷重平均基本マスタ] PRIMARY KEY ([施設番号], [食品構成グループコード], [食品構成コード])
 )
 GO
@@ -581,7 +587,7 @@ GO
 CREATE TABLE [T_献立予定食品] (
     [施設番号] smallint DEFAULT 0 NOT NULL, [時間区分] smallint DEFAULT 0 NOT NULL, [食種区分] smallint DEFAULT 0 NOT NULL,
     [献立枝番] smallint DEFAULT 0 NOT NULL, [献立日] nvarchar(8) DEFAULT '' NOT NULL, [連番] smallint DEFAULT 0 NOT NULL,
-    [個付番号] smallint DEFAULT 0 NOT NULL, [料理番号] smallint DEFAULT 0, [個付フラグ] smallint DEFAULT 0,
+    [個付番号] smallint DEFAULT 0 NOT NULL, [料理番号] smallint DEFAULT 0, [個付フラグ] bit DEFAULT 0,
     [個付内容量] money DEFAULT 0, [食品群] smallint DEFAULT 0, [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT '',
     [一人分量単位] smallint DEFAULT 0, [使用量単位] smallint DEFAULT 0, [一人分量1] money DEFAULT 0, [一人分量g1] money DEFAULT 0,
     [使用量1] money DEFAULT 0, [一人分量2] money DEFAULT 0, [一人分量g2] money DEFAULT 0, [使用量2] money DEFAULT 0,
@@ -677,7 +683,7 @@ GO
 CREATE TABLE [T_献立実績食品] (
     [施設番号] smallint DEFAULT 0 NOT NULL, [時間区分] smallint DEFAULT 0 NOT NULL, [食種区分] smallint DEFAULT 0 NOT NULL,
     [献立枝番] smallint DEFAULT 0 NOT NULL, [献立日] nvarchar(8) DEFAULT '' NOT NULL, [連番] smallint DEFAULT 0 NOT NULL,
-    [個付番号] smallint DEFAULT 0 NOT NULL, [料理番号] smallint DEFAULT 0, [個付フラグ] smallint DEFAULT 0,
+    [個付番号] smallint DEFAULT 0 NOT NULL, [料理番号] smallint DEFAULT 0, [個付フラグ] bit DEFAULT 0,
     [個付内容量] money DEFAULT 0, [食品群] smallint DEFAULT 0, [食品コード] smallint DEFAULT 0, [食品枝番] nvarchar(1) DEFAULT '',
     [一人分量単位] smallint DEFAULT 0, [使用量単位] smallint DEFAULT 0, [一人分量1] money DEFAULT 0, [一人分量g1] money DEFAULT 0,
     [使用量1] money DEFAULT 0, [一人分量2] money DEFAULT 0, [一人分量g2] money DEFAULT 0, [使用量2] money DEFAULT 0,
