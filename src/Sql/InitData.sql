@@ -94,9 +94,27 @@ UNION ALL SELECT 9, '藻類' UNION ALL SELECT 10, '魚介類' UNION ALL SELECT 1
 UNION ALL SELECT 13, '乳類' UNION ALL SELECT 14, '油脂類' UNION ALL SELECT 15, '菓子類' UNION ALL SELECT 16, 'し好飲料類'
 UNION ALL SELECT 17, '調味料及び香辛料類' UNION ALL SELECT 18, '調理加工食品類'
 GO
--- M_栄養価: the nutrient items (栄養価1 is energy in kcal, as clsDbMain's kJ conversion implies).
+-- M_栄養価: the nutrient items, numbered as clsEnum.e_eiyo_no (栄養価N is the column N of M_食品成分; 1 is energy in kcal,
+-- as clsDbMain's kJ conversion implies).
 INSERT INTO M_栄養価 (栄養価番号, 小数桁, 名称, 表示単位, 略称, 成分表番号)
-SELECT 1, 0, 'エネルギー', 'kcal', 'ｴﾈﾙｷﾞｰ', 1 UNION ALL SELECT 2, 1, 'たんぱく質', 'g', 'たんぱく', 2
-UNION ALL SELECT 3, 1, '脂質', 'g', '脂質', 3 UNION ALL SELECT 4, 1, '炭水化物', 'g', '炭水化物', 4
-UNION ALL SELECT 5, 1, '食塩相当量', 'g', '食塩', 5
+SELECT 1, 0, 'エネルギー', 'kcal', 'ｴﾈﾙｷﾞｰ', 1 UNION ALL SELECT 3, 1, 'たんぱく質', 'g', 'たんぱく質', 3
+UNION ALL SELECT 4, 1, '動物性たんぱく質', 'g', '動物性たんぱく', 4 UNION ALL SELECT 5, 1, '植物性たんぱく質', 'g', '植物性たんぱく', 5
+UNION ALL SELECT 6, 1, '必須アミノ酸', 'g', '必須ｱﾐﾉ酸', 6 UNION ALL SELECT 7, 1, '脂質', 'g', '脂質', 7
+UNION ALL SELECT 8, 1, '動物性脂質', 'g', '動物性脂質', 8 UNION ALL SELECT 9, 1, '植物性脂質', 'g', '植物性脂質', 9
+UNION ALL SELECT 10, 1, 'トリアシルグリセロール当量', 'g', 'ﾄﾘｱｼﾙｸﾞﾘｾﾛｰﾙ', 10
+UNION ALL SELECT 11, 1, '炭水化物', 'g', '炭水化物', 11 UNION ALL SELECT 13, 0, 'ナトリウム', 'mg', 'ﾅﾄﾘｳﾑ', 13
+UNION ALL SELECT 15, 0, 'カルシウム', 'mg', 'ｶﾙｼｳﾑ', 15 UNION ALL SELECT 16, 0, 'マグネシウム', 'mg', 'ﾏｸﾞﾈｼｳﾑ', 16
+UNION ALL SELECT 18, 1, '鉄', 'mg', '鉄', 18 UNION ALL SELECT 19, 1, '亜鉛', 'mg', '亜鉛', 19
+UNION ALL SELECT 31, 0, 'レチノール当量', 'μg', 'ﾚﾁﾉｰﾙ当量', 31 UNION ALL SELECT 32, 1, 'ビタミンD', 'μg', 'ﾋﾞﾀﾐﾝD', 32
+UNION ALL SELECT 38, 2, 'ビタミンB1', 'mg', 'ﾋﾞﾀﾐﾝB1', 38 UNION ALL SELECT 39, 2, 'ビタミンB2', 'mg', 'ﾋﾞﾀﾐﾝB2', 39
+UNION ALL SELECT 40, 1, 'ナイアシン', 'mg', 'ﾅｲｱｼﾝ', 40 UNION ALL SELECT 46, 0, 'ビタミンC', 'mg', 'ﾋﾞﾀﾐﾝC', 46
+UNION ALL SELECT 47, 2, '飽和脂肪酸', 'g', '飽和脂肪酸', 47 UNION ALL SELECT 48, 2, '一価不飽和脂肪酸', 'g', '一価不飽和', 48
+UNION ALL SELECT 49, 2, '多価不飽和脂肪酸', 'g', '多価不飽和', 49 UNION ALL SELECT 50, 0, 'コレステロール', 'mg', 'ｺﾚｽﾃﾛｰﾙ', 50
+UNION ALL SELECT 51, 1, '水溶性食物繊維', 'g', '水溶性繊維', 51 UNION ALL SELECT 52, 1, '不溶性食物繊維', 'g', '不溶性繊維', 52
+UNION ALL SELECT 53, 1, '食物繊維総量', 'g', '食物繊維', 53 UNION ALL SELECT 54, 1, '食塩相当量', 'g', '食塩', 54
+UNION ALL SELECT 55, 1, '利用可能炭水化物(単糖当量)', 'g', '単糖当量', 55
+UNION ALL SELECT 56, 1, 'ナイアシン当量', 'mg', 'ﾅｲｱｼﾝ当量', 56
+GO
+-- M_食数設定区分: the one setting kind of a school's head counts (clsCommon.fncGetShs reads the grades through it).
+INSERT INTO M_食数設定区分 (設定区分, 設定区分名, 職員フラグ) VALUES (1, '児童生徒', 0)
 GO
