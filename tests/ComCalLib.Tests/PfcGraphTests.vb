@@ -11,7 +11,7 @@ Public Class PfcGraphTests
     Public Sub PfcChartLinesFollowTheValues()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         Dim pfc As New uscPFCGraph
-        pfc.subSetInit(key, {1, 3})
+        pfc.subSetInit(key, {1, 7})
 
         ' 摂取量の表は栄養価マスタの名称・単位を持つ
         Dim lst = ScreenTests.fncFind(Of uscComList)(pfc, "spdList_Sesshu")
