@@ -6,10 +6,6 @@ DELETE FROM M_施設 WHERE 施設番号 IN (1801, 1802)
 GO
 INSERT INTO M_施設 (施設番号, 施設名, 施設略称, 献立枝番, 施設区分) VALUES (1801, '試験第一小学校', '一小', 1801, 1), (1802, '試験第二中学校', '二中', 1801, 2)
 GO
-DELETE FROM M_個付設定 WHERE 個付番号 = 1801
-GO
-INSERT INTO M_個付設定 (個付番号, 施設区分, 個付表示名, 施設番号) VALUES (1801, 1, '試験', 1801)
-GO
 DELETE FROM M_献立枝番 WHERE 献立枝番 = 1801
 GO
 INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (1801, '試験枝')
