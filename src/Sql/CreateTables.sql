@@ -137,7 +137,8 @@ CREATE TABLE [M_基準値] (
     [栄養価45] money DEFAULT 0, [栄養価46] money DEFAULT 0, [栄養価47] money DEFAULT 0, [栄養価48] money DEFAULT 0,
     [栄養価49] money DEFAULT 0, [栄養価50] money DEFAULT 0,
     [栄養価51] money DEFAULT 0, [栄養価52] money DEFAULT 0, [栄養価53] money DEFAULT 0, [栄養価54] money DEFAULT 0, [栄養価55] money DEFAULT 0, [栄養価56] money DEFAULT 0,
-    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    CONSTRAINT [PK_M_基準値] PRIMARY KEY ([施設番号], [食種区分], [施設区分], [棟番号])
 )
 GO
 CREATE TABLE [M_学年クラス] (

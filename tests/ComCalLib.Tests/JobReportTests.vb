@@ -7,15 +7,24 @@ Public Class JobReportTests
     ''' prm_strCond は subSetCondition の引数を「;」で区切ったもの、prm_strExpect は本のどこかの行に出る文字列を「;」で区切ったもの
     ''' </summary>
     <Theory>
-    <InlineData("clsPrintHozonNisshi", "p_HozonNisshi", "2001;二十小学校;20;二十枝;20200601;20200602", "6|1|月|試験ごはん")>
-    <InlineData("clsPrintKenshoku", "p_Kenshoku1", "2001;二十小学校;20;二十枝;20200601;20200602", "2020年 6月 2日 火曜日|二十枝|二十小学校;!試験ミルク")>
-    <InlineData("clsPrintKyuushokuNisshi", "p_KyuushokuNisshi", "2001;二十小学校;20;二十枝;20200601;20200602", "試験米||100|g|100|5000|g|5000")>
+    <InlineData("clsPrintHozonNisshi", "p_HozonNisshi", "20;二十小学校;20;二十枝;20200601;20200602", "6|1|月|試験ごはん")>
+    <InlineData("clsPrintKenshoku", "p_Kenshoku1", "20;二十小学校;20;二十枝;20200601;20200602", "2020年 6月 2日 火曜日|二十枝|二十小学校;!試験ミルク")>
+    <InlineData("clsPrintKyuushokuNisshi", "p_KyuushokuNisshi", "20;二十小学校;20;二十枝;20200601;20200602", "試験米||100|g|100|5000|g|5000|g||0.4|2000;4575|外税( 10%)：|0|91.5")>
     <InlineData("clsPrintZanshoku", "p_Zanshoku", "20;二十枝;20200601;20200602", "試験ごはん|5000|500|10")>
-    <InlineData("clsPrintAlrKonList_1", "p_AlrKonList1", "2001;二十小学校;20;二十枝;20200601;20200602;False;0;", "6/2|火|試験ごはん")>
-    <InlineData("clsPrintGakkouEiyouHoukoku1", "p_GakkouEiyouHoukoku1", "2001;二十小学校;20;二十枝;20200601;20200602", "試験ごはん|／|202001|試験米")>
-    <InlineData("clsPrintSagyouKoutei", "p_SagyouKoutei", "2001;二十小学校;20;二十枝;20200601;20200602;8;30", "8:30|00|9:30;!試験ごはん")>
-    <InlineData("clsPrintVisualKon", "p_VisualKon", "2001;二十小学校;20;二十枝;20200601;20200602", "1.試験ごはん;2.試験ミルク")>
+    <InlineData("clsPrintAlrKonList_1", "p_AlrKonList1", "20;二十小学校;20;二十枝;20200601;20200602;False;0;", "6/2|火|試験ごはん")>
+    <InlineData("clsPrintGakkouEiyouHoukoku1", "p_GakkouEiyouHoukoku1", "20;二十小学校;20;二十枝;20200601;20200602", "試験ごはん|／|202001|試験米||100|0|100|40|10|90|322|5.5|0.8")>
+    <InlineData("clsPrintSagyouKoutei", "p_SagyouKoutei", "20;二十小学校;20;二十枝;20200601;20200602;8;30", "8:30|00|9:30;!試験ごはん")>
+    <InlineData("clsPrintVisualKon", "p_VisualKon", "20;二十小学校;20;二十枝;20200601;20200602", "1.試験ごはん;2.試験ミルク")>
     <InlineData("clsPrintShnMasList", "p_ShnList1", "1;20;20;2001;2002;;", "20-2001-||試験米|")>
+    <InlineData("clsPrintKondate", "p_KondateYotei", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "91.5|91.5|91.5;試験牛乳|||206|g|206;0.4|2000;!|4575;10.4|15.8")>
+    <InlineData("clsPrintKonList", "p_KondateList", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;True", "小      計|306||||||||||||||||91.5;!612|183")>
+    <InlineData("clsPrintEiyoList_M", "p_EiyouListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no", "1|月|試験ごはん, 試験ミルク;306|496|12.9|8.7")>
+    <InlineData("clsPrintChouriTehai", "p_ChouriTehai1", "20;二十小学校;20;二十枝;20200601;20200602;False;False", "試験牛乳|206|g|10300|g;!50|50|50")>
+    <InlineData("clsPrintShishutsuKingaku_M", "p_ShishutsuKingaku_M", "20;二十小学校;20;二十枝;202006;0;9999", "")>
+    <InlineData("clsPrintKyuushokuJininDaichou", "p_KyuushokuJininDaichou", "20;二十小学校;20;二十枝;202006;jisseki;実施", "1年|50|50|100")>
+    <InlineData("clsPrintEiyoList_Y", "p_EiyouListY", "20;二十小学校;20;二十枝;202004;202103;jisseki;実施;no", "!6|2|612")>
+    <InlineData("clsPrintPFCGraph", "p_PfcGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "エネルギー|kcal|650|||496|||76.3;たんぱく質|g|25.0|||12.9|||51.6")>
+    <InlineData("clsPrintGakkouEiyouHoukoku2_1", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;1", "0|0|0|0|650|478|73.5")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         ReportTests.subLoadData()
