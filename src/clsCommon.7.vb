@@ -255,8 +255,8 @@ Partial Public Class clsCommon
 								, "(黄)穀類・いも・砂糖", "(黄)油脂・種実類" _
 								, "(緑)緑黄色野菜", "(緑)淡色野菜・果実"}
 
-			Case clsEnum.e_item_data_kbn.hejun_ptn
-				'献立行数
+			Case clsEnum.e_item_data_kbn.hejun_ptn, clsEnum.e_item_data_kbn.tounyou
+				'献立行数・糖尿区分
 				strItemData = {CInt(clsEnum.e_hejun_ptn.nasi).ToString, CInt(clsEnum.e_hejun_ptn.hyou1).ToString, CInt(clsEnum.e_hejun_ptn.hyou2).ToString _
 								, CInt(clsEnum.e_hejun_ptn.hyou3).ToString, CInt(clsEnum.e_hejun_ptn.hyou4).ToString, CInt(clsEnum.e_hejun_ptn.hyou5).ToString _
 								, CInt(clsEnum.e_hejun_ptn.hyou6).ToString, CInt(clsEnum.e_hejun_ptn.fuhyou1).ToString, CInt(clsEnum.e_hejun_ptn.fuhyou2).ToString _
@@ -265,8 +265,8 @@ Partial Public Class clsCommon
 								, "表4", "表5", "表6" _
 								, "付表1", "付表2", "付表3"}
 
-			Case clsEnum.e_item_data_kbn.betubetu_hyou
-				'別表
+			Case clsEnum.e_item_data_kbn.betubetu_hyou, clsEnum.e_item_data_kbn.jinzou
+				'別表・腎臓区分
 				strItemData = {CInt(clsEnum.e_hejun_ptn.nasi).ToString, CInt(clsEnum.e_hejun_ptn.hyou1).ToString, CInt(clsEnum.e_hejun_ptn.hyou2).ToString _
 								, CInt(clsEnum.e_hejun_ptn.hyou3).ToString, CInt(clsEnum.e_hejun_ptn.hyou4).ToString, CInt(clsEnum.e_hejun_ptn.hyou5).ToString _
 								, CInt(clsEnum.e_hejun_ptn.hyou6).ToString, CInt(clsEnum.e_hejun_ptn.besshu_hyou1).ToString, CInt(clsEnum.e_hejun_ptn.besshu_hyou2).ToString _

@@ -3311,8 +3311,8 @@ Partial Public Class clsDbSqlPri
                 ' each). Flags: the date range after 献立日, the dish table, the food table.
                 strRet = "SELECT KR.施設番号, KR.献立日, KR.時間区分, KR.食種区分, KR.献立枝番, KR.料理番号, KR.料理名, JKN.時間区分名正式, SM.呼び名, SM.糖尿区分 " + Environment.NewLine
                 strRet += ", ROUND(KS.一人分量g1, 2) [ROUND一人分量g1], ROUND(KS.一人分量g1, 1) [ROUND一人分量g1表] " + Environment.NewLine
-                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01 * {4}, 0) [ROUNDエネルギーkcal] " + Environment.NewLine
-                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01 * {4} / 80, 1) [ROUNDエネルギーkcal表] " + Environment.NewLine
+                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01, 0) [ROUNDエネルギーkcal] " + Environment.NewLine
+                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01 / 80, 1) [ROUNDエネルギーkcal表] " + Environment.NewLine
                 strRet += ", CASE WHEN EXISTS(SELECT MA.アレルギー項目コード FROM M_アレルギー食品 MA INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード = MA.アレルギー項目コード AND AK.表示フラグ = 1 " + Environment.NewLine
                 strRet += "  WHERE KS.食品群 = MA.食品群 AND KS.食品コード = MA.食品コード AND KS.食品枝番 = MA.食品枝番) THEN '1' ELSE '0' END [アレルギーフラグ] " + Environment.NewLine
                 strRet += ", CASE WHEN EXISTS(SELECT MA.アレルギー項目コード FROM M_複合食品 FS INNER JOIN M_アレルギー食品 MA ON MA.食品群 = FS.構成食品群 AND MA.食品コード = FS.構成食品コード AND MA.食品枝番 = FS.構成食品枝番 " + Environment.NewLine
@@ -3323,7 +3323,7 @@ Partial Public Class clsDbSqlPri
                 strRet += "LEFT JOIN M_食品成分 SS ON SS.食品成分群 = SM.食品成分群 AND SS.食品成分コード = SM.食品成分コード AND SS.食品成分枝番 = SM.食品成分枝番 " + Environment.NewLine
                 strRet += "LEFT JOIN M_時間区分 JKN ON JKN.時間区分 = KR.時間区分 " + Environment.NewLine
                 strRet += "{0} AND KR.献立日 {1} AND KS.個付番号 = 0 ORDER BY KR.献立日, KR.時間区分, KR.料理番号, KS.料理内表示番号, KS.連番" + Environment.NewLine
-                strRet = String.Format(strRet, strpub_Where, strArrFlg(0), strArrFlg(1).Trim, strArrFlg(2).Trim, Val(clsShard.pub_strKj))
+                strRet = String.Format(strRet, strpub_Where, strArrFlg(0), strArrFlg(1).Trim, strArrFlg(2).Trim)
 
             Case clsEnum.e_data_kind.p_Print137
                 ' One resident's planned foods from the day work table (WK), with the staple dish

@@ -465,7 +465,7 @@ n_continue:
                 strSQL &= "	+ CASE WHEN SY.施設番号 IS NULL THEN 0 ELSE SY.人数 END " & Environment.NewLine
                 strSQL &= "	+ CASE WHEN SJ.施設番号 IS NULL THEN 0 ELSE SJ.人数 END [実績実人数]  " & Environment.NewLine
                 strSQL &= "FROM ( " & Environment.NewLine
-                strSQL &= "	  SELECT SI.施設番号, [時間区分], SS.食種区分, 献立枝番, 献立日  " & Environment.NewLine
+                strSQL &= "	  SELECT SI.施設番号, [時間区分], SS.食種区分, B.献立枝番, 献立日  " & Environment.NewLine
                 strSQL &= "	       , SN.入所者区分, SN.換算率, NY.入所者区分名, NY.職員フラグ " & Environment.NewLine
                 strSQL &= "	       , SM.食種名, SS.表示順 " & Environment.NewLine
                 strSQL &= "	  FROM M_施設 SI " & Environment.NewLine
@@ -562,7 +562,7 @@ n_continue:
                 strSQL &= "	+ CASE WHEN SY.施設番号 IS NULL THEN 0 ELSE SY.人数 END " & Environment.NewLine
                 strSQL &= "	+ CASE WHEN SJ.施設番号 IS NULL THEN 0 ELSE SJ.人数 END [実績実人数]  " & Environment.NewLine
                 strSQL &= "FROM ( " & Environment.NewLine
-                strSQL &= "	  SELECT SI.施設番号, [時間区分], SS.食種区分, 献立枝番, 献立日  " & Environment.NewLine
+                strSQL &= "	  SELECT SI.施設番号, [時間区分], SS.食種区分, B.献立枝番, 献立日  " & Environment.NewLine
                 strSQL &= "	       , SN.入所者区分, SN.換算率, NY.入所者区分名, NY.職員フラグ " & Environment.NewLine
                 strSQL &= "	       , SM.食種名, SS.表示順 " & Environment.NewLine
                 strSQL &= "	  FROM M_施設 SI " & Environment.NewLine

@@ -129,7 +129,7 @@ Public Class clsHPrintGyoShiharai
             Call subSetRowStart(CInt(c_list.row_start_item))
 
             '入所者区分マスタ情報の取得(固定列数ヘッダー作成用)
-            Using DtTmp As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_nyusyosya, , , , , , clsEnum.e_db_kind.access)
+            Using DtTmp As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_nyusyosya, , , , , , clsEnum.e_db_kind.p_main)
                 With DtTmp
                     For idx = 0 To .Rows.Count - 1
                         Dim dr As DataRow
@@ -194,7 +194,7 @@ Public Class clsHPrintGyoShiharai
                 End If
             End If
 
-            Return pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print112_yti, , Joken, , , , clsEnum.e_db_kind.access)
+            Return pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print112_yti, , Joken, , , , clsEnum.e_db_kind.p_main)
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name)

@@ -239,9 +239,9 @@ Public Class clsHPrintHacchuu
             strSQL += " , KS.食品枝番 " & System.Environment.NewLine
             strSQL += " , KS.発注量単位 " & System.Environment.NewLine
             strSQL += " , KS.発注量単価 " & System.Environment.NewLine
-            ' The separate quantity columns are returned only for a detail sheet of a single
-            ' facility. 発注量合計 is always present.
-            If wk_CndStr(0) = "DETAIL" AndAlso wk_CndStr(1) = "SINGLE" Then
+            ' The separate quantity columns are returned for a detail sheet and for a group of
+            ' several facilities (their facility columns). 発注量合計 is always present.
+            If wk_CndStr(0) = "DETAIL" OrElse wk_CndStr(1) = "MULTI" Then
                 strSQL += " , SUM(KS.発注量) 発注量 " & System.Environment.NewLine
                 strSQL += " , SUM(KS.発注量2) 発注量2 " & System.Environment.NewLine
                 strSQL += " , SUM(KS.発注量3) 発注量3 " & System.Environment.NewLine
