@@ -3078,9 +3078,16 @@ Partial Public Class clsDbSqlPri
                 strRet += ", CASE WHEN DNRS.料理名 IS NULL THEN '' ELSE DNRS.料理名 END [主食夕] " + Environment.NewLine
                 strRet += ", CASE JR.献立枝番 WHEN 0 THEN '基本ﾒﾆｭｰ' WHEN 1 THEN '選択１' WHEN 2 THEN '選択２' WHEN 3 THEN '選択３' WHEN 4 THEN '選択４' END [選択メニュー] " + Environment.NewLine
                 strRet += ", CASE JR.身体活動レベル WHEN 0 THEN '' WHEN 1 THEN '低い' WHEN 2 THEN '普通' WHEN 3 THEN '高い' END [身体活動レベル名] " + Environment.NewLine
+                'アレルギー項目コード1～6の名称
+                For intAlr As Integer = 1 To 6
+                    strRet += String.Format(", CASE WHEN AK{0}.アレルギー項目コード IS NULL THEN '' ELSE AK{0}.アレルギー項目名 END [アレルギー項目名{0}] ", intAlr) + Environment.NewLine
+                Next
                 strRet += "FROM T_個人履歴 JR " + Environment.NewLine
                 strRet += "INNER JOIN M_個人情報 JJ ON JJ.施設番号 = JR.施設番号 AND JJ.個人コード = JR.個人コード " + Environment.NewLine
                 strRet += "INNER JOIN M_個人処理区分 JS ON JS.個人処理区分 = JR.個人処理区分 " + Environment.NewLine
+                For intAlr As Integer = 1 To 6
+                    strRet += String.Format("LEFT JOIN M_アレルギー項目 AK{0} ON AK{0}.アレルギー項目コード = JR.アレルギー項目コード{0} ", intAlr) + Environment.NewLine
+                Next
                 strRet += "INNER JOIN M_時間区分 MJ ON MJ.時間区分 = JR.時間区分 " + Environment.NewLine
                 strRet += "LEFT JOIN M_食種 SY ON SY.食種区分 = JR.食種区分 " + Environment.NewLine
                 strRet += "LEFT JOIN M_調理形状 TK ON TK.調理形状番号 = JR.調理形状番号 " + Environment.NewLine

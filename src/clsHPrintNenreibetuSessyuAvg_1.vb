@@ -1110,6 +1110,7 @@ Partial Public Class clsHPrintNenreibetuSessyuAvg_1
         Dim tmpPrintInfo As srtPrintMeisai
         Dim writeRow As Integer = 0
         Dim writeCount As Integer = 0
+        Dim blnHead As Boolean = False
 
         Try
 
@@ -1120,9 +1121,10 @@ Partial Public Class clsHPrintNenreibetuSessyuAvg_1
             For j As Integer = 1 To writeCount
                 tmpPrintInfo = CType(prm_arrPrintInfo.Item(j - 1), srtPrintMeisai)
 
-                ' The 身体活動レベル label and 作成日 in row 3 come from the first entry only. In the final
-                ' pass that entry is slot 0, whose strings stay empty when no row fell into it.
-                If writeRow = fncGetRowStart() Then
+                ' The 身体活動レベル label and 作成日 in row 3 come from the first entry that has a date
+                ' (a slot into which no row fell keeps its strings empty).
+                If Not blnHead AndAlso tmpPrintInfo.strAddDate <> "" Then
+                    blnHead = True
 
                     col = c_list_col.ninnzu
                     Mes = tmpPrintInfo.strShintaiLv

@@ -134,11 +134,12 @@ Public Class clsHPrintGekkanKon_1_1
         pro_lstColIdx.Clear()
 
         ' Maps a time kbn to its meal slot, 1 to 4. Keys are boxed Integer, so lookups must also
-        ' pass an Integer. oyatu has no slot here.
+        ' pass an Integer. oyatu shares the fourth (snack) slot with saji.
         pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.asa)), 1)
         pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.hiru)), 2)
         pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.yakan)), 3)
         pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.saji)), 4)
+        pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.oyatu)), 4)
     End Sub
 
     ''' <summary>
@@ -174,8 +175,7 @@ Public Class clsHPrintGekkanKon_1_1
 
         Try
 
-            ' oyatu is listed even though it has no column. subSetEiyoData prints its nutrients
-            ' inside the yakan column.
+            ' oyatu prints in the snack slot with saji.
             Dim ary() As Integer = {CInt(clsEnum.e_jikan_kbn.asa) _
                                     , CInt(clsEnum.e_jikan_kbn.oyatu) _
                                     , CInt(clsEnum.e_jikan_kbn.hiru) _
@@ -427,20 +427,10 @@ Public Class clsHPrintGekkanKon_1_1
         Try
 
             Dim dblEiyokaNetu() As Double
-            Dim dblEiyokaYasai() As Double
 
             dblEiyokaNetu = fncGetEiyo(pro_srtEiyoInfo, prm_strDate, prm_intTimeKbn)
 
             Dim i As Integer
-
-            ' For yakan, the oyatu values are added in, so the yakan column shows both. Both
-            ' arrays must hold at least pro_intEiyoMax items.
-            If prm_intTimeKbn = CInt(clsEnum.e_jikan_kbn.yakan) Then
-                dblEiyokaYasai = fncGetEiyo(pro_srtEiyoInfo, prm_strDate, CInt(clsEnum.e_jikan_kbn.oyatu))
-                For i = 0 To CInt(pro_intEiyoMax) - 1
-                    dblEiyokaNetu(i) += dblEiyokaYasai(i)
-                Next
-            End If
 
             Call subDataItemSetEiyo(prm_intColStart, prm_intRowStart + CInt(c_list.ryo_row_span), dblEiyokaNetu, 2)
 
@@ -637,11 +627,11 @@ Public Class clsHPrintGekkanKon_1_2
 
         pro_lstColIdx.Clear()
 
-        ' The base constructor has already added four entries. Clear runs first because
-        ' Hashtable.Add throws on a duplicate key, and yakan must lose its slot.
+        ' The base constructor has already added its entries. Clear runs first because
+        ' Hashtable.Add throws on a duplicate key, and the snack times must lose their slot.
         pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.asa)), 1)
         pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.hiru)), 2)
-        pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.saji)), 3)
+        pro_lstColIdx.Add(Integer.Parse(CStr(clsEnum.e_jikan_kbn.yakan)), 3)
     End Sub
 
     Protected Overrides Function fncOvrGetTimeKbn() As Integer()
@@ -651,7 +641,7 @@ Public Class clsHPrintGekkanKon_1_2
             '時間区分をセット
             Dim ary() As Integer = {CInt(clsEnum.e_jikan_kbn.asa) _
                                     , CInt(clsEnum.e_jikan_kbn.hiru) _
-                                    , CInt(clsEnum.e_jikan_kbn.saji)}
+                                    , CInt(clsEnum.e_jikan_kbn.yakan)}
 
             Return ary
 
