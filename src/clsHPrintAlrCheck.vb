@@ -456,7 +456,7 @@ Public Class clsHPrintAlrCheck
                         End If
 
                         '料理名行の明細追加
-                        printInfo = fncCreatePrintInfo(drKondate("主食料理名").ToString, c_data_kbn.ryo)
+                        printInfo = fncCreatePrintInfo(drKondate("料理名").ToString, c_data_kbn.ryo)
                         printInfo.intTimeKbn = intTimeKbn
                         printInfo.intRyoNo = intRyoNo
                         pri_ListPrintInfo.Add(printInfo)

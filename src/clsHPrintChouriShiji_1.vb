@@ -748,9 +748,10 @@ Public Class clsHPrintChouriShiji_1
                             Dim dr_data As DataRow = dt_data.Rows(0)
                             intShokusuRow = Integer.Parse(c_ninzuu.row_start_ninzuu_kei)
 
-                            ' Exactly five resident groups are read, from 食数1 to 食数5.
-                            ' htIdxNyushoshaNinzu must hold keys 1 to 5.
+                            ' Up to five resident groups are read, from 食数1 to 食数5; a group
+                            ' missing from the master has no column.
                             For intNyushoshaNo As Integer = 1 To 5
+                                If Not htIdxNyushoshaNinzu.ContainsKey(intNyushoshaNo) Then Continue For
                                 intShokusuCol = Integer.Parse(htIdxNyushoshaNinzu.Item(intNyushoshaNo))
                                 intNyushoshaKeiNinzu = CInt(dr_data.Item("食数" & intNyushoshaNo.ToString))
                                 Call Me.subDataItemSet(intShokusuCol, intShokusuRow, intNyushoshaKeiNinzu, xlColor.NO_COLOR)
@@ -774,6 +775,7 @@ Public Class clsHPrintChouriShiji_1
 
                 For intNyushoshaNo As Integer = 1 To 5
 
+                    If Not htIdxNyushoshaNinzu.ContainsKey(intNyushoshaNo) Then Continue For
                     intShokusuCol = Integer.Parse(htIdxNyushoshaNinzu.Item(intNyushoshaNo))
                     Call Me.subDataItemSet(intShokusuCol, intShokusuRow, intNyushoshaKeiNinzu, xlColor.NO_COLOR)
 

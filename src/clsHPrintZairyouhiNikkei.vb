@@ -791,7 +791,7 @@ Public Class clsHPrintZairyouhiNikkei
                     End If
 
                     ' Position in pri_nyusyosya fixes the column, while kbn picks which usage
-                    ' pair of info is shown, so kbn is expected to be 1 to 5.
+                    ' pair of info is shown (1 to 5; an unused column, kbn 0, shows 0).
                     Select Case pri_nyusyosya(ColCnt).kbn
                         Case 1
                             decTempSiyouryou = info.decSiyouryou1
@@ -811,6 +811,10 @@ Public Class clsHPrintZairyouhiNikkei
                         Case 5
                             decTempSiyouryou = info.decSiyouryou5
                             decTempKingaku = pro_clsCom.fncHasuShori(3, info.decKingaku5, 0)
+                        Case Else
+                            '入所者区分の無い列
+                            decTempSiyouryou = 0
+                            decTempKingaku = 0
                     End Select
 
                     intColSiyou = intColCntW

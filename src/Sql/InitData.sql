@@ -100,3 +100,8 @@ SELECT 1, 0, 'エネルギー', 'kcal', 'ｴﾈﾙｷﾞｰ', 1 UNION ALL SELECT
 UNION ALL SELECT 3, 1, '脂質', 'g', '脂質', 3 UNION ALL SELECT 4, 1, '炭水化物', 'g', '炭水化物', 4
 UNION ALL SELECT 5, 1, '食塩相当量', 'g', '食塩', 5
 GO
+-- M_入所者区分: the five resident classes the meal counts (食数1～5) and the facility residents (入所者1～5) are kept in.
+INSERT INTO M_入所者区分 (入所者区分, 入所者区分名, 入所者区分略称, 職員フラグ)
+SELECT 1, '入所者区分1', '区分1', 0 UNION ALL SELECT 2, '入所者区分2', '区分2', 0 UNION ALL SELECT 3, '入所者区分3', '区分3', 0
+UNION ALL SELECT 4, '入所者区分4', '区分4', 0 UNION ALL SELECT 5, '入所者区分5', '区分5', 0
+GO
