@@ -11,7 +11,7 @@ Public Class FacilityReportTests
         Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
         clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
         Try
-            Dim lst = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond) : IO.File.WriteAllLines("/tmp/i22/" & prm_strClass & ".txt", lst) : Return lst
+            Return ReportTests.fncPrintBook(key, prm_strClass, prm_strCond)
         Finally
             clsShard.pub_PkgInfo.pkg_shohin_kind = kind
         End Try
@@ -35,6 +35,38 @@ Public Class FacilityReportTests
         Assert.Contains(lstRows, Function(s) s.Contains("ふかし芋"))
         lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGekkanKondate_1, "clsHPrintGekkanKon_1_2", "2201", "試験施設A", "202201", "2201", "試験常食", "0", "基本", "0", "", "p_Print149_yti")
         Assert.Contains(lstRows, Function(s) s.Contains("卵焼き"))
+    End Sub
+
+    <Fact>
+    Public Sub SupplierPaymentReadsTheMainDatabase()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGyoShiharai, "clsHPrintGyoShiharai", "22", "試験グループ", "20220110", "20220111", "2201")
+        Assert.Contains(lstRows, Function(s) s.Contains("試験卵"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderSheetForSeveralFacilitiesShowsFacilityQuantities()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hHacchuu2, "clsHPrintHacchuu_3", "22", "試験グループ", "20220110", "20220111", "2201", "False", "25342")
+        Assert.Contains(lstRows, Function(s) s.Contains("試験卵||||750|g|"))
+    End Sub
+
+    <Fact>
+    Public Sub MealCountDayListReadsTheCounts()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hShokusuuNikkei, "clsHPrintShokusuuNikkei", "2201", "試験施設A", "20220110", "20220111", "yotei", "予定")
+        Assert.Contains(lstRows, Function(s) s.Contains("試験常食|入所者区分1|12|"))
+    End Sub
+
+    <Fact>
+    Public Sub MaterialCostDayListLeavesUnusedClassColumnsEmpty()
+        ' 入所者区分が1つだけのとき、残りの列に区分1の値を繰り返さない
+        ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_入所者区分 WHERE 入所者区分 > 1"})
+        Try
+            Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hKyushokuZairyoDayKei, "clsHPrintZairyouhiNikkei", "2201", "試験施設A", "2201", "試験常食", "0", "基本", "20220110", "20220110", "yotei", "予定")
+            Assert.Contains(lstRows, Function(s) s.Contains("試験卵||750|1500|0|0|0|0|"))
+        Finally
+            db.fncDbExec({"INSERT INTO M_入所者区分 (入所者区分, 入所者区分名, 入所者区分略称, 職員フラグ) SELECT 2, '入所者区分2', '区分2', 0 UNION ALL SELECT 3, '入所者区分3', '区分3', 0 UNION ALL SELECT 4, '入所者区分4', '区分4', 0 UNION ALL SELECT 5, '入所者区分5', '区分5', 0"})
+        End Try
     End Sub
 
 End Class
