@@ -31,16 +31,21 @@ Public Class FacilityReportTests
 
     <Fact>
     Public Sub MonthlyMenuPrintsSnackAndDinner()
-        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGekkanKondate_1, "clsHPrintGekkanKon_1_1", "2201", "試験施設A", "202201", "2201", "試験常食", "0", "基本", "0", "", "p_Print149_yti")
-        Assert.Contains(lstRows, Function(s) s.Contains("ふかし芋"))
-        lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGekkanKondate_1, "clsHPrintGekkanKon_1_2", "2201", "試験施設A", "202201", "2201", "試験常食", "0", "基本", "0", "", "p_Print149_yti")
-        Assert.Contains(lstRows, Function(s) s.Contains("卵焼き"))
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGekkanKondate_1, "clsHPrintGekkanKon_1_1", "2201", "試験施設A", "202201", "2201", "試験常食", "0", "基本", "0", "", "p_Print3_yti")
+        ' 朝・昼・夕・おやつの4枠と日計（米 274 + 卵 75 + 芋 50 kcal）
+        Assert.Contains("Page1!10" & vbLf & "(月)|ごはん|卵焼き|ふかし芋", lstRows)
+        Assert.Contains("Page1!|274|kcal||75|kcal||50|kcal", lstRows)
+        Assert.Contains("Page1!|399|kcal", lstRows)
+        lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGekkanKondate_1, "clsHPrintGekkanKon_1_2", "2201", "試験施設A", "202201", "2201", "試験常食", "0", "基本", "0", "", "p_Print3_yti")
+        ' おやつなし：朝・昼・夕の3枠で、日計に夕食が入る
+        Assert.Contains("Page1!10" & vbLf & "(月)|ごはん|卵焼き", lstRows)
+        Assert.Contains("Page1!|349|kcal", lstRows)
     End Sub
 
     <Fact>
     Public Sub SupplierPaymentReadsTheMainDatabase()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGyoShiharai, "clsHPrintGyoShiharai", "22", "試験グループ", "20220110", "20220111", "2201")
-        Assert.Contains(lstRows, Function(s) s.Contains("試験卵"))
+        Assert.Contains("Page1!試験卵|750|g|2|1500|1500|0|0|0|0", lstRows)
     End Sub
 
     <Fact>
