@@ -74,4 +74,18 @@ Public Class FacilityReportTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SelectedMealCountListReadsTheCounts()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hSelShokusuuList, "clsHPrintSelShokusuuList", "2201", "試験施設A", "20220110", "20220111", "2201", "試験常食", "yotei", "予定", "excel_out")
+        Assert.Contains("Page1!試験常食|入所者区分1|朝|12|0|12", lstRows)
+    End Sub
+
+    <Fact>
+    Public Sub MonthlyMealCountListsReadTheCounts()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hShokusuuList_M_1, "clsHPrintShokusuuList_M_1", "2201", "試験施設A", "202201", "2201", "試験常食", "yotei", "予定")
+        Assert.Contains("Page1!試験常食|朝|15|0|15", lstRows)
+        lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hShokusuuList_M_2, "clsHPrintShokusuuList_M_2", "2201", "試験施設A", "202201", "2201", "試験常食", "yotei", "予定")
+        Assert.Contains("Page1!入所者区分1|朝|12|0|12", lstRows)
+    End Sub
+
 End Class
