@@ -88,4 +88,11 @@ Public Class FacilityReportTests
         Assert.Contains("Page1!入所者区分1|朝|12|0|12", lstRows)
     End Sub
 
+    <Fact>
+    Public Sub AgeRequirementAverageHeadsWithTheRegistrationDate()
+        ' 年齢区分1・男性の所要量が無くても、作成日は登録のある枠から取る
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hNenreibetuSessyuAvg_1, "clsHPrintNenreibetuSessyuAvg_1", "2201", "試験施設A", "2201", "試験常食", "0", "1", "excel_out")
+        Assert.Contains(lstRows, Function(s) s.Contains("|作成日：2022年 1月 5日 (水)|"))
+    End Sub
+
 End Class

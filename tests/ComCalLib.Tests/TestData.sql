@@ -82,3 +82,11 @@ GO
 DELETE FROM M_施設時間 WHERE 施設番号 IN (2201, 2202)
 GO
 INSERT INTO M_施設時間 (施設番号, 時間区分, 表示, 予算) SELECT 2201, 1, 1, 0 UNION ALL SELECT 2201, 2, 1, 0 UNION ALL SELECT 2201, 3, 1, 0 UNION ALL SELECT 2201, 5, 1, 0
+GO
+DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 = 26081
+GO
+INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (26081, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0)
+GO
+DELETE FROM M_栄養所要量 WHERE 施設番号 = 2201
+GO
+INSERT INTO M_栄養所要量 (施設番号, 食種区分, 身体活動レベル, 登録日, 年齢区分, 性別, 栄養価1) VALUES (2201, 2201, 2, '20220105', 3, 2, 1850)
