@@ -3066,6 +3066,8 @@ Partial Public Class clsDbSqlPri
             Case clsEnum.e_data_kind.p_Print141
                 ' History changes of one day with the resident and master names; JR is T_個人履歴.
                 strRet = "SELECT JR.*, JJ.個人ID [個人情報_個人ID], JJ.氏名, JS.処理名, JS.処理種別, MJ.時間区分名 " + Environment.NewLine
+                '並べ替え用：氏名の読みと部屋の表示順
+                strRet += ", JJ.個人コード [個人情報_個人コード], JJ.フリガナ, CASE WHEN TH.部屋番号 IS NULL THEN 0 ELSE TH.表示順 END [出力順] " + Environment.NewLine
                 strRet += ", CASE WHEN SY.食種区分 IS NULL THEN '' ELSE SY.食種名 END [食種名] " + Environment.NewLine
                 strRet += ", CASE WHEN TK.調理形状番号 IS NULL THEN '' ELSE TK.調理形状名 END [調理形状名] " + Environment.NewLine
                 strRet += ", CASE WHEN NY.入所者区分 IS NULL THEN '' ELSE NY.入所者区分名 END [入所者区分名] " + Environment.NewLine
@@ -3340,6 +3342,7 @@ Partial Public Class clsDbSqlPri
                 strRet += ", KS.食品群, KS.食品コード, KS.食品枝番, KS.一人分量1 [一人分量], KS.一人分量g1 [一人分量g], KS.一人分量単位, " + fncTaniCase("KS.一人分量単位", "単位", "''") + " [一人分量単位名] " + Environment.NewLine
                 strRet += ", JKN.時間区分略称, JKN.時間区分名正式, ED.献立枝番名, SKS.食種名, SKS.食種略称, CASE WHEN RM.料理名 IS NULL THEN '' ELSE RM.料理名 END [主食料理名] " + Environment.NewLine
                 For intNo As Integer = 1 To 6
+                    strRet += ", WK.アレルギー項目コード" & intNo & " " + Environment.NewLine
                     strRet += ", CASE WHEN EXISTS(SELECT MA.食品群 FROM M_アレルギー食品 MA WHERE MA.アレルギー項目コード = WK.アレルギー項目コード" & intNo & " AND ((MA.食品群 = KS.食品群 AND MA.食品コード = KS.食品コード AND MA.食品枝番 = KS.食品枝番) " + Environment.NewLine
                     strRet += "  OR EXISTS(SELECT FS.食品群 FROM M_複合食品 FS WHERE FS.食品群 = KS.食品群 AND FS.食品コード = KS.食品コード AND FS.食品枝番 = KS.食品枝番 AND FS.構成食品群 = MA.食品群 AND FS.構成食品コード = MA.食品コード AND FS.構成食品枝番 = MA.食品枝番))) THEN 1 ELSE 0 END [アレルギー有無" & intNo & "] " + Environment.NewLine
                 Next

@@ -44,13 +44,13 @@ Public Class FacilityReportTests
 
     <Fact>
     Public Sub SupplierPaymentReadsTheMainDatabase()
-        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGyoShiharai, "clsHPrintGyoShiharai", "22", "試験グループ", "20220110", "20220111", "2201")
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGyoShiharai, "clsHPrintGyoShiharai", "2201", "試験グループ", "20220110", "20220111", "2201")
         Assert.Contains("Page1!試験卵|750|g|2|1500|1500|0|0|0|0", lstRows)
     End Sub
 
     <Fact>
     Public Sub OrderSheetForSeveralFacilitiesShowsFacilityQuantities()
-        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hHacchuu2, "clsHPrintHacchuu_3", "22", "試験グループ", "20220110", "20220111", "2201", "False", "25342")
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hHacchuu2, "clsHPrintHacchuu_3", "2201", "試験グループ", "20220110", "20220111", "2201", "False", "25342")
         Assert.Contains(lstRows, Function(s) s.Contains("試験卵||||750|g|"))
     End Sub
 
@@ -109,6 +109,34 @@ Public Class FacilityReportTests
     Public Sub NutritionReportPrintsEveryNutrient()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hTokuteiEiyouHoukoku, "clsHPrintTokuteiEiyouHoukoku", "2201", "試験施設A", "20220110", "20220111", "2201", "試験常食", "0", "基本", "yotei", "予定", "22", "試験構成", "0", "", "True")
         Assert.Contains("Page3!65.0|||||4.8||||7.4|0|||0||0", lstRows)
+    End Sub
+
+    ''' <summary>配列の条件（カンマ区切り）を起動が受け取ること：issue 14 を待つ</summary>
+    Private Const pri_conSkipArray As String = "issue 14 の起動（配列の条件をカンマ区切りで渡す）が入ってから"
+
+    <Fact(Skip:=pri_conSkipArray)>
+    Public Sub ResidentChangeListNamesTheAllergies()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hNyushosyaChangeList, "clsHPrintNyuushoshaChgList", "2201", "試験施設A", "1,3,5", "20220110", "0", "", "0")
+        Assert.Contains("Page1!継続|ID2201||||試験卵|試験常食　試験入所|試験常食　試験変更||||", lstRows)
+    End Sub
+
+    <Fact(Skip:=pri_conSkipArray)>
+    Public Sub AllergyCheckHeadsDishesByName()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_AlrCheck, "clsHPrintAlrCheck", "2201", "試験施設A", "20220110", "20220110", "0", "0", "0", "2201", "1,2,3,5")
+        Assert.Contains("Page1!【ごはん】|【卵焼き】", lstRows)
+    End Sub
+
+    <Fact(Skip:=pri_conSkipArray)>
+    Public Sub AllergyUseListFindsTheAllergenDish()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hKojinAlyShnUseKon, "clsHPrintAlrShiyouKonList", "2201", "試験施設A", "20220110", "20220110", "0", "0", "0", "2201", "False")
+        ' 卵アレルギーの入所者の夕食（卵焼き）に印
+        Assert.Contains("Page1!夕|常食/基本||●", lstRows)
+    End Sub
+
+    <Fact(Skip:=pri_conSkipArray)>
+    Public Sub MealCountSheetPrintsTheAge()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hKojinShokusuuKanri, "clsHPrintShokusuuKanri", "2201", "試験施設A", "202201", "0", "", "2201", "True", "excel_out")
+        Assert.Contains(lstRows, Function(s) s.Contains("71歳"))
     End Sub
 
 End Class
