@@ -3066,7 +3066,7 @@ Partial Public Class clsDbSqlPri
             Case clsEnum.e_data_kind.p_Print141
                 ' History changes of one day with the resident and master names; JR is T_個人履歴.
                 strRet = "SELECT JR.*, JJ.個人ID [個人情報_個人ID], JJ.氏名, JS.処理名, JS.処理種別, MJ.時間区分名 " + Environment.NewLine
-                '並べ替え用：氏名の読みと部屋の表示順
+                '並べ替え用：個人コード・氏名の読み・部屋の表示順
                 strRet += ", JJ.個人コード [個人情報_個人コード], JJ.フリガナ, CASE WHEN TH.部屋番号 IS NULL THEN 0 ELSE TH.表示順 END [出力順] " + Environment.NewLine
                 strRet += ", CASE WHEN SY.食種区分 IS NULL THEN '' ELSE SY.食種名 END [食種名] " + Environment.NewLine
                 strRet += ", CASE WHEN TK.調理形状番号 IS NULL THEN '' ELSE TK.調理形状名 END [調理形状名] " + Environment.NewLine

@@ -139,4 +139,19 @@ Public Class FacilityReportTests
         Assert.Contains(lstRows, Function(s) s.Contains("71歳"))
     End Sub
 
+    <Fact(Skip:=pri_conSkipArray)>
+    Public Sub CookingInstructionsWithTwoResidentClasses()
+        ' 入所者区分が2つだけのとき、区分1・2の食数を出して止まらない
+        ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_入所者区分 WHERE 入所者区分 > 2"})
+        Try
+            Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hChouriShiji_1, "clsHPrintChouriShiji_1", "2201", "試験施設A", "20220110", "20220110", "2201", "試験常食", "0", "基本", "1", "False")
+            Assert.Contains("Page1!12|3", lstRows)
+            Assert.Contains("Page1!　試験米||||||||||||80|||1200|||||||||||||||", lstRows)
+        Finally
+            db.fncDbExec({"INSERT INTO M_入所者区分 (入所者区分, 入所者区分名, 入所者区分略称, 職員フラグ) SELECT 3, '入所者区分3', '区分3', 0 UNION ALL SELECT 4, '入所者区分4', '区分4', 0 UNION ALL SELECT 5, '入所者区分5', '区分5', 0"})
+        End Try
+    End Sub
+
 End Class
