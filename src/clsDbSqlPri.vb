@@ -3066,6 +3066,8 @@ Partial Public Class clsDbSqlPri
             Case clsEnum.e_data_kind.p_Print141
                 ' History changes of one day with the resident and master names; JR is T_個人履歴.
                 strRet = "SELECT JR.*, JJ.個人ID [個人情報_個人ID], JJ.氏名, JS.処理名, JS.処理種別, MJ.時間区分名 " + Environment.NewLine
+                '並べ替え用：個人コード・氏名の読み・部屋の表示順
+                strRet += ", JJ.個人コード [個人情報_個人コード], JJ.フリガナ, CASE WHEN TH.部屋番号 IS NULL THEN 0 ELSE TH.表示順 END [出力順] " + Environment.NewLine
                 strRet += ", CASE WHEN SY.食種区分 IS NULL THEN '' ELSE SY.食種名 END [食種名] " + Environment.NewLine
                 strRet += ", CASE WHEN TK.調理形状番号 IS NULL THEN '' ELSE TK.調理形状名 END [調理形状名] " + Environment.NewLine
                 strRet += ", CASE WHEN NY.入所者区分 IS NULL THEN '' ELSE NY.入所者区分名 END [入所者区分名] " + Environment.NewLine
@@ -3078,9 +3080,16 @@ Partial Public Class clsDbSqlPri
                 strRet += ", CASE WHEN DNRS.料理名 IS NULL THEN '' ELSE DNRS.料理名 END [主食夕] " + Environment.NewLine
                 strRet += ", CASE JR.献立枝番 WHEN 0 THEN '基本ﾒﾆｭｰ' WHEN 1 THEN '選択１' WHEN 2 THEN '選択２' WHEN 3 THEN '選択３' WHEN 4 THEN '選択４' END [選択メニュー] " + Environment.NewLine
                 strRet += ", CASE JR.身体活動レベル WHEN 0 THEN '' WHEN 1 THEN '低い' WHEN 2 THEN '普通' WHEN 3 THEN '高い' END [身体活動レベル名] " + Environment.NewLine
+                'アレルギー項目コード1～6の名称
+                For intAlr As Integer = 1 To 6
+                    strRet += String.Format(", CASE WHEN AK{0}.アレルギー項目コード IS NULL THEN '' ELSE AK{0}.アレルギー項目名 END [アレルギー項目名{0}] ", intAlr) + Environment.NewLine
+                Next
                 strRet += "FROM T_個人履歴 JR " + Environment.NewLine
                 strRet += "INNER JOIN M_個人情報 JJ ON JJ.施設番号 = JR.施設番号 AND JJ.個人コード = JR.個人コード " + Environment.NewLine
                 strRet += "INNER JOIN M_個人処理区分 JS ON JS.個人処理区分 = JR.個人処理区分 " + Environment.NewLine
+                For intAlr As Integer = 1 To 6
+                    strRet += String.Format("LEFT JOIN M_アレルギー項目 AK{0} ON AK{0}.アレルギー項目コード = JR.アレルギー項目コード{0} ", intAlr) + Environment.NewLine
+                Next
                 strRet += "INNER JOIN M_時間区分 MJ ON MJ.時間区分 = JR.時間区分 " + Environment.NewLine
                 strRet += "LEFT JOIN M_食種 SY ON SY.食種区分 = JR.食種区分 " + Environment.NewLine
                 strRet += "LEFT JOIN M_調理形状 TK ON TK.調理形状番号 = JR.調理形状番号 " + Environment.NewLine
@@ -3311,8 +3320,8 @@ Partial Public Class clsDbSqlPri
                 ' each). Flags: the date range after 献立日, the dish table, the food table.
                 strRet = "SELECT KR.施設番号, KR.献立日, KR.時間区分, KR.食種区分, KR.献立枝番, KR.料理番号, KR.料理名, JKN.時間区分名正式, SM.呼び名, SM.糖尿区分 " + Environment.NewLine
                 strRet += ", ROUND(KS.一人分量g1, 2) [ROUND一人分量g1], ROUND(KS.一人分量g1, 1) [ROUND一人分量g1表] " + Environment.NewLine
-                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01 * {4}, 0) [ROUNDエネルギーkcal] " + Environment.NewLine
-                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01 * {4} / 80, 1) [ROUNDエネルギーkcal表] " + Environment.NewLine
+                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01, 0) [ROUNDエネルギーkcal] " + Environment.NewLine
+                strRet += ", ROUND(CASE WHEN SS.栄養価1 IS NULL THEN 0 ELSE SS.栄養価1 END * KS.一人分量g1 * 0.01 / 80, 1) [ROUNDエネルギーkcal表] " + Environment.NewLine
                 strRet += ", CASE WHEN EXISTS(SELECT MA.アレルギー項目コード FROM M_アレルギー食品 MA INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード = MA.アレルギー項目コード AND AK.表示フラグ = 1 " + Environment.NewLine
                 strRet += "  WHERE KS.食品群 = MA.食品群 AND KS.食品コード = MA.食品コード AND KS.食品枝番 = MA.食品枝番) THEN '1' ELSE '0' END [アレルギーフラグ] " + Environment.NewLine
                 strRet += ", CASE WHEN EXISTS(SELECT MA.アレルギー項目コード FROM M_複合食品 FS INNER JOIN M_アレルギー食品 MA ON MA.食品群 = FS.構成食品群 AND MA.食品コード = FS.構成食品コード AND MA.食品枝番 = FS.構成食品枝番 " + Environment.NewLine
@@ -3323,7 +3332,7 @@ Partial Public Class clsDbSqlPri
                 strRet += "LEFT JOIN M_食品成分 SS ON SS.食品成分群 = SM.食品成分群 AND SS.食品成分コード = SM.食品成分コード AND SS.食品成分枝番 = SM.食品成分枝番 " + Environment.NewLine
                 strRet += "LEFT JOIN M_時間区分 JKN ON JKN.時間区分 = KR.時間区分 " + Environment.NewLine
                 strRet += "{0} AND KR.献立日 {1} AND KS.個付番号 = 0 ORDER BY KR.献立日, KR.時間区分, KR.料理番号, KS.料理内表示番号, KS.連番" + Environment.NewLine
-                strRet = String.Format(strRet, strpub_Where, strArrFlg(0), strArrFlg(1).Trim, strArrFlg(2).Trim, Val(clsShard.pub_strKj))
+                strRet = String.Format(strRet, strpub_Where, strArrFlg(0), strArrFlg(1).Trim, strArrFlg(2).Trim)
 
             Case clsEnum.e_data_kind.p_Print137
                 ' One resident's planned foods from the day work table (WK), with the staple dish
@@ -3333,6 +3342,7 @@ Partial Public Class clsDbSqlPri
                 strRet += ", KS.食品群, KS.食品コード, KS.食品枝番, KS.一人分量1 [一人分量], KS.一人分量g1 [一人分量g], KS.一人分量単位, " + fncTaniCase("KS.一人分量単位", "単位", "''") + " [一人分量単位名] " + Environment.NewLine
                 strRet += ", JKN.時間区分略称, JKN.時間区分名正式, ED.献立枝番名, SKS.食種名, SKS.食種略称, CASE WHEN RM.料理名 IS NULL THEN '' ELSE RM.料理名 END [主食料理名] " + Environment.NewLine
                 For intNo As Integer = 1 To 6
+                    strRet += ", WK.アレルギー項目コード" & intNo & " " + Environment.NewLine
                     strRet += ", CASE WHEN EXISTS(SELECT MA.食品群 FROM M_アレルギー食品 MA WHERE MA.アレルギー項目コード = WK.アレルギー項目コード" & intNo & " AND ((MA.食品群 = KS.食品群 AND MA.食品コード = KS.食品コード AND MA.食品枝番 = KS.食品枝番) " + Environment.NewLine
                     strRet += "  OR EXISTS(SELECT FS.食品群 FROM M_複合食品 FS WHERE FS.食品群 = KS.食品群 AND FS.食品コード = KS.食品コード AND FS.食品枝番 = KS.食品枝番 AND FS.構成食品群 = MA.食品群 AND FS.構成食品コード = MA.食品コード AND FS.構成食品枝番 = MA.食品枝番))) THEN 1 ELSE 0 END [アレルギー有無" & intNo & "] " + Environment.NewLine
                 Next

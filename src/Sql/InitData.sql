@@ -118,3 +118,8 @@ GO
 -- M_食数設定区分: the one setting kind of a school's head counts (clsCommon.fncGetShs reads the grades through it).
 INSERT INTO M_食数設定区分 (設定区分, 設定区分名, 職員フラグ) VALUES (1, '児童生徒', 0)
 GO
+-- M_入所者区分: the five resident classes the meal counts (食数1～5) and the facility residents (入所者1～5) are kept in.
+INSERT INTO M_入所者区分 (入所者区分, 入所者区分名, 入所者区分略称, 職員フラグ)
+SELECT 1, '入所者区分1', '区分1', 0 UNION ALL SELECT 2, '入所者区分2', '区分2', 0 UNION ALL SELECT 3, '入所者区分3', '区分3', 0
+UNION ALL SELECT 4, '入所者区分4', '区分4', 0 UNION ALL SELECT 5, '入所者区分5', '区分5', 0
+GO
