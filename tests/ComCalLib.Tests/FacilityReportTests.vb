@@ -96,16 +96,15 @@ Public Class FacilityReportTests
     End Sub
 
     ''' <summary>栄養価マスタが帳票の栄養価番号（clsEnum.e_eiyo_no）を全て持つこと：issue 18 の M_栄養価の番号付けを待つ</summary>
-    Private Const pri_conSkipSeed As String = "issue 18 の M_栄養価（clsEnum.e_eiyo_no の番号）と栄養価51～56の列が入ってから"
 
-    <Fact(Skip:=pri_conSkipSeed)>
+    <Fact>
     Public Sub PfcGraphNamesEveryNutrient()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hPfcGraph, "clsHPrintPFCGraph", "2201", "試験施設A", "20220110", "20220111", "2201", "試験常食", "0", "基本", "yotei", "予定")
         Assert.Contains("Page1!たんぱく質|g|65.0|||8.1|||12.5", lstRows)
         Assert.DoesNotContain(lstRows, Function(s) s.StartsWith("Page1!||"))
     End Sub
 
-    <Fact(Skip:=pri_conSkipSeed)>
+    <Fact>
     Public Sub NutritionReportPrintsEveryNutrient()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hTokuteiEiyouHoukoku, "clsHPrintTokuteiEiyouHoukoku", "2201", "試験施設A", "20220110", "20220111", "2201", "試験常食", "0", "基本", "yotei", "予定", "22", "試験構成", "0", "", "True")
         Assert.Contains("Page3!65.0|||||4.8||||7.4|0|||0||0", lstRows)
