@@ -160,7 +160,7 @@ Public Class clsDbSqlJsk
                 ' Rows with 個付フラグ=1 count their grams only for the 個付番号 set on class 1 of the
                 ' facility's 基準学年. Rows with other 個付番号 contribute 0 to the sums. If that
                 ' class row is missing, all such rows contribute 0.
-                strSql = strSql & "         , CASE WHEN KS.個付フラグ=0 OR (KS.個付フラグ=1 AND KS.個付番号=GC.個付番号) THEN 一人分量g1 ELSE 0 END [一人分量g1] "
+                strSql = strSql & "         , CASE WHEN KS.個付フラグ=0 OR (KS.個付フラグ=1 AND KS.個付番号=GC.個付番号) THEN KS.一人分量g1 ELSE 0 END [一人分量g1] "
                 strSql = strSql & "         , SS.* "
                 strSql = strSql & "     FROM {1} KS "
                 strSql = strSql & "     INNER JOIN M_施設 MS ON MS.施設番号=KS.施設番号 "

@@ -453,6 +453,10 @@ Public Class clsDbSqlKon
                     strReturnSql = Me.fncGetSqlSisetu(prm_data_kind, strSelect, strWhereArray, strTblNm, strFlg, strWhere)
                     Exit Select
                 End If
+                If prm_data_kind = clsEnum.e_data_kind.k_kon2 Then
+                    '料理別栄養価合計(予定) k_jsk2(実績)と同じSQLを予定テーブル(Tbl:料理<TAB>食品)で作る（予定料理に残食率はない）
+                    strReturnSql = New clsDbSqlJsk().fncGetSqlString(clsEnum.e_data_kind.k_jsk2, prm_strSelect, prm_strWhere.Replace("T_献立予定", "T_献立実績"), prm_strTblNm, prm_strFlg).Replace("KR2.残食率", "0 [残食率]")
+                End If
         End Select
         Return strReturnSql
     End Function
