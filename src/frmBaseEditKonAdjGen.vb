@@ -105,7 +105,7 @@ Public Class frmBaseEditKonAdjGen
             End If
             ' Fills prmkey for the list form with draft number, date and branch, and leaves the
             ' menu number open.
-            prmkey.subSetKey(uscKonGenNo.Prp_SelectedValue, Nothing, uscDate.Prp_FromDate.ToString("yyyyMMdd"), Nothing, Nothing, uscEdaCmb.Prp_SelectedValue, Nothing)
+            prmkey.subSetKey(pro_srtPrmkey.kon_gen_no, Nothing, uscDate.Prp_FromDate.ToString("yyyyMMdd"), Nothing, Nothing, uscEdaCmb.Prp_SelectedValue, Nothing)
         Catch ex As clsShard.ThrowException
             Call ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, pro_strGmnNm, ex.Message, MessageBoxIcon.Error, ex.strBiko)
         Catch ex As Exception
@@ -403,14 +403,14 @@ Public Class frmBaseEditKonAdjGen
                         Dim clsPrintPFCGraph As New clsPrintPFCGraph_Gen(Me, e_syokki_ser_cd.gen_pfc, e_youshi.a4, pro_srtPrmkey, pro_clsDb)
                         '    条件設定
 
-                        clsPrintPFCGraph.subSetCondition(uscKonGenNo.Prp_SelectedValue, "", intKeyNo, "", pro_srtPrmkey.eda, uscEdaCmb.fncGetSelectedText, pro_srtPrmkey.kon_day.Substring(0, 6), uscKonNo.Prp_Text)
+                        clsPrintPFCGraph.subSetCondition(pro_srtPrmkey.kon_gen_no, "", intKeyNo, "", pro_srtPrmkey.eda, uscEdaCmb.fncGetSelectedText, pro_srtPrmkey.kon_day.Substring(0, 6), uscKonNo.Prp_Text)
                         clsPrintPFCGraph.subPreviewMain()
                     Else
                         pro_srtPrmkey.gmn_prt_no = e_gmn_prt_no.p_KouseiGraph
 
                         Dim clsPrintShnKsiGraph As New clsPrintShnKsiGraph_Gen(Me, e_syokki_ser_cd.gen_pfc, e_youshi.a4, pro_srtPrmkey, pro_clsDb)
 
-                        clsPrintShnKsiGraph.subSetCondition(uscKonGenNo.Prp_SelectedValue, "", intKeyNo, "", pro_srtPrmkey.eda, uscEdaCmb.fncGetSelectedText, pro_srtPrmkey.kon_day.Substring(0, 6), uscKonNo.Prp_Text)
+                        clsPrintShnKsiGraph.subSetCondition(pro_srtPrmkey.kon_gen_no, "", intKeyNo, "", pro_srtPrmkey.eda, uscEdaCmb.fncGetSelectedText, pro_srtPrmkey.kon_day.Substring(0, 6), uscKonNo.Prp_Text)
                         clsPrintShnKsiGraph.subPreviewMain()
                     End If
 

@@ -132,6 +132,26 @@ Namespace System.Data.SqlServerCe
             SelectCommand = prm_cmd
         End Sub
 
+        ''' <summary>
+        '''     式の列（宣言型の無い列）は SQLite が先頭行の値で型を決めるため、後の行の小数が切れます。
+        '''     空の表には列を読み取り順に先に作り、数値の式の列は Decimal（SQL Server の money/numeric）にします。</summary>
+        Protected Overrides Function Fill(ByVal dataTables() As DataTable, ByVal dataReader As IDataReader, ByVal startRecord As Integer, ByVal maxRecords As Integer) As Integer
+            If dataTables.Length = 1 AndAlso dataTables(0).Columns.Count = 0 Then
+                For i As Integer = 0 To dataReader.FieldCount - 1
+                    Dim typ As Type = dataReader.GetFieldType(i)
+                    If dataReader.GetDataTypeName(i) = "" AndAlso (typ Is GetType(Long) OrElse typ Is GetType(Double)) Then typ = GetType(Decimal)
+                    '同じ名前の列は Fill と同じく 名前1, 名前2 … とする
+                    Dim strName As String = dataReader.GetName(i)
+                    Dim intNo As Integer = 0
+                    While dataTables(0).Columns.Contains(If(intNo = 0, strName, strName & intNo))
+                        intNo += 1
+                    End While
+                    dataTables(0).Columns.Add(If(intNo = 0, strName, strName & intNo), typ)
+                Next
+            End If
+            Return MyBase.Fill(dataTables, dataReader, startRecord, maxRecords)
+        End Function
+
     End Class
 
     ''' <summary>

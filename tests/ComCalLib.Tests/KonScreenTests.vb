@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -5,22 +6,77 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class KonScreenTests
 
+    ''' <summary>表示されたメッセージ（本文）とプレビューの表のセル</summary>
+    Private pri_msgs As New List(Of String)
+
+    ''' <summary>メッセージには先頭のボタンで答え、プレビューはセルを読んで閉じる</summary>
+    Private Sub subAnswer(sender As Object, e As EventArgs)
+        Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
+                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
+                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            ElseIf TypeOf frm Is frmBasePreview AndAlso frm.Visible Then
+                For Each grd In fncAll(frm).OfType(Of DataGridView)()
+                    pri_msgs.AddRange(From r As DataGridViewRow In grd.Rows Select String.Join("|", From c As DataGridViewCell In r.Cells Select CStr(c.Value)))
+                Next
+                frm.Close()
+            End If
+        Next
+    End Sub
+
+    Private Shared Function fncAll(ByVal prm_ctl As Control) As IEnumerable(Of Control)
+        Return prm_ctl.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(fncAll(c)))
+    End Function
+
     ''' <summary>施設・食品（栄養価付き）と予定・実績献立（20160410 昼 食種1 枝番1）を入れる</summary>
     Private Shared Sub subLoadMenu()
         Dim db As New clsDbMain
         Dim lst As New List(Of String) From {
             "DELETE FROM M_施設 WHERE 施設番号 = 1601", "INSERT INTO M_施設 (施設番号, 施設名) VALUES (1601, '十六小学校')",
+            "DELETE FROM M_食種 WHERE 食種区分 = 16", "INSERT INTO M_食種 (食種区分, 食種名, 食種番号) VALUES (16, '十六食', 16)",
+            "DELETE FROM M_献立枝番 WHERE 献立枝番 = 16", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (16, '十六枝')",
             "DELETE FROM M_食品 WHERE 食品群 = 16", "DELETE FROM M_食品成分 WHERE 食品成分群 = 16",
             "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (16, 1601, '', 16, 1601, '十六米', 'g', 1, 0.4)",
-            "INSERT INTO M_食品成分 (食品成分群, 食品成分コード, 食品成分枝番, 食品名, 栄養価1, 栄養価2, 栄養価3, 栄養価4) VALUES (16, 1601, '', '十六米', 350, 6, 1, 77)"}
+            "INSERT INTO M_食品成分 (食品成分群, 食品成分コード, 食品成分枝番, 食品名, 栄養価1, 栄養価3, 栄養価7, 栄養価11) VALUES (16, 1601, '', '十六米', 350, 6, 1, 77)"}
         For Each strKind In {"予定", "実績"}
             lst.AddRange({"DELETE FROM T_献立" & strKind & " WHERE 施設番号 = 1601", "DELETE FROM T_献立" & strKind & "料理 WHERE 施設番号 = 1601", "DELETE FROM T_献立" & strKind & "食品 WHERE 施設番号 = 1601",
-                          "INSERT INTO T_献立" & strKind & " (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (1601, 2, 1, 1, '20160410', 1)",
-                          "INSERT INTO T_献立" & strKind & "料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (1601, 2, 1, 1, '20160410', 1, 1, '十六ごはん')",
+                          "INSERT INTO T_献立" & strKind & " (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (1601, 2, 16, 16, '20160410', 1)",
+                          "INSERT INTO T_献立" & strKind & "料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (1601, 2, 16, 16, '20160410', 1, 1, '十六ごはん')",
                           "INSERT INTO T_献立" & strKind & "食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 使用量1, 料理内表示番号) " &
-                          "VALUES (1601, 2, 1, 1, '20160410', 1, 0, 1, 16, 1601, '', 1, 1, 80, 80, 8, 1)"})
+                          "VALUES (1601, 2, 16, 16, '20160410', 1, 0, 1, 16, 1601, '', 1, 1, 80, 80, 8, 1)"})
         Next
+        lst.AddRange({"DELETE FROM M_献立原案番号 WHERE 献立原案番号 = 16", "INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES (16, '十六原案')",
+                      "DELETE FROM T_献立基本 WHERE 献立原案番号 = 16", "DELETE FROM T_献立基本料理 WHERE 献立原案番号 = 16", "DELETE FROM T_献立基本食品 WHERE 献立原案番号 = 16",
+                      "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数) VALUES (16, '201604', 2, 16, 16, 5, 1)",
+                      "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名) VALUES (16, '201604', 2, 16, 16, 5, 1, 1, '十六原案ごはん')",
+                      "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) " &
+                      "VALUES (16, '201604', 2, 16, 16, 5, 1, 1, 16, 1601, '', 1, 1, 80, 80, 1)"})
         db.fncDbExec(lst.ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub DraftPfcGraphShowsTheMenu()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subLoadMenu()
+        Dim db As New clsDbMain
+        '原案の画面は先頭の施設の施設区分の基準値と比べる
+        db.fncDbExec({"DELETE FROM M_基準値 WHERE 名称 = '十六基準'", "INSERT INTO M_基準値 (施設番号, 食種区分, 施設区分, 一人分量, P基準値, F基準値, C基準値, 名称, 栄養価1) SELECT TOP 1 0, 0, 施設区分, 500, 15, 25, 60, '十六基準', 650 FROM M_施設 ORDER BY 施設番号",
+                      "INSERT INTO M_施設区分 (施設区分名, 施設区分) SELECT TOP 1 '十六区分', 施設区分 FROM M_施設 WHERE 施設区分 NOT IN (SELECT 施設区分 FROM M_施設区分) ORDER BY 施設番号",
+                      "INSERT INTO M_個付設定 (個付番号, 個付表示名) SELECT 0, '十六個付' WHERE NOT EXISTS (SELECT * FROM M_個付設定)"})
+        key.kon_gen_no = 16 : key.kon_day = "201604" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16" : key.kon_no = 5 : key.kon_kind = clsEnum.e_kon_kind.genan
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjGen)("frmEditKonAdjGen", key)
+            Try
+                ScreenTests.fncFind(Of Button)(frm, "btnPfc").PerformClick()
+                Assert.Contains(pri_msgs, Function(s) s.Contains("|280|"))  'エネルギー 350 kcal/100 g × 80 g
+            Finally
+                frm.Close()
+                db.fncDbExec({"DELETE FROM M_基準値 WHERE 名称 = '十六基準'", "DELETE FROM M_施設区分 WHERE 施設区分名 = '十六区分'", "DELETE FROM M_個付設定 WHERE 個付表示名 = '十六個付'"})
+            End Try
+        End Using
     End Sub
 
     <Fact>
@@ -28,14 +84,36 @@ Public Class KonScreenTests
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         subLoadMenu()
         Dim db As New clsDbMain
-        db.fncDbExec({"INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 表示単位, 小数桁) VALUES (510, 1, 1601, 1, 2, '十六たんぱく', 'g', 1)"})
+        db.fncDbExec({"INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 表示単位, 小数桁) VALUES (510, 1, 1601, 1, 3, '十六たんぱく', 'g', 1)"})
         Try
-            key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_KondatePlanList : key.time_div = 2 : key.shokusyu_kbn = 1
-            Dim rows = ReportTests.fncPrintBook(key, "clsPrintKonPlanList", "1601", "十六小学校", "1", "", "201604")
+            key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_KondatePlanList : key.time_div = 2 : key.shokusyu_kbn = 16
+            Dim rows = ReportTests.fncPrintBook(key, "clsPrintKonPlanList", "1601", "十六小学校", "16", "", "201604")
             '予定献立の栄養価合計（80 g × 6 g/100 g）
             Assert.Contains("Page1!4.8||g", rows)
         Finally
             db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 出力栄養価番号 = 1601"})
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CountTabKeepsTheDecimalRate()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subLoadMenu()
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_食数設定区分 WHERE 設定区分 = 1616", "INSERT INTO M_食数設定区分 (設定区分, 設定区分名) VALUES (1616, '十六')",
+                      "DELETE FROM M_学年クラス WHERE 施設番号 = 1601", "INSERT INTO M_学年クラス (施設番号, 学年番号, クラス番号, 学年名) VALUES (1601, 1, 1, '十六年')",
+                      "DELETE FROM M_換算率 WHERE 施設番号 = 1601", "INSERT INTO M_換算率 (施設番号, 換算率, 食種番号, 学年番号) VALUES (1601, 1.1, 16, 1)",
+                      "DELETE FROM T_食数基本 WHERE 施設番号 = 1601",
+                      "INSERT INTO T_食数基本 (施設番号, 時間区分, 食種区分, 献立枝番, 適応開始日, 学年番号, クラス番号, 設定区分, 曜日区分, 人数, 食種番号) VALUES (1601, 2, 16, 16, '20160401', 1, 1, 1616, 0, 40, 16)"})
+        key.sisetu = "1601" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16" : key.kon_day = "20160410" : key.kon_kind = clsEnum.e_kon_kind.yotei
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjYti)("frmEditKonAdjYti", key)
+        Try
+            '食数タブ：換算率 1.1 と換算人数 40 × 1.1 = 44
+            Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdSsuSet")
+            Dim rows = Enumerable.Range(0, 3).Select(Function(r) String.Join("|", Enumerable.Range(0, 5).Select(Function(c) lst.fncGetText(r, c)))).ToList()
+            Assert.Contains(rows, Function(s) s.Contains("十六年|40|1.10|44.00"))
+        Finally
+            frm.Close()
         End Try
     End Sub
 
