@@ -49,7 +49,8 @@ Partial Public Class frmBaseEditKonAdjJsk
             spdListTotal.subSetListDataInit(1)
 
             pro_EiyokaCnt = pro_clsKonEditJsk.fncAddColEiyoka(False)
-            spdList.subSetFrozonCol(e_col_no.eiyoka_hitori)
+            '料理名までを固定する(この画面の列順では eiyoka_hitori の前に使用量・納品の列が並ぶため)
+            spdList.subSetFrozonCol(e_col_no.kozuke)
             subOvrRead()
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name)

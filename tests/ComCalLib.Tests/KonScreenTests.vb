@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports FarPoint.Win.Spread
 
 ''' <summary>
 ''' 献立画面（原案・予定・実績）のグラフ、栄養価合計、実績使用量、栄養価タブ、食数タブ、献立再利用のテスト（施設 1601、2016年）
@@ -75,6 +76,41 @@ Public Class KonScreenTests
             Finally
                 frm.Close()
                 db.fncDbExec({"DELETE FROM M_基準値 WHERE 名称 = '十六基準'", "DELETE FROM M_施設区分 WHERE 施設区分名 = '十六区分'", "DELETE FROM M_個付設定 WHERE 個付表示名 = '十六個付'"})
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ServedMenuTakesTheActualUseFromItsTab()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subLoadMenu()
+        key.sisetu = "1601" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16" : key.kon_day = "20160410" : key.kon_kind = clsEnum.e_kon_kind.jisseki
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjJsk)("frmEditKonAdjJsk", key)
+            Try
+                '実績使用量入力タブで、実績使用量の欄（8.00）まで横に送ると画面に入る
+                frm.Controls.Find("tabMain", True).OfType(Of TabControl)().First().SelectedIndex = 1
+                Application.DoEvents()
+                Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+                Dim intRow As Integer = Enumerable.Range(0, 4).First(Function(r) lst.fncGetText(r, 13) = "十六米")
+                Dim intCol As Integer = Enumerable.Range(0, 30).First(Function(c) lst.fncGetText(intRow, c) = "8.00" AndAlso Not lst.fncGetCellLock(intRow, c))
+                spd.SetViewportLeftColumn(0, intCol)
+                Dim rect = spd.GetCellRectangle(0, 0, intRow, intCol)
+                Assert.True(Not rect.IsEmpty AndAlso rect.Right <= spd.ClientSize.Width, "cell: " & rect.ToString)
+
+                '8500 g を入れて保存すると、そのまま保存される
+                lst.subSetActiveCell(intRow, intCol)
+                lst.subSetCellEditing(True)
+                spd.EditingControl.Text = "8500"
+                lst.subSetCellEditing(False)
+                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
+                Application.DoEvents()
+                Assert.Equal(8500D, CDec(New clsDbMain().fncGetQueryData("SELECT 使用量1 FROM T_献立実績食品 WHERE 施設番号 = 1601").Rows(0)(0)))
+            Finally
+                frm.Close()
             End Try
         End Using
     End Sub
