@@ -401,6 +401,8 @@ Namespace FarPoint.Win.Spread
 
         Public Property Value As Object
             Get
+                '式のあるセルは計算した値（GetValue と同じ）
+                If pri_is_data Then Return pri_sheet.GetValue(pri_r1, pri_c1)
                 Dim d As CellData = fncFirst()
                 Return If(d Is Nothing, Nothing, d.Value)
             End Get
