@@ -541,7 +541,7 @@ Dim pri_blnLoadFlg As Boolean = True
                 Me.DisplayMember = prm_strDisplayMember
                 ' The bound table must have a KEY1 column to serve as the value member.
                 Me.ValueMember = "KEY1"
-                If prm_strSelectKey.Length > 0 Then SelectedValue = Convert.ChangeType(prm_strSelectKey, dt.Columns("KEY1").DataType)
+                If Len(prm_strSelectKey) > 0 Then SelectedValue = Convert.ChangeType(prm_strSelectKey, dt.Columns("KEY1").DataType)
                 ' If the select key matched no row, or none was given, the first row is
                 ' selected.
                 If IsNothing(Me.SelectedValue) = True Then

@@ -153,4 +153,72 @@ Public Class KonScreenTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub NutrientTabShowsTheMenuTotals()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subLoadMenu()
+        Dim db As New clsDbMain
+        '栄養価列（101）と主要栄養価（100）にエネルギー
+        db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 出力栄養価番号 = 1602",
+                      "INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (101, 1, 1602, 1, 1, 'エネ', 'エネ', 'kcal', 0)",
+                      "INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (100, 1, 1602, 1, 1, 'エネ', 'エネ', 'kcal', 0)"})
+        key.kon_gen_no = 16 : key.kon_day = "201604" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16" : key.kon_no = 5 : key.kon_kind = clsEnum.e_kon_kind.genan
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjGen)("frmEditKonAdjGen", key)
+        Try
+            'No の欄の数字はスピンボタンの下に隠れない
+            Dim nud = fncAll(frm.Controls.Find("uscKonNo", True)(0)).OfType(Of NumericUpDown)().First()
+            Assert.Equal("5", nud.Text)
+            Assert.True(nud.Controls(1).Right <= nud.Controls(0).Left)
+
+            '栄養価タブ：合計行（一覧のすぐ下、画面の中）と主要栄養価に 280 kcal
+            frm.Controls.Find("tabMain", True).OfType(Of TabControl)().First().SelectedIndex = 1
+            Application.DoEvents()
+            Dim tot = frm.Controls.Find("spdListTotal", True).OfType(Of uscComList)().First()
+            Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+            Dim rctTot = frm.RectangleToClient(tot.RectangleToScreen(tot.ClientRectangle))
+            Assert.Equal({"80", "280"}, {tot.fncGetText(0, 0), tot.fncGetText(0, 1)})
+            Assert.InRange(rctTot.Top, frm.RectangleToClient(lst.RectangleToScreen(lst.ClientRectangle)).Bottom - 1, frm.ClientSize.Height - rctTot.Height)
+            Assert.Equal("280", frm.Controls.Find("lblEiyoVal1", True)(0).Text)
+        Finally
+            frm.Close()
+            db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 出力栄養価番号 = 1602"})
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DraftScreenReusesAServedOrPlannedMenu()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subLoadMenu()
+        key.kon_gen_no = 16 : key.kon_day = "201604" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16" : key.kon_no = 5 : key.kon_kind = clsEnum.e_kon_kind.genan
+        Dim strFirst As String = ""
+        '献立一覧は先頭の施設で開く。利用者は十六小学校を選び、先頭の献立を選ぶ
+        Dim subPick As EventHandler =
+            Sub(sender, e)
+                For Each f In Application.OpenForms.OfType(Of frmBaseListSelKon)().Where(Function(x) x.Visible).ToList()
+                    Dim cmb = fncAll(f.Controls.Find("uscSisetuCmb", True)(0)).OfType(Of ComboBox)().First()
+                    strFirst = cmb.Text
+                    cmb.SelectedIndex = Enumerable.Range(0, cmb.Items.Count).First(Function(i) cmb.GetItemText(cmb.Items(i)).Contains("十六小学校"))
+                    GetType(frmBaseListSelOrg).GetMethod("subOvrListSelMain", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {0})
+                Next
+            End Sub
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, subPick
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjGen)("frmEditKonAdjGen", key)
+            Try
+                'ファイル > 献立再利用 > 実施献立
+                Dim tls = frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First()
+                tls.Items.OfType(Of ToolStripDropDownItem)().SelectMany(Function(i) i.DropDownItems.Cast(Of ToolStripItem)()).First(Function(i) CStr(i.Tag) = "181").PerformClick()
+                Application.DoEvents()
+                Assert.Empty(pri_msgs)
+                Assert.Contains(New clsDbMain().fncGetQueryData("SELECT TOP 1 施設名 FROM M_施設 ORDER BY 施設番号").Rows(0)(0).ToString, strFirst)
+                Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                Assert.Equal({"十六ごはん", "十六米"}, {lst.fncGetText(1, 13), lst.fncGetText(2, 13).Trim})
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
 End Class
