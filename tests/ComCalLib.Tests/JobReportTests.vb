@@ -25,6 +25,9 @@ Public Class JobReportTests
     <InlineData("clsPrintEiyoList_Y", "p_EiyouListY", "20;二十小学校;20;二十枝;202004;202103;jisseki;実施;no", "!6|2|612")>
     <InlineData("clsPrintPFCGraph", "p_PfcGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "エネルギー|kcal|650|||496|||76.3;たんぱく質|g|25.0|||12.9|||51.6")>
     <InlineData("clsPrintGakkouEiyouHoukoku2_1", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;1", "0|0|0|0|650|478|73.5")>
+    <InlineData("clsPrintGekkanKon", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;False", "予定献立|二十小学校;1日|2日;試験ミルク|試験ミルク")>
+    <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "20;二十小学校;20;二十枝;20200601;20200602", "1日 (月)|2日 (火);    試験牛乳|206g|206|    試験牛乳|206g|206")>
+    <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "20;二十小学校;20;二十枝;202006", "1|月|試験ごはん|試験ミルク;2|火|試験ごはん|試験ミルク")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         ReportTests.subLoadData()
