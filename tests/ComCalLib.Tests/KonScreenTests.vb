@@ -62,7 +62,7 @@ Public Class KonScreenTests
         subLoadMenu()
         Dim db As New clsDbMain
         '原案の画面は先頭の施設の施設区分の基準値と比べる
-        db.fncDbExec({"DELETE FROM M_基準値 WHERE 名称 = '十六基準'", "INSERT INTO M_基準値 (施設番号, 食種区分, 施設区分, 一人分量, P基準値, F基準値, C基準値, 名称, 栄養価1) SELECT TOP 1 0, 0, 施設区分, 500, 15, 25, 60, '十六基準', 650 FROM M_施設 ORDER BY 施設番号",
+        db.fncDbExec({"DELETE FROM M_基準値 WHERE 名称 = '十六基準'", "INSERT INTO M_基準値 (施設番号, 食種区分, 施設区分, 一人分量, P基準値, F基準値, C基準値, 名称, 栄養価1) SELECT TOP 1 0, 0, S.施設区分, 500, 15, 25, 60, '十六基準', 650 FROM M_施設 S WHERE NOT EXISTS (SELECT * FROM M_基準値 B WHERE B.施設番号 = 0 AND B.食種区分 = 0 AND B.棟番号 = 0 AND B.施設区分 = S.施設区分) ORDER BY S.施設番号",
                       "INSERT INTO M_施設区分 (施設区分名, 施設区分) SELECT TOP 1 '十六区分', 施設区分 FROM M_施設 WHERE 施設区分 NOT IN (SELECT 施設区分 FROM M_施設区分) ORDER BY 施設番号",
                       "INSERT INTO M_個付設定 (個付番号, 個付表示名) SELECT 0, '十六個付' WHERE NOT EXISTS (SELECT * FROM M_個付設定)"})
         key.kon_gen_no = 16 : key.kon_day = "201604" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16" : key.kon_no = 5 : key.kon_kind = clsEnum.e_kon_kind.genan
