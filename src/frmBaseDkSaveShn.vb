@@ -1,4 +1,4 @@
-Option Strict On
+﻿Option Strict On
 Option Explicit On
 
 Imports ComCalLib.clsShard
@@ -338,9 +338,10 @@ Public Class frmBaseDkSaveShn
             ' Padding must match the SQL side: group 1, code 23 gives '001023', then the branch
             ' text. PadLeft never truncates, so group or code must stay within three digits for
             ' the keys to line up.
+            ' 開始側の枝番 "_"（枝番なし）は最も小さい枝番なので、開始キーには付けない（枝番が空の食品も範囲に入る）
             Dim strStartKey As String = Me.uscShnCode.Prp_FromGunValue.ToString.PadLeft(3, "0"c) &
                         Me.uscShnCode.Prp_FromCodeValue.ToString.PadLeft(3, "0"c) &
-                        Me.uscShnCode.Prp_FromEdaValue.ToString.Replace("'", "''")
+                        Me.uscShnCode.Prp_FromEdaValue.ToString.Replace("'", "''").Replace("_", "")
             Dim strEndKey As String = Me.uscShnCode.Prp_ToGunValue.ToString.PadLeft(3, "0"c) &
                         Me.uscShnCode.Prp_ToCodeValue.ToString.PadLeft(3, "0"c) &
                         Me.uscShnCode.Prp_ToEdaValue.ToString.Replace("'", "''")

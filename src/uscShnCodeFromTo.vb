@@ -1,4 +1,4 @@
-Public Class uscShnCodeFromTo
+﻿Public Class uscShnCodeFromTo
     Inherits ComCalLib.uscBaseOrg
     '***********************************************************
     '   機能               : 食品コードFrom-To(2013年仕様用)処理を行うクラス
@@ -367,9 +367,10 @@ Public Class uscShnCodeFromTo
     System.ComponentModel.DefaultValue(pri_ToShnEda)> _
     Public Property Prp_ToEdaValue() As String
         Get
-            ' Reading this property fills an empty or blank branch box with "_".
+            ' Reading this property fills an empty or blank branch box with "z", the To side's
+            ' highest branch, so that the To food's every branch stays in the range.
             If uscTo.txtEda.Text.Trim = "" Then
-                uscTo.txtEda.Text = pri_FromShnEda
+                uscTo.txtEda.Text = pri_ToShnEda
             End If
             Return uscTo.txtEda.Text
         End Get

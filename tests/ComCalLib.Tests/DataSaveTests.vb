@@ -115,4 +115,33 @@ Public Class DataSaveTests
         Assert.Equal(1, db.fncGetQueryData("SELECT * FROM M_食品 WHERE 食品群 = 18 AND 食品コード = 951").Rows.Count)
     End Sub
 
+    ''' <summary>食品コード範囲の保存は両端の食品を含む（開始側は枝番なし、終了側は枝番が空の欄）</summary>
+    <Fact>
+    Public Sub FoodRangeSaveHoldsBothEndFoods()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        key.db_version = New clsCommon().fncGetNowVersion(clsEnum.e_now_ver_kind.db, clsShard.pub_CnStr)
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_食品 WHERE 食品群 = 19",
+                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 呼び名) VALUES (19, 191, '', '範囲開始食品')",
+                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 呼び名) VALUES (19, 192, 'a', '範囲終了食品')"})
+        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "dksave" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(strDir)
+
+        Dim frmSave = ScreenTests.fncOpen(Of frmBaseDkSaveShn)("frmDkSaveShn", key)
+        Try
+            ScreenTests.fncFind(Of uscComText)(frmSave, "uscSavePlace").Prp_Text = strDir
+            Dim usc = ScreenTests.fncFind(Of uscShnCodeFromTo)(frmSave, "uscShnCode")
+            usc.Prp_FromGunValue = 19 : usc.Prp_FromCodeValue = 191
+            usc.Prp_ToGunValue = 19 : usc.Prp_ToCodeValue = 192 : usc.Prp_ToEdaValue = ""
+            subClick(frmSave, "btnExec")
+        Finally
+            frmSave.Close()
+        End Try
+        Dim strFiles() As String = IO.Directory.GetFiles(strDir, "*.calshn")
+        Assert.True(strFiles.Length = 1, String.Join(" / ", pri_msgs))
+        Dim strCn As String = db.fncGetConStr(clsEnum.e_db_kind.sqlcpt, strFiles(0), clsShard.pub_PkgInfo.pkg_db_password)
+        Dim rows = db.fncGetQueryData("SELECT 食品コード FROM M_食品 WHERE 食品群 = 19 ORDER BY 食品コード", strCn, clsEnum.e_db_kind.sqlcpt).Rows
+        Assert.Equal("191 192", String.Join(" ", rows.Cast(Of DataRow).Select(Function(r) r(0).ToString)))
+    End Sub
+
 End Class
