@@ -660,4 +660,24 @@ Public Class frmBaseOrg
     End Function
 #End Region
 
+    ''' <summary>デザイナーが設定した自動スケールの基準（文字の大きさ）</summary>
+    Private pri_szfAutoScale As System.Drawing.SizeF
+    ''' <summary>
+    ''' 自動スケールの基準。Mono は継承の段ごとのデザイナーがこれを設定し直すたびに、前の段で拡大済みの
+    ''' コントロールまで拡大し直す（段が深い画面ほど下にずれる）。ここで受け取り、読込時に一度だけ拡大する。
+    ''' </summary>
+    Public Shadows Property AutoScaleDimensions As System.Drawing.SizeF
+        Get
+            Return pri_szfAutoScale
+        End Get
+        Set(ByVal value As System.Drawing.SizeF)
+            pri_szfAutoScale = value
+        End Set
+    End Property
+
+    Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.AutoScaleDimensions = pri_szfAutoScale
+        MyBase.OnLoad(e)
+    End Sub
+
 End Class

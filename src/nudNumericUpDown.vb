@@ -28,6 +28,15 @@ Public Class nudNumericUpDown
         Prp_SelectedEvent = True
 
         Me.ContextMenuStrip = New ContextMenuStrip
+
+        ' Mono の NumericUpDown は入力欄（Controls(1)）を上下ボタン（Controls(0)）の下まで広げるので、右寄せの数字の
+        ' 右端がボタンに隠れる（年の欄が「20」だけになる）。入力欄は OnLayout でボタンの左までに置く。
+        Me.Controls(1).Dock = DockStyle.None
+    End Sub
+
+    Protected Overrides Sub OnLayout(ByVal e As System.Windows.Forms.LayoutEventArgs)
+        MyBase.OnLayout(e)
+        Me.Controls(1).SetBounds(0, 0, Me.Controls(0).Left, 0, BoundsSpecified.Location Or BoundsSpecified.Width)
     End Sub
 
     Private Sub subEnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.EnabledChanged
