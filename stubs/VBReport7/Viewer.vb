@@ -86,12 +86,22 @@ Namespace AdvanceSoftware.VBReport7
                 For Each row As IRow In sh
                     intCols = Math.Max(intCols, row.LastCellNum)
                 Next
+                'シートの画像（グラフなど）：表はその範囲まで広げ、表の上にアンカーのセル範囲いっぱいに描く
+                Dim pics As New List(Of KeyValuePair(Of IClientAnchor, System.Drawing.Image))
+                Dim pat As HSSFPatriarch = TryCast(sh.DrawingPatriarch, HSSFPatriarch)
+                If pat IsNot Nothing Then
+                    For Each pic As HSSFPicture In pat.Children.OfType(Of HSSFPicture)()
+                        pics.Add(New KeyValuePair(Of IClientAnchor, System.Drawing.Image)(pic.ClientAnchor, System.Drawing.Image.FromStream(New MemoryStream(pic.PictureData.Data))))
+                        intCols = Math.Max(intCols, pic.ClientAnchor.Col2 + 1)
+                    Next
+                End If
+                Dim intRows As Integer = pics.Select(Function(kv) kv.Key.Row2).Concat({sh.LastRowNum}).Max()
                 For c As Integer = 0 To intCols - 1
                     Dim col As New DataGridViewTextBoxColumn With {.HeaderText = NPOI.SS.Util.CellReference.ConvertNumToColString(c), .SortMode = DataGridViewColumnSortMode.NotSortable}
                     col.Width = Math.Max(20, CInt(sh.GetColumnWidth(c) / 256.0 * 8))
                     grd.Columns.Add(col)
                 Next
-                For r As Integer = 0 To If(intCols = 0, -1, sh.LastRowNum)
+                For r As Integer = 0 To If(intCols = 0, -1, intRows)
                     Dim vals(intCols - 1) As Object
                     Dim row As IRow = sh.GetRow(r)
                     If row IsNot Nothing Then
@@ -105,11 +115,32 @@ Namespace AdvanceSoftware.VBReport7
                     End If
                     grd.Rows(grd.Rows.Add(vals)).HeaderCell.Value = (r + 1).ToString
                 Next
+                AddHandler grd.Paint, Sub(sender, e)
+                                          '見出しの上には描かない
+                                          e.Graphics.SetClip(System.Drawing.Rectangle.FromLTRB(grd.RowHeadersWidth, grd.ColumnHeadersHeight, grd.ClientSize.Width, grd.ClientSize.Height))
+                                          For Each kv In pics
+                                              e.Graphics.DrawImage(kv.Value, System.Drawing.Rectangle.FromLTRB(fncCellX(grd, kv.Key.Col1), fncCellY(grd, kv.Key.Row1), fncCellX(grd, kv.Key.Col2), fncCellY(grd, kv.Key.Row2)))
+                                          Next
+                                      End Sub
                 Dim page As New TabPage(sh.SheetName)
                 page.Controls.Add(grd)
                 pri_tab.TabPages.Add(page)
             Next
         End Sub
+
+        ''' <summary>表の列 prm_intCol の左端（画面上の x）：見えている最初の列の位置から列幅を足し引きする</summary>
+        Private Shared Function fncCellX(ByVal prm_grd As DataGridView, ByVal prm_intCol As Integer) As Integer
+            Dim intFirst As Integer = Enumerable.Range(0, prm_grd.Columns.Count).FirstOrDefault(Function(c) prm_grd.GetColumnDisplayRectangle(c, False).Width > 0)
+            Dim fncSum = Function(a As Integer, b As Integer) prm_grd.Columns.Cast(Of DataGridViewColumn)().Skip(a).Take(Math.Max(0, b - a)).Sum(Function(c) c.Width)
+            Return prm_grd.GetColumnDisplayRectangle(intFirst, False).X + fncSum(intFirst, prm_intCol) - fncSum(prm_intCol, intFirst)
+        End Function
+
+        ''' <summary>表の行 prm_intRow の上端（画面上の y）：見えている最初の行の位置から行の高さを足し引きする</summary>
+        Private Shared Function fncCellY(ByVal prm_grd As DataGridView, ByVal prm_intRow As Integer) As Integer
+            Dim intFirst As Integer = Enumerable.Range(0, prm_grd.Rows.Count).FirstOrDefault(Function(r) prm_grd.GetRowDisplayRectangle(r, False).Height > 0)
+            Dim fncSum = Function(a As Integer, b As Integer) prm_grd.Rows.Cast(Of DataGridViewRow)().Skip(a).Take(Math.Max(0, b - a)).Sum(Function(r) r.Height)
+            Return prm_grd.GetRowDisplayRectangle(intFirst, False).Y + fncSum(intFirst, prm_intRow) - fncSum(prm_intRow, intFirst)
+        End Function
 
     End Class
 
