@@ -1,5 +1,5 @@
 ' Stand-in for the commercial Excel-template report library, over NPOI.
-' The viewer shows a Document's sheets as grids, "prints" it and saves it as .xls. A printer is a
+' The viewer shows a Document's sheets as grids with their pictures, "prints" it and saves it as .xls. A printer is a
 ' device: printing writes the book to a file in the report's temporary folder.
 Imports System.IO
 Imports System.Windows.Forms
