@@ -39,14 +39,6 @@ Public Class nudNumericUpDown
         Me.Controls(1).SetBounds(0, 0, Me.Controls(0).Left, 0, BoundsSpecified.Location Or BoundsSpecified.Width)
     End Sub
 
-    ''' <summary>
-    ''' 文字欄をスピンボタンの左までにする（右寄せの数字がボタンの下に隠れないように）
-    ''' </summary>
-    Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
-        MyBase.OnLayout(e)
-        If Controls.Count > 1 Then Controls(1).Width = Controls(0).Left
-    End Sub
-
     Private Sub subEnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.EnabledChanged
         If Me.Enabled = False Then
             Me.BackColor = Color.WhiteSmoke
