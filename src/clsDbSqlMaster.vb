@@ -84,7 +84,10 @@ Public Class clsDbSqlMaster
                     strFrom = "M_アレルギー食品"
                     strOrder = "食品群, 食品コード, 食品枝番, アレルギー項目コード"
                 Case clsEnum.e_data_kind.m_fukugou          '複合食品(作業テーブル指定可)
-                    strFrom = If(arrTblNm(0).Length > 0, arrTblNm(0) & " M_複合食品", "M_複合食品")
+                    strSel = If(strSel = "*", "M_複合食品.*, SH.呼び名", strSel)
+                    strFrom = If(arrTblNm(0).Length > 0, arrTblNm(0) & " M_複合食品", "M_複合食品") & _
+                              " LEFT JOIN M_食品 SH ON SH.食品群 = M_複合食品.構成食品群 AND SH.食品コード = M_複合食品.構成食品コード AND SH.食品枝番 = M_複合食品.構成食品枝番"
+                    If arrTblNm(0).Length > 0 Then strWhere = strWhere.Replace(arrTblNm(0) & ".", "M_複合食品.")
                     strOrder = "M_複合食品.構成明細番号, M_複合食品.構成食品群, M_複合食品.構成食品コード, M_複合食品.構成食品枝番"
                 Case clsEnum.e_data_kind.m_timekbn          '時間区分
                     strFrom = "M_時間区分"
@@ -130,8 +133,9 @@ Public Class clsDbSqlMaster
                 Case clsEnum.e_data_kind.m_eda              '献立枝番
                     strFrom = "M_献立枝番"
                     strOrder = "献立枝番"
-                Case clsEnum.e_data_kind.m_ryori            '料理
-                    strFrom = "M_料理"
+                Case clsEnum.e_data_kind.m_ryori            '料理(RM:料理)
+                    strFrom = "M_料理 RM"
+                    strWhere = strWhere.Replace("M_料理.", "RM.")
                     strOrder = "食種区分, 調理形態大分類, 調理形態小分類, 料理番号, 代替番号"
                 Case clsEnum.e_data_kind.m_ryo_mei          '料理明細(食品名・アレルギー有無付き)
                     strSel = "RD.*, SH.呼び名, KK.切り方名" & Environment.NewLine & _

@@ -364,6 +364,123 @@ Partial Public Class frmBaseEditShn
         End Try
     End Sub
 
+    '一覧検索で選択された食品を読み込む
+    Private Sub uscShnCode_evtSelected(ByVal prmkey As clsShard.srtPrmKey) Handles uscShnCode.evtSelected
+        Try
+            Me.uscShnCode.Prp_uscGunValue = CInt(prmkey.select_inf(0).ToString)
+            Me.uscShnCode.Prp_uscCodeValue = CInt(prmkey.select_inf(1).ToString)
+            Me.uscShnCode.Prp_uscEdaValue = prmkey.select_inf(2).ToString
+            Me.subOvrReadMain(True)
+        Catch ex As clsShard.ThrowException
+            ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, pro_strGmnNm, ex.Message, MessageBoxIcon.Error, ex.strBiko)
+        Catch ex As Exception
+            Dim exthr As New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name)
+            exthr.subErrMsgDisp(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, pro_strGmnNm, ex.Message, MessageBoxIcon.Error)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
+    '複合食品設定：編集中の食品の構成を複合食品登録画面で設定する（登録で M_複合食品 へ保存）
+    Private Sub btnFukugo_Click(sender As Object, e As EventArgs) Handles btnFukugo.Click
+        Dim srtKey As clsShard.srtPrmKey
+        Try
+            srtKey = pro_srtPrmkey
+            srtKey.shnGun = uscShnCode.Prp_uscGunValue
+            srtKey.shnCode = uscShnCode.Prp_uscCodeValue
+            srtKey.shnEda = uscShnCode.Prp_uscEdaValue
+            srtKey.changed = False
+            srtKey.subSetPrmKey(uscShnNameSyuho.Prp_Text)
+            pro_clsCom.subShowNextForm(Me, "frmEditShnFukugo", srtKey, False, True, True, True)
+            If srtKey.changed Then
+                subSetFukugouLabel(srtKey.shnGun, srtKey.shnCode, srtKey.shnEda)
+                subEditChanged()
+            End If
+        Catch ex As clsShard.ThrowException
+            ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, pro_strGmnNm, ex.Message, MessageBoxIcon.Error, ex.strBiko)
+        Catch ex As Exception
+            Dim exthr As New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name)
+            exthr.subErrMsgDisp(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, pro_strGmnNm, ex.Message, MessageBoxIcon.Error)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
+    'マスタ一覧（業者・産地・支払分類・食品構成・週報分類）から選んだコードと名称を設定する
+    Private Sub btnMas_Click(sender As Object, e As EventArgs) Handles btnGyosya.Click, btnSanchi.Click, btnShiharai.Click, btnShnksi.Click, btnSyuho.Click
+        Dim srtKey As clsShard.srtPrmKey
+        Dim uscCode As uscComNum12
+        Dim lblName As lblLabel
+        Try
+            srtKey = pro_srtPrmkey
+            srtKey.subListPrmClr()
+            If sender Is btnGyosya Then
+                srtKey.gmn_prt_no = clsEnum.e_gmn_prt_no.m_gyousha : uscCode = uscGyosya : lblName = lblGyosya
+            ElseIf sender Is btnSanchi Then
+                srtKey.gmn_prt_no = clsEnum.e_gmn_prt_no.m_sanchi : uscCode = uscSanchi : lblName = lblSanchi
+            ElseIf sender Is btnShiharai Then
+                srtKey.gmn_prt_no = clsEnum.e_gmn_prt_no.m_shiharai : uscCode = uscShiharai : lblName = lblShiharai
+            ElseIf sender Is btnShnksi Then
+                srtKey.gmn_prt_no = clsEnum.e_gmn_prt_no.m_kjkbo : uscCode = uscShnksi : lblName = lblShnksi
+            Else
+                srtKey.gmn_prt_no = clsEnum.e_gmn_prt_no.m_shuuhouBun : uscCode = uscSyuho : lblName = lblSyuho
+            End If
+            pro_clsCom.subShowNextForm(Me, "frmListSelMas", srtKey, False, True, True, True)
+            If srtKey.selected Then
+                uscCode.Prp_Value = CInt(srtKey.select_inf(0))
+                lblName.Text = srtKey.select_inf(1)
+                subEditChanged()
+            End If
+        Catch ex As clsShard.ThrowException
+            ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, pro_strGmnNm, ex.Message, MessageBoxIcon.Error, ex.strBiko)
+        Catch ex As Exception
+            Dim exthr As New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name)
+            exthr.subErrMsgDisp(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, pro_strGmnNm, ex.Message, MessageBoxIcon.Error)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
+    '食品の移動（前へ・次へ）：食品コード順で前後の食品を読み込む
+    Private Sub btnFrontNext_Click(sender As Object, e As EventArgs) Handles btnFront.Click, btnNext.Click
+        Dim drNew As DataRow = Nothing
+        Dim intCmp As Integer
+        Try
+            '編集中の場合確認処理
+            If pro_blnEditFlg = True Then
+                If clsShard.fncShowMessage(clsEnum.e_msg_no.q_edit_change, pro_strGmnNm, "", MessageBoxButtons.YesNo, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, "", False) = Windows.Forms.DialogResult.No Then
+                    Exit Sub
+                End If
+            End If
+            ' 群・コード・枝番の順で、次へは直後の食品、前へは直前の食品を探す
+            Using dt As DataTable = pro_clsDb.fncGetQueryData("SELECT 食品群, 食品コード, 食品枝番 FROM M_食品 ORDER BY 食品群, 食品コード, 食品枝番")
+                For Each dr As DataRow In dt.Rows
+                    intCmp = CInt(dr("食品群")).CompareTo(uscShnCode.Prp_uscGunValue)
+                    If intCmp = 0 Then intCmp = CInt(dr("食品コード")).CompareTo(uscShnCode.Prp_uscCodeValue)
+                    If intCmp = 0 Then intCmp = String.CompareOrdinal(dr("食品枝番").ToString, uscShnCode.Prp_uscEdaValue)
+                    If sender Is btnNext AndAlso intCmp > 0 Then
+                        drNew = dr
+                        Exit For
+                    ElseIf sender Is btnFront AndAlso intCmp < 0 Then
+                        drNew = dr
+                    End If
+                Next
+                If drNew Is Nothing Then Exit Sub
+                uscShnCode.Prp_uscGunValue = CInt(drNew("食品群"))
+                uscShnCode.Prp_uscCodeValue = CInt(drNew("食品コード"))
+                uscShnCode.Prp_uscEdaValue = drNew("食品枝番").ToString
+            End Using
+            Me.subOvrReadMain(True)
+        Catch ex As clsShard.ThrowException
+            ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, pro_strGmnNm, ex.Message, MessageBoxIcon.Error, ex.strBiko)
+        Catch ex As Exception
+            Dim exthr As New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name)
+            exthr.subErrMsgDisp(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, pro_strGmnNm, ex.Message, MessageBoxIcon.Error)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
 #End Region
 
 End Class

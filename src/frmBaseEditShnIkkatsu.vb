@@ -1650,14 +1650,14 @@ Public Class frmBaseEditShnIkkatsu
                         pcBuler.Append(",更新ユーザー名='{29}',更新日付= '{30}'")
                         pcBuler.Append(strShnwk)
                         ' Placeholders {12} and {16} to {22} take the list code kept in each
-                        ' cell's tag, not the displayed label.
+                        ' cell's tag, not the displayed label. Empty code cells (not set) are written as 0.
                         updTbl(intArllopto) = String.Format(pcBuler.ToString(), strSeibunGun, strSeibunCd, strSeibunEda _
                     , pro_clsDb.fncStzSql(.fncGetText(intRow, e_col_no.shn_nm_sh)), _
                     pro_clsDb.fncStzSql(.fncGetText(intRow, e_col_no.shn_nm)), pro_clsDb.fncStzSql(.fncGetText(intRow, e_col_no.yobina_kanji)), pro_clsDb.fncStzSql(.fncGetText(intRow, e_col_no.yobina_kana)) _
-                    , pro_clsDb.fncStzSql(.fncGetText(intRow, e_col_no.kikaku)), pro_clsDb.fncStzSql(.fncGetText(intRow, e_col_no.kanri)), .fncGetValue(intRow, e_col_no.syuho_cd, True) _
-                    , .fncGetValue(intRow, e_col_no.shnkosei_cd, True), .fncGetValue(intRow, e_col_no.shiharai_cd, True), CInt(.fncGetTag(intRow, e_col_no.sixshn)), .fncGetValue(intRow, e_col_no.sanchi_cd, True) _
+                    , pro_clsDb.fncStzSql(.fncGetText(intRow, e_col_no.kikaku)), pro_clsDb.fncStzSql(.fncGetText(intRow, e_col_no.kanri)), Val(.fncGetValue(intRow, e_col_no.syuho_cd, True)) _
+                    , Val(.fncGetValue(intRow, e_col_no.shnkosei_cd, True)), Val(.fncGetValue(intRow, e_col_no.shiharai_cd, True)), CInt(.fncGetTag(intRow, e_col_no.sixshn)), Val(.fncGetValue(intRow, e_col_no.sanchi_cd, True)) _
                     , strQuery_btu _
-                    , .fncGetValue(intRow, e_col_no.gyo_cd_hacchu, True), CInt(.fncGetTag(intRow, e_col_no.hacchu_tani)), CInt(.fncGetTag(intRow, e_col_no.marume_houhou)), CInt(.fncGetTag(intRow, e_col_no.marume_keta)) _
+                    , Val(.fncGetValue(intRow, e_col_no.gyo_cd_hacchu, True)), CInt(.fncGetTag(intRow, e_col_no.hacchu_tani)), CInt(.fncGetTag(intRow, e_col_no.marume_houhou)), CInt(.fncGetTag(intRow, e_col_no.marume_keta)) _
                     , CInt(.fncGetTag(intRow, e_col_no.hacchu_kbn)), CInt(.fncGetTag(intRow, e_col_no.kazei)), CInt(.fncGetTag(intRow, e_col_no.tax_rate_kbn)), CInt(.fncGetTag(intRow, e_col_no.nouhinbi)) _
                     , .fncGetCheck(intRow, e_col_no.komugi), .fncGetCheck(intRow, e_col_no.kokurui), .fncGetCheck(intRow, e_col_no.hozon_nisshi) _
                     , .fncGetCheck(intRow, e_col_no.okiniiri), .fncGetValue(intRow, e_col_no.haiki, True), .fncGetValue(intRow, e_col_no.modoshi, True) _

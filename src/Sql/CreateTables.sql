@@ -260,7 +260,7 @@ GO
 CREATE TABLE [M_栄養価] (
     [栄養価番号] smallint DEFAULT 0 NOT NULL, [小数桁] smallint DEFAULT 0, [名称] nvarchar(100) DEFAULT '',
     [表示単位] nvarchar(100) DEFAULT '', [略称] nvarchar(100) DEFAULT '', [熱損耗率] money DEFAULT 0,
-    [熱損耗番号] smallint DEFAULT 0, [成分表番号] smallint DEFAULT 0, [編集不可] nvarchar(100) DEFAULT '',
+    [熱損耗番号] smallint DEFAULT 0, [成分表番号] smallint DEFAULT 0, [編集不可] bit DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_栄養価] PRIMARY KEY ([栄養価番号])
 )
 GO
@@ -363,10 +363,10 @@ CREATE TABLE [M_発注グループ設定] (
 GO
 CREATE TABLE [M_複合食品] (
     [食品群] smallint DEFAULT 0 NOT NULL, [食品コード] smallint DEFAULT 0 NOT NULL, [食品枝番] nvarchar(1) DEFAULT '' NOT NULL,
-    [構成食品群] smallint DEFAULT 0 NOT NULL, [構成食品コード] smallint DEFAULT 0 NOT NULL,
-    [構成食品枝番] nvarchar(1) DEFAULT '' NOT NULL, [構成明細番号] smallint DEFAULT 0 NOT NULL, [構成分量] money DEFAULT 0,
-    [構成比率] money DEFAULT 0, [複合食品区分] smallint DEFAULT 0, [複合食品数] smallint DEFAULT 0, [製品重量] money DEFAULT 0,
-    [呼び名] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
+    [構成明細番号] smallint DEFAULT 0 NOT NULL, [構成食品群] smallint DEFAULT 0 NOT NULL, [構成食品コード] smallint DEFAULT 0 NOT NULL,
+    [構成食品枝番] nvarchar(1) DEFAULT '' NOT NULL, [製品重量] money DEFAULT 0, [構成分量] money DEFAULT 0,
+    [構成比率] money DEFAULT 0, [複合食品区分] smallint DEFAULT 0,
+    [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_複合食品] PRIMARY KEY ([食品群], [食品コード], [食品枝番], [構成食品群], [構成食品コード], [構成食品枝番], [構成明細番号])
 )
 GO

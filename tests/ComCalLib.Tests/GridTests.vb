@@ -21,7 +21,7 @@ Public Class GridTests
     End Sub
 
     ''' <summary>セルの中央を左クリックする</summary>
-    Private Shared Sub subClick(ByVal prm_spd As FpSpread, ByVal prm_row As Integer, ByVal prm_col As Integer)
+    Friend Shared Sub subClick(ByVal prm_spd As FpSpread, ByVal prm_row As Integer, ByVal prm_col As Integer)
         Dim rc As Rectangle = prm_spd.GetCellRectangle(0, 0, prm_row, prm_col)
         Dim lp As Integer = ((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2)
         subSend(prm_spd, WM_LBUTTONDOWN, 1, lp)

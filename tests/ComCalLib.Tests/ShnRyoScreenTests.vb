@@ -1,0 +1,152 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports FarPoint.Win.Spread
+
+''' <summary>
+''' 食品・料理の画面（食品の一覧検索、複合食品設定、食品一括設定、料理移動、料理マスタ食品変換、料理一覧）のテスト。
+''' 試験の食品は 21-1～3、料理は 2101～2103（issue 21 の番号）
+''' </summary>
+Public Class ShnRyoScreenTests
+
+    Private Const pri_flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>試験の食品（21-1 ～ 21-3）を入れ直す</summary>
+    Private Shared Sub subFoods()
+        Dim lst As New List(Of String) From {"DELETE FROM M_食品 WHERE 食品群 = 21",
+            "DELETE FROM M_食品成分 WHERE 食品成分群 = 21",
+            "DELETE FROM M_複合食品 WHERE 食品群 = 21"}
+        For i As Integer = 1 To 3
+            lst.Add(String.Format("INSERT INTO M_食品成分 (食品成分群, 食品成分コード, 食品成分枝番, 食品名, 成分表フラグ, 栄養価1) VALUES (21, {0}, '_', '試験食品{0}', 0, {0}00)", i))
+            lst.Add(String.Format("INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 食品成分枝番, 週報用食品名, 献立表用食品名, 呼び名, 規格, 単位1, 換算1, 発注単位, 戻し率, 消費税率区分) " &
+                                  "VALUES (21, {0}, '_', 21, {0}, '_', '試験食品{0}', '試験食品{0}', '試験食品{0}', '1kg', 'g', 1, 1, 1, 1)", i))
+        Next
+        Call New clsDbMain().fncDbExec(lst.ToArray)
+    End Sub
+
+    ''' <summary>画面の保護メソッドを呼ぶ（メニュー・ボタンから呼ばれる処理）</summary>
+    Private Shared Function fncCall(ByVal prm_obj As Object, ByVal prm_name As String, ByVal ParamArray prm_args() As Object) As Object
+        Return prm_obj.GetType().GetMethods(BindingFlags.Public Or pri_flg).First(Function(m) m.Name = prm_name AndAlso m.GetParameters.Length = prm_args.Length).Invoke(prm_obj, prm_args)
+    End Function
+
+    ''' <summary>出たメッセージを閉じて、その本文を prm_msgs に残すタイマー</summary>
+    Private Shared Function fncMsgTimer(ByVal prm_msgs As List(Of String)) As Timer
+        Dim tmrMsg As New Timer With {.Interval = 200}
+        AddHandler tmrMsg.Tick, Sub()
+                                    For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                        prm_msgs.Add(CStr(box.GetType().GetField("msgbox_text", pri_flg).GetValue(box)))
+                                        box.Close()
+                                    Next
+                                End Sub
+        tmrMsg.Start()
+        Return tmrMsg
+    End Function
+
+    ''' <summary>モーダルに開く画面 T が出たら prm_act を行う（出たメッセージは閉じて prm_msgs に残す）</summary>
+    Private Shared Function fncOnModal(Of T As Form)(ByVal prm_act As Action(Of T), ByVal prm_msgs As List(Of String)) As Timer
+        Dim tmrMsg As Timer = fncMsgTimer(prm_msgs)
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Disposed, Sub() tmrMsg.Dispose()
+        AddHandler tmr.Tick, Sub()
+                                 Dim frm = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                 If frm IsNot Nothing AndAlso frm.Visible Then
+                                     tmr.Stop()
+                                     prm_act(frm)
+                                 End If
+                             End Sub
+        tmr.Start()
+        Return tmr
+    End Function
+
+    ''' <summary>画面の一覧（uscComList の spdList）</summary>
+    Private Shared Function fncList(ByVal prm_frm As Control, Optional ByVal prm_name As String = "spdList") As uscComList
+        Return prm_frm.Controls.Find(prm_name, True).OfType(Of uscComList)().First()
+    End Function
+
+    ''' <summary>一覧の行（列 0～prm_cols を | で結ぶ）</summary>
+    Private Shared Function fncRows(ByVal prm_lst As uscComList, ByVal prm_cols As Integer) As List(Of String)
+        Return Enumerable.Range(0, prm_lst.Prp_RowCnt).Select(Function(r) String.Join("|", Enumerable.Range(0, prm_cols + 1).Select(Function(c) prm_lst.fncGetText(r, c)))).ToList()
+    End Function
+
+    <Fact>
+    Public Sub FoodPickedInTheListIsReadIntoTheFoodEdit()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subFoods()
+        key.shnGun = 21
+        Dim msgs As New List(Of String)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditShn)("frmEditShn", key)
+        ' 食品一覧で 21-2 の行をクリックする
+        Using tmr = fncOnModal(Of frmBaseListSelShn)(Sub(f)
+                                                          Dim lst = fncList(f)
+                                                          Dim intRow = fncRows(lst, 1).FindIndex(Function(s) s.Replace(" ", "").EndsWith("|21-2"))
+                                                          GridTests.subClick(ScreenTests.fncFind(Of FpSpread)(lst, "spdList"), intRow, 3)
+                                                      End Sub, msgs)
+            Try
+                ' 選択ボタンで検索に切り替え、一覧検索ボタンを押す
+                ScreenTests.fncFind(Of Button)(frm, "btnSelect").PerformClick()
+                ScreenTests.fncFind(Of uscShnCode)(frm, "uscShnCode").Controls.Find("btnList", True).Concat(frm.Controls.Find("btnListDown", True)).OfType(Of Button).First(Function(b) b.Visible).PerformClick()
+                Assert.Equal("試験食品2", ScreenTests.fncFind(Of uscComText)(frm, "uscShnNameSyuho").Prp_Text)
+            Finally
+                frm.Close()
+            End Try
+        End Using
+        Assert.Equal("", String.Join(vbLf, msgs))
+    End Sub
+
+    <Fact>
+    Public Sub CompoundFoodIsEnteredThroughItsButtonAndSaved()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subFoods()
+        key.shnGun = 21
+        key.shnCode = 3
+        Dim msgs As New List(Of String)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditShn)("frmEditShn", key)
+        ' 複合食品登録で 21-1 を 100% として登録する
+        Using tmr = fncOnModal(Of frmBaseEditShnFukugo)(Sub(f)
+                                                             Assert.Equal("試験食品3", ScreenTests.fncFind(Of uscComText)(f, "uscShnNm").Prp_Text)
+                                                             Dim lst = fncList(f)
+                                                             lst.subSetValue(0, 1, "21-1-_")
+                                                             lst.subSetValue(0, 4, "試験食品1")
+                                                             lst.subSetValue(0, 5, 50D)
+                                                             fncCall(f, "ucpSpd_Change", 0, 5)
+                                                             fncCall(f, "subOvrUpdateMain", False, True)
+                                                         End Sub, msgs)
+            Try
+                fncCall(frm, "subOvrReadMain", True)
+                ScreenTests.fncFind(Of Button)(frm, "btnFukugo").PerformClick()
+                Assert.Equal("設定済み", ScreenTests.fncFind(Of Label)(frm, "lblFukugou").Text)
+                fncCall(frm, "subOvrUpdateMain", False, True)
+            Finally
+                frm.Close()
+            End Try
+        End Using
+        Assert.Equal("", String.Join(vbLf, msgs))
+        Dim dt = New clsDbMain().fncGetQueryData("SELECT 構成食品コード, 構成比率 FROM M_複合食品 WHERE 食品群 = 21 AND 食品コード = 3")
+        Assert.Equal("1|100", String.Join(";", dt.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & CDec(r(1)).ToString("0"))))
+    End Sub
+
+    <Fact>
+    Public Sub BulkFoodSettingsOpenAndSaveAChangedSpec()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subFoods()
+        Dim msgs As New List(Of String)
+        Dim tmr = fncMsgTimer(msgs)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditShnIkkatsu)("frmEditShnIkkatsu", key)
+        Try
+            Dim usc = ScreenTests.fncFind(Of uscShnCode)(frm, "uscShnCode")
+            usc.Prp_uscGunValue = 21
+            usc.Prp_uscCodeValue = 1
+            fncCall(frm, "subOvrReadMain", True)
+            ' 規格（8 列）を書き換えて登録する
+            Dim lst = fncList(frm)
+            lst.subSetText(0, 8, "2kg")
+            fncCall(frm, "spdList_evtEditModeOff", 0, 8, "2kg")
+            fncCall(frm, "subOvrUpdateMain", False, True)
+        Finally
+            frm.Close()
+            tmr.Dispose()
+        End Try
+        Assert.Equal("", String.Join(vbLf, msgs))
+        Assert.Equal("2kg", New clsDbMain().fncGetQueryData("SELECT 規格 FROM M_食品 WHERE 食品群 = 21 AND 食品コード = 1").Rows(0)(0))
+    End Sub
+
+End Class
