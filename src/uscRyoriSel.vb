@@ -213,7 +213,8 @@ Public Class uscRyoriSel
                     End If
                 Case clsEnum.e_ryo_sel_mode.save,
                     clsEnum.e_ryo_sel_mode.dk_ryore,
-                    clsEnum.e_ryo_sel_mode.daigae
+                    clsEnum.e_ryo_sel_mode.daigae,
+                    clsEnum.e_ryo_sel_mode.kanri
                     '選択された時に詳細を表示
                     Call subRyoriSelected(prm_intRow)
             End Select
@@ -1409,7 +1410,7 @@ Public Class uscRyoriSel
                 strEiyou = strKari.Split(Chr(9))
 
                 For i = 0 To strEiyou.Length - 1
-                    sngEiyou(i) = CType(strEiyou(i), Double)
+                    sngEiyou(i) = Val(strEiyou(i))
                 Next i
                 uscEiyokaMain.subSetEiyouka(sngEiyou(0), sngEiyou(1), sngEiyou(2), sngEiyou(3), sngEiyou(4), sngEiyou(5))
 

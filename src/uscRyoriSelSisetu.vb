@@ -1695,7 +1695,7 @@ Partial Public Class uscRyoriSelSisetu
             Dim strEiyokaList As String = pri_row_to_eiyoka.Item(intMeisaiNo)
             Dim aryEiyoka As String() = strEiyokaList.Split(vbTab)
             For i As Integer = 0 To aryEiyoka.Length - 1
-                dblEiyo(i) = aryEiyoka(i)
+                dblEiyo(i) = Val(aryEiyoka(i))
             Next
 
             uscEiyokaMain.subSetEiyouka(New String() {dblEiyo(0), dblEiyo(1), dblEiyo(2), dblEiyo(3), dblEiyo(4), dblEiyo(5)})

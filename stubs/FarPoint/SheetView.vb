@@ -118,6 +118,8 @@ Namespace FarPoint.Win.Spread
 
         Public Property ActiveRowIndex As Integer
             Get
+                ' 行の無いシートでは -1
+                If pri_rows.Count = 0 Then Return -1
                 Return pri_active_row
             End Get
             Set(ByVal value As Integer)

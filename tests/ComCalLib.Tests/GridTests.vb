@@ -14,7 +14,7 @@ Public Class GridTests
     Private Const WM_LBUTTONUP As Integer = &H202
 
     ''' <summary>コントロールへウィンドウメッセージを送る</summary>
-    Private Shared Sub subSend(ByVal prm_ctl As Control, ByVal prm_msg As Integer, ByVal prm_wp As Integer, ByVal prm_lp As Integer)
+    Friend Shared Sub subSend(ByVal prm_ctl As Control, ByVal prm_msg As Integer, ByVal prm_wp As Integer, ByVal prm_lp As Integer)
         Dim m As Message = Message.Create(prm_ctl.Handle, prm_msg, New IntPtr(prm_wp), New IntPtr(prm_lp))
         prm_ctl.WindowTarget.OnMessage(m)
         Application.DoEvents()

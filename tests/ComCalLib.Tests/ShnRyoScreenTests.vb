@@ -23,18 +23,40 @@ Public Class ShnRyoScreenTests
         Call New clsDbMain().fncDbExec(lst.ToArray)
     End Sub
 
+    ''' <summary>試験の料理：調理形態 21（小分類 1・2）に料理 1（食品 21-1）と料理 2（食品 21-2）</summary>
+    Private Shared Sub subDishes(ByVal prm_shokusyu As Integer)
+        subFoods()
+        Call New clsDbMain().fncDbExec({"DELETE FROM M_調理形態 WHERE 調理形態大分類 = 21", "DELETE FROM M_料理 WHERE 調理形態大分類 = 21", "DELETE FROM M_料理明細 WHERE 調理形態大分類 = 21",
+            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (21, 0, 2100, '試験大', '試験大')",
+            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (21, 1, 2101, '試験小1', '試験小1')",
+            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (21, 2, 2102, '試験小2', '試験小2')",
+            String.Format("INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (21, 1, {0}, 0, 1, '試験料理1', 1)", prm_shokusyu),
+            String.Format("INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (21, 1, {0}, 0, 2, '試験料理2', 1)", prm_shokusyu),
+            String.Format("INSERT INTO M_料理明細 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 明細番号, 食品群, 食品コード, 食品枝番, 一人分量1, 一人分量g1) VALUES (21, 1, {0}, 0, 1, 1, 21, 1, '_', 10, 10)", prm_shokusyu),
+            String.Format("INSERT INTO M_料理明細 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 明細番号, 食品群, 食品コード, 食品枝番, 一人分量1, 一人分量g1) VALUES (21, 1, {0}, 0, 2, 1, 21, 2, '_', 20, 20)", prm_shokusyu)})
+    End Sub
+
+    ''' <summary>調理形態の木で名前の節を選ぶ</summary>
+    Private Shared Sub subSelectNode(ByVal prm_ctl As Control, ByVal prm_trv As String, ByVal prm_text As String)
+        Dim trv = prm_ctl.Controls.Find(prm_trv, True).OfType(Of TreeView)().First()
+        trv.SelectedNode = trv.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = prm_text)
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>画面の保護メソッドを呼ぶ（メニュー・ボタンから呼ばれる処理）</summary>
     Private Shared Function fncCall(ByVal prm_obj As Object, ByVal prm_name As String, ByVal ParamArray prm_args() As Object) As Object
         Return prm_obj.GetType().GetMethods(BindingFlags.Public Or pri_flg).First(Function(m) m.Name = prm_name AndAlso m.GetParameters.Length = prm_args.Length).Invoke(prm_obj, prm_args)
     End Function
 
-    ''' <summary>出たメッセージを閉じて、その本文を prm_msgs に残すタイマー</summary>
+    ''' <summary>出たメッセージを閉じて（確認には「はい」）、その本文を prm_msgs に残すタイマー</summary>
     Private Shared Function fncMsgTimer(ByVal prm_msgs As List(Of String)) As Timer
         Dim tmrMsg As New Timer With {.Interval = 200}
         AddHandler tmrMsg.Tick, Sub()
                                     For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
                                         prm_msgs.Add(CStr(box.GetType().GetField("msgbox_text", pri_flg).GetValue(box)))
-                                        box.Close()
+                                        ' 確認には「はい」で答える
+                                        Dim btnYes = box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                        If btnYes IsNot Nothing Then btnYes.PerformClick() Else box.Close()
                                     Next
                                 End Sub
         tmrMsg.Start()
@@ -147,6 +169,72 @@ Public Class ShnRyoScreenTests
         End Try
         Assert.Equal("", String.Join(vbLf, msgs))
         Assert.Equal("2kg", New clsDbMain().fncGetQueryData("SELECT 規格 FROM M_食品 WHERE 食品群 = 21 AND 食品コード = 1").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub DishMoveMovesADishAndAClickShowsItsFoods()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subDishes(key.shokusyu_kbn)
+        Dim msgs As New List(Of String)
+        Dim tmr = fncMsgTimer(msgs)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditRyoKanri)("frmEditRyoKanri", key)
+        Try
+            Dim usc = ScreenTests.fncFind(Of uscRyoriSel)(frm, "uscRyoriSel")
+            subSelectNode(usc, "trvTkt", "試験小1")
+            ' 料理 1 をクリックすると、横の一覧にその食品が出る
+            Dim lst = fncList(usc, "spdListRyo")
+            GridTests.subClick(ScreenTests.fncFind(Of FpSpread)(lst, "spdList"), fncRows(lst, 3).FindIndex(Function(r) r.Contains("試験料理1")), 3)
+            Assert.Equal("試験食品1", fncList(usc, "spdListShn").fncGetText(0, 2))
+            ' 料理移動で No 10 の行へ移す
+            ScreenTests.fncFind(Of Button)(frm, "btnRyoMove").PerformClick()
+            Dim lstMove = fncList(frm, "spdListRyoMoveA")
+            GridTests.subClick(ScreenTests.fncFind(Of FpSpread)(lstMove, "spdList"), 9, 2)
+            Application.DoEvents()
+        Finally
+            frm.Close()
+            tmr.Dispose()
+        End Try
+        Assert.DoesNotContain(msgs, Function(m) m.Contains("クラス："))
+        Dim dt = New clsDbMain().fncGetQueryData("SELECT M.料理番号, M.料理名, D.食品コード FROM M_料理 M LEFT JOIN M_料理明細 D ON D.調理形態大分類 = M.調理形態大分類 AND D.調理形態小分類 = M.調理形態小分類 AND D.食種区分 = M.食種区分 AND D.料理番号 = M.料理番号 WHERE M.調理形態大分類 = 21 ORDER BY M.料理番号")
+        Assert.Equal("2|試験料理2|2;10|試験料理1|1", String.Join(";", dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray))))
+    End Sub
+
+    <Fact>
+    Public Sub DishListShowsSearchesPointsAndPicksOnANewDatabase()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subDishes(key.shokusyu_kbn)
+        Call New clsDbMain().fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 = 100"})
+        Dim msgs As New List(Of String)
+        Dim tmr = fncMsgTimer(msgs)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseListSelRyo)("frmListSelRyo", key)
+        Try
+            Dim usc = ScreenTests.fncFind(Of uscRyoriSel)(frm, "uscRyoriSel")
+            subSelectNode(usc, "trvTkt", "試験小1")
+            Dim lst = fncList(usc, "spdListRyo")
+            Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+            Dim intRow = fncRows(lst, 3).FindIndex(Function(r) r.Contains("試験料理2"))
+            ' 料理を指すと食品が出る
+            Dim rc = spd.GetCellRectangle(0, 0, intRow, 3)
+            GridTests.subSend(spd, &H200, 0, ((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2))
+            Assert.Equal("試験食品2", fncList(usc, "spdListShn").fncGetText(0, 2))
+            ' 名前で探して何も無い
+            usc.Controls.Find("txtSerchText", True)(0).Text = "zz"
+            Application.DoEvents()
+            Assert.Equal(0, lst.Prp_RowCnt)
+            usc.Controls.Find("txtSerchText", True)(0).Text = ""
+            Application.DoEvents()
+            ' 料理を選ぶ
+            intRow = fncRows(lst, 3).FindIndex(Function(r) r.Contains("試験料理2"))
+            GridTests.subClick(spd, intRow, 3)
+            Dim fld = GetType(frmBaseOrg).GetField("pro_srtPrmkey", pri_flg)
+            Dim srtKey = CType(fld.GetValue(frm), clsShard.srtPrmKey)
+            Assert.True(srtKey.selected)
+            Assert.Equal("2", srtKey.select_inf(4))
+        Finally
+            frm.Close()
+            tmr.Dispose()
+        End Try
+        Assert.Equal("", String.Join(vbLf, msgs))
     End Sub
 
 End Class
