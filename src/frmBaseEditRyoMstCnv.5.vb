@@ -278,15 +278,15 @@ Partial Public Class frmBaseEditRyoMstCnv
                 '商品名称への代入
                 spdList.subSetText(prm_intRow, 8, arrShnmstData(1))
                 ' Columns 8, 9 and 10 now hold the new product's tab-separated unit names,
-                ' conversion values and prices. The unit is reset to code 0 and B is emptied next,
-                ' so an old unit code never indexes the new lists.
+                ' conversion values and prices. The unit is reset to code 0 (g) and B takes the
+                ' gram amount, so an old unit code never indexes the new lists.
                 spdList.subSetText(prm_intRow, 9, arrShnmstData(2))
                 spdList.subSetText(prm_intRow, 10, arrShnmstData(3))
 
                 '単位をクリア
                 subHitoriTaniSelect(prm_intRow, 28, 0, "", False, False)
-                '量名を空
-                spdList.subSetText(prm_intRow, 27, "")
+                '一人分量はg相当量のまま
+                spdList.subSetValue(prm_intRow, 27, spdList.fncGetValue(prm_intRow, 29, True))
                 '編集チェックオン
                 spdList.subSetValue(prm_intRow, 19, True)
                 '処理変更フラグ
@@ -748,8 +748,8 @@ Partial Public Class frmBaseEditRyoMstCnv
 #Region "単位変換計算　B項目からG項目へ"
     ''' <summary>
     ''' Converts B to grams as B times the conversion value of the unit code tagged on column
-    ''' prm_intCol + 1. For example, B 2.5 with a conversion of 80.000 gives 200.00. The code must
-    ''' lie between 1 and the length of the column 9 list, or the array index throws.
+    ''' prm_intCol + 1. For example, B 2.5 with a conversion of 80.000 gives 200.00. Code 0 is g
+    ''' (conversion 1); other codes index the column 9 list from 1.
     ''' </summary>
     Private Function fncGetBtoG(
         ByVal prm_bun As Decimal,
@@ -772,8 +772,8 @@ Partial Public Class frmBaseEditRyoMstCnv
         '単位コードの引き出し
         intTaniCd = CInt(spdList.fncGetTag(prm_intRow, prm_intCol + 1))
 
-        '単位コード
-        decTani = Decimal.Parse(arrTaniKanzan(intTaniCd - 1))
+        '単位コード（0 は g）
+        decTani = If(intTaniCd = 0, 1D, Decimal.Parse(arrTaniKanzan(intTaniCd - 1)))
 
         'G項目
         ret_val = prm_bun * decTani

@@ -17,8 +17,8 @@ Public Class ShnRyoScreenTests
             "DELETE FROM M_複合食品 WHERE 食品群 = 21"}
         For i As Integer = 1 To 3
             lst.Add(String.Format("INSERT INTO M_食品成分 (食品成分群, 食品成分コード, 食品成分枝番, 食品名, 成分表フラグ, 栄養価1) VALUES (21, {0}, '_', '試験食品{0}', 0, {0}00)", i))
-            lst.Add(String.Format("INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 食品成分枝番, 週報用食品名, 献立表用食品名, 呼び名, 規格, 単位1, 換算1, 発注単位, 戻し率, 消費税率区分) " &
-                                  "VALUES (21, {0}, '_', 21, {0}, '_', '試験食品{0}', '試験食品{0}', '試験食品{0}', '1kg', 'g', 1, 1, 1, 1)", i))
+            lst.Add(String.Format("INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 食品成分枝番, 週報用食品名, 献立表用食品名, 呼び名, 規格, 単位1, 換算1, 単位2, 換算2, 発注単位, 戻し率, 消費税率区分) " &
+                                  "VALUES (21, {0}, '_', 21, {0}, '_', '試験食品{0}', '試験食品{0}', '試験食品{0}', '1kg', 'g', 1, '袋', 500, 1, 1, 1)", i))
         Next
         Call New clsDbMain().fncDbExec(lst.ToArray)
     End Sub
@@ -235,6 +235,49 @@ Public Class ShnRyoScreenTests
             tmr.Dispose()
         End Try
         Assert.Equal("", String.Join(vbLf, msgs))
+    End Sub
+
+    <Fact>
+    Public Sub DishFoodConversionReplacesTheFoodOfADish()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subDishes(key.shokusyu_kbn)
+        key.shnGun = 21
+        Dim msgs As New List(Of String)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditRyoMstCnv)("frmEditRyoMstCnv", key)
+        ' 置き換える食品は一覧で 21-3 を選ぶ
+        Using tmr = fncOnModal(Of frmBaseListSelShn)(Sub(f)
+                                                          Dim lstShn = fncList(f)
+                                                          GridTests.subClick(ScreenTests.fncFind(Of FpSpread)(lstShn, "spdList"), fncRows(lstShn, 1).FindIndex(Function(r) r.Replace(" ", "").EndsWith("|21-3")), 3)
+                                                      End Sub, msgs)
+            Try
+                ' 食品名「試験食品」で料理 1（食品 21-1）と料理 2（食品 21-2）を読み込む
+                ScreenTests.fncFind(Of uscRadioGrpEx12)(frm, "uscSelectSitei").Prp_BtnSelectedIdx = 1
+                ScreenTests.fncFind(Of uscComText)(frm, "uscSerchText").Prp_Text = "試験食品"
+                fncCall(frm, "subOvrReadMain", True)
+                Dim lst = fncList(frm)
+                Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+                Dim intRow1 = fncRows(lst, 23).FindIndex(Function(r) r.EndsWith("|試験料理1"))
+                Dim intRow2 = fncRows(lst, 23).FindIndex(Function(r) r.EndsWith("|試験料理2"))
+                ' 料理 1：変更後の食品（26 列）をダブルクリックして 21-3 を選ぶ（量はそのまま）
+                fncCall(frm, "spdList_evtCellDoubleClick", intRow1, 26, False)
+                Assert.Equal("試験食品3", lst.fncGetText(intRow1, 26))
+                ' 料理 2：g のまま一人分量 30 を入れてから、単位（28 列）をクリックして「袋」を選ぶ
+                lst.subSetActiveCell(intRow2, 27, clsEnum.e_focus_set.fcs_none)
+                lst.subSetValue(intRow2, 27, 30D)
+                fncCall(frm, "spdList_evtEditModeOff", intRow2, 27, 30D)
+                GridTests.subClick(spd, intRow2, 28)
+                Dim lstTani = fncList(frm, "spdTani")
+                GridTests.subClick(ScreenTests.fncFind(Of FpSpread)(lstTani, "spdList"), fncRows(lstTani, 1).FindIndex(Function(r) r.Contains("袋")), 1)
+                Assert.Equal("袋", lst.fncGetText(intRow2, 28))
+                ' 変換
+                fncCall(frm, "subOvrUpdateMain", True, True)
+            Finally
+                frm.Close()
+            End Try
+        End Using
+        Assert.DoesNotContain(msgs, Function(m) m.Contains("クラス："))
+        Dim dt = New clsDbMain().fncGetQueryData("SELECT 料理番号, 食品コード, 一人分量単位, 一人分量1, 一人分量g1 FROM M_料理明細 WHERE 調理形態大分類 = 21 ORDER BY 料理番号")
+        Assert.Equal("1|3|0|10|10;2|2|2|0.06|30", String.Join(";", dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(Function(o) CDec(o).ToString("0.##"))))))
     End Sub
 
 End Class
