@@ -4,7 +4,7 @@ Imports FarPoint.Win.Spread
 
 ''' <summary>
 ''' 食品・料理の画面（食品の一覧検索、複合食品設定、食品一括設定、料理移動、料理マスタ食品変換、料理一覧）のテスト。
-''' 試験の食品は 21-1～3、料理は 2101～2103（issue 21 の番号）
+''' 試験の食品は群 21 の 1～3、料理は調理形態 21 の料理 1・2（issue 21 の番号）
 ''' </summary>
 Public Class ShnRyoScreenTests
 
@@ -23,13 +23,12 @@ Public Class ShnRyoScreenTests
         Call New clsDbMain().fncDbExec(lst.ToArray)
     End Sub
 
-    ''' <summary>試験の料理：調理形態 21（小分類 1・2）に料理 1（食品 21-1）と料理 2（食品 21-2）</summary>
+    ''' <summary>試験の料理：調理形態 21-1 に料理 1（食品 21-1）と料理 2（食品 21-2）</summary>
     Private Shared Sub subDishes(ByVal prm_shokusyu As Integer)
         subFoods()
         Call New clsDbMain().fncDbExec({"DELETE FROM M_調理形態 WHERE 調理形態大分類 = 21", "DELETE FROM M_料理 WHERE 調理形態大分類 = 21", "DELETE FROM M_料理明細 WHERE 調理形態大分類 = 21",
             "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (21, 0, 2100, '試験大', '試験大')",
             "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (21, 1, 2101, '試験小1', '試験小1')",
-            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (21, 2, 2102, '試験小2', '試験小2')",
             String.Format("INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (21, 1, {0}, 0, 1, '試験料理1', 1)", prm_shokusyu),
             String.Format("INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (21, 1, {0}, 0, 2, '試験料理2', 1)", prm_shokusyu),
             String.Format("INSERT INTO M_料理明細 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 明細番号, 食品群, 食品コード, 食品枝番, 一人分量1, 一人分量g1) VALUES (21, 1, {0}, 0, 1, 1, 21, 1, '_', 10, 10)", prm_shokusyu),
