@@ -149,6 +149,8 @@ Public Class ShnRyoScreenTests
     Public Sub BulkFoodSettingsOpenAndSaveAChangedSpec()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         subFoods()
+        ' 画面のアレルギー列は項目コード 1～50（他の試験が入れる 900 番台の項目は除く）
+        Call New clsDbMain().fncDbExec({"DELETE FROM M_アレルギー項目 WHERE アレルギー項目コード > 50"})
         Dim msgs As New List(Of String)
         Dim tmr = fncMsgTimer(msgs)
         Dim frm = ScreenTests.fncOpen(Of frmBaseEditShnIkkatsu)("frmEditShnIkkatsu", key)
