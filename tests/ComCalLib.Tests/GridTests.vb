@@ -14,14 +14,14 @@ Public Class GridTests
     Private Const WM_LBUTTONUP As Integer = &H202
 
     ''' <summary>コントロールへウィンドウメッセージを送る</summary>
-    Private Shared Sub subSend(ByVal prm_ctl As Control, ByVal prm_msg As Integer, ByVal prm_wp As Integer, ByVal prm_lp As Integer)
+    Friend Shared Sub subSend(ByVal prm_ctl As Control, ByVal prm_msg As Integer, ByVal prm_wp As Integer, ByVal prm_lp As Integer)
         Dim m As Message = Message.Create(prm_ctl.Handle, prm_msg, New IntPtr(prm_wp), New IntPtr(prm_lp))
         prm_ctl.WindowTarget.OnMessage(m)
         Application.DoEvents()
     End Sub
 
     ''' <summary>セルの中央を左クリックする</summary>
-    Private Shared Sub subClick(ByVal prm_spd As FpSpread, ByVal prm_row As Integer, ByVal prm_col As Integer)
+    Friend Shared Sub subClick(ByVal prm_spd As FpSpread, ByVal prm_row As Integer, ByVal prm_col As Integer)
         Dim rc As Rectangle = prm_spd.GetCellRectangle(0, 0, prm_row, prm_col)
         Dim lp As Integer = ((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2)
         subSend(prm_spd, WM_LBUTTONDOWN, 1, lp)
