@@ -181,7 +181,8 @@ Public Class clsDbSqlMaster
                     strWhere = strWhere.Replace("M_施設食種.", "SSY.")
                     strOrder = If(arrFlg(0).Trim.Length > 0, arrFlg(0), "SSY.施設番号, SSY.表示順, SSY.食種区分")
                 Case clsEnum.e_data_kind.m_out_eiyoka, clsEnum.e_data_kind.m_out_eiyoka_all '出力栄養価設定
-                    strFrom = "M_出力栄養価設定"
+                    strSel = "M_出力栄養価設定.画面帳票番号, M_出力栄養価設定.デフォルト区分, M_出力栄養価設定.出力栄養価番号, M_出力栄養価設定.表示順序, M_栄養価.*"
+                    strFrom = "M_出力栄養価設定 INNER JOIN M_栄養価 ON M_栄養価.栄養価番号 = M_出力栄養価設定.出力栄養価番号"
                     strOrder = "M_出力栄養価設定.画面帳票番号, M_出力栄養価設定.表示順序, M_出力栄養価設定.出力栄養価番号"
                 Case clsEnum.e_data_kind.m_ouin             '押印
                     strFrom = "M_押印"

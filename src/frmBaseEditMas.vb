@@ -231,6 +231,9 @@ Public Class frmBaseEditMas
                         spdList.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "ｺｰﾄﾞ", 40, True, True, System.Drawing.Color.AntiqueWhite, clsEnum.e_alm_hzn.center, clsEnum.e_alm_vcl.center, 0, "アレルギー項目コード", False, 0, False, System.Drawing.Color.Black, 100, False, False, System.Windows.Forms.ImeMode.On)
                         spdList.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "名　称", 154, False, True, gbcHead, clsEnum.e_alm_hzn.left, clsEnum.e_alm_vcl.center, 0, "アレルギー項目名", False, 0, False, gbcHead, 16, False, False, System.Windows.Forms.ImeMode.On)
                         spdList.subSetInfCheck(-1, -1, clsEnum.e_spd_inf_act.column_add, "表示", 45, False, True, gbcHead, clsEnum.e_alm_hzn.center, clsEnum.e_alm_vcl.center, 0, "表示フラグ", False, 0, False, gbcHead, False)
+                        '色設定画面で設定する項目（非表示で保持し、登録で消さない）
+                        spdList.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "表示色", 0, True, False, gbcHead, clsEnum.e_alm_hzn.left, clsEnum.e_alm_vcl.center, 0, "表示色", False, 0, False, gbcHead, 100, False, False, System.Windows.Forms.ImeMode.Disable)
+                        spdList.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "表示記号", 0, True, False, gbcHead, clsEnum.e_alm_hzn.left, clsEnum.e_alm_vcl.center, 0, "表示記号", False, 0, False, gbcHead, 2, False, False, System.Windows.Forms.ImeMode.Disable)
 
                         srtSetForm.subSetGmnInf("アレルギー項目マスタ", "M_アレルギー項目", 734, 300, 584, False, clsEnum.e_btn_size.w120h40)
 
@@ -255,6 +258,22 @@ Public Class frmBaseEditMas
                         spdList.subSetActiveCell(0, 2, clsEnum.e_focus_set.fcs_none)
 
                         pro_srtPrmkey.data_kind = clsEnum.e_data_kind.m_kirikata
+
+                    Case clsEnum.e_gmn_prt_no.g_tokki
+                        'リスト設定
+                        spdList.subSetInit(clsEnum.e_spd_op_mode.nomal, True, 0, True, False, -1, -1, -1.0F, -1, 20.0F, True, True, True, gbcHead, True, False, 2, True, False, True, True, False, 0, True, False, False, False, False)
+
+                        spdList.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "ｷｰ項目", 25, True, False, gbcHead, clsEnum.e_alm_hzn.left, clsEnum.e_alm_vcl.center, 0, "特記事項番号", False, 0, False, gbcHead, 100, False, False, System.Windows.Forms.ImeMode.On)
+                        spdList.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "ｺｰﾄﾞ", 40, True, True, System.Drawing.Color.AntiqueWhite, clsEnum.e_alm_hzn.center, clsEnum.e_alm_vcl.center, 0, "特記事項番号", False, 0, False, System.Drawing.Color.Black, 100, False, False, System.Windows.Forms.ImeMode.On)
+                        spdList.subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "名　称", 147, False, True, gbcHead, clsEnum.e_alm_hzn.left, clsEnum.e_alm_vcl.center, 0, "特記事項名", False, 0, False, gbcHead, 36, False, False, System.Windows.Forms.ImeMode.On)
+
+                        srtSetForm.subSetGmnInf("特記事項マスタ", "M_特記事項")
+
+                        spdList.subSetListDataInit(100, -1, 0, 0, 0)
+
+                        spdList.subSetActiveCell(0, 2, clsEnum.e_focus_set.fcs_none)
+
+                        pro_srtPrmkey.data_kind = clsEnum.e_data_kind.m_tokki
 
                     Case clsEnum.e_gmn_prt_no.m_kozuke
                         'リスト設定
@@ -846,6 +865,8 @@ Public Class frmBaseEditMas
         Dim strWhere As String = ""
 
         Try
+            'アレルギー重複色の行は一覧に出さず、登録でも削除しない
+            If pro_srtPrmkey.gmn_prt_no = clsEnum.e_gmn_prt_no.m_arlkmk Then strWhere = "アレルギー項目コード<>" & clsShard.pub_AlrFukusuCd.ToString
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name)

@@ -68,7 +68,7 @@ Public Class frmBasePassChange
                     intHeight = pri_login_form_height
                     blnVisible = True
                     strLoginName = pro_srtPrmkey.user_nm
-                Case clsEnum.e_gmn_prt_no.g_master
+                Case clsEnum.e_gmn_prt_no.g_master, clsEnum.e_gmn_prt_no.g_user_kanri
                     intHeight = pri_master_form_height
                     blnVisible = False
                     strLoginName = ""

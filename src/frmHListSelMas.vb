@@ -239,11 +239,15 @@ Public Class frmHListSelMas
                     int_code = Integer.Parse(CStr(prm_dt.Rows(prm_intRecCnt)("特記事項番号")))
                     str_mnm = prm_dt.Rows(prm_intRecCnt)("特記事項名").ToString.Trim
 
+                Case clsEnum.e_gmn_prt_no.g_shnksi
+                    int_code = Integer.Parse(CStr(prm_dt.Rows(prm_intRecCnt)("食品構成コード")))
+                    str_mnm = prm_dt.Rows(prm_intRecCnt)("食品構成名").ToString.Trim
+
             End Select
 
-            ' int_code stays 0 for every kind except special notes, so for those kinds this method
-            ' writes nothing beyond the base call. A special note numbered 0 or less is also
-            ' skipped.
+            ' int_code stays 0 for every kind except special notes and food compositions, so for
+            ' those kinds this method writes nothing beyond the base call. A code of 0 or less is
+            ' also skipped.
             If int_code > 0 Then
                 ' The key column and the code column get the same number.
                 spdList.subSetValue(prm_intRowIdx, 0, int_code)

@@ -93,17 +93,14 @@ CREATE TABLE [M_入所者区分] (
 )
 GO
 CREATE TABLE [M_出力アレルギー設定] (
-    [アレルギー項目コード] smallint DEFAULT 0 NOT NULL, [画面帳票番号] smallint DEFAULT 0 NOT NULL,
+    [画面帳票番号] smallint DEFAULT 0 NOT NULL, [アレルギー項目コード] smallint DEFAULT 0 NOT NULL,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_M_出力アレルギー設定] PRIMARY KEY ([画面帳票番号], [アレルギー項目コード])
 )
 GO
 CREATE TABLE [M_出力栄養価設定] (
     [画面帳票番号] smallint DEFAULT 0, [デフォルト区分] smallint DEFAULT 0, [出力栄養価番号] smallint DEFAULT 0,
-    [表示順序] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
-    [栄養価番号] smallint DEFAULT 0, [略称] nvarchar(100) DEFAULT '', [主要栄養価用名称] nvarchar(100) DEFAULT '',
-    [表示単位] nvarchar(100) DEFAULT '', [小数桁] smallint DEFAULT 0, [熱損耗番号] smallint DEFAULT 0, [熱損耗率] money DEFAULT 0,
-    [略称3文字] nvarchar(100) DEFAULT ''
+    [表示順序] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
 )
 GO
 CREATE TABLE [M_出力調理形態設定] (
@@ -261,6 +258,7 @@ CREATE TABLE [M_栄養価] (
     [栄養価番号] smallint DEFAULT 0 NOT NULL, [小数桁] smallint DEFAULT 0, [名称] nvarchar(100) DEFAULT '',
     [表示単位] nvarchar(100) DEFAULT '', [略称] nvarchar(100) DEFAULT '', [熱損耗率] money DEFAULT 0,
     [熱損耗番号] smallint DEFAULT 0, [成分表番号] smallint DEFAULT 0, [編集不可] nvarchar(100) DEFAULT '',
+    [主要栄養価用名称] nvarchar(100) DEFAULT '', [略称3文字] nvarchar(100) DEFAULT '',
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_栄養価] PRIMARY KEY ([栄養価番号])
 )
 GO

@@ -86,6 +86,9 @@ UNION ALL SELECT 117, 1, 0, 0, 'T_個人履歴', 0, '', '', '', ''
 UNION ALL SELECT 118, 1, 0, 0, 'T_在庫', 0, '', '', '', ''
 UNION ALL SELECT 119, 1, 0, 0, 'T_献立基本基準食数リンク', 0, '', '', '', ''
 GO
+-- M_アレルギー項目: the row of the overlap colour (code clsShard.pub_AlrFukusuCd), read and saved by frmAllergyColorSet.
+INSERT INTO M_アレルギー項目 (アレルギー項目名, アレルギー項目コード, 表示フラグ, 表示色, 表示記号) VALUES ('重複', 0, 1, '#FFFFFF', '')
+GO
 -- M_食品群: the food groups of the standard food composition table (the food list's tree).
 INSERT INTO M_食品群 (食品群, 食品群名)
 SELECT 1, '穀類' UNION ALL SELECT 2, 'いも及びでん粉類' UNION ALL SELECT 3, '砂糖及び甘味類' UNION ALL SELECT 4, '豆類'

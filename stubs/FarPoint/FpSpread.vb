@@ -576,11 +576,11 @@ Namespace FarPoint.Win.Spread
             s.AddSelection(Math.Min(r, s.ActiveRowIndex), Math.Min(c, s.ActiveColumnIndex), Math.Abs(r - s.ActiveRowIndex) + 1, Math.Abs(c - s.ActiveColumnIndex) + 1)
         End Sub
 
-        ''' <summary>チェックボックスは値を反転、ボタンは押下として ButtonClicked、コンボは一覧を開く</summary>
+        ''' <summary>チェックボックスは値を反転、ボタンは押下として ButtonClicked（ロックされたボタンも押せる）、コンボは一覧を開く</summary>
         Private Sub subClickCellType(ByVal r As Integer, ByVal c As Integer)
             Dim s As SheetView = ActiveSheet
-            If s.fncGetLocked(r, c) Then Return
             Dim ct As ICellType = s.GetCellType(r, c)
+            If s.fncGetLocked(r, c) AndAlso Not TypeOf ct Is ButtonCellType Then Return
             If TypeOf ct Is CheckBoxCellType Then
                 Dim v As Object = s.GetValue(r, c)
                 s.Models.Data.SetValue(r, c, Not (v IsNot Nothing AndAlso CBool(If(TypeOf v Is String AndAlso Not IsNumeric(v), Boolean.TryParse(CStr(v), Nothing) AndAlso CBool(v), v))))
@@ -645,6 +645,11 @@ Namespace FarPoint.Win.Spread
                     Return True
             End Select
             Return MyBase.IsInputKey(keyData)
+        End Function
+
+        ''' <summary>入力文字はグリッドが受ける（メニューのショートカットに渡さず、OnKeyPress で編集を始める）</summary>
+        Protected Overrides Function IsInputChar(ByVal charCode As Char) As Boolean
+            Return True
         End Function
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
