@@ -164,6 +164,21 @@ Public Class MasterScreenTests
     End Sub
 
     <Fact>
+    Public Sub DayClickedInTheCalendarReachesTheCallback()
+        Dim key = ComCalHost.modStart.fncInitKey()
+        Dim strDay As String = ""
+        Dim frm As New frmBaseCalen("201701", Sub(k, d) strDay = d, True)
+        frm.subShowForm(New Form, key, False, False)
+        Application.DoEvents()
+        Try
+            subClickCell(fncSpread(frm.Controls.Find("uscCalender", True)(0)), 2, 3)
+            Assert.StartsWith("201701", strDay)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LetterTypedIntoAMasterGridCellEditsIt()
         Dim key = ComCalHost.modStart.fncInitKey()
         key.gmn_prt_no = clsEnum.e_gmn_prt_no.m_kirikata
