@@ -570,9 +570,9 @@ Public Class frmBaseEditMas
             intLen += 1
             ReDim Preserve strSql(intLen)
             ' Index 0 of the batch is always this DELETE, so saving a grid with no named rows
-            ' still empties the table (or the part chosen by fncOvrGetWhere). With the base
-            ' fncOvrGetWhere returning "", no WHERE is added and every row of tbl_name is deleted
-            ' before the inserts.
+            ' still empties the table (or the part chosen by fncOvrGetWhere). Where the base
+            ' fncOvrGetWhere returns "" (every kind but the allergy items), no WHERE is added and
+            ' every row of tbl_name is deleted before the inserts.
             strSql(intLen) = "DELETE FROM " & srtSetForm.tbl_name & IIf(strWhere.Length = 0, "", " WHERE ") & strWhere
 
             For intRow As Integer = 0 To spdList.Prp_RowCnt - 1
