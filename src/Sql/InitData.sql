@@ -86,6 +86,9 @@ UNION ALL SELECT 117, 1, 0, 0, 'T_個人履歴', 0, '', '', '', ''
 UNION ALL SELECT 118, 1, 0, 0, 'T_在庫', 0, '', '', '', ''
 UNION ALL SELECT 119, 1, 0, 0, 'T_献立基本基準食数リンク', 0, '', '', '', ''
 GO
+-- M_アレルギー項目: the row of the overlap colour (code clsShard.pub_AlrFukusuCd), read and saved by frmAllergyColorSet.
+INSERT INTO M_アレルギー項目 (アレルギー項目名, アレルギー項目コード, 表示フラグ, 表示色, 表示記号) VALUES ('重複', 0, 1, '#FFFFFF', '')
+GO
 -- M_食品群: the food groups of the standard food composition table (the food list's tree).
 INSERT INTO M_食品群 (食品群, 食品群名)
 SELECT 1, '穀類' UNION ALL SELECT 2, 'いも及びでん粉類' UNION ALL SELECT 3, '砂糖及び甘味類' UNION ALL SELECT 4, '豆類'
@@ -114,6 +117,9 @@ UNION ALL SELECT 51, 1, '水溶性食物繊維', 'g', '水溶性繊維', 51 UNIO
 UNION ALL SELECT 53, 1, '食物繊維総量', 'g', '食物繊維', 53 UNION ALL SELECT 54, 1, '食塩相当量', 'g', '食塩', 54
 UNION ALL SELECT 55, 1, '利用可能炭水化物(単糖当量)', 'g', '単糖当量', 55
 UNION ALL SELECT 56, 1, 'ナイアシン当量', 'mg', 'ﾅｲｱｼﾝ当量', 56
+GO
+-- 主要栄養価用名称（献立画面の主要栄養価の帯の名前）と略称3文字（帳票の短い見出し）は略称から
+UPDATE M_栄養価 SET 主要栄養価用名称 = 略称, 略称3文字 = SUBSTRING(略称, 1, 3)
 GO
 -- M_食数設定区分: the one setting kind of a school's head counts (clsCommon.fncGetShs reads the grades through it).
 INSERT INTO M_食数設定区分 (設定区分, 設定区分名, 職員フラグ) VALUES (1, '児童生徒', 0)

@@ -32,14 +32,14 @@ Public Class FacilityReportTests
     <Fact>
     Public Sub MonthlyMenuPrintsSnackAndDinner()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGekkanKondate_1, "clsHPrintGekkanKon_1_1", "2201", "試験施設A", "202201", "2201", "試験常食", "0", "基本", "0", "", "p_Print3_yti")
-        ' 朝・昼・夕・おやつの4枠と日計（米 274 + 卵 75 + 芋 50 kcal）
+        ' 朝・昼・夕・おやつの4枠と日計（米 274 + 卵 75 + 芋 50 kcal）、見出しは栄養価の略称3文字
         Assert.Contains("Page1!10" & vbLf & "(月)|ごはん|卵焼き|ふかし芋", lstRows)
-        Assert.Contains("Page1!|274|kcal||75|kcal||50|kcal", lstRows)
-        Assert.Contains("Page1!|399|kcal", lstRows)
+        Assert.Contains(lstRows, Function(r) r.EndsWith("274|kcal|ｴﾈﾙ|75|kcal|ｴﾈﾙ|50|kcal"))
+        Assert.Contains(lstRows, Function(r) r.EndsWith("|399|kcal"))
         lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGekkanKondate_1, "clsHPrintGekkanKon_1_2", "2201", "試験施設A", "202201", "2201", "試験常食", "0", "基本", "0", "", "p_Print3_yti")
         ' おやつなし：朝・昼・夕の3枠で、日計に夕食が入る
         Assert.Contains("Page1!10" & vbLf & "(月)|ごはん|卵焼き", lstRows)
-        Assert.Contains("Page1!|349|kcal", lstRows)
+        Assert.Contains(lstRows, Function(r) r.EndsWith("|349|kcal"))
     End Sub
 
     <Fact>

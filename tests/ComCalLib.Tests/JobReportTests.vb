@@ -37,7 +37,6 @@ Public Class JobReportTests
         ReportTests.subLoadData()
         key.gmn_prt_no = CType([Enum].Parse(GetType(clsEnum.e_gmn_prt_no), prm_strPrtNo), clsEnum.e_gmn_prt_no)
         Dim lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
-        IO.File.WriteAllLines("/tmp/i20/" & prm_strClass & ".txt", lstRows)
         Assert.DoesNotContain(lstRows, Function(s) s.StartsWith("ERR:") OrElse s.StartsWith("MSG:"))
         For Each strExpect As String In prm_strExpect.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
             Assert.Contains(lstRows, Function(s) s.Contains(strExpect))

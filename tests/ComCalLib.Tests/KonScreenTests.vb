@@ -120,14 +120,14 @@ Public Class KonScreenTests
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         subLoadMenu()
         Dim db As New clsDbMain
-        db.fncDbExec({"INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 表示単位, 小数桁) VALUES (510, 1, 1601, 1, 3, '十六たんぱく', 'g', 1)"})
+        db.fncDbExec({"INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序) VALUES (510, 1, 3, 1)"})
         Try
             key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_KondatePlanList : key.time_div = 2 : key.shokusyu_kbn = 16
             Dim rows = ReportTests.fncPrintBook(key, "clsPrintKonPlanList", "1601", "十六小学校", "16", "", "201604")
             '予定献立の栄養価合計（80 g × 6 g/100 g）
             Assert.Contains("Page1!4.8||g", rows)
         Finally
-            db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 出力栄養価番号 = 1601"})
+            db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 = 510"})
         End Try
     End Sub
 
@@ -159,9 +159,9 @@ Public Class KonScreenTests
         subLoadMenu()
         Dim db As New clsDbMain
         '栄養価列（101）と主要栄養価（100）にエネルギー
-        db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 出力栄養価番号 = 1602",
-                      "INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (101, 1, 1602, 1, 1, 'エネ', 'エネ', 'kcal', 0)",
-                      "INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (100, 1, 1602, 1, 1, 'エネ', 'エネ', 'kcal', 0)"})
+        db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 IN (100, 101)",
+                      "INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序) VALUES (101, 1, 1, 1)",
+                      "INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序) VALUES (100, 1, 1, 1)"})
         key.kon_gen_no = 16 : key.kon_day = "201604" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16" : key.kon_no = 5 : key.kon_kind = clsEnum.e_kon_kind.genan
         Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjGen)("frmEditKonAdjGen", key)
         Try
@@ -181,7 +181,7 @@ Public Class KonScreenTests
             Assert.Equal("280", frm.Controls.Find("lblEiyoVal1", True)(0).Text)
         Finally
             frm.Close()
-            db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 出力栄養価番号 = 1602"})
+            db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 IN (100, 101)"})
         End Try
     End Sub
 
