@@ -18,6 +18,8 @@ Public Module modStart
     Public Sub Main(ByVal prm_args() As String)
         Try
             Application.EnableVisualStyles()
+            'ライブラリの画面が呼び出し元へ投げた例外は、ホストがライブラリと同じ形で表示する
+            AddHandler Application.ThreadException, AddressOf subThreadException
             If prm_args.Length = 0 Then
                 Console.WriteLine("usage: ComCalHost frmXxx [field=value ...] | print clsPrintXxx [field=value ...] [condition ...]")
                 Exit Sub
@@ -64,11 +66,30 @@ Public Module modStart
     ''' 文字列を項目の型に変換する（列挙型は名前でも数値でもよい）
     ''' </summary>
     Public Function fncConvert(ByVal prm_value As String, ByVal prm_type As Type) As Object
+        If prm_type.IsByRef Then prm_type = prm_type.GetElementType
+        If prm_type.IsArray Then
+            'カンマ区切りの値は要素の型の配列にする（空の値は空の配列）
+            Dim strValues() As String = If(prm_value = "", New String() {}, prm_value.Split(","c))
+            Dim ary As Array = Array.CreateInstance(prm_type.GetElementType, strValues.Length)
+            For i As Integer = 0 To strValues.Length - 1
+                ary.SetValue(fncConvert(strValues(i), prm_type.GetElementType), i)
+            Next
+            Return ary
+        End If
         If prm_type.IsEnum Then
             Return [Enum].Parse(prm_type, prm_value)
         End If
         Return Convert.ChangeType(prm_value, prm_type, Globalization.CultureInfo.InvariantCulture)
     End Function
+
+    ''' <summary>
+    ''' ライブラリの画面から投げられた例外の表示（ライブラリが自分の例外を表示するのと同じ形）
+    ''' </summary>
+    Public Sub subThreadException(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+        Dim ex As clsShard.ThrowException = TryCast(e.Exception, clsShard.ThrowException)
+        If ex Is Nothing Then ex = New clsShard.ThrowException(e.Exception.Message, e.Exception, GetType(modStart).ToString, "subThreadException", "")
+        ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, If(Form.ActiveForm Is Nothing, "ComCalHost", Form.ActiveForm.Text), ex.Message, MessageBoxIcon.Error, ex.strBiko)
+    End Sub
 
     ''' <summary>
     ''' キー情報と共通設定の初期化（フォルダはこのプログラムのフォルダの下）
@@ -90,6 +111,8 @@ Public Module modStart
         IO.Directory.CreateDirectory(key.pic_dir)
 
         Dim clsDb As New clsDbMain
+        '商品種別：指定が無ければ学校版（起動時の pkg_shohin_kind= の指定はこの後に入る）
+        If clsShard.pub_PkgInfo.pkg_shohin_kind = 0 Then clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.school
         clsShard.pub_DbKind = clsEnum.e_db_kind.sqlcpt
         clsShard.pub_strWkPlace = pub_conWkPlace
         subMakeDb(clsDb, key.data_dir & pub_conTempDbName, False)
