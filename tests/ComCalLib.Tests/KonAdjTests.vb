@@ -17,6 +17,8 @@ Public Class KonAdjTests
             If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
                 pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
                 CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            ElseIf TypeOf frm Is ComCalHost.frmEditKonSave AndAlso frm.Visible Then
+                frm.Close()  'ホストの保存画面は保存せずに閉じる
             End If
         Next
     End Sub
