@@ -110,7 +110,7 @@ Public Class StartTests
         subMakeKon(db, 1401, "予定", "20140401")
         key.sisetu = "1401" : key.time_div = 2 : key.shokusyu_kbn = 1401 : key.eda = "1401" : key.kon_day = "20140401" : key.kon_kind = clsEnum.e_kon_kind.yotei
         '保存画面が開いたら「保存」を押す
-        pri_act = Sub(frm) If frm.Name = "frmEditKonSave" OrElse TypeOf frm Is ComCalHost.frmEditKonSave Then frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "保存").PerformClick()
+        pri_act = Sub(frm) If TypeOf frm Is ComCalHost.frmEditKonSave Then frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "保存").PerformClick()
         Using tmr As New Timer With {.Interval = 300}
             AddHandler tmr.Tick, AddressOf subAnswer
             tmr.Start()
@@ -125,6 +125,8 @@ Public Class StartTests
                 ScreenTests.fncFind(Of FarPoint.Win.Spread.FpSpread)(lst, "spdList").EditingControl.Text = "42"
                 lst.subSetCellEditing(False)
                 subToolClick(frm, "140")
+                '保存後に読み直した画面に保存した分量が出る
+                Assert.Contains(Enumerable.Range(0, 21), Function(c) lst.fncGetText(intRow, c) = "42.00")
             Finally
                 frm.Close()
             End Try
