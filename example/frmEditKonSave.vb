@@ -18,6 +18,7 @@ Public Class frmEditKonSave
         pri_key.selected = False
         Text = "予定献立保存"
         ClientSize = New Size(240, 110)
+        StartPosition = FormStartPosition.CenterParent
         Controls.AddRange({New Label With {.Text = pri_key.kon_day & "  " & CStr(pri_key.prm_ary_key(0)), .Location = New Point(20, 20), .AutoSize = True}, btnSave, btnBack})
         ShowDialog(Owner)
         prm_key = pri_key

@@ -21,6 +21,7 @@ Public Class frmPicSet
         pri_key.selected = False
         Text = "画像設定 - " & CStr(pri_key.prm_ary_key(1))
         ClientSize = New Size(320, 285)
+        StartPosition = FormStartPosition.CenterParent
         picImage.Image = CType(pri_key.prm_ary_key(3), Image)
         Controls.AddRange({txtFile, btnRef, picImage, btnSet, btnBack})
         ShowDialog(Owner)
@@ -30,7 +31,7 @@ Public Class frmPicSet
     ''' <summary>参照：画像ファイルを選ぶ</summary>
     Private Sub btnRef_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRef.Click
         Using dlg As New OpenFileDialog With {.Filter = "画像|*.jpg;*.jpeg;*.png;*.bmp;*.gif|すべて|*.*"}
-            If dlg.ShowDialog(Me) = DialogResult.OK Then txtFile.Text = dlg.FileName
+            If dlg.ShowDialog(Me) = DialogResult.OK Then txtFile.Text = dlg.FileName : picImage.ImageLocation = dlg.FileName
         End Using
     End Sub
 
