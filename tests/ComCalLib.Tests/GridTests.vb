@@ -137,10 +137,10 @@ Public Class GridTests
     <Fact>
     Public Sub PicSetButtonRunsItsHandler()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
-        ' 画像設定画面はホストのもの（ここには無い）。その失敗やエラーの表示は閉じて進める
+        ' 画像設定画面（ホストの frmPicSet）とエラーの表示は閉じて進める
         Dim tmr As New Timer With {.Interval = 300}
         AddHandler tmr.Tick, Sub()
-                                 For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                 For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm" OrElse TypeOf f Is ComCalHost.frmPicSet).ToList()
                                      box.Close()
                                  Next
                              End Sub
