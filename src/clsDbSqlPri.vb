@@ -3088,7 +3088,7 @@ Partial Public Class clsDbSqlPri
                 strRet += "INNER JOIN M_個人情報 JJ ON JJ.施設番号 = JR.施設番号 AND JJ.個人コード = JR.個人コード " + Environment.NewLine
                 strRet += "INNER JOIN M_個人処理区分 JS ON JS.個人処理区分 = JR.個人処理区分 " + Environment.NewLine
                 For intAlr As Integer = 1 To 6
-                    strRet += String.Format("LEFT JOIN M_アレルギー項目 AK{0} ON AK{0}.アレルギー項目コード = JR.アレルギー項目コード{0} ", intAlr) + Environment.NewLine
+                    strRet += String.Format("LEFT JOIN M_アレルギー項目 AK{0} ON AK{0}.アレルギー項目コード = JR.アレルギー項目コード{0} AND AK{0}.アレルギー項目コード > 0 ", intAlr) + Environment.NewLine
                 Next
                 strRet += "INNER JOIN M_時間区分 MJ ON MJ.時間区分 = JR.時間区分 " + Environment.NewLine
                 strRet += "LEFT JOIN M_食種 SY ON SY.食種区分 = JR.食種区分 " + Environment.NewLine

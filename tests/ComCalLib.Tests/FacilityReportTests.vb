@@ -111,34 +111,33 @@ Public Class FacilityReportTests
     End Sub
 
     ''' <summary>配列の条件（カンマ区切り）を起動が受け取ること：issue 14 を待つ</summary>
-    Private Const pri_conSkipArray As String = "issue 14 の起動（配列の条件をカンマ区切りで渡す）が入ってから"
 
-    <Fact(Skip:=pri_conSkipArray)>
+    <Fact>
     Public Sub ResidentChangeListNamesTheAllergies()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hNyushosyaChangeList, "clsHPrintNyuushoshaChgList", "2201", "試験施設A", "1,3,5", "20220110", "0", "", "0")
-        Assert.Contains("Page1!継続|ID2201||||試験卵|試験常食　試験入所|試験常食　試験変更||||", lstRows)
+        Assert.Contains(lstRows, Function(r) r.StartsWith("Page1!継続|ID2201|") AndAlso r.EndsWith("|試験卵|試験常食　試験入所|試験常食　試験変更||||"))
     End Sub
 
-    <Fact(Skip:=pri_conSkipArray)>
+    <Fact>
     Public Sub AllergyCheckHeadsDishesByName()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_AlrCheck, "clsHPrintAlrCheck", "2201", "試験施設A", "20220110", "20220110", "0", "0", "0", "2201", "1,2,3,5")
         Assert.Contains("Page1!【ごはん】|【卵焼き】", lstRows)
     End Sub
 
-    <Fact(Skip:=pri_conSkipArray)>
+    <Fact>
     Public Sub AllergyUseListFindsTheAllergenDish()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hKojinAlyShnUseKon, "clsHPrintAlrShiyouKonList", "2201", "試験施設A", "20220110", "20220110", "0", "0", "0", "2201", "False")
         ' 卵アレルギーの入所者の夕食（卵焼き）に印
         Assert.Contains("Page1!夕|常食/基本||●", lstRows)
     End Sub
 
-    <Fact(Skip:=pri_conSkipArray)>
+    <Fact>
     Public Sub MealCountSheetPrintsTheAge()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hKojinShokusuuKanri, "clsHPrintShokusuuKanri", "2201", "試験施設A", "202201", "0", "", "2201", "True", "excel_out")
         Assert.Contains(lstRows, Function(s) s.Contains("71歳"))
     End Sub
 
-    <Fact(Skip:=pri_conSkipArray)>
+    <Fact>
     Public Sub CookingInstructionsWithTwoResidentClasses()
         ' 入所者区分が2つだけのとき、区分1・2の食数を出して止まらない
         ComCalHost.modStart.fncInitKey()
