@@ -298,7 +298,7 @@ Public Class clsHPrintShikomi
                                            , Me.pro_srtCdtn.srtDate.strS _
                                            , Me.pro_srtCdtn.srtDate.strE _
                                            , "" _
-                                           , clsEnum.e_hacchu_kbn.All _
+                                           , CType(-1, clsEnum.e_hacchu_kbn) _
                                            , True _
                                            , False _
                                            , True)
