@@ -8,7 +8,7 @@ Public Class FacilityJobReportTests
     ''' 値の出所：米 80 g（342 kcal/100 g）＝274、芋 50 g（100）＝50、卵 50 g（150）＝75 kcal → 1/10 は 399、1/11 は 274（月計は日の値の和 673）。
     ''' 単価 米・芋 1 円/g、卵 2 円/g → 1/10 の一人分 230 円、納品 米 1200 g×2 日、芋 750 g、卵 750 g×2 円 → 計 4650 円。
     ''' 食数 1/10 朝 区分1 12・区分2 3 ＝ 15（米 80 g×15 ＝ 1200 g）。試験茶 100 g×3 円 ＝ 300 円、税 10% 30 円。
-    ''' 穀類（食品構成 2050）は米 80 g/日、基準 200 g → 40%。所要量は施設 2202 の年齢区分 13 の 2050 kcal、在庫は米 500 g×1 円。
+    ''' 穀類（食品構成 2050）は米 80 g/日、基準 200 g → 40%。所要量は施設 2202 の年齢区分 13 の 2050 kcal、在庫は米 500 g×1 円、料理 2050 は米 40 g ＝ 137 kcal。
     ''' </summary>
     <Theory>
     <InlineData("clsHPrintAlrKonList_1", "p_hAlrKonList_1", "2201;試験施設A;20220110;20220111;2201;試験常食;0;基本", "1/10|月|朝|ごはん|;||夕|卵焼き|○")>
@@ -32,6 +32,9 @@ Public Class FacilityJobReportTests
     <InlineData("clsHPrintKyuushokuNisshi", "p_hKyuushokuNisshi", "2201;試験施設A;20220110;20220111;2201;試験常食;0;基本;yotei;予定", "夕|卵焼き|;入所者区分1|12|12|")>
     <InlineData("clsHPrintMasList", "p_hShokusyuList", "2022;2201;試験施設A", "2201|試験常食|常食|")>
     <InlineData("clsHPrintNenreibetuSessyuAvg_2", "p_hNenreibetuSessyuAvg_2", "2202;試験施設B;2201;試験常食;0;1;excel_out", "|2|男|0|2,050|")>
+    <InlineData("clsHPrintRyoMasList1", "p_hRyoList", "1;2050;2050;1;1;2050;2050", "試験主食-試験粥類|||2050||試験粥|137")>
+    <InlineData("clsHPrintRyoMasList2", "p_hRyouriShousai", "1;2050;2050;1;1;2050;2050", "|01-2201-0|　試験米|40.00|")>
+    <InlineData("clsHPrintRyoMasList3", "p_hRyouriRecipe", "1;2050;2050;1;1;2050;2050", "No = 2050|試験粥|;01-2201-0|　試験米|40.00|")>
     <InlineData("clsHPrintSesshuList_M", "p_hSesshuListM", "2201;試験施設A;202201;2201;試験常食;0;基本;yotei;予定;2050;試験構成", "穀類|80|80|80|200|40")>
     <InlineData("clsHPrintShiyouShuukei", "p_hUseShnSum", "2201;試験施設A;2201;試験常食;0;基本;20220110;20220111;yotei;予定;excel_out", "01-2202-0|試験卵||750|750||2|1500;合　　計|4650")>
     <InlineData("clsHPrintShnKenshuu_1", "p_hShnKenshuu1", "2201;試験グループ;20220110;20220111;2201;False;25361", "900|1/10(月)||試験米||||1200|g")>
