@@ -67,7 +67,7 @@ Public Class FacilityJobReportTests
 
     ''' <summary>配列の条件（カンマ区切り）を起動が受け取ること：issue 14 を待つ。
     ''' 区分1 12×80 g ＝ 960、区分2 3×80 g ＝ 240。試験一郎 165 cm・60.5 kg → BMI 22.2、体重は 1 月 60.5・2 月 59。</summary>
-    <Theory(Skip:="issue 14")>
+    <Theory>
     <InlineData("clsHPrintChouriShiji_2", "p_hChouriShiji_2", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;False", "12|3|0|0|0|15;　試験米|80|ｇ|1200|")>
     <InlineData("clsHPrintHaishoku", "p_hHaishokuList", "2201;試験施設A;0;基本;20220110;20220110;1,2,3,5", "配食数|2|")>
     <InlineData("clsHPrintHaizen", "p_hHaizenList", "2201;試験施設A;0;基本;20220110;20220110;1,2,3,5;22;1;excel_out", "!試験棟|101号|試験一郎|試験常食|")>
