@@ -304,3 +304,48 @@ SELECT 2201, 1, 2201, 0, '20220101', 2201, '20220101', 2201, 22, 1, 1, 0, 1 UNIO
 UNION ALL SELECT 2201, 1, 2201, 0, '20220101', 2202, '20220101', 2201, 22, 1, 1, 0, 1
 GO
 UPDATE T_個人履歴 SET 給食曜日 = '1111111', 給食時間 = '1111111' WHERE 施設番号 = 2201
+GO
+-- issue 20 master: masters for the master lists (codes 2101), food composition 2101/2102 (group 1) for the issue 20 foods,
+-- a dish 21-1-2101 of 試験米 100 g, and output nutrients (energy) for the monthly and weekly menus (515, 517)
+DELETE FROM M_産地 WHERE 産地コード = 2101
+GO
+INSERT INTO M_産地 (産地コード, 産地名, 産地略称) VALUES (2101, '試験産地', '試産')
+GO
+DELETE FROM M_切り方 WHERE 切り方コード = 2101
+GO
+INSERT INTO M_切り方 (切り方コード, 切り方名) VALUES (2101, '試験切り')
+GO
+DELETE FROM M_個付単位 WHERE 個付単位コード = 2101
+GO
+INSERT INTO M_個付単位 (個付単位コード, 個付単位名) VALUES (2101, '試験袋')
+GO
+DELETE FROM M_休日 WHERE 休日コード = 2101
+GO
+INSERT INTO M_休日 (休日年度, 休日コード, 休日開始年月日, 休日終了年月日, 休日名) VALUES ('2020', 2101, '20200720', '20200831', '試験夏休み')
+GO
+DELETE FROM M_週報分類 WHERE 週報分類コード = 2101
+GO
+INSERT INTO M_週報分類 (週報分類コード, 週報分類名, 食品構成コード, 基準値1, 基準値2) VALUES (2101, '試験週報', 2101, 30, 5)
+GO
+DELETE FROM M_食品構成 WHERE 食品構成コード IN (2101, 2102)
+GO
+INSERT INTO M_食品構成 (食品構成名, 食品構成グループコード, 食品構成コード) VALUES ('試験穀類', 1, 2101), ('試験乳類', 1, 2102)
+GO
+UPDATE M_食品 SET 食品構成コード = 2100 + 食品コード - 2000, 週報分類コード = 2101 WHERE 食品群 = 20 AND 食品コード IN (2001, 2002)
+GO
+DELETE FROM M_調理形態 WHERE 調理形態大分類 = 21
+GO
+INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (21, 1, 1, '試験主食', '試験主食')
+GO
+DELETE FROM M_料理 WHERE 料理番号 = 2101
+GO
+INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数, 調理指示) VALUES (21, 1, 0, 0, 2101, '試験ごはん', 1, '試験炊飯')
+GO
+DELETE FROM M_料理明細 WHERE 料理番号 = 2101
+GO
+INSERT INTO M_料理明細 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 明細番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 切り方コード) VALUES (21, 1, 0, 0, 2101, 1, 20, 2001, '', 1, 1, 100, 100, 2101)
+GO
+DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 IN (515, 517)
+GO
+INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (515, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0), (517, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0)
+GO

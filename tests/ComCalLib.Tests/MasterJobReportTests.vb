@@ -1,0 +1,79 @@
+''' <summary>
+''' 学校版の帳票とマスタ一覧表：ホストの印刷画面から試験データ（TestData.sql の issue 20 と issue 20 master の行）で印刷し、本に出た値を確かめる
+''' </summary>
+Public Class MasterJobReportTests
+
+    ''' <summary>
+    ''' prm_strCond は subSetCondition の引数を「;」で区切ったもの、prm_strExpect は本のどこかの行に出る文字列を「;」で区切ったもの
+    ''' （試験米 100 g・試験牛乳 206 g を一日 50 食、6/1 の試験ごはんは残食率 10%、単価 0.4 と 0.25）
+    ''' </summary>
+    <Theory>
+    <InlineData("clsPrintAlrCheck", "p_AlrCheck", "20;二十小学校;20;二十枝;20200601;20200602;False;1;1年", "二十枝|1年|二十小学校;　　試験米|100|g|100|　　試験米|100|g|100")>
+    <InlineData("clsPrintAlrKonList_2", "p_AlrKonList2", "20;二十小学校;20;二十枝;20200601;20200602;False;1;1年", "2020年 6月 2日 火曜日;　試験牛乳||206|g|206")>
+    <InlineData("clsPrintGakkouEiyouHoukoku2_3", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;3", "202001|試験米|90|100|190|95;試験週報  計|296|306|602|301")>
+    <InlineData("clsPrintGakkouEiyouHoukoku2_4", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;4", "試験週報|296|306|602|301")>
+    <InlineData("clsPrintGakkouEiyouHoukoku2_5", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;5", "二十小学校;Page1!50|;Page1!100")>
+    <InlineData("clsPrintSesshuList_M", "p_SesshuListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;2101;2102;1", "試験穀類|;換　算　人|50|50|100|50")>
+    <InlineData("clsPrintSesshuList_Y", "p_SesshuListY", "20;二十小学校;20;二十枝;202004;202103;jisseki;実施;no;2101;2102;1", "(0回)|(0回)|(2回)|(0回);試験乳類|;換　算　人|100|100|50")>
+    <InlineData("clsPrintShishutsuKingaku_Y", "p_ShishutsuKingaku_Y", "20;二十小学校;20;二十枝;202004;202103;0;9999", "試験主食|9150|9150|4575")>
+    <InlineData("clsPrintShnKsiGraph", "p_KouseiGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;1", "2020年 6月 1日 ～ 2020年 6月 2日;実施|二十枝|二十小学校")>
+    <InlineData("clsPrintShnMasList", "p_ShnList2", "2;20;20;2001;2002;;", "20-2001-|試験米|g|1|0.4")>
+    <InlineData("clsPrintShnMasList", "p_ShnList3", "3;20;20;2001;2002;;", "20-2002-|試験牛乳|その他|2101|試験週報|2102||20|試験主食")>
+    <InlineData("clsPrintShnMasList", "p_ShnList5", "5;20;20;2001;2002;;", "20-2001-|試験米;20-2002-|試験牛乳")>
+    <InlineData("clsPrintRyoMasList1", "p_RyoList", "1;21;21;1;1;2101;2101", "-試験主食||2101||試験ごはん")>
+    <InlineData("clsPrintRyoMasList3", "p_RyouriRecipe", "3;21;21;1;1;2101;2101", "20-2001-|試験米|100.00|試験切り|試験炊飯")>
+    <InlineData("clsPrintMasList", "p_Sisetu", "2020", "20|二十小学校|二十小")>
+    <InlineData("clsPrintMasList", "p_Kijun", "2020", "エネルギー")>
+    <InlineData("clsPrintMasList", "p_Gyousha", "2020", "1801|試験青果|青果|03-1800-0001")>
+    <InlineData("clsPrintMasList", "p_Sanchi", "2020", "2101|試験産地|試産")>
+    <InlineData("clsPrintMasList", "p_Kirikata", "2020", "2101|試験切り")>
+    <InlineData("clsPrintMasList", "p_KozukeTani", "2020", "2101|試験袋")>
+    <InlineData("clsPrintMasList", "p_ShokuhinGun", "2020", "1|穀類")>
+    <InlineData("clsPrintMasList", "p_Holiday", "2020", "2020年度;2101|試験夏休み|2020/07/20|2020/08/31")>
+    <InlineData("clsPrintMasList", "p_ShouBunrui", "2020", "2101|試験週報|30.00|5.00")>
+    <InlineData("clsPrintMasList", "p_KisoShnList", "2020", "2101|試験穀類")>
+    <InlineData("clsPrintMasList", "p_ShiharaiBunrui", "2020", "20|試験主食")>
+    Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        key.gmn_prt_no = CType([Enum].Parse(GetType(clsEnum.e_gmn_prt_no), prm_strPrtNo), clsEnum.e_gmn_prt_no)
+        Dim lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
+        Assert.DoesNotContain(lstRows, Function(s) s.StartsWith("ERR:") OrElse s.StartsWith("MSG:"))
+        For Each strExpect As String In prm_strExpect.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Contains(lstRows, Function(s) s.Contains(strExpect))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' 配列の条件（学校・枝番の一覧）を取る帳票：issue 14 のカンマ区切りの変換が入るまで印刷画面から条件を渡せない
+    ''' </summary>
+    <Theory(Skip:="issue 14")>
+    <InlineData("clsPrintHaifuKon_1", "p_HaifuKondate1", "20;二十小学校;20;二十枝;202006;1,2,3;False;False;False;False;False", "試験ごはん")>
+    <InlineData("clsPrintHaifuKon_2", "p_HaifuKondate2", "20;二十小学校;20;二十枝;202006;1,2,3;False;False;False;False;False", "試験ごはん")>
+    <InlineData("clsPrintHaifuKon_3", "p_HaifuKondate3", "20;二十小学校;20;二十枝;202006;1,2,3;False;False;False;False;False", "試験ごはん")>
+    <InlineData("clsPrintHacchu_1", "p_Hacchuu1", "20;20;20200601;20200602;0;9999;False;False;False", "試験米")>
+    <InlineData("clsPrintHacchu_2", "p_Hacchuu2", "20;20;20200601;20200602;0;9999;False;False;False", "試験米")>
+    <InlineData("clsPrintGyoHacchuList", "p_GyoHacchuuList", "20;20;20200601;0;9999;0", "試験米")>
+    <InlineData("clsPrintShnKenshuu_1", "p_ShnKenshuu1", "20;20;20200601;20200602;0;9999;False;False;0;0", "試験米")>
+    <InlineData("clsPrintShnKenshuu_2", "p_ShnKenshuu2", "20;20;20200601;20200602;0;9999;False;False;0;0", "試験米")>
+    <InlineData("clsPrintGyoShiharai", "p_GyoShiharai", "20;二十小学校;20;20200601;20200630;0;9999;jisseki;False", "試験米")>
+    Public Sub ArrayConditionReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
+        ReportPrintsTheFiguresOfTheTestData(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect)
+    End Sub
+
+    ''' <summary>
+    ''' 良いデータで止まる帳票（行ごとの注記の障害が直るまで）
+    ''' </summary>
+    <Theory(Skip:="report faults, see each row")>
+    <InlineData("clsPrintGekkanKon", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;False", "試験ごはん")>                   'fncGetEiyo: Empty SQL statement
+    <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "20;二十小学校;20;二十枝;20200601;20200602", "試験ごはん")>       'fncGetEiyo: Empty SQL statement
+    <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "20;二十小学校;20;二十枝;202006", "試験ごはん")>                 'Empty SQL statement
+    <InlineData("clsPrintRyoMasList2", "p_RyouriShousai", "2;21;21;1;1;2101;2101", "試験ごはん;試験米")>                    'subGetDtInfo: Column '使用量単位名' does not belong to table
+    <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;1", "試験米")>  '食品構成が登録されていません（食品構成 2101/2102 があっても）
+    <InlineData("clsPrintShnMasList", "p_ShnList6", "6;20;20;2001;2002;;", "20-2001-|試験米")>                             '該当するデータがありません
+    <InlineData("clsPrintMasList", "p_System", "2020", "**")>                                                                'タイトルだけで本体の値が出ない
+    Public Sub FaultyReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
+        ReportPrintsTheFiguresOfTheTestData(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect)
+    End Sub
+
+End Class
