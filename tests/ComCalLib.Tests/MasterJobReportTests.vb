@@ -24,7 +24,7 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintRyoMasList3", "p_RyouriRecipe", "3;21;21;1;1;2101;2101", "20-2001-|試験米|100.00|試験切り|試験炊飯")>
     <InlineData("clsPrintMasList", "p_Sisetu", "2020", "20|二十小学校|二十小")>
     <InlineData("clsPrintMasList", "p_Kijun", "2020", "エネルギー")>
-    <InlineData("clsPrintMasList", "p_Gyousha", "2020", "1801|試験青果|青果|03-1800-0001")>
+    <InlineData("clsPrintMasList", "p_Gyousha", "2020", "2101|試験米店|米店|03-2100-0001")>
     <InlineData("clsPrintMasList", "p_Sanchi", "2020", "2101|試験産地|試産")>
     <InlineData("clsPrintMasList", "p_Kirikata", "2020", "2101|試験切り")>
     <InlineData("clsPrintMasList", "p_KozukeTani", "2020", "2101|試験袋")>
@@ -34,14 +34,54 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintMasList", "p_KisoShnList", "2020", "2101|試験穀類")>
     <InlineData("clsPrintMasList", "p_ShiharaiBunrui", "2020", "20|試験主食")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
+        subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, False)
+    End Sub
+
+    ''' <summary>
+    ''' 帳票を印刷して（prm_blnSisetsu なら施設版で）本の行に期待の文字列があることを確かめる
+    ''' </summary>
+    Private Shared Sub subPrintAndCheck(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String, ByVal prm_blnSisetsu As Boolean)
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         ReportTests.subLoadData()
         key.gmn_prt_no = CType([Enum].Parse(GetType(clsEnum.e_gmn_prt_no), prm_strPrtNo), clsEnum.e_gmn_prt_no)
-        Dim lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        If prm_blnSisetsu Then clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
+        Dim lstRows As List(Of String)
+        Try
+            lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
+        Finally
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+        End Try
         Assert.DoesNotContain(lstRows, Function(s) s.StartsWith("ERR:") OrElse s.StartsWith("MSG:"))
         For Each strExpect As String In prm_strExpect.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
             Assert.Contains(lstRows, Function(s) s.Contains(strExpect))
         Next
+    End Sub
+
+    ''' <summary>
+    ''' 施設版のマスタ一覧表（clsHPrintMasList）を施設版の印刷画面から出す（年度 2020、施設 20）
+    ''' </summary>
+    <Theory>
+    <InlineData("p_hKijunchi", "二十小学校;エネルギー")>
+    <InlineData("p_hGyousha", "2101|試験米店|米店|03-2100-0001")>
+    <InlineData("p_hSanchi", "2101|試験産地|試産")>
+    <InlineData("p_hKirikata", "2101|試験切り")>
+    <InlineData("p_hAllergy", "2101|試験そば")>
+    <InlineData("p_KozukeTani", "2101|試験袋")>
+    <InlineData("p_hShokuhinGun", "1|穀類")>
+    <InlineData("p_hHoliday", "2020年度;2101|試験夏休み|2020/07/20")>
+    <InlineData("p_hShnKouseiMst", "21|試験構成群")>
+    <InlineData("p_hShokusyuList", "1801|試験給食|試験")>
+    <InlineData("p_hNyushosyaKbnList", "1|入所者区分1|区分1")>
+    <InlineData("p_hThouriKeijouList", "2101|試験きざみ|きざみ")>
+    <InlineData("p_hSippeiList", "2101|試験疾病")>
+    <InlineData("p_hTokkiJikouList", "2101|試験特記")>
+    <InlineData("p_hUserKanriList", "試験利用者|20|二十小|システム|レ|レ|")>
+    <InlineData("p_hTouHeyaList", "22|試験棟")>
+    <InlineData("p_hChouriKeitaiList", "1|試験主食")>
+    <InlineData("p_hSisetuChouriShokusuuList", "二十小学校;||試験主食")>
+    Public Sub FacilityMasterListPrintsTheRowsOfTheTestData(ByVal prm_strPrtNo As String, ByVal prm_strExpect As String)
+        subPrintAndCheck("clsHPrintMasList", prm_strPrtNo, "2020;20;二十小学校", prm_strExpect, True)
     End Sub
 
     ''' <summary>
@@ -74,6 +114,16 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintMasList", "p_System", "2020", "**")>                                                                'タイトルだけで本体の値が出ない
     Public Sub FaultyReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         ReportPrintsTheFiguresOfTheTestData(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect)
+    End Sub
+
+    ''' <summary>
+    ''' 良いデータで止まる施設版のマスタ一覧表（行ごとの注記の障害が直るまで）
+    ''' </summary>
+    <Theory(Skip:="report faults, see each row")>
+    <InlineData("p_hSisetuInfo", "20|二十小学校")>                   '発注グループ番号 2201（issue 22 の施設）が pub_grp_items の外で止まる
+    <InlineData("p_hSystemList", "二十小学校")>                      'subSetSystemInf: データベースファイルが見つかりません（施設版）
+    Public Sub FaultyFacilityMasterListPrintsTheRowsOfTheTestData(ByVal prm_strPrtNo As String, ByVal prm_strExpect As String)
+        FacilityMasterListPrintsTheRowsOfTheTestData(prm_strPrtNo, prm_strExpect)
     End Sub
 
 End Class

@@ -349,3 +349,31 @@ DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 IN (515, 517)
 GO
 INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (515, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0), (517, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0)
 GO
+DELETE FROM M_食品構成グループ WHERE 食品構成グループコード = 21
+GO
+INSERT INTO M_食品構成グループ (食品構成グループコード, 食品構成グループ名) VALUES (21, '試験構成群')
+GO
+DELETE FROM M_調理形状 WHERE 調理形状番号 = 2101
+GO
+INSERT INTO M_調理形状 (調理形状番号, 調理形状名, 調理形状略称) VALUES (2101, '試験きざみ', 'きざみ')
+GO
+DELETE FROM M_疾病 WHERE 疾病番号 = 2101
+GO
+INSERT INTO M_疾病 (疾病番号, 疾病名) VALUES (2101, '試験疾病')
+GO
+DELETE FROM M_特記事項 WHERE 特記事項番号 = 2101
+GO
+INSERT INTO M_特記事項 (特記事項番号, 特記事項名) VALUES (2101, '試験特記')
+GO
+DELETE FROM M_ユーザー WHERE ユーザー名 = '試験利用者'
+GO
+INSERT INTO M_ユーザー (ユーザー名, 施設番号, 管理者レベル, 食品登録, 料理登録, ユーティリティ登録) VALUES ('試験利用者', 20, 1, '1', '1', '0')
+GO
+DELETE FROM M_業者 WHERE 業者コード = 2101
+GO
+INSERT INTO M_業者 (業者コード, 業者名, 業者略称, 電話番号, FAX番号) VALUES (2101, '試験米店', '米店', '03-2100-0001', '03-2100-0002')
+GO
+DELETE FROM M_アレルギー項目 WHERE アレルギー項目コード = 2101
+GO
+INSERT INTO M_アレルギー項目 (アレルギー項目コード, アレルギー項目名) VALUES (2101, '試験そば')
+GO
