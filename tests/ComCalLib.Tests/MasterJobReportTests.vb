@@ -13,14 +13,20 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintGakkouEiyouHoukoku2_3", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;3", "202001|試験米|90|100|190|95;試験週報  計|296|306|602|301")>
     <InlineData("clsPrintGakkouEiyouHoukoku2_4", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;4", "試験週報|296|306|602|301")>
     <InlineData("clsPrintGakkouEiyouHoukoku2_5", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;5", "二十小学校;Page1!50|;Page1!100")>
-    <InlineData("clsPrintSesshuList_M", "p_SesshuListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;2101;2102;1", "試験穀類|;換　算　人|50|50|100|50")>
-    <InlineData("clsPrintSesshuList_Y", "p_SesshuListY", "20;二十小学校;20;二十枝;202004;202103;jisseki;実施;no;2101;2102;1", "(0回)|(0回)|(2回)|(0回);試験乳類|;換　算　人|100|100|50")>
+    <InlineData("clsPrintSesshuList_M", "p_SesshuListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;2101;2102;1", "試験穀類|100|100|200|100;試験乳類|206|206|412|206;換　算　人|50|50|100|50")>
+    <InlineData("clsPrintSesshuList_Y", "p_SesshuListY", "20;二十小学校;20;二十枝;202004;202103;jisseki;実施;no;2101;2102;1", "(0回)|(0回)|(2回)|(0回);試験穀類|200|200|100;試験乳類|412|412|206")>
     <InlineData("clsPrintShishutsuKingaku_Y", "p_ShishutsuKingaku_Y", "20;二十小学校;20;二十枝;202004;202103;0;9999", "試験主食|9150|9150|4575")>
     <InlineData("clsPrintShnKsiGraph", "p_KouseiGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;1", "2020年 6月 1日 ～ 2020年 6月 2日;実施|二十枝|二十小学校")>
+    <InlineData("clsPrintKonGenList", "p_KondateGenanList", "2101;試験原案;20;二十枝;202006", "2020年 6月|二十枝|試験原案;1|試験原案ごはん")>
+    <InlineData("clsPrintEiyoList_M_Gen", "p_EiyouListM", "no;20;二十小学校;20;二十枝;202006;1;小学校;1", "1|試験原案ごはん;|120|430|7.3|1.1")>
+    <InlineData("clsPrintSesshuList_M_Gen", "p_SesshuListM", "no;20;二十小学校;20;二十枝;202006;1;小学校;1;2101;2102;1", "原案献立|二十枝|小学校;試験穀類|120|120|120")>
+    <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;1", "306|496;試験穀類|試験乳類;100|206;91.5|91.5|91.5")>
+    <InlineData("clsPrintShnMasList", "p_ShnList6", "6;20;20;2101;2101;;", "20-2101-|試験ミルク粥|100;試験米|40|40;試験牛乳")>
     <InlineData("clsPrintShnMasList", "p_ShnList2", "2;20;20;2001;2002;;", "20-2001-|試験米|g|1|0.4")>
-    <InlineData("clsPrintShnMasList", "p_ShnList3", "3;20;20;2001;2002;;", "20-2002-|試験牛乳|その他|2101|試験週報|2102||20|試験主食")>
+    <InlineData("clsPrintShnMasList", "p_ShnList3", "3;20;20;2001;2002;;", "20-2002-|試験牛乳|その他|2101|試験週報|2102|試験乳類|20|試験主食")>
     <InlineData("clsPrintShnMasList", "p_ShnList5", "5;20;20;2001;2002;;", "20-2001-|試験米;20-2002-|試験牛乳")>
     <InlineData("clsPrintRyoMasList1", "p_RyoList", "1;21;21;1;1;2101;2101", "-試験主食||2101||試験ごはん")>
+    <InlineData("clsPrintRyoMasList2", "p_RyouriShousai", "2;21;21;1;1;2101;2101", "No = 2101|試験ごはん;20-2001-|試験米|100.00|g|試験切り")>
     <InlineData("clsPrintRyoMasList3", "p_RyouriRecipe", "3;21;21;1;1;2101;2101", "20-2001-|試験米|100.00|試験切り|試験炊飯")>
     <InlineData("clsPrintMasList", "p_Sisetu", "2020", "20|二十小学校|二十小")>
     <InlineData("clsPrintMasList", "p_Kijun", "2020", "エネルギー")>
@@ -44,8 +50,10 @@ Public Class MasterJobReportTests
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         ReportTests.subLoadData()
         key.gmn_prt_no = CType([Enum].Parse(GetType(clsEnum.e_gmn_prt_no), prm_strPrtNo), clsEnum.e_gmn_prt_no)
+        key.kon_gen_no = 2101   '献立原案の帳票はキーの原案番号を読む（試験の原案）
         Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
-        If prm_blnSisetsu Then clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
+        '学校版・施設版のホストはそれぞれの商品種別で動く
+        clsShard.pub_PkgInfo.pkg_shohin_kind = If(prm_blnSisetsu, clsEnum.e_shohin_kind.sisetsu, clsEnum.e_shohin_kind.school)
         Dim lstRows As List(Of String)
         Try
             lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
@@ -105,13 +113,11 @@ Public Class MasterJobReportTests
     ''' 良いデータで止まる帳票（行ごとの注記の障害が直るまで）
     ''' </summary>
     <Theory(Skip:="report faults, see each row")>
-    <InlineData("clsPrintGekkanKon", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;False", "試験ごはん")>                   'fncGetEiyo: Empty SQL statement
-    <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "20;二十小学校;20;二十枝;20200601;20200602", "試験ごはん")>       'fncGetEiyo: Empty SQL statement
-    <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "20;二十小学校;20;二十枝;202006", "試験ごはん")>                 'Empty SQL statement
-    <InlineData("clsPrintRyoMasList2", "p_RyouriShousai", "2;21;21;1;1;2101;2101", "試験ごはん;試験米")>                    'subGetDtInfo: Column '使用量単位名' does not belong to table
-    <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;1", "試験米")>  '食品構成が登録されていません（食品構成 2101/2102 があっても）
-    <InlineData("clsPrintShnMasList", "p_ShnList6", "6;20;20;2001;2002;;", "20-2001-|試験米")>                             '該当するデータがありません
-    <InlineData("clsPrintMasList", "p_System", "2020", "**")>                                                                'タイトルだけで本体の値が出ない
+    <InlineData("clsPrintGekkanKon", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;False", "試験ごはん")>                   'clsCommon.fncGetKonEiyoka が k_kon2 を頼むが学校版の clsDbSqlKon.fncGetSqlString に k_kon2 が無く Empty SQL statement
+    <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "20;二十小学校;20;二十枝;20200601;20200602", "試験ごはん")>       'clsCommon.fncGetKonEiyoka が k_kon2 を頼むが学校版の clsDbSqlKon.fncGetSqlString に k_kon2 が無く Empty SQL statement
+    <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "20;二十小学校;20;二十枝;202006", "試験ごはん")>                 '同じ（fncGetEiyoData から fncGetKonEiyoka）
+    <InlineData("clsPrintGekkanKon_Gen", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;1;小学校;1;False", "試験原案ごはん")>   '反映年月日{学校番号} の列を読む：学校 1～8 のほかは no such column
+    <InlineData("clsPrintMasList", "p_System", "2020", "10")>                                                                  'p_System.xls に差し込み名（**名前）のセルが無く、タイトルだけが出る
     Public Sub FaultyReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         ReportPrintsTheFiguresOfTheTestData(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect)
     End Sub

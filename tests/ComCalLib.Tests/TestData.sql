@@ -305,8 +305,8 @@ UNION ALL SELECT 2201, 1, 2201, 0, '20220101', 2202, '20220101', 2201, 22, 1, 1,
 GO
 UPDATE T_個人履歴 SET 給食曜日 = '1111111', 給食時間 = '1111111' WHERE 施設番号 = 2201
 GO
--- issue 20 master: masters for the master lists (codes 2101), food composition 2101/2102 (group 1) for the issue 20 foods,
--- a dish 21-1-2101 of 試験米 100 g, and output nutrients (energy) for the monthly and weekly menus (515, 517)
+-- issue 20 master: masters for the master lists (codes 2101), food composition 2101/2102 (groups 0 and 1) for the issue 20 foods,
+-- a dish 21-1-2101 of 試験米 100 g, and output nutrients (energy) for the monthly and weekly menus and the nutrition report (515, 517, 546)
 DELETE FROM M_産地 WHERE 産地コード = 2101
 GO
 INSERT INTO M_産地 (産地コード, 産地名, 産地略称) VALUES (2101, '試験産地', '試産')
@@ -329,9 +329,9 @@ INSERT INTO M_週報分類 (週報分類コード, 週報分類名, 食品構成
 GO
 DELETE FROM M_食品構成 WHERE 食品構成コード IN (2101, 2102)
 GO
-INSERT INTO M_食品構成 (食品構成名, 食品構成グループコード, 食品構成コード) VALUES ('試験穀類', 1, 2101), ('試験乳類', 1, 2102)
+INSERT INTO M_食品構成 (食品構成名, 食品構成グループコード, 食品構成コード) VALUES ('試験穀類', 1, 2101), ('試験乳類', 1, 2102), ('試験穀類', 0, 2101), ('試験乳類', 0, 2102)
 GO
-UPDATE M_食品 SET 食品構成コード = 2100 + 食品コード - 2000, 週報分類コード = 2101 WHERE 食品群 = 20 AND 食品コード IN (2001, 2002)
+UPDATE M_食品 SET 食品構成コード = 2100 + 食品コード - 2000, 週報分類コード = 2101, 戻し率 = 1 WHERE 食品群 = 20 AND 食品コード IN (2001, 2002)
 GO
 DELETE FROM M_調理形態 WHERE 調理形態大分類 = 21
 GO
@@ -345,9 +345,9 @@ DELETE FROM M_料理明細 WHERE 料理番号 = 2101
 GO
 INSERT INTO M_料理明細 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 明細番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 切り方コード) VALUES (21, 1, 0, 0, 2101, 1, 20, 2001, '', 1, 1, 100, 100, 2101)
 GO
-DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 IN (515, 517)
+DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 IN (515, 517, 546)
 GO
-INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (515, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0), (517, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0)
+INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序, 栄養価番号, 略称, 主要栄養価用名称, 表示単位, 小数桁) VALUES (515, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0), (517, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0), (546, 1, 1, 1, 1, 'ｴﾈﾙｷﾞｰ', 'エネルギー', 'kcal', 0)
 GO
 DELETE FROM M_食品構成グループ WHERE 食品構成グループコード = 21
 GO
@@ -376,4 +376,34 @@ GO
 DELETE FROM M_アレルギー項目 WHERE アレルギー項目コード = 2101
 GO
 INSERT INTO M_アレルギー項目 (アレルギー項目コード, アレルギー項目名) VALUES (2101, '試験そば')
+GO
+DELETE FROM M_献立原案番号 WHERE 献立原案番号 = 2101
+GO
+INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES (2101, '試験原案')
+GO
+DELETE FROM T_献立基本 WHERE 献立原案番号 = 2101
+GO
+DELETE FROM T_献立基本料理 WHERE 献立原案番号 = 2101
+GO
+DELETE FROM T_献立基本食品 WHERE 献立原案番号 = 2101
+GO
+INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数, 反映年月日) VALUES (2101, '202006', 0, 0, 20, 1, 1, '20200603')
+GO
+INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 調理形態大分類, 調理形態小分類, 料理名) VALUES (2101, '202006', 0, 0, 20, 1, 1, 1, 21, 1, '試験原案ごはん')
+GO
+INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 単価, 料理内表示番号)
+VALUES (2101, '202006', 0, 0, 20, 1, 1, 0, 1, 20, 2001, '', 1, 1, 120, 120, 0.4, 1)
+GO
+DELETE FROM M_食品構成割当 WHERE 食品群 = 20 AND 食品コード IN (2001, 2002)
+GO
+INSERT INTO M_食品構成割当 (食品群, 食品コード, 食品枝番, 食品構成グループコード, 食品構成コード) VALUES (20, 2001, '', 1, 2101), (20, 2002, '', 1, 2102), (20, 2001, '', 0, 2101), (20, 2002, '', 0, 2102)
+GO
+DELETE FROM M_食品 WHERE 食品群 = 20 AND 食品コード = 2101
+GO
+INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 呼び名, 単位1, 換算1, 戻し率) VALUES (20, 2101, '', '試験ミルク粥', 'g', 1, 1)
+GO
+DELETE FROM M_複合食品 WHERE 食品群 = 20 AND 食品コード = 2101
+GO
+INSERT INTO M_複合食品 (食品群, 食品コード, 食品枝番, 構成食品群, 構成食品コード, 構成食品枝番, 構成明細番号, 構成分量, 構成比率, 複合食品数, 製品重量, 呼び名)
+VALUES (20, 2101, '', 20, 2001, '', 1, 40, 40, 2, 100, '試験ミルク粥'), (20, 2101, '', 20, 2002, '', 2, 60, 60, 2, 100, '試験ミルク粥')
 GO
