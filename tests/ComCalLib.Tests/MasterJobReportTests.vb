@@ -22,6 +22,7 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintSesshuList_M_Gen", "p_SesshuListM", "no;20;二十小学校;20;二十枝;202006;1;小学校;1;2101;2102;1", "原案献立|二十枝|小学校;試験穀類|120|120|120")>
     <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;1", "306|496;試験穀類|試験乳類;100|206;91.5|91.5|91.5")>
     <InlineData("clsPrintShnMasList", "p_ShnList6", "6;20;20;2101;2101;;", "20-2101-|試験ミルク粥|100;試験米|40|40;試験牛乳")>
+    <InlineData("clsPrintKenshoku_1", "p_Kenshoku2", "20;二十小学校;20;二十枝;20200601;20200602", "2020年 6月 2日 火曜日|二十枝|二十小学校;試験ミルク")>
     <InlineData("clsPrintShnMasList", "p_ShnList2", "2;20;20;2001;2002;;", "20-2001-|試験米|g|1|0.4")>
     <InlineData("clsPrintShnMasList", "p_ShnList3", "3;20;20;2001;2002;;", "20-2002-|試験牛乳|その他|2101|試験週報|2102|試験乳類|20|試験主食")>
     <InlineData("clsPrintShnMasList", "p_ShnList5", "5;20;20;2001;2002;;", "20-2001-|試験米;20-2002-|試験牛乳")>
@@ -90,6 +91,17 @@ Public Class MasterJobReportTests
     <InlineData("p_hSisetuChouriShokusuuList", "二十小学校;||試験主食")>
     Public Sub FacilityMasterListPrintsTheRowsOfTheTestData(ByVal prm_strPrtNo As String, ByVal prm_strExpect As String)
         subPrintAndCheck("clsHPrintMasList", prm_strPrtNo, "2020;20;二十小学校", prm_strExpect, True)
+    End Sub
+
+    ''' <summary>
+    ''' 施設版の料理一覧表（料理 21-1-2101）を施設版の印刷画面から出す
+    ''' </summary>
+    <Theory>
+    <InlineData("clsHPrintRyoMasList1", "p_hRyoList", "1", "-試験主食|||2101||試験ごはん")>
+    <InlineData("clsHPrintRyoMasList2", "p_hRyouriShousai", "2", "No = 2101|試験ごはん;20-2001-|　試験米|100.00|試験切り")>
+    <InlineData("clsHPrintRyoMasList3", "p_hRyouriRecipe", "3", "20-2001-|　試験米|100.00|試験切り|試験炊飯")>
+    Public Sub FacilityDishListPrintsTheDishOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strYousiki As String, ByVal prm_strExpect As String)
+        subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strYousiki & ";21;21;1;1;2101;2101", prm_strExpect, True)
     End Sub
 
     ''' <summary>
