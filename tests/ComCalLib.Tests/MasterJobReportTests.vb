@@ -1,5 +1,5 @@
 ''' <summary>
-''' 学校版の帳票とマスタ一覧表：ホストの印刷画面から試験データ（TestData.sql の issue 20 と issue 20 master の行）で印刷し、本に出た値を確かめる
+''' 学校版の帳票とマスタ一覧表（施設版のマスタ・料理一覧も）：ホストの印刷画面から試験データ（TestData.sql の issue 20 と issue 20 master の行）で印刷し、本に出た値を確かめる
 ''' </summary>
 Public Class MasterJobReportTests
 
@@ -30,7 +30,6 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintRyoMasList2", "p_RyouriShousai", "2;21;21;1;1;2101;2101", "No = 2101|試験ごはん;20-2001-|試験米|100.00|g|試験切り")>
     <InlineData("clsPrintRyoMasList3", "p_RyouriRecipe", "3;21;21;1;1;2101;2101", "20-2001-|試験米|100.00|試験切り|試験炊飯")>
     <InlineData("clsPrintMasList", "p_Sisetu", "2020", "20|二十小学校|二十小")>
-    <InlineData("clsPrintMasList", "p_Kijun", "2020", "エネルギー")>
     <InlineData("clsPrintMasList", "p_Gyousha", "2020", "2101|試験米店|米店|03-2100-0001")>
     <InlineData("clsPrintMasList", "p_Sanchi", "2020", "2101|試験産地|試産")>
     <InlineData("clsPrintMasList", "p_Kirikata", "2020", "2101|試験切り")>
@@ -129,6 +128,7 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "20;二十小学校;20;二十枝;20200601;20200602", "試験ごはん")>       'clsCommon.fncGetKonEiyoka が k_kon2 を頼むが学校版の clsDbSqlKon.fncGetSqlString に k_kon2 が無く Empty SQL statement
     <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "20;二十小学校;20;二十枝;202006", "試験ごはん")>                 '同じ（fncGetEiyoData から fncGetKonEiyoka）
     <InlineData("clsPrintGekkanKon_Gen", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;1;小学校;1;False", "試験原案ごはん")>   '反映年月日{学校番号} の列を読む：学校 1～8 のほかは no such column
+    <InlineData("clsPrintMasList", "p_Kijun", "2020", "試験区分;400")>                                                       '基準値を intCol(int_i)（基準値の行の番号）の列に書く：施設区分より基準値の行が多いと Index was outside（intCol(int_j) のはず）
     <InlineData("clsPrintMasList", "p_System", "2020", "10")>                                                                  'p_System.xls に差し込み名（**名前）のセルが無く、タイトルだけが出る
     Public Sub FaultyReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         ReportPrintsTheFiguresOfTheTestData(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect)
