@@ -104,44 +104,20 @@ Public Class MasterJobReportTests
     End Sub
 
     ''' <summary>
-    ''' 配列の条件（学校・枝番の一覧）を取る帳票：issue 14 のカンマ区切りの変換が入るまで印刷画面から条件を渡せない
+    ''' 配列の条件（学校・枝番の一覧）を取る帳票：起動がカンマ区切りを配列にして渡す
     ''' </summary>
-    <Theory(Skip:="issue 14")>
+    <Theory>
     <InlineData("clsPrintHaifuKon_1", "p_HaifuKondate1", "20;二十小学校;20;二十枝;202006;1,2,3;False;False;False;False;False", "試験ごはん")>
     <InlineData("clsPrintHaifuKon_2", "p_HaifuKondate2", "20;二十小学校;20;二十枝;202006;1,2,3;False;False;False;False;False", "試験ごはん")>
     <InlineData("clsPrintHaifuKon_3", "p_HaifuKondate3", "20;二十小学校;20;二十枝;202006;1,2,3;False;False;False;False;False", "試験ごはん")>
-    <InlineData("clsPrintHacchu_1", "p_Hacchuu1", "20;20;20200601;20200602;0;9999;False;False;False", "試験米")>
-    <InlineData("clsPrintHacchu_2", "p_Hacchuu2", "20;20;20200601;20200602;0;9999;False;False;False", "試験米")>
-    <InlineData("clsPrintGyoHacchuList", "p_GyoHacchuuList", "20;20;20200601;0;9999;0", "試験米")>
-    <InlineData("clsPrintShnKenshuu_1", "p_ShnKenshuu1", "20;20;20200601;20200602;0;9999;False;False;0;0", "試験米")>
-    <InlineData("clsPrintShnKenshuu_2", "p_ShnKenshuu2", "20;20;20200601;20200602;0;9999;False;False;0;0", "試験米")>
-    <InlineData("clsPrintGyoShiharai", "p_GyoShiharai", "20;二十小学校;20;20200601;20200630;0;9999;jisseki;False", "試験米")>
+    <InlineData("clsPrintHacchu_1", "p_Hacchuu1", "20;20;20200601;20200602;0;9999;False;False;False", "6/1(月)|試験米|||5000|g|6/1")>
+    <InlineData("clsPrintHacchu_2", "p_Hacchuu2", "20;20;20200601;20200602;0;9999;False;False;False", "6/1(月)|試験米|||5000|g|5000|g|6/1")>
+    <InlineData("clsPrintGyoHacchuList", "p_GyoHacchuuList", "20;20;20200601;0;9999;0", "米店|試験米|5000|g|0.4")>
+    <InlineData("clsPrintShnKenshuu_1", "p_ShnKenshuu1", "20;20;20200601;20200602;0;9999;False;False;0;0", "6/1(月)|米店|試験米|5000|g")>
+    <InlineData("clsPrintShnKenshuu_2", "p_ShnKenshuu2", "20;20;20200601;20200602;0;9999;False;False;0;0", "6/1(月)|6/1|試験米|5000|g")>
+    <InlineData("clsPrintGyoShiharai", "p_GyoShiharai", "20;二十小学校;20;20200601;20200630;0;9999;jisseki;False", "月|試験米|5000|g|0.4|2000;合計金額|9,150")>
     Public Sub ArrayConditionReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         ReportPrintsTheFiguresOfTheTestData(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect)
-    End Sub
-
-    ''' <summary>
-    ''' 良いデータで止まる帳票（行ごとの注記の障害が直るまで）
-    ''' </summary>
-    <Theory(Skip:="report faults, see each row")>
-    <InlineData("clsPrintGekkanKon", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;False", "試験ごはん")>                   'clsCommon.fncGetKonEiyoka が k_kon2 を頼むが学校版の clsDbSqlKon.fncGetSqlString に k_kon2 が無く Empty SQL statement
-    <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "20;二十小学校;20;二十枝;20200601;20200602", "試験ごはん")>       'clsCommon.fncGetKonEiyoka が k_kon2 を頼むが学校版の clsDbSqlKon.fncGetSqlString に k_kon2 が無く Empty SQL statement
-    <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "20;二十小学校;20;二十枝;202006", "試験ごはん")>                 '同じ（fncGetEiyoData から fncGetKonEiyoka）
-    <InlineData("clsPrintGekkanKon_Gen", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;1;小学校;1;False", "試験原案ごはん")>   '反映年月日{学校番号} の列を読む：学校 1～8 のほかは no such column
-    <InlineData("clsPrintMasList", "p_Kijun", "2020", "試験区分;400")>                                                       '基準値を intCol(int_i)（基準値の行の番号）の列に書く：施設区分より基準値の行が多いと Index was outside（intCol(int_j) のはず）
-    <InlineData("clsPrintMasList", "p_System", "2020", "10")>                                                                  'p_System.xls に差し込み名（**名前）のセルが無く、タイトルだけが出る
-    Public Sub FaultyReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
-        ReportPrintsTheFiguresOfTheTestData(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect)
-    End Sub
-
-    ''' <summary>
-    ''' 良いデータで止まる施設版のマスタ一覧表（行ごとの注記の障害が直るまで）
-    ''' </summary>
-    <Theory(Skip:="report faults, see each row")>
-    <InlineData("p_hSisetuInfo", "20|二十小学校")>                   '発注グループ番号 2201（issue 22 の施設）が pub_grp_items の外で止まる
-    <InlineData("p_hSystemList", "二十小学校")>                      'subSetSystemInf: データベースファイルが見つかりません（施設版）
-    Public Sub FaultyFacilityMasterListPrintsTheRowsOfTheTestData(ByVal prm_strPrtNo As String, ByVal prm_strExpect As String)
-        FacilityMasterListPrintsTheRowsOfTheTestData(prm_strPrtNo, prm_strExpect)
     End Sub
 
 End Class
