@@ -1,0 +1,83 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports FarPoint.Win.Spread
+
+''' <summary>
+''' 残りの画面（一覧選択・データ保守）の仕事一つに一つ：ホストと同じく名前で開き、主な仕事をして、DB か返った選択を確かめる。
+''' 試験データは施設 2250・献立枝番 2250・献立原案 2250・食品 20-2250（2020年8月）
+''' </summary>
+Public Class JobScreenTests
+
+    ''' <summary>原案 2250（2020年8月・昼 0・食種 0・枝番 2250）の料理 2 つと、施設 2250 の 2020-08-03 の予定献立</summary>
+    Private Shared Sub subLoad()
+        Const strGen As String = "献立原案番号 = 2250"
+        Const strSis As String = "施設番号 = 2250"
+        Call New clsDbMain().fncDbExec({
+            "DELETE FROM M_施設 WHERE " & strSis, "INSERT INTO M_施設 (施設番号, 施設名, 施設略称, 献立枝番, 施設区分, 基準学年) VALUES (2250, '二二五〇小', '二二五〇', 2250, 1, 1)",
+            "DELETE FROM M_献立枝番 WHERE 献立枝番 = 2250", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (2250, '試験枝')",
+            "DELETE FROM M_献立原案番号 WHERE " & strGen, "INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES (2250, '試験原案')",
+            "DELETE FROM T_献立基本 WHERE " & strGen, "DELETE FROM T_献立基本料理 WHERE " & strGen, "DELETE FROM T_献立基本食品 WHERE " & strGen,
+            "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数, 反映年月日) VALUES (2250, '202008', 0, 0, 2250, 1, 2, '20200803')",
+            "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名) VALUES (2250, '202008', 0, 0, 2250, 1, 1, 1, '原案カレー'), (2250, '202008', 0, 0, 2250, 1, 2, 1, '原案サラダ')",
+            "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) VALUES (2250, '202008', 0, 0, 2250, 1, 1, 1, 20, 2001, '', 1, 1, 80, 80, 1), (2250, '202008', 0, 0, 2250, 1, 2, 2, 20, 2002, '', 1, 1, 30, 30, 1)"})
+    End Sub
+
+    ''' <summary>キーに原案 2250 を入れる</summary>
+    Private Shared Function fncKey() As clsShard.srtPrmKey
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subLoad()
+        key.kon_gen_no = 2250 : key.kon_day = "20200801" : key.time_div = 0 : key.shokusyu_kbn = 0 : key.eda = "2250" : key.sisetu = "2250" : key.kon_no = 1
+        Return key
+    End Function
+
+    ''' <summary>
+    ''' 一覧画面を名前でモーダルに開き、prm_strText を含む行をクリックして選ばせる。返ったキーを返す
+    ''' </summary>
+    Private Shared Function fncPick(Of T As frmBaseListSelOrg)(ByVal prm_strName As String, ByVal prm_key As clsShard.srtPrmKey, ByVal prm_strText As String, Optional ByVal prm_subInput As Action(Of T) = Nothing) As clsShard.srtPrmKey
+        Dim strRows As String = "(開かない)"
+        Using tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick,
+                Sub(s, e)
+                    Dim frm = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                    If frm Is Nothing Then Exit Sub
+                    tmr.Stop()
+                    If prm_subInput IsNot Nothing Then prm_subInput(frm)
+                    Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
+                    Dim rows = Enumerable.Range(0, lst.Prp_RowCnt).Select(Function(r) String.Join("|", Enumerable.Range(0, lst.Prp_ColCnt).Select(Function(c) lst.fncGetText(r, c)))).ToList()
+                    strRows = String.Join(" / ", rows)
+                    Dim intRow = rows.FindIndex(Function(r) r.Contains(prm_strText))
+                    If intRow < 0 Then frm.Close() : Exit Sub
+                    Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+                    Dim rc As Rectangle = spd.GetCellRectangle(0, 0, intRow, 1)
+                    For Each msg In {&H201, &H202}
+                        If spd.IsDisposed Then Exit For
+                        Dim m As Message = Message.Create(spd.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2)))
+                        spd.WindowTarget.OnMessage(m)
+                    Next
+                End Sub
+            tmr.Start()
+            Call New clsCommon().subShowNextForm(New Form, prm_strName, prm_key, False, True, True, GetType(clsCommon).Assembly.GetType("ComCalLib." & prm_strName) Is Nothing)
+        End Using
+        Assert.True(prm_key.selected, strRows)
+        Return prm_key
+    End Function
+
+    <Fact>
+    Public Sub DraftListHandsThePickedDraftToTheCaller()
+        Dim key = fncPick(Of frmBaseListSelGen)("frmListSelGen", fncKey(), "原案サラダ")
+        Assert.Equal("2250|202008|0|0|2250|1", String.Join("|", key.select_inf).Replace(vbTab, "|"))
+    End Sub
+
+    <Fact>
+    Public Sub DraftListByDateShowsTheDayTheDraftWasSpreadTo()
+        Dim key = fncPick(Of frmBaseListSelGenDate)("frmListSelGenDate", fncKey(), "8月 3日")
+        Assert.Equal("2250|202008|0|0|2250|1", String.Join("|", key.select_inf).Replace(vbTab, "|"))
+    End Sub
+
+    <Fact>
+    Public Sub FacilityBaseMenuListHandsThePickedMenuToTheCaller()
+        Dim key = fncPick(Of frmHListSelGen)("frmHListSelGen", fncKey(), "原案カレー")
+        Assert.StartsWith("2250" & vbTab & "202008", key.select_inf(0))
+    End Sub
+
+End Class
