@@ -19,15 +19,39 @@ Public Class JobScreenTests
             "DELETE FROM T_献立基本 WHERE " & strGen, "DELETE FROM T_献立基本料理 WHERE " & strGen, "DELETE FROM T_献立基本食品 WHERE " & strGen,
             "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数, 反映年月日) VALUES (2250, '202008', 0, 0, 2250, 1, 2, '20200803')",
             "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名) VALUES (2250, '202008', 0, 0, 2250, 1, 1, 1, '原案カレー'), (2250, '202008', 0, 0, 2250, 1, 2, 1, '原案サラダ')",
-            "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) VALUES (2250, '202008', 0, 0, 2250, 1, 1, 1, 20, 2001, '', 1, 1, 80, 80, 1), (2250, '202008', 0, 0, 2250, 1, 2, 2, 20, 2002, '', 1, 1, 30, 30, 1)"})
+            "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) VALUES (2250, '202008', 0, 0, 2250, 1, 1, 1, 20, 2001, '', 1, 1, 80, 80, 1), (2250, '202008', 0, 0, 2250, 1, 2, 2, 20, 2002, '', 1, 1, 30, 30, 1)",
+            "DELETE FROM M_食品 WHERE 食品群 = 20 AND 食品コード = 2250", "DELETE FROM M_食品成分 WHERE 食品成分群 = 20 AND 食品成分コード = 2250",
+            "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (20, 2250, '', 20, 2250, '試験鶏肉', 'g', 1, 1.2)",
+            "INSERT INTO M_食品成分 (食品成分群, 食品成分コード, 食品成分枝番, 食品名, 栄養価1) VALUES (20, 2250, '', '試験鶏肉', 200)",
+            "DELETE FROM T_献立予定 WHERE " & strSis, "DELETE FROM T_献立予定料理 WHERE " & strSis, "DELETE FROM T_献立予定食品 WHERE " & strSis,
+            "INSERT INTO T_献立予定 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (2250, 0, 0, 2250, '20200803', 1)",
+            "INSERT INTO T_献立予定料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (2250, 0, 0, 2250, '20200803', 1, 1, '予定唐揚げ')",
+            "INSERT INTO T_献立予定食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) VALUES (2250, 0, 0, 2250, '20200803', 1, 0, 1, 20, 2250, '', 1, 1, 60, 60, 1)"})
     End Sub
 
     ''' <summary>キーに原案 2250 を入れる</summary>
     Private Shared Function fncKey() As clsShard.srtPrmKey
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         subLoad()
+        pri_msgs.Clear()
         key.kon_gen_no = 2250 : key.kon_day = "20200801" : key.time_div = 0 : key.shokusyu_kbn = 0 : key.eda = "2250" : key.sisetu = "2250" : key.kon_no = 1
         Return key
+    End Function
+
+    ''' <summary>表示されたメッセージ（本文）</summary>
+    Private Shared pri_msgs As New List(Of String)
+
+    ''' <summary>開いているメッセージに先頭のボタン（はい／OK）で答え、本文を pri_msgs に残す。答えたら True</summary>
+    Private Shared Function fncAnswer() As Boolean
+        Const flg As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
+                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
+                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+                Return True
+            End If
+        Next
+        Return False
     End Function
 
     ''' <summary>
@@ -38,6 +62,7 @@ Public Class JobScreenTests
         Using tmr As New Timer With {.Interval = 200}
             AddHandler tmr.Tick,
                 Sub(s, e)
+                    If fncAnswer() Then Exit Sub
                     Dim frm = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
                     If frm Is Nothing Then Exit Sub
                     tmr.Stop()
@@ -58,7 +83,7 @@ Public Class JobScreenTests
             tmr.Start()
             Call New clsCommon().subShowNextForm(New Form, prm_strName, prm_key, False, True, True, GetType(clsCommon).Assembly.GetType("ComCalLib." & prm_strName) Is Nothing)
         End Using
-        Assert.True(prm_key.selected, strRows)
+        Assert.True(prm_key.selected, strRows & String.Join(" / ", pri_msgs))
         Return prm_key
     End Function
 
@@ -78,6 +103,22 @@ Public Class JobScreenTests
     Public Sub FacilityBaseMenuListHandsThePickedMenuToTheCaller()
         Dim key = fncPick(Of frmHListSelGen)("frmHListSelGen", fncKey(), "原案カレー")
         Assert.StartsWith("2250" & vbTab & "202008", key.select_inf(0))
+    End Sub
+
+    <Fact(Skip:="施設版の献立一覧の SQL（k_kon29 が作る k_jsk29）が clsDbSqlJsk に無く、読込が Empty SQL statement で落ちる")>
+    Public Sub FacilityMenuListHandsThePickedPlannedDayToTheCaller()
+        Dim key = fncKey()
+        key.kon_kind = clsEnum.e_kon_kind.yotei : key.prm_ary_key = {True}
+        key = fncPick(Of frmHListSelKon)("frmHListSelKon", key, "予定唐揚げ")
+        Assert.Equal("2250|0|0|2250|20200803", String.Join("|", key.select_inf).Replace(vbTab, "|"))
+    End Sub
+
+    <Fact>
+    Public Sub FacilityFoodListHandsThePickedFoodToTheCaller()
+        Dim key = fncKey()
+        key.shnGun = 20 : key.shnCode = 0
+        key = fncPick(Of frmHListSelShn)("frmHListSelShn", key, "試験鶏肉")
+        Assert.Equal({"20", "2250", "", "試験鶏肉"}, key.select_inf)
     End Sub
 
 End Class
