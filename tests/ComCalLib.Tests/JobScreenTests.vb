@@ -26,7 +26,10 @@ Public Class JobScreenTests
             "DELETE FROM T_献立予定 WHERE " & strSis, "DELETE FROM T_献立予定料理 WHERE " & strSis, "DELETE FROM T_献立予定食品 WHERE " & strSis,
             "INSERT INTO T_献立予定 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (2250, 0, 0, 2250, '20200803', 1)",
             "INSERT INTO T_献立予定料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (2250, 0, 0, 2250, '20200803', 1, 1, '予定唐揚げ')",
-            "INSERT INTO T_献立予定食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) VALUES (2250, 0, 0, 2250, '20200803', 1, 0, 1, 20, 2250, '', 1, 1, 60, 60, 1)"})
+            "INSERT INTO T_献立予定食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) VALUES (2250, 0, 0, 2250, '20200803', 1, 0, 1, 20, 2250, '', 1, 1, 60, 60, 1)",
+            "DELETE FROM M_学年クラス WHERE " & strSis, "INSERT INTO M_学年クラス (施設番号, 個付番号, 学年番号, クラス番号, 学年名, クラス名, 換算率) VALUES (2250, 0, 1, 1, '1年', '1組', 1), (2250, 0, 2, 1, '2年', '1組', 1)",
+            "DELETE FROM T_食数基本 WHERE " & strSis,
+            "INSERT INTO T_食数基本 (施設番号, 時間区分, 食種区分, 食種番号, 献立枝番, 適応開始日, 学年番号, クラス番号, 人数, 牛乳のみ, 牛乳なし) VALUES (2250, 0, 0, 0, 2250, '20200801', 1, 1, 30, 0, 0), (2250, 0, 0, 0, 2250, '20200801', 2, 1, 28, 0, 0), (2250, 0, 0, 0, 2250, '20200801', 0, 0, 0, 2, 1)"})
     End Sub
 
     ''' <summary>キーに原案 2250 を入れる</summary>
@@ -119,6 +122,12 @@ Public Class JobScreenTests
         key.shnGun = 20 : key.shnCode = 0
         key = fncPick(Of frmHListSelShn)("frmHListSelShn", key, "試験鶏肉")
         Assert.Equal({"20", "2250", "", "試験鶏肉"}, key.select_inf)
+    End Sub
+
+    <Fact>
+    Public Sub BaseMealCountListSumsTheGradesOfADayAndHandsItToTheCaller()
+        Dim key = fncPick(Of frmBaseListSelShsBase)("frmListSelShsBase", fncKey(), "|58|30|28|2|1")
+        Assert.Equal("2250|2250|20200801", String.Join("|", key.select_inf).Replace(vbTab, "|"))
     End Sub
 
 End Class
