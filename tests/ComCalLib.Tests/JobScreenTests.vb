@@ -57,6 +57,21 @@ Public Class JobScreenTests
         Return False
     End Function
 
+    ''' <summary>ボタンを押す。その間に出るメッセージには先頭のボタンで、確認画面（frmDkKakunin）には実行ボタンで答える</summary>
+    Private Shared Sub subClick(ByVal prm_frm As Form, ByVal prm_strBtn As String)
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick,
+                Sub(s, e)
+                    If fncAnswer() Then Exit Sub
+                    Dim dlg = Application.OpenForms.OfType(Of frmBaseDkKakunin)().FirstOrDefault(Function(f) f.Visible)
+                    If dlg IsNot Nothing Then pri_msgs.Add("確認") : ScreenTests.fncFind(Of Button)(dlg, "btnExecute").PerformClick()
+                End Sub
+            tmr.Start()
+            ScreenTests.fncFind(Of Button)(prm_frm, prm_strBtn).PerformClick()
+            Application.DoEvents()
+        End Using
+    End Sub
+
     ''' <summary>
     ''' 一覧画面を名前でモーダルに開き、prm_strText を含む行をクリックして選ばせる。返ったキーを返す
     ''' </summary>
@@ -128,6 +143,47 @@ Public Class JobScreenTests
     Public Sub BaseMealCountListSumsTheGradesOfADayAndHandsItToTheCaller()
         Dim key = fncPick(Of frmBaseListSelShsBase)("frmListSelShsBase", fncKey(), "|58|30|28|2|1")
         Assert.Equal("2250|2250|20200801", String.Join("|", key.select_inf).Replace(vbTab, "|"))
+    End Sub
+
+    <Fact>
+    Public Sub MenuDeleteDeletesThePlannedMenusOfTheRangeAfterConfirmingTheCount()
+        Dim key = fncKey()
+        Dim frm = ScreenTests.fncOpen(Of frmBaseDkDelKon)("frmDkDelKon", key)
+        Try
+            ScreenTests.fncFind(Of uscComCmb)(frm, "uscSisetuCmb").Prp_SelectedValue = 2250
+            ScreenTests.fncFind(Of uscComCmb)(frm, "uscEdaCmb").Prp_SelectedValue = 2250
+            Dim dt = ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate")
+            dt.Prp_FromDate = #8/1/2020# : dt.Prp_ToDate = #8/31/2020#
+            subClick(frm, "btnExec")
+        Finally
+            frm.Close()
+        End Try
+        Assert.Equal({"削除対象件数は1件です。よろしいですか？", "処理が終了しました。"}, pri_msgs)
+        Dim db As New clsDbMain
+        Assert.Equal(0, db.fncGetQueryData("SELECT * FROM T_献立予定料理 WHERE 施設番号 = 2250").Rows.Count)
+        Assert.Equal(0, db.fncGetQueryData("SELECT * FROM T_献立予定食品 WHERE 施設番号 = 2250").Rows.Count)
+    End Sub
+
+    ''' <summary>原案の削除は原案番号 0 の献立（学校版の原案）を月で消す</summary>
+    <Fact>
+    Public Sub DraftDeleteDeletesTheDraftsOfTheMonth()
+        Dim key = fncKey()
+        Dim db As New clsDbMain
+        Dim strKey As String = "献立原案番号 = 0 AND 献立枝番 = 2250"
+        db.fncDbExec({"DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey,
+                      "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数) VALUES (0, '202008', 0, 0, 2250, 1, 1), (0, '202008', 0, 0, 2250, 2, 1), (0, '202009', 0, 0, 2250, 1, 1)",
+                      "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 料理名) VALUES (0, '202008', 0, 0, 2250, 1, 1, '削除カレー'), (0, '202009', 0, 0, 2250, 1, 1, '残すカレー')"})
+        Dim frm = ScreenTests.fncOpen(Of frmBaseDkDelGen)("frmDkDelGen", key)
+        Try
+            ScreenTests.fncFind(Of uscComCmb)(frm, "uscEdaCmb").Prp_SelectedValue = 2250
+            ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate").Prp_FromDate = #8/1/2020#
+            subClick(frm, "btnExec")
+        Finally
+            frm.Close()
+        End Try
+        Assert.Equal({"削除対象件数は2件です。よろしいですか？", "処理が終了しました。"}, pri_msgs)
+        Assert.Equal({"202009"}, db.fncGetQueryData("SELECT 献立年月 FROM T_献立基本 WHERE " & strKey).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+        Assert.Equal(1, db.fncGetQueryData("SELECT * FROM T_献立基本料理 WHERE " & strKey).Rows.Count)
     End Sub
 
 End Class
