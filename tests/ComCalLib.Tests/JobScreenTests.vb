@@ -73,6 +73,39 @@ Public Class JobScreenTests
     End Sub
 
     ''' <summary>
+    ''' 保存画面で prm_subSave の条件を入れて一時フォルダへ保存し、prm_subDel で消してから、再利用画面でそのファイルを読んで実行する
+    ''' </summary>
+    Private Shared Sub subSaveRecl(ByVal prm_key As clsShard.srtPrmKey, ByVal prm_strKind As String, ByVal prm_strExt As String, ByVal prm_subSave As Action(Of Form), ByVal prm_subDel As Action, Optional ByVal prm_subRecl As Action(Of Form) = Nothing)
+        prm_key.db_version = New clsCommon().fncGetNowVersion(clsEnum.e_now_ver_kind.db, clsShard.pub_CnStr)
+        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "dksave" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(strDir)
+        Dim ds As New DataSaveTests
+        Dim frmSave = ScreenTests.fncOpen(Of frmBaseDkSaveOrg)("frmDkSave" & prm_strKind, prm_key)
+        Try
+            ScreenTests.fncFind(Of uscComText)(frmSave, "uscSavePlace").Prp_Text = strDir
+            prm_subSave(frmSave)
+            ds.subClick(frmSave, "btnExec")
+        Finally
+            frmSave.Close()
+        End Try
+        Dim strFiles() As String = IO.Directory.GetFiles(strDir, "*." & prm_strExt)
+        Assert.True(strFiles.Length = 1, String.Join(" / ", ds.pri_msgs))
+        prm_subDel()
+
+        Dim frmRecl = ScreenTests.fncOpen(Of frmBaseDkReclOrg)("frmDkRecl" & prm_strKind, prm_key)
+        Try
+            ds.pri_dlg = CType(GetType(frmBaseDkReclOrg).GetProperty("OpenFileDialog1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmRecl), OpenFileDialog)
+            ds.pri_strFile = strFiles(0)
+            ds.subClick(frmRecl, "btnRecl")
+            If prm_subRecl IsNot Nothing Then prm_subRecl(frmRecl)
+            ds.subClick(frmRecl, "btnExec")
+        Finally
+            frmRecl.Close()
+        End Try
+        pri_msgs.AddRange(ds.pri_msgs)
+    End Sub
+
+    ''' <summary>
     ''' 一覧画面を名前でモーダルに開き、prm_strText を含む行をクリックして選ばせる。返ったキーを返す
     ''' </summary>
     Private Shared Function fncPick(Of T As frmBaseListSelOrg)(ByVal prm_strName As String, ByVal prm_key As clsShard.srtPrmKey, ByVal prm_strText As String, Optional ByVal prm_subInput As Action(Of T) = Nothing) As clsShard.srtPrmKey
@@ -184,6 +217,21 @@ Public Class JobScreenTests
         Assert.Equal({"削除対象件数は2件です。よろしいですか？", "処理が終了しました。"}, pri_msgs)
         Assert.Equal({"202009"}, db.fncGetQueryData("SELECT 献立年月 FROM T_献立基本 WHERE " & strKey).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
         Assert.Equal(1, db.fncGetQueryData("SELECT * FROM T_献立基本料理 WHERE " & strKey).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SavedDraftFileBringsTheDeletedDraftBack()
+        Dim key = fncKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "献立原案番号 = 2250"
+        subSaveRecl(key, "Gen", "calgen",
+            Sub(frm)
+                ScreenTests.fncFind(Of uscComCmb)(frm, "uscEdaCmb").Prp_SelectedValue = 2250
+                ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate").Prp_FromDate = #8/1/2020#
+            End Sub,
+            Sub() db.fncDbExec({"DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey}))
+        Assert.True(db.fncGetQueryData("SELECT * FROM T_献立基本料理 WHERE " & strKey).Rows.Count = 2, String.Join(" / ", pri_msgs))
+        Assert.Equal(30D, CDec(db.fncGetQueryData("SELECT 一人分量1 FROM T_献立基本食品 WHERE 料理番号 = 2 AND " & strKey).Rows(0)(0)))
     End Sub
 
 End Class
