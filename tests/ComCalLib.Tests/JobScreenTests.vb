@@ -234,4 +234,25 @@ Public Class JobScreenTests
         Assert.Equal(30D, CDec(db.fncGetQueryData("SELECT 一人分量1 FROM T_献立基本食品 WHERE 料理番号 = 2 AND " & strKey).Rows(0)(0)))
     End Sub
 
+    <Fact>
+    Public Sub SavedDishFileBringsTheDeletedDishBack()
+        Dim key = fncKey()
+        key.shokusyu_kbn = 2250
+        Dim db As New clsDbMain
+        Const strKey As String = "食種区分 = 2250 AND 料理番号 = 2250"
+        Dim strDel() As String = {"DELETE FROM M_料理 WHERE " & strKey, "DELETE FROM M_料理明細 WHERE " & strKey}
+        db.fncDbExec(strDel.Concat({"DELETE FROM M_調理形態 WHERE 調理形態大分類 IN (22, 23)",
+            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (22, 0, 2250, '試験大', '試験大'), (22, 50, 2251, '試験小', '試験小'), (23, 0, 2249, '試験前', '試験前')",
+            "INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (22, 50, 2250, 0, 2250, '試験唐揚げ', 1)",
+            "INSERT INTO M_料理明細 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 明細番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1) VALUES (22, 50, 2250, 0, 2250, 1, 20, 2250, '', 1, 1, 60, 60)"}).ToArray())
+        ' 利用者と同じく調理形態大分類（表示順）を選ぶと小分類が読まれる
+        subSaveRecl(key, "Ryo", "calryo",
+            Sub(frm)
+                ScreenTests.fncFind(Of uscComCmb)(frm, "uscChoriDaiFrom").Prp_SelectedValue = 2250
+                ScreenTests.fncFind(Of uscComCmb)(frm, "uscChoriDaiTo").Prp_SelectedValue = 2250
+            End Sub, Sub() db.fncDbExec(strDel))
+        Assert.True(db.fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '試験唐揚げ' AND " & strKey).Rows.Count = 1, String.Join(" / ", pri_msgs))
+        Assert.Equal(60D, CDec(db.fncGetQueryData("SELECT 一人分量1 FROM M_料理明細 WHERE " & strKey).Rows(0)(0)))
+    End Sub
+
 End Class
