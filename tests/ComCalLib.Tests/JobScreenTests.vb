@@ -255,4 +255,30 @@ Public Class JobScreenTests
         Assert.Equal(60D, CDec(db.fncGetQueryData("SELECT 一人分量1 FROM M_料理明細 WHERE " & strKey).Rows(0)(0)))
     End Sub
 
+    <Fact>
+    Public Sub SavedDataFileBringsTheDeletedDraftBack()
+        Dim key = fncKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "献立原案番号 = 2250"
+        subSaveRecl(key, "Data", "calhs", Sub(frm) Return,
+            Sub() db.fncDbExec({"DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey}),
+            Sub(frm) ScreenTests.fncFind(Of uscRadioGrpEx)(frm, "uscReclObj").Prp_BtnSelectedIdx = 0)
+        Assert.True(db.fncGetQueryData("SELECT * FROM T_献立基本料理 WHERE " & strKey).Rows.Count = 2, String.Join(" / ", pri_msgs))
+        Assert.Equal(1, db.fncGetQueryData("SELECT * FROM T_献立基本 WHERE " & strKey).Rows.Count)
+    End Sub
+
+    ''' <summary>必須の入力の検査：再利用元のファイルを選ばずに実行すると、選択を求めて何もしない</summary>
+    <Fact>
+    Public Sub DataReuseWithNoSourceFileAsksForOne()
+        Dim key = fncKey()
+        key.db_version = New clsCommon().fncGetNowVersion(clsEnum.e_now_ver_kind.db, clsShard.pub_CnStr)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseDkReclData)("frmDkReclData", key)
+        Try
+            subClick(frm, "btnExec")
+        Finally
+            frm.Close()
+        End Try
+        Assert.Equal({"再利用元を指定して下さい。"}, pri_msgs)
+    End Sub
+
 End Class
