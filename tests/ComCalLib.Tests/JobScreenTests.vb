@@ -281,4 +281,22 @@ Public Class JobScreenTests
         Assert.Equal({"再利用元を指定して下さい。"}, pri_msgs)
     End Sub
 
+    ''' <summary>範囲にデータが無い検査：献立の削除で献立の無い月を選ぶと「該当するデータがありません」と出て何も消さない</summary>
+    <Fact>
+    Public Sub MenuDeleteOnAMonthWithNoMenuSaysThereIsNoDataAndDeletesNothing()
+        Dim key = fncKey()
+        Dim frm = ScreenTests.fncOpen(Of frmBaseDkDelKon)("frmDkDelKon", key)
+        Try
+            ScreenTests.fncFind(Of uscComCmb)(frm, "uscSisetuCmb").Prp_SelectedValue = 2250
+            ScreenTests.fncFind(Of uscComCmb)(frm, "uscEdaCmb").Prp_SelectedValue = 2250
+            Dim dt = ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate")
+            dt.Prp_FromDate = #9/1/2020# : dt.Prp_ToDate = #9/30/2020#
+            subClick(frm, "btnExec")
+        Finally
+            frm.Close()
+        End Try
+        Assert.Equal({"該当するデータがありません。"}, pri_msgs)
+        Assert.Equal(1, New clsDbMain().fncGetQueryData("SELECT * FROM T_献立予定料理 WHERE 施設番号 = 2250").Rows.Count)
+    End Sub
+
 End Class
