@@ -299,4 +299,21 @@ Public Class JobScreenTests
         Assert.Equal(1, New clsDbMain().fncGetQueryData("SELECT * FROM T_献立予定料理 WHERE 施設番号 = 2250").Rows.Count)
     End Sub
 
+    ''' <summary>料理登録の一括保存：キーの料理をその料理の場所（調理形態・食種・番号）へ料理マスタとして書く</summary>
+    <Fact>
+    Public Sub DishRegistrationInBatchWritesTheDishIntoTheDishMaster()
+        Dim key = fncKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "食種区分 = 2250 AND 料理番号 = 2251"
+        db.fncDbExec({"DELETE FROM M_料理 WHERE " & strKey, "DELETE FROM M_料理明細 WHERE " & strKey})
+        Dim shn As New clsShard.srtRyoriShn With {.mei_no = 1, .shnGun = "20", .shnCode = "2250", .shnEda = "", .h_tani = 1, .u_tani = 1, .tanka = 72,
+            .hitori = {New clsShard.srtRyoriHitori With {.h_bun = 60, .h_g = 60}, New clsShard.srtRyoriHitori}}
+        key.ryori = New clsShard.srtRyori With {.t_dai = 22, .t_sho = 50, .shokusyu_kbn = 2250, .ryo_no = 2251, .name = "登録唐揚げ", .kana = "", .tyori_siji = "揚げる", .memo = "", .img_id = "", .mei_cnt = 1, .shn = {shn}}
+        key.subSetPrmKey(clsEnum.e_ryo_save_mode.ry_save_ry)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditRyoSave)("frmEditRyoSave", key)
+        frm.Close()
+        Assert.True(db.fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録唐揚げ' AND 調理指示 = '揚げる' AND 調理形態大分類 = 22 AND 調理形態小分類 = 50 AND " & strKey).Rows.Count = 1, String.Join(" / ", pri_msgs))
+        Assert.Equal("20|2250|60|72", String.Join("|", db.fncGetQueryData("SELECT 食品群, 食品コード, 一人分量1, 単価 FROM M_料理明細 WHERE " & strKey).Rows(0).ItemArray))
+    End Sub
+
 End Class
