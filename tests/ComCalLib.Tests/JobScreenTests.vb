@@ -13,7 +13,9 @@ Public Class JobScreenTests
         Const strGen As String = "献立原案番号 = 2250"
         Const strSis As String = "施設番号 = 2250"
         Call New clsDbMain().fncDbExec({
-            "DELETE FROM M_施設 WHERE " & strSis, "INSERT INTO M_施設 (施設番号, 施設名, 施設略称, 献立枝番, 施設区分, 基準学年) VALUES (2250, '二二五〇小', '二二五〇', 2250, 1, 1)",
+            "DELETE FROM M_施設 WHERE " & strSis, "INSERT INTO M_施設 (施設番号, 施設名, 施設略称, 献立枝番, 施設区分, 基準学年) VALUES (2250, '二二五〇小', '二二五〇', 2250, 22, 1)",
+            "DELETE FROM M_施設区分 WHERE 施設区分 = 22", "INSERT INTO M_施設区分 (施設区分, 施設区分名) VALUES (22, '試験区分')",
+            "DELETE FROM M_基準値 WHERE 施設区分 = 22", "INSERT INTO M_基準値 (施設番号, 食種区分, 施設区分, 一人分量, 名称, 栄養価1, 栄養価3, 栄養価7, 栄養価11) VALUES (0, 0, 22, 1, '二二五〇基準', 600, 20, 18, 85)",
             "DELETE FROM M_献立枝番 WHERE 献立枝番 = 2250", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (2250, '試験枝')",
             "DELETE FROM M_献立原案番号 WHERE " & strGen, "INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES (2250, '試験原案')",
             "DELETE FROM T_献立基本 WHERE " & strGen, "DELETE FROM T_献立基本料理 WHERE " & strGen, "DELETE FROM T_献立基本食品 WHERE " & strGen,
@@ -108,23 +110,24 @@ Public Class JobScreenTests
     ''' <summary>
     ''' 一覧画面を名前でモーダルに開き、prm_strText を含む行をクリックして選ばせる。返ったキーを返す
     ''' </summary>
-    Private Shared Function fncPick(Of T As frmBaseListSelOrg)(ByVal prm_strName As String, ByVal prm_key As clsShard.srtPrmKey, ByVal prm_strText As String, Optional ByVal prm_subInput As Action(Of T) = Nothing) As clsShard.srtPrmKey
+    Private Shared Function fncPick(Of T As frmBaseListSelOrg)(ByVal prm_strName As String, ByVal prm_key As clsShard.srtPrmKey, ByVal prm_strText As String) As clsShard.srtPrmKey
         Dim strRows As String = "(開かない)"
         Using tmr As New Timer With {.Interval = 200}
             AddHandler tmr.Tick,
                 Sub(s, e)
                     If fncAnswer() Then Exit Sub
-                    Dim frm = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                    ' 読込の終わった（入力できる）画面の行を、画面が閉じるまでクリックする
+                    Dim frm = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Enabled)
                     If frm Is Nothing Then Exit Sub
-                    tmr.Stop()
-                    If prm_subInput IsNot Nothing Then prm_subInput(frm)
                     Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
                     Dim rows = Enumerable.Range(0, lst.Prp_RowCnt).Select(Function(r) String.Join("|", Enumerable.Range(0, lst.Prp_ColCnt).Select(Function(c) lst.fncGetText(r, c)))).ToList()
                     strRows = String.Join(" / ", rows)
                     Dim intRow = rows.FindIndex(Function(r) r.Contains(prm_strText))
                     If intRow < 0 Then frm.Close() : Exit Sub
                     Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
-                    Dim rc As Rectangle = spd.GetCellRectangle(0, 0, intRow, 1)
+                    ' 文字のあるセル（無ければ 1 列目）をクリックする（隠れた列は押せない）
+                    Dim intCol = Enumerable.Range(1, lst.Prp_ColCnt - 1).FirstOrDefault(Function(c) lst.fncGetText(intRow, c).Contains(prm_strText))
+                    Dim rc As Rectangle = spd.GetCellRectangle(0, 0, intRow, Math.Max(intCol, 1))
                     For Each msg In {&H201, &H202}
                         If spd.IsDisposed Then Exit For
                         Dim m As Message = Message.Create(spd.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2)))
@@ -153,7 +156,7 @@ Public Class JobScreenTests
     <Fact>
     Public Sub FacilityBaseMenuListHandsThePickedMenuToTheCaller()
         Dim key = fncPick(Of frmHListSelGen)("frmHListSelGen", fncKey(), "原案カレー")
-        Assert.StartsWith("2250" & vbTab & "202008", key.select_inf(0))
+        Assert.Equal("2250|202008|0|0|2250|1", String.Join("|", key.select_inf))
     End Sub
 
     <Fact(Skip:="施設版の献立一覧の SQL（k_kon29 が作る k_jsk29）が clsDbSqlJsk に無く、読込が Empty SQL statement で落ちる")>
@@ -314,6 +317,40 @@ Public Class JobScreenTests
         frm.Close()
         Assert.True(db.fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録唐揚げ' AND 調理指示 = '揚げる' AND 調理形態大分類 = 22 AND 調理形態小分類 = 50 AND " & strKey).Rows.Count = 1, String.Join(" / ", pri_msgs))
         Assert.Equal("20|2250|60|72", String.Join("|", db.fncGetQueryData("SELECT 食品群, 食品コード, 一人分量1, 単価 FROM M_料理明細 WHERE " & strKey).Rows(0).ItemArray))
+    End Sub
+
+    ''' <summary>基準値の学校区分を選ぶと、原案の献立の PFC グラフをプレビューに出す（プレビューの本を保存して読む）</summary>
+    <Fact(Skip:="frmBaseKijunSclSel.subOvrExecute が条件を prm_ary_key(1..6) から読むが、frmBaseOrg が読込後に prm_ary_key を消すため NullReferenceException になる")>
+    Public Sub StandardSchoolPickPreviewsThePfcGraphOfTheDraftMenu()
+        Dim key = fncKey()
+        key.subSetPrmKey(22, 2250, 2250, 2250, "試験枝", "202008", 1)
+        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "kijun" & Guid.NewGuid.ToString("N") & ".xls")
+        Using tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick,
+                Sub(s, e)
+                    If fncAnswer() Then Exit Sub
+                    Dim pre = Application.OpenForms.OfType(Of frmBasePreview)().FirstOrDefault(Function(f) f.Visible)
+                    If pre IsNot Nothing Then
+                        ScreenTests.fncFind(Of AdvanceSoftware.VBReport7.ViewerControl)(pre, "viewerControl").SaveAs(strFile, AdvanceSoftware.VBReport7.xlsVersion.xls2003)
+                        pre.Close()
+                        Exit Sub
+                    End If
+                    Dim frm = Application.OpenForms.OfType(Of frmBaseKijunSclSel)().FirstOrDefault(Function(f) f.Visible AndAlso f.Enabled)
+                    If frm IsNot Nothing AndAlso pri_msgs.Count > 1 Then frm.Close() : Exit Sub
+                    If frm IsNot Nothing AndAlso Not pri_msgs.Contains("実行") Then pri_msgs.Add("実行") : frm.BeginInvoke(New Action(AddressOf ScreenTests.fncFind(Of Button)(frm, "btnExecute").PerformClick))
+                End Sub
+            tmr.Start()
+            Call New clsCommon().subShowNextForm(New Form, "frmKijunSclSel", key, False, True)
+        End Using
+        Assert.True(IO.File.Exists(strFile), String.Join(" / ", pri_msgs))
+        Dim rows As New List(Of String)
+        Using fs As New IO.FileStream(strFile, IO.FileMode.Open, IO.FileAccess.Read)
+            Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook(fs)
+            For Each row As NPOI.SS.UserModel.IRow In wb.GetSheetAt(0)
+                rows.Add(String.Join("|", row.Cells.Select(Function(c) c.ToString())))
+            Next
+        End Using
+        Assert.Contains(rows, Function(r) r.Contains("原案カレー"))
     End Sub
 
 End Class
