@@ -59,14 +59,12 @@ Public Class JobScreenTests
         Return False
     End Function
 
-    ''' <summary>ボタンを押す。その間に出るメッセージには先頭のボタンで、確認画面（frmDkKakunin）には実行ボタンで答える</summary>
+    ''' <summary>ボタンを押す。その間に出るメッセージには先頭のボタンで答える</summary>
     Private Shared Sub subClick(ByVal prm_frm As Form, ByVal prm_strBtn As String)
         Using tmr As New Timer With {.Interval = 300}
             AddHandler tmr.Tick,
                 Sub(s, e)
-                    If fncAnswer() Then Exit Sub
-                    Dim dlg = Application.OpenForms.OfType(Of frmBaseDkKakunin)().FirstOrDefault(Function(f) f.Visible)
-                    If dlg IsNot Nothing Then pri_msgs.Add("確認") : ScreenTests.fncFind(Of Button)(dlg, "btnExecute").PerformClick()
+                    fncAnswer()
                 End Sub
             tmr.Start()
             ScreenTests.fncFind(Of Button)(prm_frm, prm_strBtn).PerformClick()
