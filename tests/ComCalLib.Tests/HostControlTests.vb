@@ -70,4 +70,23 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub LargeDateTakesItsStartDateAndTimeComboListsTheMealTimes()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        key.sisetu = "20"
+        Dim dte = fncHost(New uscComDateLarge)
+        Dim tim = fncHost(New uscTimeKbn12)
+        Try
+            dte.subSetInit(key, "20200601")
+            Assert.Equal(New Date(2020, 6, 1), dte.Prp_FromDate)
+            tim.subSetInit(key)
+            tim.Prp_SelectedValue = 2
+            Assert.Equal(2, tim.Prp_SelectedValue)
+        Finally
+            dte.FindForm.Close()
+            tim.FindForm.Close()
+        End Try
+    End Sub
+
 End Class
