@@ -9,7 +9,7 @@ Public Class EditScreenTests
     ''' <summary>
     ''' 確認メッセージなしで登録する（ツールメニューからの登録と同じ経路）
     ''' </summary>
-    Private Shared Sub subUpdate(ByVal prm_frm As Form)
+    Friend Shared Sub subUpdate(ByVal prm_frm As Form)
         prm_frm.GetType().GetMethod("subOvrUpdateMain", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(prm_frm, {False, True})
     End Sub
 

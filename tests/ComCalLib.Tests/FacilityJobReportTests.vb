@@ -48,24 +48,10 @@ Public Class FacilityJobReportTests
     <InlineData("clsHPrintShnKsiList", "p_hShnKouseiList", "2201;試験施設A;2201;試験常食;2050;試験構成;0;excel_out", "穀類|200.00")>
     <InlineData("clsHPrintTanaorosiList", "p_hTanaorosiList", "2201;試験グループ;20200701;20200731;excel_out", "試験米|g||500|g|500|")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
-        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
-        ReportTests.subLoadData()
-        key.gmn_prt_no = CType([Enum].Parse(GetType(clsEnum.e_gmn_prt_no), prm_strPrtNo), clsEnum.e_gmn_prt_no)
-        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
-        clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
-        Dim lstRows As List(Of String)
-        Try
-            lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
-        Finally
-            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
-        End Try
-        Assert.DoesNotContain(lstRows, Function(s) s.StartsWith("ERR:") OrElse s.StartsWith("MSG:"))
-        For Each strExpect As String In prm_strExpect.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
-            Assert.Contains(lstRows, Function(s) s.Contains(strExpect))
-        Next
+        JobReportTests.subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, True)
     End Sub
 
-    ''' <summary>配列の条件（カンマ区切り）を起動が受け取ること：issue 14 を待つ。
+    ''' <summary>配列の条件（カンマ区切り）を起動が配列にして渡す帳票。
     ''' 区分1 12×80 g ＝ 960、区分2 3×80 g ＝ 240。試験一郎 165 cm・60.5 kg → BMI 22.2、体重は 1 月 60.5・2 月 59。</summary>
     <Theory>
     <InlineData("clsHPrintChouriShiji_2", "p_hChouriShiji_2", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;False", "12|3|0|0|0|15;　試験米|80|ｇ|1200|")>

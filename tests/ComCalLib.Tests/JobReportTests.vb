@@ -33,10 +33,26 @@ Public Class JobReportTests
     <InlineData("clsPrintSesshuList_M", "p_SesshuListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;0;9999;0", "試験穀類|100|100|200|100|80|125")>
     <InlineData("clsPrintShnKsiGraph", "p_KouseiGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;0", "食品構成グラフ;実施|二十枝|二十小学校")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
+        subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, False)
+    End Sub
+
+    ''' <summary>
+    ''' 帳票を印刷して（prm_blnSisetsu なら施設版で）本の行に期待の文字列があることを確かめる
+    ''' </summary>
+    Friend Shared Sub subPrintAndCheck(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String, ByVal prm_blnSisetsu As Boolean)
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         ReportTests.subLoadData()
         key.gmn_prt_no = CType([Enum].Parse(GetType(clsEnum.e_gmn_prt_no), prm_strPrtNo), clsEnum.e_gmn_prt_no)
-        Dim lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
+        key.kon_gen_no = 2101   '献立原案の帳票はキーの原案番号を読む（試験の原案）
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        '学校版・施設版のホストはそれぞれの商品種別で動く
+        clsShard.pub_PkgInfo.pkg_shohin_kind = If(prm_blnSisetsu, clsEnum.e_shohin_kind.sisetsu, clsEnum.e_shohin_kind.school)
+        Dim lstRows As List(Of String)
+        Try
+            lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
+        Finally
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+        End Try
         Assert.DoesNotContain(lstRows, Function(s) s.StartsWith("ERR:") OrElse s.StartsWith("MSG:"))
         For Each strExpect As String In prm_strExpect.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
             Assert.Contains(lstRows, Function(s) s.Contains(strExpect))

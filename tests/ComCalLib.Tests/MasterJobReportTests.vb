@@ -40,31 +40,9 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintMasList", "p_KisoShnList", "2020", "2101|試験穀類")>
     <InlineData("clsPrintMasList", "p_ShiharaiBunrui", "2020", "20|試験主食")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
-        subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, False)
+        JobReportTests.subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, False)
     End Sub
 
-    ''' <summary>
-    ''' 帳票を印刷して（prm_blnSisetsu なら施設版で）本の行に期待の文字列があることを確かめる
-    ''' </summary>
-    Private Shared Sub subPrintAndCheck(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String, ByVal prm_blnSisetsu As Boolean)
-        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
-        ReportTests.subLoadData()
-        key.gmn_prt_no = CType([Enum].Parse(GetType(clsEnum.e_gmn_prt_no), prm_strPrtNo), clsEnum.e_gmn_prt_no)
-        key.kon_gen_no = 2101   '献立原案の帳票はキーの原案番号を読む（試験の原案）
-        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
-        '学校版・施設版のホストはそれぞれの商品種別で動く
-        clsShard.pub_PkgInfo.pkg_shohin_kind = If(prm_blnSisetsu, clsEnum.e_shohin_kind.sisetsu, clsEnum.e_shohin_kind.school)
-        Dim lstRows As List(Of String)
-        Try
-            lstRows = ReportTests.fncPrintBook(key, prm_strClass, prm_strCond.Split(";"c))
-        Finally
-            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
-        End Try
-        Assert.DoesNotContain(lstRows, Function(s) s.StartsWith("ERR:") OrElse s.StartsWith("MSG:"))
-        For Each strExpect As String In prm_strExpect.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
-            Assert.Contains(lstRows, Function(s) s.Contains(strExpect))
-        Next
-    End Sub
 
     ''' <summary>
     ''' 施設版のマスタ一覧表（clsHPrintMasList）を施設版の印刷画面から出す（年度 2020、施設 20）
@@ -89,7 +67,7 @@ Public Class MasterJobReportTests
     <InlineData("p_hChouriKeitaiList", "1|試験主食")>
     <InlineData("p_hSisetuChouriShokusuuList", "二十小学校;||試験主食")>
     Public Sub FacilityMasterListPrintsTheRowsOfTheTestData(ByVal prm_strPrtNo As String, ByVal prm_strExpect As String)
-        subPrintAndCheck("clsHPrintMasList", prm_strPrtNo, "2020;20;二十小学校", prm_strExpect, True)
+        JobReportTests.subPrintAndCheck("clsHPrintMasList", prm_strPrtNo, "2020;20;二十小学校", prm_strExpect, True)
     End Sub
 
     ''' <summary>
@@ -100,7 +78,7 @@ Public Class MasterJobReportTests
     <InlineData("clsHPrintRyoMasList2", "p_hRyouriShousai", "2", "No = 2101|試験ごはん;20-2001-|　試験米|100.00|試験切り")>
     <InlineData("clsHPrintRyoMasList3", "p_hRyouriRecipe", "3", "20-2001-|　試験米|100.00|試験切り|試験炊飯")>
     Public Sub FacilityDishListPrintsTheDishOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strYousiki As String, ByVal prm_strExpect As String)
-        subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strYousiki & ";21;21;1;1;2101;2101", prm_strExpect, True)
+        JobReportTests.subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strYousiki & ";21;21;1;1;2101;2101", prm_strExpect, True)
     End Sub
 
     ''' <summary>

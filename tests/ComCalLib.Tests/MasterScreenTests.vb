@@ -7,11 +7,6 @@ Imports FarPoint.Win.Spread
 ''' </summary>
 Public Class MasterScreenTests
 
-    ''' <summary>確認メッセージなしで登録する（ツールメニューからの登録と同じ経路）</summary>
-    Private Shared Sub subUpdate(ByVal prm_frm As Form)
-        prm_frm.GetType().GetMethod("subOvrUpdateMain", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(prm_frm, {False, True})
-    End Sub
-
     ''' <summary>画面上のグリッド本体</summary>
     Private Shared Function fncSpread(ByVal prm_ctl As Control) As FpSpread
         Return If(TryCast(prm_ctl, FpSpread), prm_ctl.Controls.Cast(Of Control).Select(Function(c) fncSpread(c)).FirstOrDefault(Function(c) c IsNot Nothing))
@@ -42,7 +37,7 @@ Public Class MasterScreenTests
         Dim frm = ScreenTests.fncOpen(Of frmBaseEditMas)("frmEditMas", key)
         Try
             fncList(frm).subSetValue(16, 2, "試験特記17")
-            subUpdate(frm)
+            EditScreenTests.subUpdate(frm)
         Finally
             frm.Close()
         End Try
@@ -78,7 +73,7 @@ Public Class MasterScreenTests
             Dim lst = fncList(frm)
             Dim p = fncCell(lst)
             lst.subSetValue(p.Y, p.X + 1, True)
-            subUpdate(frm)
+            EditScreenTests.subUpdate(frm)
         Finally
             frm.Close()
         End Try
@@ -109,7 +104,7 @@ Public Class MasterScreenTests
         key.gmn_prt_no = clsEnum.e_gmn_prt_no.m_arlkmk
         Dim frm = ScreenTests.fncOpen(Of frmBaseEditMas)("frmEditMas", key)
         Try
-            subUpdate(frm)
+            EditScreenTests.subUpdate(frm)
         Finally
             frm.Close()
         End Try
@@ -127,7 +122,7 @@ Public Class MasterScreenTests
         Dim frm = ScreenTests.fncOpen(Of frmBaseEditEiyo)("frmEditEiyo", key)
         Try
             ScreenTests.fncFind(Of uscEiyokaList)(frm, "spdListEiyo").subEiyokaSelChecked(CInt(clsEnum.e_eiyo_no.tanpaku), True, True)
-            subUpdate(frm)
+            EditScreenTests.subUpdate(frm)
         Finally
             frm.Close()
         End Try

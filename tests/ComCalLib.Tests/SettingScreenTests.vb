@@ -1,15 +1,9 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
 ''' 設定画面一つに一つ：ホストと同じく名前で開き、入力して登録し、データベース（と帳票）で確かめる
 ''' </summary>
 Public Class SettingScreenTests
-
-    ''' <summary>確認メッセージなしで登録する（ツールメニューからの登録と同じ経路）</summary>
-    Private Shared Sub subUpdate(ByVal prm_frm As Form)
-        prm_frm.GetType().GetMethod("subOvrUpdateMain", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(prm_frm, {False, True})
-    End Sub
 
     <Fact>
     Public Sub HolidaySettingShowsTheYearsHolidaysAndSavesANewOne()
@@ -25,7 +19,7 @@ Public Class SettingScreenTests
             lst.subSetValue(1, 2, "試験休み")
             lst.subSetValue(1, 3, New Date(intNendo, 8, 13))
             lst.subSetValue(1, 4, New Date(intNendo, 8, 16))
-            subUpdate(frm)
+            EditScreenTests.subUpdate(frm)
         Finally
             frm.Close()
         End Try
@@ -41,7 +35,7 @@ Public Class SettingScreenTests
         Dim frm = ScreenTests.fncOpen(Of frmBaseEditPrintTitle)("frmEditPrintTitle", key)
         Try
             ScreenTests.fncFind(Of uscComText)(frm, "txtTitle").Prp_Text = "試験残食表"
-            subUpdate(frm)
+            EditScreenTests.subUpdate(frm)
         Finally
             frm.Close()
         End Try
@@ -58,7 +52,7 @@ Public Class SettingScreenTests
             ScreenTests.fncFind(Of CheckBox)(frm, "ChkOuin1").Checked = True
             ScreenTests.fncFind(Of TextBox)(frm, "TxtOuin2").Text = "栄養士"
             ScreenTests.fncFind(Of CheckBox)(frm, "ChkOuin2").Checked = False
-            subUpdate(frm)
+            EditScreenTests.subUpdate(frm)
         Finally
             frm.Close()
         End Try
