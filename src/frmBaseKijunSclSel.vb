@@ -8,6 +8,8 @@ Public Class frmBaseKijunSclSel
 
    End Sub
 #Region "--初期処理--"
+   '呼出元の条件（読込後に基底クラスが prm_ary_key を消すため、実行用に残す）
+   Private pri_ary_key As Object()
    'クラス名：frmBaseKijunSclSel
    'クラス説明        ：本module.xlsmのダイアログ画面のベースクラス
    '機能              :(なし)
@@ -31,6 +33,7 @@ Public Class frmBaseKijunSclSel
          uscSisetuKbn.subSetDataSource("KEY1", "施設区分名", cmDB.fncGetTblData(clsEnum.e_data_kind.n_sisetukbn))
          ' Key 0 preselects the school category, and a non-numeric key fails this conversion.
          uscSisetuKbn.Prp_SelectedValue = CType(pro_srtPrmkey.prm_ary_key(0), Integer)
+         pri_ary_key = pro_srtPrmkey.prm_ary_key
 
       Catch cd As clsShard.ThrowException
          ' Add this method to the route trail and rethrow the same exception.
@@ -57,6 +60,7 @@ Public Class frmBaseKijunSclSel
       ' Set the print number before constructing the report, because the same pro_srtPrmkey is
       ' handed to it.
       pro_srtPrmkey.gmn_prt_no = clsEnum.e_gmn_prt_no.p_PfcGraph
+      pro_srtPrmkey.prm_ary_key = pri_ary_key
       Dim clsP001 As New clsPrintPFCGraph_Gen(Me, 68, clsEnum.e_youshi.a4, pro_srtPrmkey, cmDB)
 
       ' Keys 1 to 6 from the calling screen are passed by position, so their order must match

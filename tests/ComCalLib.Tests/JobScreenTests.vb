@@ -157,11 +157,17 @@ Public Class JobScreenTests
         Assert.Equal("2250|202008|0|0|2250|1", String.Join("|", key.select_inf))
     End Sub
 
-    <Fact(Skip:="施設版の献立一覧の SQL（k_kon29 が作る k_jsk29）が clsDbSqlJsk に無く、読込が Empty SQL statement で落ちる")>
+    <Fact>
     Public Sub FacilityMenuListHandsThePickedPlannedDayToTheCaller()
         Dim key = fncKey()
         key.kon_kind = clsEnum.e_kon_kind.yotei : key.prm_ary_key = {True}
-        key = fncPick(Of frmHListSelKon)("frmHListSelKon", key, "予定唐揚げ")
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu '施設版の画面（ホストは pkg_shohin_kind=sisetsu で開く）
+        Try
+            key = fncPick(Of frmHListSelKon)("frmHListSelKon", key, "予定唐揚げ")
+        Finally
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+        End Try
         Assert.Equal("2250|0|0|2250|20200803", String.Join("|", key.select_inf).Replace(vbTab, "|"))
     End Sub
 
@@ -318,9 +324,12 @@ Public Class JobScreenTests
     End Sub
 
     ''' <summary>基準値の学校区分を選ぶと、原案の献立の PFC グラフをプレビューに出す（プレビューの本を保存して読む）</summary>
-    <Fact(Skip:="frmBaseKijunSclSel.subOvrExecute が条件を prm_ary_key(1..6) から読むが、frmBaseOrg が読込後に prm_ary_key を消すため NullReferenceException になる")>
+    <Fact>
     Public Sub StandardSchoolPickPreviewsThePfcGraphOfTheDraftMenu()
         Dim key = fncKey()
+        ReportTests.subLoadData()
+        '呼出元の原案入力画面がワークに置いた原案を読む
+        Call New clsDbMain().fncDbExec({"T_献立基本", "T_献立基本料理", "T_献立基本食品"}.SelectMany(Function(t) {"DELETE FROM WK_" & t, "INSERT INTO WK_" & t & " SELECT * FROM " & t & " WHERE 献立原案番号 = 2250"}).ToArray())
         key.subSetPrmKey(22, 2250, 2250, 2250, "試験枝", "202008", 1)
         Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "kijun" & Guid.NewGuid.ToString("N") & ".xls")
         Using tmr As New Timer With {.Interval = 200}
@@ -348,7 +357,7 @@ Public Class JobScreenTests
                 rows.Add(String.Join("|", row.Cells.Select(Function(c) c.ToString())))
             Next
         End Using
-        Assert.Contains(rows, Function(r) r.Contains("原案カレー"))
+        Assert.Contains("エネルギー|kcal|600|||306|||51", rows)
     End Sub
 
 End Class
