@@ -175,6 +175,13 @@ CREATE TABLE [M_料理代替] (
     [代替番号] smallint DEFAULT 0, [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT ''
 )
 GO
+-- e_tblId 6, 68, 69: the data reuse (frmBaseDkReclData, 個々に指定) copies them whole with SELECT * only; no other columns are known.
+CREATE TABLE [M_栄養価説明] ([更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '')
+GO
+CREATE TABLE [M_画面設定] ([更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '')
+GO
+CREATE TABLE [M_成分バージョン] ([更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '')
+GO
 CREATE TABLE [M_料理区分] (
     [料理区分] smallint DEFAULT 0 NOT NULL, [料理区分名] nvarchar(100) DEFAULT '', [更新ユーザー名] nvarchar(30) DEFAULT '',
     [更新日付] nvarchar(14) DEFAULT '', CONSTRAINT [PK_M_料理区分] PRIMARY KEY ([料理区分])

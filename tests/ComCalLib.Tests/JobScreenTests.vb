@@ -274,6 +274,19 @@ Public Class JobScreenTests
         Assert.Equal(1, db.fncGetQueryData("SELECT * FROM T_献立基本 WHERE " & strKey).Rows.Count)
     End Sub
 
+    ''' <summary>保存したデータ一式を「個々に指定」（初期の選択：システム・マスター・原案ほか）で再利用すると、消した原案が戻る</summary>
+    <Fact>
+    Public Sub SavedDataFileBringsTheDeletedDraftBackWhenPickedIndividually()
+        Dim key = fncKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "献立原案番号 = 2250"
+        subSaveRecl(key, "Data", "calhs", Sub(frm) Return,
+            Sub() db.fncDbExec({"DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey}),
+            Sub(frm) ScreenTests.fncFind(Of uscRadioGrpEx)(frm, "uscReclObj").Prp_BtnSelectedIdx = 1)
+        Assert.True(db.fncGetQueryData("SELECT * FROM T_献立基本料理 WHERE " & strKey).Rows.Count = 2, String.Join(" / ", pri_msgs))
+        Assert.Equal(1, db.fncGetQueryData("SELECT * FROM T_献立基本 WHERE " & strKey).Rows.Count)
+    End Sub
+
     ''' <summary>必須の入力の検査：再利用元のファイルを選ばずに実行すると、選択を求めて何もしない</summary>
     <Fact>
     Public Sub DataReuseWithNoSourceFileAsksForOne()
