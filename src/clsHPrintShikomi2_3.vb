@@ -737,10 +737,9 @@ Public Class clsHPrintShikomi2_3
                 ReDim intTimeKbn(1)
                 intTimeKbn(1) = pro_srtCdtn.intTimeKbn(0).ToString
             Else
-                ' With three or more selected, indices 0 to 6 of the condition array are read,
-                ' so it must then hold at least seven values.
-                ReDim intTimeKbn(pro_conTimekbnMax)
-                For intTime As Integer = 1 To pro_conTimekbnMax
+                ' ３つ以上選択時は選択された時間区分を全て読む
+                ReDim intTimeKbn(UBound(pro_srtCdtn.intTimeKbn, 1) + 1)
+                For intTime As Integer = 1 To UBound(pro_srtCdtn.intTimeKbn, 1) + 1
                     intTimeKbn(intTime) = pro_srtCdtn.intTimeKbn(intTime - 1).ToString
                 Next
             End If

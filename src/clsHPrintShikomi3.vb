@@ -4,7 +4,7 @@ Imports System.Reflection
 ''' a column offset is the block start plus 6 times the block index.
 ''' </summary>
 Public Class clsHPrintShikomi3
-    Inherits clsHPrintShikomi2_3
+    Inherits clsHPrintShikomi2
     Private Enum c_list21
         row_start_header = 3
         row_start_m_header_sks = 6

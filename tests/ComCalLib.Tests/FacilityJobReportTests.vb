@@ -68,6 +68,8 @@ Public Class FacilityJobReportTests
     <InlineData("clsHPrintShikomi", "p_hShikomi", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1;False", "朝|【ごはん】|;　試験米|1200||80|80g|1200|")>
     <InlineData("clsHPrintShikomi2", "p_hShikomi2", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1;False;仕込;excel_out;False", "|朝食|15食|;ごはん|0食|15食")>
     <InlineData("clsHPrintShikomi3", "p_hShikomi3", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1;False;仕込;excel_out;True", "|朝食|15食|;ごはん|15食;　試験米|||80|1.2|")>
+    <InlineData("clsHPrintShikomi2", "p_hShikomi2", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;False;仕込;excel_out;False", "|朝食|15食|;　試験米|||0|0||80|1.2")>
+    <InlineData("clsHPrintShikomi3", "p_hShikomi3", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1;False;仕込;excel_out;False", "|朝食|15食|;ごはん|15食;　試験米|||80|1.2|")>
     <InlineData("clsHPrintShuukanKon", "p_hShuukanKondate", "2201;試験施設A;20220110;2201;試験常食;1,2,3,5;0;True", "朝|基本|ごはん;夕|基本|卵焼き")>
     <InlineData("clsHPrintSokuteiList", "p_hTukibetuSokutei", "2201;試験施設A;202201;202212;22;1;2201;0;excel_out", "試験一郎|ID2201|試験棟|101号|60.5|59")>
     <InlineData("clsHPrintTaijuuGraph", "p_hTaijuuSuiiGraph", "2201;試験施設A;202201;202212;22;1;2201;40;80", "2022/01/05|2022/02/05|;Page1!60.5|59")>
