@@ -25,7 +25,7 @@ Public Class ReportTests
         ComCalHost.modStart.pub_strPrintClass = prm_strClass
         ComCalHost.modStart.pub_strConditions.Clear()
         ComCalHost.modStart.pub_strConditions.AddRange(prm_strCond)
-        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), prm_strClass & ".xls")
+        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), prm_strClass & "_" & Process.GetCurrentProcess().Id & ".xls")
         IO.File.Delete(strFile)
         Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         '開いたメッセージは読み取って先頭のボタンで答える
