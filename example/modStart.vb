@@ -10,6 +10,8 @@ Public Module modStart
     Public Const pub_conDbName As String = "CAL7SCHOOL.sdf"
     Public Const pub_conTempDbName As String = "CAL7SCHOOL_TEMP.sdf"
     Public Const pub_conPicDbName As String = "CAL7PIC.sdf"
+    '施設版のデータベース：施設版のシステム情報（シリアルNO）はこのファイルから読まれる
+    Public Const pub_conHomeDbName As String = "CAL8HOME.sdf"
     '作業場所：作業テーブル名の頭に付ける文字（ライブラリは作業テーブルを clsShard.pub_strWkPlace & テーブル名 で使う）
     Public Const pub_conWkPlace As String = "WK_"
     Public pub_strPrintClass As String = ""
@@ -118,6 +120,7 @@ Public Module modStart
         subMakeDb(clsDb, key.data_dir & pub_conTempDbName, False)
         subMakeDb(clsDb, key.data_dir & pub_conDbName, True)
         subMakeDb(clsDb, key.data_dir & pub_conPicDbName, False)
+        subMakeDb(clsDb, key.data_dir & pub_conHomeDbName, True)
         clsShard.pub_CnStr = clsDb.fncGetConStr(clsEnum.e_db_kind.sqlcpt, key.data_dir & pub_conDbName, clsShard.pub_PkgInfo.pkg_db_password, clsEnum.e_con_kind.local_compact, key, True)
         '処理概要 : システム情報（用紙・税率など）を読み込む
         Call New clsCommon().subSetSystemInf(key)

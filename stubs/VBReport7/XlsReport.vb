@@ -51,6 +51,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
         Friend pri_book As HSSFWorkbook
         Friend pri_sheet As ISheet                                          '現在のページのシート
         Private pri_tpl As New Dictionary(Of String, Integer)               'テンプレートシート名→位置
+        Private pri_names As New Dictionary(Of String, Integer())           '現在のページの差し込み名→（行, 列）
         Private pri_styles As New Dictionary(Of String, ICellStyle)
         Private pri_fonts As New Dictionary(Of String, IFont)
         Private pri_draw As New Dictionary(Of ISheet, HSSFPatriarch)
@@ -109,11 +110,14 @@ Namespace AdvanceSoftware.VBReport7.Xls
 
         ''' <summary>
         ''' テンプレートに書かれた差し込み名（"**名前"）のセル。無ければどこにも書かないセル
+        ''' （値を書いた後も、同じページでは同じ名前が同じセルを指す）
         ''' </summary>
         Public Function Cell(ByVal prm_strName As String) As Cell
+            If pri_names.ContainsKey(prm_strName) Then Return New Cell(Me, pri_names(prm_strName)(0), pri_names(prm_strName)(1), pri_names(prm_strName)(0), pri_names(prm_strName)(1))
             For Each row As IRow In fncSheet()
                 For Each c As ICell In row
                     If c.CellType = CellType.String AndAlso c.StringCellValue = prm_strName Then
+                        pri_names(prm_strName) = {c.RowIndex, c.ColumnIndex}
                         Return New Cell(Me, c.RowIndex, c.ColumnIndex, c.RowIndex, c.ColumnIndex)
                     End If
                 Next
@@ -135,6 +139,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
 
         ''' <summary>RowCopy した行を prm_row の位置に挿入する（以降の行は下へずれる）</summary>
         Public Sub RowInsertCopied(ByVal prm_row As Integer)
+            pri_names.Clear()      'セルがずれるので差し込み名は探し直す
             Dim sh As ISheet = fncSheet()
             If pri_rowClip Is Nothing Then subRaise(ErrorNo.NotStarted, "RowCopy がされていません。")
             If prm_row <= sh.LastRowNum Then sh.ShiftRows(prm_row, sh.LastRowNum, 1, True, False)
@@ -146,6 +151,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
         End Sub
 
         Public Sub RowDelete(ByVal prm_row As Integer, ByVal prm_row2 As Integer)
+            pri_names.Clear()      'セルがずれるので差し込み名は探し直す
             Dim sh As ISheet = fncSheet()
             subEditMerges(Function(m) If(m.LastRow < prm_row OrElse m.FirstRow > prm_row2, m, Nothing))
             For r As Integer = prm_row To prm_row2
@@ -165,6 +171,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
 
         ''' <summary>ColumnCopy した列を prm_col の位置に挿入する（以降の列は右へずれる）</summary>
         Public Sub ColumnInsertCopied(ByVal prm_col As Integer)
+            pri_names.Clear()      'セルがずれるので差し込み名は探し直す
             Dim sh As ISheet = fncSheet()
             If pri_colClip Is Nothing Then subRaise(ErrorNo.NotStarted, "ColumnCopy がされていません。")
             Dim intMax As Integer = subMoveColumns(prm_col, 1)
@@ -179,6 +186,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
         End Sub
 
         Public Sub ColumnDelete(ByVal prm_col As Integer, ByVal prm_col2 As Integer)
+            pri_names.Clear()      'セルがずれるので差し込み名は探し直す
             Dim sh As ISheet = fncSheet()
             Dim n As Integer = prm_col2 - prm_col + 1
             subEditMerges(Function(m) If(m.LastColumn < prm_col, m, If(m.FirstColumn > prm_col2, New CellRangeAddress(m.FirstRow, m.LastRow, m.FirstColumn - n, m.LastColumn - n), Nothing)))
@@ -362,6 +370,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
             If pri_book Is Nothing Then subRaise(ErrorNo.NotStarted, "レポートが開始されていません。")
             If Not pri_tpl.ContainsKey(prm_strSheet) Then subRaise(ErrorNo.SheetNotFound, "シートがありません：" & prm_strSheet)
             pri_sheet = pri_book.CloneSheet(pri_tpl(prm_strSheet))
+            pri_names.Clear()
             subSetName(prm_strSheet)
         End Sub
 

@@ -39,6 +39,7 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintMasList", "p_ShouBunrui", "2020", "2101|試験週報|30.00|5.00")>
     <InlineData("clsPrintMasList", "p_KisoShnList", "2020", "2101|試験穀類")>
     <InlineData("clsPrintMasList", "p_ShiharaiBunrui", "2020", "20|試験主食")>
+    <InlineData("clsPrintMasList", "p_System", "2020", "10|8|;A4|100;基本")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         JobReportTests.subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, False)
     End Sub
@@ -66,6 +67,7 @@ Public Class MasterJobReportTests
     <InlineData("p_hTouHeyaList", "22|試験棟")>
     <InlineData("p_hChouriKeitaiList", "1|試験主食")>
     <InlineData("p_hSisetuChouriShokusuuList", "二十小学校;||試験主食")>
+    <InlineData("p_hSystemList", "10|8||※軽減税率対象|A4|100")>
     Public Sub FacilityMasterListPrintsTheRowsOfTheTestData(ByVal prm_strPrtNo As String, ByVal prm_strExpect As String)
         JobReportTests.subPrintAndCheck("clsHPrintMasList", prm_strPrtNo, "2020;20;二十小学校", prm_strExpect, True)
     End Sub
