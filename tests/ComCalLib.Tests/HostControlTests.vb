@@ -89,4 +89,19 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub FoodCodeBoxGivesTheNextFreeCodeOfTheGroup()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_食品 WHERE 食品群 = 97", "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 呼び名) VALUES (97, 1, '', '試験一'), (97, 2, '', '試験二')"})
+        Dim shn = fncHost(New uscShnCode12 With {.Prp_VisibleEda = True})
+        Try
+            shn.subSetInit(key)
+            shn.subGetShnCode(97)
+            Assert.Equal(3, shn.Prp_uscCodeValue)
+        Finally
+            shn.FindForm.Close()
+        End Try
+    End Sub
+
 End Class
