@@ -262,27 +262,17 @@ Public Class JobScreenTests
         Assert.Equal(60D, CDec(db.fncGetQueryData("SELECT 一人分量1 FROM M_料理明細 WHERE " & strKey).Rows(0)(0)))
     End Sub
 
-    <Fact>
-    Public Sub SavedDataFileBringsTheDeletedDraftBack()
+    ''' <summary>保存したデータ一式を「全て」(0) または「個々に指定」(1、初期の選択：システム・マスター・原案ほか) で再利用すると、消した原案が戻る</summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(1)>
+    Public Sub SavedDataFileBringsTheDeletedDraftBack(ByVal prm_intReclObj As Integer)
         Dim key = fncKey()
         Dim db As New clsDbMain
         Const strKey As String = "献立原案番号 = 2250"
         subSaveRecl(key, "Data", "calhs", Sub(frm) Return,
             Sub() db.fncDbExec({"DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey}),
-            Sub(frm) ScreenTests.fncFind(Of uscRadioGrpEx)(frm, "uscReclObj").Prp_BtnSelectedIdx = 0)
-        Assert.True(db.fncGetQueryData("SELECT * FROM T_献立基本料理 WHERE " & strKey).Rows.Count = 2, String.Join(" / ", pri_msgs))
-        Assert.Equal(1, db.fncGetQueryData("SELECT * FROM T_献立基本 WHERE " & strKey).Rows.Count)
-    End Sub
-
-    ''' <summary>保存したデータ一式を「個々に指定」（初期の選択：システム・マスター・原案ほか）で再利用すると、消した原案が戻る</summary>
-    <Fact>
-    Public Sub SavedDataFileBringsTheDeletedDraftBackWhenPickedIndividually()
-        Dim key = fncKey()
-        Dim db As New clsDbMain
-        Const strKey As String = "献立原案番号 = 2250"
-        subSaveRecl(key, "Data", "calhs", Sub(frm) Return,
-            Sub() db.fncDbExec({"DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey}),
-            Sub(frm) ScreenTests.fncFind(Of uscRadioGrpEx)(frm, "uscReclObj").Prp_BtnSelectedIdx = 1)
+            Sub(frm) ScreenTests.fncFind(Of uscRadioGrpEx)(frm, "uscReclObj").Prp_BtnSelectedIdx = prm_intReclObj)
         Assert.True(db.fncGetQueryData("SELECT * FROM T_献立基本料理 WHERE " & strKey).Rows.Count = 2, String.Join(" / ", pri_msgs))
         Assert.Equal(1, db.fncGetQueryData("SELECT * FROM T_献立基本 WHERE " & strKey).Rows.Count)
     End Sub
