@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -56,16 +57,20 @@ Public Class HostControlTests
     <Fact>
     Public Sub ItemizedTextBoxesRaiseTheirChangeAndDatePickerTakesADate()
         Dim txt = fncHost(New uscComTextItemizeEx)
+        Dim txt6 = fncHost(New uscComTextItemize)
         Dim dtp = fncHost(New dtpDateTimePicker)
         Try
-            Dim intChanged As Integer = 0
-            AddHandler txt.evtTextChanged, Sub(s, e) intChanged += 1
+            Dim lstChanged As New List(Of Object)
+            AddHandler txt.evtTextChanged, Sub(s, e) lstChanged.Add(s)
+            AddHandler txt6.evtTextChanged, Sub(s, e) lstChanged.Add(s)
             txt.txtTxt(11).Text = "12"
-            Assert.Equal(1, intChanged)
+            txt6.txtTxt(6).Text = "6"
+            Assert.Equal({txt.txtTxt(11), txt6.txtTxt(6)}, lstChanged)
             dtp.subSetValue(New Date(2026, 4, 20))
             Assert.Equal(New Date(2026, 4, 20), dtp.Value.Date)
         Finally
             txt.FindForm.Close()
+            txt6.FindForm.Close()
             dtp.FindForm.Close()
         End Try
     End Sub
@@ -101,6 +106,91 @@ Public Class HostControlTests
             Assert.Equal(3, shn.Prp_uscCodeValue)
         Finally
             shn.FindForm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SupplierRadioComboGivesTheChoiceAndTheSupplier()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Call New clsDbMain().fncDbExec({"DELETE FROM M_業者 WHERE 業者コード IN (2301, 2302)", "INSERT INTO M_業者 (業者コード, 業者名, 業者略称) VALUES (2301, '試験乾物', '乾物'), (2302, '試験鮮魚', '鮮魚')"})
+        ' 業者の種類は見出しだけ。リストの中身（業者）は subSetCmbKind で渡す
+        Dim usc = fncHost(New uscComRadioCmb With {.Prp_CmbKind = uscComRadioCmb.e_cmb_kind.Gyousha})
+        Try
+            usc.subSetCmbKind(clsEnum.e_cmb_kind.gyousha)
+            usc.subSetInit(key)
+            Assert.False(usc.cmbCom.Enabled)
+            ScreenTests.fncFind(Of RadioButton)(usc, "rdoKobetsu").PerformClick()
+            Assert.True(usc.cmbCom.Enabled)
+            usc.Prp_SelectedValue = 2302
+            Assert.Equal(2302, usc.Prp_SelectedValue)
+            Assert.EndsWith(":試験鮮魚", usc.fncGetSelectedText())
+            ScreenTests.fncFind(Of RadioButton)(usc, "rdoAll").PerformClick()
+            Assert.False(usc.cmbCom.Enabled)
+        Finally
+            usc.FindForm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NutrientGraphDrawsTheReferenceAndTheSelectionBars()
+        Dim usc = fncHost(New uscEiyokaGraph)
+        Try
+            ' ホストと同じく栄養価 10 項目（黄 3・赤 3・緑 4）
+            usc.subSetInit(Enumerable.Range(1, 10).Select(Function(i) "栄養価" & i).ToArray, 3, 3, 4)
+            usc.subSetValue_All({100D, 80D, 80D, 50D, 40D, 40D, 30D, 30D, 30D, 30D})
+            usc.subDraw_All()
+            usc.subSetValue_Sel({120D, 50D, 50D, 40D, 40D, 40D, 20D, 20D, 20D, 20D})
+            usc.subDraw_Sel()
+            Dim spd = ScreenTests.fncFind(Of FarPoint.Win.Spread.FpSpread)(usc, "spdListImg")
+            ' 基準の棒は濃い色（黄・赤・緑）、選択の棒は薄い色。高さは値に比例（0～150）
+            Dim intBase = ShnKsiGraphTests.fncBarHeight(spd, Color.FromArgb(255, 255, 0))
+            Assert.InRange(intBase / ShnKsiGraphTests.fncBarHeight(spd, Color.FromArgb(255, 0, 0)), 1.8, 2.2)
+            Assert.InRange(ShnKsiGraphTests.fncBarHeight(spd, Color.FromArgb(255, 255, 180)) / intBase, 1.1, 1.3)
+            Dim lblBase = ScreenTests.fncFind(Of lblLabel)(usc, "lblBase1")
+            Dim lblData = ScreenTests.fncFind(Of lblLabel)(usc, "lblData1")
+            Assert.Equal({"100.0%", "120.0%", "50.0%"}, {lblBase.Text, lblData.Text, ScreenTests.fncFind(Of lblLabel)(usc, "lblData2").Text})
+            Assert.Equal(Color.Red, lblData.ForeColor)
+        Finally
+            usc.FindForm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MenuNumberRangeLiftsToUpToFromAndItsListButtonHandsBackTheDraft()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Call New clsDbMain().fncDbExec({"DELETE FROM M_献立枝番 WHERE 献立枝番 = 2300", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (2300, '試験枝')",
+            "DELETE FROM T_献立基本 WHERE 献立原案番号 = 2300", "DELETE FROM T_献立基本料理 WHERE 献立原案番号 = 2300",
+            "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数) VALUES (2300, '202304', 0, 0, 2300, 3, 1)",
+            "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名) VALUES (2300, '202304', 0, 0, 2300, 3, 1, 0, '試験親子丼')"})
+        key.kon_gen_no = 2300 : key.kon_day = "20230401" : key.time_div = 0 : key.shokusyu_kbn = 0 : key.eda = "2300"
+        Dim usc = fncHost(New uscKonBase14)
+        Try
+            usc.subSetInit(key)
+            ' From を To より上にすると To が From に合わせて上がる
+            usc.Prp_ValueKonNoTo = 5
+            usc.Prp_ValueKonNoFrom = 8
+            Assert.Equal({8D, 8D}, {usc.Prp_ValueKonNoFrom, usc.Prp_ValueKonNoTo})
+
+            Dim lstSel As New List(Of String)
+            AddHandler usc.evtSelected, Sub(ft, k) lstSel.Add(CInt(ft) & "|" & String.Join("|", k.select_inf))
+            Using tmr As New Timer With {.Interval = 200}
+                ' 開いた原案一覧の 1 行目をクリックする
+                AddHandler tmr.Tick,
+                    Sub(s, e)
+                        Dim frm = Application.OpenForms.OfType(Of frmBaseListSelGen)().FirstOrDefault(Function(f) f.Visible AndAlso f.Enabled)
+                        If frm Is Nothing Then Exit Sub
+                        Dim spd = ScreenTests.fncFind(Of FarPoint.Win.Spread.FpSpread)(ScreenTests.fncFind(Of uscComList)(frm, "spdList"), "spdList")
+                        Dim rc As Rectangle = spd.GetCellRectangle(0, 0, 0, 1)
+                        For Each msg In {&H201, &H202}
+                            If Not spd.IsDisposed Then spd.WindowTarget.OnMessage(Message.Create(spd.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2))))
+                        Next
+                    End Sub
+                tmr.Start()
+                ScreenTests.fncFind(Of Button)(usc, "btnListTo").PerformClick()
+            End Using
+            Assert.Equal({CInt(clsEnum.e_from_to.To) & "|2300|202304|0|0|2300|3"}, lstSel)
+        Finally
+            usc.FindForm.Close()
         End Try
     End Sub
 

@@ -9,7 +9,7 @@ Public Class ShnKsiGraphTests
     ''' <summary>
     ''' 棒の高さ：その色の点がある行の数
     ''' </summary>
-    Private Shared Function fncBarHeight(ByVal prm_spd As FpSpread, ByVal prm_color As Color) As Integer
+    Friend Shared Function fncBarHeight(ByVal prm_spd As FpSpread, ByVal prm_color As Color) As Integer
         Using bmp As Bitmap = prm_spd.ActiveSheet.Charts(0).RenderImage()
             Return (From y In Enumerable.Range(0, bmp.Height) Where Enumerable.Range(0, bmp.Width).Any(Function(x) bmp.GetPixel(x, y).ToArgb() = prm_color.ToArgb())).Count()
         End Using
