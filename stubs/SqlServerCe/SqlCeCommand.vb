@@ -64,12 +64,44 @@ Namespace System.Data.SqlServerCe
 
         Public Overrides Function ExecuteNonQuery() As Integer
             If Not fncPrepare() Then Return 0
+            Dim intRet As Integer
             Try
-                Return pri_cmd.ExecuteNonQuery()
+                intRet = pri_cmd.ExecuteNonQuery()
             Catch ex As SqliteException When fncFitInsert(ex.Message)
-                Return pri_cmd.ExecuteNonQuery()
+                intRet = pri_cmd.ExecuteNonQuery()
             End Try
+            subBitTrigger()
+            Return intRet
         End Function
+
+        ''' <summary>
+        '''     SQL Server Compact の bit 列は 0 以外の値を 1 として持ちます（True を -1 と書いても 1）。
+        '''     SQLite は書いた値のまま持つため、bit 列のある表を作ったら、追加・更新の後に
+        '''     0・1 以外の値を 1 に直すトリガーを作ります。</summary>
+        Private Sub subBitTrigger()
+            Dim mTbl As Match = Regex.Match(pri_cmd.CommandText, "^\s*CREATE\s+TABLE\s+(\[[^\]]+\]|\S+)", RegexOptions.IgnoreCase)
+            If Not mTbl.Success Then Return
+            Dim strTbl As String = mTbl.Groups(1).Value.Trim("["c, "]"c)
+            Dim lstSet As New List(Of String)
+            Dim lstWhen As New List(Of String)
+            Using cmd As New SqliteCommand("PRAGMA table_info([" & strTbl & "])", pri_cmd.Connection, pri_cmd.Transaction)
+                Using rd As SqliteDataReader = cmd.ExecuteReader()
+                    While rd.Read()
+                        If String.Equals(rd.GetString(2), "bit", StringComparison.OrdinalIgnoreCase) Then
+                            lstSet.Add(String.Format("[{0}] = ([{0}] <> 0)", rd.GetString(1)))
+                            lstWhen.Add(String.Format("NEW.[{0}] NOT IN (0, 1)", rd.GetString(1)))
+                        End If
+                    End While
+                End Using
+            End Using
+            If lstSet.Count = 0 Then Return
+            For Each strEvent As String In {"INSERT", "UPDATE"}
+                Using cmd As New SqliteCommand(String.Format("CREATE TRIGGER [{0}_bit_{1}] AFTER {1} ON [{0}] WHEN {2} BEGIN UPDATE [{0}] SET {3} WHERE rowid = NEW.rowid; END",
+                                                             strTbl, strEvent, String.Join(" OR ", lstWhen), String.Join(", ", lstSet)), pri_cmd.Connection, pri_cmd.Transaction)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Sub
 
         ''' <summary>
         '''     列リストの無い INSERT INTO 表 SELECT … の値が表の列より少ないとき、先頭から値の数だけの

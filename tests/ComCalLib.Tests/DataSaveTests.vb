@@ -76,6 +76,8 @@ Public Class DataSaveTests
             frmRecl.Close()
         End Try
         Assert.True(fncGyoCount(db) = 1, String.Join(" / ", pri_msgs))
+        'bit 列の True は 1 で戻る（アレルギー色設定は表示フラグ=1 の行を読む）
+        Assert.Equal(1, db.fncGetQueryData("SELECT * FROM M_アレルギー項目 WHERE 表示フラグ = 1 AND アレルギー項目コード = " & clsShard.pub_AlrFukusuCd).Rows.Count)
     End Sub
 
     ''' <summary>食品の再利用は作業テーブルを通る（全ての食品を保存し、消した食品が戻る）</summary>

@@ -92,8 +92,7 @@ Public Class MasterScreenTests
     Public Sub AllergyColoursOpenAndAreKeptWhenTheItemsAreSaved()
         Dim key = ComCalHost.modStart.fncInitKey()
         Dim db As New clsDbMain
-        db.fncDbExec({"DELETE FROM M_アレルギー項目 WHERE アレルギー項目コード = 17", "INSERT INTO M_アレルギー項目 (アレルギー項目名, アレルギー項目コード, 表示フラグ, 表示色, 表示記号) VALUES ('試験17', 17, 1, '#FF0000', 'Z')",
-                      "UPDATE M_アレルギー項目 SET 表示フラグ = 1 WHERE アレルギー項目コード = " & clsShard.pub_AlrFukusuCd})
+        db.fncDbExec({"DELETE FROM M_アレルギー項目 WHERE アレルギー項目コード = 17", "INSERT INTO M_アレルギー項目 (アレルギー項目名, アレルギー項目コード, 表示フラグ, 表示色, 表示記号) VALUES ('試験17', 17, 1, '#FF0000', 'Z')"})
         Dim frmColor = ScreenTests.fncOpen(Of frmBaseAllergyColorSet)("frmAllergyColorSet", key)
         Try
             Dim lst = fncList(frmColor)
