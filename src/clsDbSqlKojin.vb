@@ -61,12 +61,12 @@ Public Class clsDbSqlKojin
                 strSQL += "LEFT JOIN M_棟 TH ON TH.棟番号=JR.棟番号 AND TH.部屋番号=JR.部屋番号 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_入所者区分 NY ON NY.入所者区分=JR.入所者区分 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_疾病 SP ON SP.疾病番号=JR.疾病番号 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK1 ON MK1.アレルギー項目コード=JR.アレルギー項目コード1 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK2 ON MK2.アレルギー項目コード=JR.アレルギー項目コード2 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK3 ON MK3.アレルギー項目コード=JR.アレルギー項目コード3 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK4 ON MK4.アレルギー項目コード=JR.アレルギー項目コード4 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK5 ON MK5.アレルギー項目コード=JR.アレルギー項目コード5 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK6 ON MK6.アレルギー項目コード=JR.アレルギー項目コード6 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK1 ON MK1.アレルギー項目コード=JR.アレルギー項目コード1 AND MK1.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK2 ON MK2.アレルギー項目コード=JR.アレルギー項目コード2 AND MK2.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK3 ON MK3.アレルギー項目コード=JR.アレルギー項目コード3 AND MK3.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK4 ON MK4.アレルギー項目コード=JR.アレルギー項目コード4 AND MK4.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK5 ON MK5.アレルギー項目コード=JR.アレルギー項目コード5 AND MK5.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK6 ON MK6.アレルギー項目コード=JR.アレルギー項目コード6 AND MK6.アレルギー項目コード>0 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_食種 SY ON JR.食種区分=SY.食種区分 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_調理形状 TK ON JR.調理形状番号=TK.調理形状番号 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_料理 MNGS " & Environment.NewLine
@@ -192,12 +192,12 @@ Public Class clsDbSqlKojin
                 strSQL += "LEFT JOIN M_疾病 SP ON SP.疾病番号=JR.疾病番号 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_棟 T ON T.棟番号=JR.棟番号 AND T.部屋番号=0 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_棟 H ON H.棟番号=JR.棟番号 AND H.部屋番号=JR.部屋番号" & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK1 ON MK1.アレルギー項目コード=JR.アレルギー項目コード1 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK2 ON MK2.アレルギー項目コード=JR.アレルギー項目コード2 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK3 ON MK3.アレルギー項目コード=JR.アレルギー項目コード3 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK4 ON MK4.アレルギー項目コード=JR.アレルギー項目コード4 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK5 ON MK5.アレルギー項目コード=JR.アレルギー項目コード5 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK6 ON MK6.アレルギー項目コード=JR.アレルギー項目コード6 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK1 ON MK1.アレルギー項目コード=JR.アレルギー項目コード1 AND MK1.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK2 ON MK2.アレルギー項目コード=JR.アレルギー項目コード2 AND MK2.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK3 ON MK3.アレルギー項目コード=JR.アレルギー項目コード3 AND MK3.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK4 ON MK4.アレルギー項目コード=JR.アレルギー項目コード4 AND MK4.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK5 ON MK5.アレルギー項目コード=JR.アレルギー項目コード5 AND MK5.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK6 ON MK6.アレルギー項目コード=JR.アレルギー項目コード6 AND MK6.アレルギー項目コード>0 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_食種 SS ON SS.食種区分 = JR.食種区分 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_調理形状 TK ON JR.調理形状番号=TK.調理形状番号 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_料理 MNGS " & Environment.NewLine
@@ -293,12 +293,12 @@ Public Class clsDbSqlKojin
                 strSQL += "LEFT JOIN M_疾病 SP ON SP.疾病番号=JR.疾病番号 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_棟 T ON T.棟番号=JR.棟番号 AND T.部屋番号=0 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_棟 H ON H.棟番号=JR.棟番号 AND H.部屋番号=JR.部屋番号" & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK1 ON MK1.アレルギー項目コード=JR.アレルギー項目コード1 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK2 ON MK2.アレルギー項目コード=JR.アレルギー項目コード2 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK3 ON MK3.アレルギー項目コード=JR.アレルギー項目コード3 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK4 ON MK4.アレルギー項目コード=JR.アレルギー項目コード4 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK5 ON MK5.アレルギー項目コード=JR.アレルギー項目コード5 " & Environment.NewLine
-                strSQL += "LEFT JOIN M_アレルギー項目 MK6 ON MK6.アレルギー項目コード=JR.アレルギー項目コード6 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK1 ON MK1.アレルギー項目コード=JR.アレルギー項目コード1 AND MK1.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK2 ON MK2.アレルギー項目コード=JR.アレルギー項目コード2 AND MK2.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK3 ON MK3.アレルギー項目コード=JR.アレルギー項目コード3 AND MK3.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK4 ON MK4.アレルギー項目コード=JR.アレルギー項目コード4 AND MK4.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK5 ON MK5.アレルギー項目コード=JR.アレルギー項目コード5 AND MK5.アレルギー項目コード>0 " & Environment.NewLine
+                strSQL += "LEFT JOIN M_アレルギー項目 MK6 ON MK6.アレルギー項目コード=JR.アレルギー項目コード6 AND MK6.アレルギー項目コード>0 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_食種 SS ON SS.食種区分 = JR.食種区分 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_調理形状 TK ON JR.調理形状番号=TK.調理形状番号 " & Environment.NewLine
                 strSQL += "LEFT JOIN M_料理 MNGS " & Environment.NewLine

@@ -3242,7 +3242,7 @@ Partial Public Class clsDbSqlPri
                 strRet += "LEFT JOIN M_施設食種 SY ON SY.施設番号 = WK.施設番号 AND SY.食種区分 = WK.食種区分 " + Environment.NewLine
                 strRet += "LEFT JOIN M_料理 RM ON RM.調理形態大分類 = WK.調理形態大分類 AND RM.調理形態小分類 = WK.調理形態小分類 AND RM.食種区分 = 0 AND RM.代替番号 = 0 AND RM.料理番号 = WK.料理番号 " + Environment.NewLine
                 For intNo As Integer = 1 To 6
-                    strRet += "LEFT JOIN M_アレルギー項目 A" & intNo & " ON A" & intNo & ".アレルギー項目コード = WK.アレルギー項目コード" & intNo & " " + Environment.NewLine
+                    strRet += "LEFT JOIN M_アレルギー項目 A" & intNo & " ON A" & intNo & ".アレルギー項目コード = WK.アレルギー項目コード" & intNo & " AND A" & intNo & ".アレルギー項目コード > 0 " + Environment.NewLine
                 Next
                 strRet += "{0} ORDER BY WK.献立日, WK.時間区分" + Environment.NewLine
                 strRet = String.Format(strRet, strpub_Where, clsShard.pub_strWkPlace)
@@ -3392,7 +3392,7 @@ Partial Public Class clsDbSqlPri
                 strRet += "LEFT JOIN M_入所者区分 JNY ON JNY.入所者区分 = JR.入所者区分 LEFT JOIN M_食種 SY ON SY.食種区分 = JR.食種区分 " + Environment.NewLine
                 strRet += "LEFT JOIN M_棟 TT ON TT.施設番号 = JR.施設番号 AND TT.棟番号 = JR.棟番号 AND TT.部屋番号 = 0 LEFT JOIN M_棟 TH ON TH.施設番号 = JR.施設番号 AND TH.棟番号 = JR.棟番号 AND TH.部屋番号 = JR.部屋番号 " + Environment.NewLine
                 For intNo As Integer = 1 To 6
-                    strRet += "LEFT JOIN M_アレルギー項目 A" & intNo & " ON A" & intNo & ".アレルギー項目コード = JR.アレルギー項目コード" & intNo & " "
+                    strRet += "LEFT JOIN M_アレルギー項目 A" & intNo & " ON A" & intNo & ".アレルギー項目コード = JR.アレルギー項目コード" & intNo & " AND A" & intNo & ".アレルギー項目コード > 0 "
                 Next
                 For Each strTm As String In New String() {"朝", "昼", "夕"}
                     strRet += Environment.NewLine + String.Format("LEFT JOIN M_料理 R{0} ON R{0}.調理形態大分類 = JR.調理形態大分類{0} AND R{0}.調理形態小分類 = JR.調理形態小分類{0} AND R{0}.食種区分 = 0 AND R{0}.代替番号 = 0 AND R{0}.料理番号 = JR.料理番号{0} ", strTm)

@@ -111,6 +111,22 @@ Public Class MasterScreenTests
         Assert.Equal(1, db.fncGetQueryData("SELECT * FROM M_アレルギー項目 WHERE アレルギー項目コード = " & clsShard.pub_AlrFukusuCd).Rows.Count)
     End Sub
 
+    ''' <summary>入所者変更一覧（施設版）の変更前の欄：空のアレルギー欄（0）は重複色の行（コード 0）の名前にならない</summary>
+    <Fact>
+    Public Sub ResidentChangeListLeavesAnEmptyAllergySlotBlank()
+        Dim key = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_hNyushosyaChangeList
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
+        Try
+            Dim lstRows = ReportTests.fncPrintBook(key, "clsHPrintNyuushoshaChgList", "2201", "試験施設A", "1,3,5", "20220110", "0", "", "0")
+            Assert.True(lstRows.Any(Function(r) r.Contains("試験卵")) AndAlso Not lstRows.Any(Function(r) r.Contains("重複")), String.Join(" / ", lstRows))
+        Finally
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ChosenOutputNutrientsReadBack()
         Dim key = ComCalHost.modStart.fncInitKey()
