@@ -92,8 +92,7 @@ Public Class MasterScreenTests
     Public Sub AllergyColoursOpenAndAreKeptWhenTheItemsAreSaved()
         Dim key = ComCalHost.modStart.fncInitKey()
         Dim db As New clsDbMain
-        db.fncDbExec({"DELETE FROM M_アレルギー項目 WHERE アレルギー項目コード = 17", "INSERT INTO M_アレルギー項目 (アレルギー項目名, アレルギー項目コード, 表示フラグ, 表示色, 表示記号) VALUES ('試験17', 17, 1, '#FF0000', 'Z')",
-                      "UPDATE M_アレルギー項目 SET 表示フラグ = 1 WHERE アレルギー項目コード = " & clsShard.pub_AlrFukusuCd})
+        db.fncDbExec({"DELETE FROM M_アレルギー項目 WHERE アレルギー項目コード = 17", "INSERT INTO M_アレルギー項目 (アレルギー項目名, アレルギー項目コード, 表示フラグ, 表示色, 表示記号) VALUES ('試験17', 17, 1, '#FF0000', 'Z')"})
         Dim frmColor = ScreenTests.fncOpen(Of frmBaseAllergyColorSet)("frmAllergyColorSet", key)
         Try
             Dim lst = fncList(frmColor)
@@ -110,6 +109,22 @@ Public Class MasterScreenTests
         End Try
         Assert.Equal("#FF0000|Z", String.Join("|", db.fncGetQueryData("SELECT 表示色, 表示記号 FROM M_アレルギー項目 WHERE アレルギー項目コード = 17").Rows(0).ItemArray))
         Assert.Equal(1, db.fncGetQueryData("SELECT * FROM M_アレルギー項目 WHERE アレルギー項目コード = " & clsShard.pub_AlrFukusuCd).Rows.Count)
+    End Sub
+
+    ''' <summary>入所者変更一覧（施設版）の変更前の欄：空のアレルギー欄（0）は重複色の行（コード 0）の名前にならない</summary>
+    <Fact>
+    Public Sub ResidentChangeListLeavesAnEmptyAllergySlotBlank()
+        Dim key = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_hNyushosyaChangeList
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
+        Try
+            Dim lstRows = ReportTests.fncPrintBook(key, "clsHPrintNyuushoshaChgList", "2201", "試験施設A", "1,3,5", "20220110", "0", "", "0")
+            Assert.True(lstRows.Any(Function(r) r.Contains("試験卵")) AndAlso Not lstRows.Any(Function(r) r.Contains("重複")), String.Join(" / ", lstRows))
+        Finally
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+        End Try
     End Sub
 
     <Fact>
