@@ -120,22 +120,48 @@ Public Class JobScreenTests
                     Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
                     Dim rows = Enumerable.Range(0, lst.Prp_RowCnt).Select(Function(r) String.Join("|", Enumerable.Range(0, lst.Prp_ColCnt).Select(Function(c) lst.fncGetText(r, c)))).ToList()
                     strRows = String.Join(" / ", rows)
-                    Dim intRow = rows.FindIndex(Function(r) r.Contains(prm_strText))
-                    If intRow < 0 Then frm.Close() : Exit Sub
-                    Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
-                    ' 文字のあるセル（無ければ 1 列目）をクリックする（隠れた列は押せない）
-                    Dim intCol = Enumerable.Range(1, lst.Prp_ColCnt - 1).FirstOrDefault(Function(c) lst.fncGetText(intRow, c).Contains(prm_strText))
-                    Dim rc As Rectangle = spd.GetCellRectangle(0, 0, intRow, Math.Max(intCol, 1))
-                    For Each msg In {&H201, &H202}
-                        If spd.IsDisposed Then Exit For
-                        Dim m As Message = Message.Create(spd.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2)))
-                        spd.WindowTarget.OnMessage(m)
-                    Next
+                    If Not rows.Any(Function(r) r.Contains(prm_strText)) Then frm.Close() : Exit Sub
+                    subClickRow(lst, prm_strText)
                 End Sub
             tmr.Start()
             Call New clsCommon().subShowNextForm(New Form, prm_strName, prm_key, False, True, True, GetType(clsCommon).Assembly.GetType("ComCalLib." & prm_strName) Is Nothing)
         End Using
         Assert.True(prm_key.selected, strRows & String.Join(" / ", pri_msgs))
+        Return prm_key
+    End Function
+
+    ''' <summary>一覧で prm_strText を含む行の、文字のあるセル（無ければ 1 列目）を左クリックする（隠れた列は押せない）</summary>
+    Private Shared Sub subClickRow(ByVal prm_lst As uscComList, ByVal prm_strText As String)
+        Dim intRow = Enumerable.Range(0, prm_lst.Prp_RowCnt).First(Function(r) String.Join("|", Enumerable.Range(0, prm_lst.Prp_ColCnt).Select(Function(c) prm_lst.fncGetText(r, c))).Contains(prm_strText))
+        Dim intCol = Enumerable.Range(1, prm_lst.Prp_ColCnt - 1).FirstOrDefault(Function(c) prm_lst.fncGetText(intRow, c).Contains(prm_strText))
+        Dim spd = ScreenTests.fncFind(Of FpSpread)(prm_lst, "spdList")
+        Dim rc As Rectangle = spd.GetCellRectangle(0, 0, intRow, Math.Max(intCol, 1))
+        For Each msg In {&H201, &H202}
+            If spd.IsDisposed Then Exit For
+            Dim m As Message = Message.Create(spd.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(((rc.Y + rc.Height \ 2) << 16) Or (rc.X + rc.Width \ 2)))
+            spd.WindowTarget.OnMessage(m)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' 画面を名前でモーダルに開き、入力できるようになったら prm_sub をする（その間のメッセージには先頭のボタンで答え、
+    ''' 閉じなければ 10 秒で閉じる）。閉じて返ったキーを返す
+    ''' </summary>
+    Private Shared Function fncDialog(Of T As Form)(ByVal prm_strName As String, ByVal prm_key As clsShard.srtPrmKey, ByVal prm_sub As Action(Of T)) As clsShard.srtPrmKey
+        Dim intTick As Integer = 0
+        Using tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick,
+                Sub(s, e)
+                    If fncAnswer() Then Exit Sub
+                    Dim frm = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Enabled)
+                    If frm Is Nothing Then Exit Sub
+                    intTick += 1
+                    If intTick = 1 Then frm.BeginInvoke(New Action(Sub() prm_sub(frm)))
+                    If intTick > 50 Then frm.Close()
+                End Sub
+            tmr.Start()
+            Call New clsCommon().subShowNextForm(New Form, prm_strName, prm_key, False, True)
+        End Using
         Return prm_key
     End Function
 
@@ -324,6 +350,81 @@ Public Class JobScreenTests
         frm.Close()
         Assert.True(db.fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録唐揚げ' AND 調理指示 = '揚げる' AND 調理形態大分類 = 22 AND 調理形態小分類 = 50 AND " & strKey).Rows.Count = 1, String.Join(" / ", pri_msgs))
         Assert.Equal("20|2250|60|72", String.Join("|", db.fncGetQueryData("SELECT 食品群, 食品コード, 一人分量1, 単価 FROM M_料理明細 WHERE " & strKey).Rows(0).ItemArray))
+    End Sub
+
+    ''' <summary>
+    ''' 料理登録（対話）：調理形態 2400（大）-1（小）の料理番号 2400 に「旧煮物」を置き、キーに登録する料理「登録煮物」（食品 20-2250 を 60）と
+    ''' prm_ary_key を入れて名前でモーダルに開き、prm_sub をする。返ったキーを返す
+    ''' </summary>
+    Private Shared Function fncRyoSave(ByVal prm_ary_key() As Object, ByVal prm_sub As Action(Of frmBaseEditRyoSave), Optional ByVal prm_blnPreset As Boolean = False) As clsShard.srtPrmKey
+        Dim key = fncKey()
+        Call New clsDbMain().fncDbExec({"DELETE FROM M_調理形態 WHERE 調理形態大分類 = 2400", "DELETE FROM M_料理 WHERE 調理形態大分類 = 2400", "DELETE FROM M_料理明細 WHERE 調理形態大分類 = 2400",
+            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (2400, 0, 2400, '二四大', '二四大'), (2400, 1, 2401, '二四小', '二四小')",
+            "INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (2400, 1, 0, 0, 2400, '旧煮物', 0)"})
+        Dim shn As New clsShard.srtRyoriShn With {.mei_no = 1, .shnGun = "20", .shnCode = "2250", .shnEda = "", .h_tani = 1, .u_tani = 1,
+            .hitori = {New clsShard.srtRyoriHitori With {.h_bun = 60, .h_g = 60}, New clsShard.srtRyoriHitori}}
+        key.ryori = New clsShard.srtRyori With {.name = "登録煮物", .kana = "", .tyori_siji = "", .memo = "", .img_id = "", .mei_cnt = 1, .shn = {shn}}
+        '取込（再利用）では呼出元が元の料理のキーを入れ、その場所が開いて選ばれている
+        If prm_blnPreset Then key.ryori.t_dai = 2400 : key.ryori.t_sho = 1 : key.ryori.ryo_no = 2400
+        key.prm_ary_key = prm_ary_key
+        Return fncDialog(Of frmBaseEditRyoSave)("frmEditRyoSave", key, prm_sub)
+    End Function
+
+    ''' <summary>料理登録の一覧で調理形態 2400 を選び、「旧煮物」の行をクリックする（確認には「はい」）</summary>
+    Private Shared Sub subPickOldDish(ByVal prm_frm As frmBaseEditRyoSave)
+        Dim trv = ScreenTests.fncFind(Of TreeView)(prm_frm, "trvTkt")
+        trv.SelectedNode = trv.Nodes.Cast(Of TreeNode)().First(Function(n) n.Tag.ToString = "2400" & vbTab & "0")
+        subClickRow(ScreenTests.fncFind(Of uscComList)(prm_frm, "spdListRyo"), "旧煮物")
+    End Sub
+
+    ''' <summary>料理画面からの登録：選んだ場所に上書きし、その場所のキーを呼出元へ返す</summary>
+    <Fact>
+    Public Sub DishRegistrationFromTheDishScreenOverwritesThePickedSlotAndHandsItsKeyBack()
+        Dim key = fncRyoSave({clsEnum.e_ryo_save_mode.ryo_save_ryo}, AddressOf subPickOldDish)
+        Dim db As New clsDbMain
+        Assert.True(db.fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録煮物' AND 調理形態大分類 = 2400 AND 調理形態小分類 = 1 AND 料理番号 = 2400").Rows.Count = 1, String.Join(" / ", pri_msgs))
+        Assert.Equal("20|2250|60", String.Join("|", db.fncGetQueryData("SELECT 食品群, 食品コード, 一人分量1 FROM M_料理明細 WHERE 料理番号 = 2400 AND 調理形態大分類 = 2400").Rows(0).ItemArray))
+        Assert.Equal("2400|1|2400", String.Join("|", key.ryori.t_dai, key.ryori.t_sho, key.ryori.ryo_no))
+    End Sub
+
+    ''' <summary>献立画面からの登録：入れたメモも料理マスタに書く</summary>
+    <Fact>
+    Public Sub DishRegistrationFromTheMenuScreenSavesTheEnteredMemo()
+        fncRyoSave({clsEnum.e_ryo_save_mode.ryo_save_kon},
+            Sub(frm)
+                ScreenTests.fncFind(Of uscComText)(frm, "uscMemo").Prp_Text = "2400memo"
+                subPickOldDish(frm)
+            End Sub)
+        Assert.True(New clsDbMain().fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録煮物' AND メモ = '2400memo' AND 調理形態大分類 = 2400 AND 料理番号 = 2400").Rows.Count = 1, String.Join(" / ", pri_msgs))
+    End Sub
+
+    ''' <summary>料理の再利用（個々に確認）からの取込：登録は開いた場所に書いて dk_exec、スキップ・中止は書かずに dk_skip・dk_stop を返す</summary>
+    <Theory>
+    <InlineData("btnUpdate", clsEnum.e_dk_kakunin.dk_exec, "登録煮物")>
+    <InlineData("btnKakuninSkip", clsEnum.e_dk_kakunin.dk_skip, "旧煮物")>
+    <InlineData("btnEnd", clsEnum.e_dk_kakunin.dk_stop, "旧煮物")>
+    Public Sub DishImportSavesOnRegisterAndReturnsTheAnswer(ByVal prm_strBtn As String, ByVal prm_answer As clsEnum.e_dk_kakunin, ByVal prm_strName As String)
+        Dim key = fncRyoSave({clsEnum.e_ryo_save_mode.ryo_save_dk, clsEnum.e_dk_kakunin.dk_exec}, Sub(frm) ScreenTests.fncFind(Of Button)(frm, prm_strBtn).PerformClick(), True)
+        Assert.Equal(prm_answer, CType(key.prm_ary_key(0), clsEnum.e_dk_kakunin))
+        Assert.Equal(prm_strName, New clsDbMain().fncGetQueryData("SELECT 料理名 FROM M_料理 WHERE 調理形態大分類 = 2400 AND 調理形態小分類 = 1 AND 料理番号 = 2400").Rows(0)(0))
+    End Sub
+
+    ''' <summary>再利用確認（削除）：削除フラグで実行ボタンが「削　除」になり、実行・スキップ・中止の答えを prm_ary_key(0) に返す</summary>
+    <Fact>
+    Public Sub ConfirmDialogReturnsTheAnswerOfEachButton()
+        Dim key = ComCalHost.modStart.fncInitKey()
+        Dim strCaption As String = ""
+        Dim answers = {"btnExecute", "btnKakuninSkip", "btnEnd"}.Select(
+            Function(b)
+                key.subSetPrmKey(clsEnum.e_save_kind.gen, True)
+                Return CType(fncDialog(Of frmBaseDkKakunin)("frmDkKakunin", key,
+                    Sub(frm)
+                        strCaption = ScreenTests.fncFind(Of Button)(frm, "btnExecute").Text
+                        ScreenTests.fncFind(Of Button)(frm, b).PerformClick()
+                    End Sub).prm_ary_key(0), clsEnum.e_dk_kakunin)
+            End Function).ToArray()
+        Assert.Equal("削　除", strCaption)
+        Assert.Equal({clsEnum.e_dk_kakunin.dk_exec, clsEnum.e_dk_kakunin.dk_skip, clsEnum.e_dk_kakunin.dk_stop}, answers)
     End Sub
 
     ''' <summary>基準値の学校区分を選ぶと、原案の献立の PFC グラフをプレビューに出す（プレビューの本を保存して読む）</summary>
