@@ -1069,8 +1069,8 @@ Public Class clsEnum
         cancel = 3          'dk_stopと同じ
         delete_on = 4       '削除する
         delete_notexec = 5  '削除しない
-        dk_recent = 6
-        dk_close = 7
+        dk_recent = 2       'dk_skipと同じ
+        dk_close = 3        'dk_stopと同じ
         sel_next = 8
         sel_no = 9
         sel_cancel = 10

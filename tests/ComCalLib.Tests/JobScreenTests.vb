@@ -409,6 +409,37 @@ Public Class JobScreenTests
         Assert.Equal(prm_strName, New clsDbMain().fncGetQueryData("SELECT 料理名 FROM M_料理 WHERE 調理形態大分類 = 2400 AND 調理形態小分類 = 1 AND 料理番号 = 2400").Rows(0)(0))
     End Sub
 
+    ''' <summary>料理の再利用を「個々に確認する」で実行し、最初の取込の確認で中止すると、残りの料理は確かめずに止める（どれも書かない）</summary>
+    <Fact>
+    Public Sub DishReuseOneByOneEndsAtTheFirstStop()
+        Dim key = fncKey()
+        key.shokusyu_kbn = 2400
+        Dim db As New clsDbMain
+        Const strKey As String = "食種区分 = 2400 AND 調理形態大分類 = 2400"
+        Dim strDel() As String = {"DELETE FROM M_料理 WHERE " & strKey, "DELETE FROM M_料理明細 WHERE " & strKey}
+        db.fncDbExec(strDel.Concat({"DELETE FROM M_調理形態 WHERE 調理形態大分類 = 2400",
+            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (2400, 0, 2400, '二四大', '二四大'), (2400, 1, 2401, '二四小', '二四小')",
+            "INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (2400, 1, 2400, 0, 2401, '再煮物一', 1), (2400, 1, 2400, 0, 2402, '再煮物二', 1)",
+            "INSERT INTO M_料理明細 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 明細番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1) VALUES (2400, 1, 2400, 0, 2401, 1, 20, 2250, '', 1, 1, 60, 60), (2400, 1, 2400, 0, 2402, 1, 20, 2250, '', 1, 1, 60, 60)"}).ToArray())
+        Dim seen As New HashSet(Of Form)
+        Using tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick,
+                Sub(s, e)
+                    Dim frm = Application.OpenForms.OfType(Of frmBaseEditRyoSave)().FirstOrDefault(Function(f) f.Visible AndAlso f.Enabled)
+                    If frm IsNot Nothing AndAlso seen.Add(frm) Then frm.BeginInvoke(New Action(AddressOf ScreenTests.fncFind(Of Button)(frm, "btnEnd").PerformClick))
+                End Sub
+            tmr.Start()
+            subSaveRecl(key, "Ryo", "calryo",
+                Sub(frm)
+                    ScreenTests.fncFind(Of uscComCmb)(frm, "uscChoriDaiFrom").Prp_SelectedValue = 2400
+                    ScreenTests.fncFind(Of uscComCmb)(frm, "uscChoriDaiTo").Prp_SelectedValue = 2400
+                End Sub, Sub() db.fncDbExec(strDel),
+                Sub(frm) ScreenTests.fncFind(Of uscRadioGrpEx)(frm, "uscUwagaki").Prp_BtnSelectedIdx = 2)
+        End Using
+        Assert.True(seen.Count = 1, seen.Count & ": " & String.Join(" / ", pri_msgs))
+        Assert.Equal(0, db.fncGetQueryData("SELECT * FROM M_料理 WHERE " & strKey).Rows.Count)
+    End Sub
+
     ''' <summary>再利用確認（削除）：削除フラグで実行ボタンが「削　除」になり、実行・スキップ・中止の答えを prm_ary_key(0) に返す</summary>
     <Fact>
     Public Sub ConfirmDialogReturnsTheAnswerOfEachButton()
