@@ -398,11 +398,10 @@ Public Class JobScreenTests
         Assert.True(New clsDbMain().fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録煮物' AND メモ = '2400memo' AND 調理形態大分類 = 2400 AND 料理番号 = 2400").Rows.Count = 1, String.Join(" / ", pri_msgs))
     End Sub
 
-    ''' <summary>料理の再利用（個々に確認）からの取込：登録は開いた場所に書いて dk_exec、スキップ・中止は書かずに dk_skip・dk_stop を返す</summary>
+    ''' <summary>料理の再利用（個々に確認）からの取込：登録は開いた場所に書いて dk_exec、スキップは書かずに dk_skip を返す（中止は次の再利用の試験）</summary>
     <Theory>
     <InlineData("btnUpdate", clsEnum.e_dk_kakunin.dk_exec, "登録煮物")>
     <InlineData("btnKakuninSkip", clsEnum.e_dk_kakunin.dk_skip, "旧煮物")>
-    <InlineData("btnEnd", clsEnum.e_dk_kakunin.dk_stop, "旧煮物")>
     Public Sub DishImportSavesOnRegisterAndReturnsTheAnswer(ByVal prm_strBtn As String, ByVal prm_answer As clsEnum.e_dk_kakunin, ByVal prm_strName As String)
         Dim key = fncRyoSave({clsEnum.e_ryo_save_mode.ryo_save_dk, clsEnum.e_dk_kakunin.dk_exec}, Sub(frm) ScreenTests.fncFind(Of Button)(frm, prm_strBtn).PerformClick(), True)
         Assert.Equal(prm_answer, CType(key.prm_ary_key(0), clsEnum.e_dk_kakunin))
