@@ -934,7 +934,7 @@ Public Class clsEnum
         vw_List_ksn_eiyoka_keisan_sub_subGr_menu = 90164
         v_shokuji_keisiki_m = 90165
         v_shokuji_keisiki_s = 90166
-        f_shokuji_keisiki_m = 90167
+        f_shokuji_keisiki_m = 26061       '食品構成割当一覧表の出力栄養価設定の画面帳票番号（p_hShnKouseiList）
         t_eiyou = 90168
         m_nyusyosha = 1205             'm_nyusyosyaと同じ
     End Enum

@@ -731,9 +731,8 @@ Public Class clsHPrintShikomi2_3
             wstrWhere = ""             ' Where句       2012-10-16
 
             '食種の項目見出し
-            If UBound(pro_srtCdtn.intTimeKbn, 1) + 1 <= 2 Then
-                ' One or two selected time codes leave a single slot at index 1 holding only
-                ' the first code.
+            If UBound(pro_srtCdtn.intTimeKbn, 1) + 1 < 2 Then
+                ' １つ選択時は添字1にその時間区分
                 ReDim intTimeKbn(1)
                 intTimeKbn(1) = pro_srtCdtn.intTimeKbn(0).ToString
             Else

@@ -52,8 +52,12 @@ Public Class clsShard
     Public Shared pub_AlrFukusuCd As Integer = 0
     ''' <summary>白の色コード</summary>
     Public Shared pub_white_color_code As String = "#FFFFFF"
-    ''' <summary>発注グループ名（添字 = 発注グループ番号）</summary>
-    Public Shared pub_grp_items As String() = {"なし", "グループ1", "グループ2", "グループ3", "グループ4", "グループ5", "グループ6", "グループ7", "グループ8", "グループ9"}
+    ''' <summary>発注グループ名（添字 = 発注グループ番号、0 はなし）</summary>
+    Public Shared ReadOnly Property pub_grp_items(ByVal prm_intGrpNo As Integer) As String
+        Get
+            Return If(prm_intGrpNo = 0, "なし", "グループ" & prm_intGrpNo)
+        End Get
+    End Property
     ''' <summary>時間選択の項目（添字 = clsEnum.e_time_sel の値）</summary>
     Public Shared pub_time_sel_items As String() = {"全て", "施設設定", "選択"}
 #End Region

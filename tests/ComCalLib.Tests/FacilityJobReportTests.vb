@@ -8,7 +8,7 @@ Public Class FacilityJobReportTests
     ''' 値の出所：米 80 g（342 kcal/100 g）＝274、芋 50 g（100）＝50、卵 50 g（150）＝75 kcal → 1/10 は 399、1/11 は 274（月計は日の値の和 673）。
     ''' 単価 米・芋 1 円/g、卵 2 円/g → 1/10 の一人分 230 円、納品 米 1200 g×2 日、芋 750 g、卵 750 g×2 円 → 計 4650 円。
     ''' 食数 1/10 朝 区分1 12・区分2 3 ＝ 15（米 80 g×15 ＝ 1200 g）。試験茶 100 g×3 円 ＝ 300 円、税 10% 30 円。
-    ''' 穀類（食品構成 2050）は米 80 g/日、基準 200 g → 40%。所要量は施設 2202 の年齢区分 13 の 2050 kcal、在庫は米 500 g×1 円、料理 2050 と基本献立 2050 の 1 番は米 40 g ＝ 137 kcal（1800 の 7.6%）、たんぱく質 2.4 g（65 の 3.7%）。
+    ''' 穀類（食品構成 2050）は米 80 g/日、基準 200 g → 40%。食品構成割当の穀類 200 g（350 kcal/100 g）＝700 kcal は基準 1800 の 38.9%。所要量は施設 2202 の年齢区分 13 の 2050 kcal、在庫は米 500 g×1 円、料理 2050 と基本献立 2050 の 1 番は米 40 g ＝ 137 kcal（1800 の 7.6%）、たんぱく質 2.4 g（65 の 3.7%）。
     ''' </summary>
     <Theory>
     <InlineData("clsHPrintAlrKonList_1", "p_hAlrKonList_1", "2201;試験施設A;20220110;20220111;2201;試験常食;0;基本", "1/10|月|朝|ごはん|;||夕|卵焼き|○")>
@@ -33,6 +33,7 @@ Public Class FacilityJobReportTests
     <InlineData("clsHPrintKyusyokuZairyouhi", "p_hKyushokuZairyoKei", "2201;試験施設A;2201;試験常食;0;基本;20220110;20220111;2;予定", "1/10(月)|3450|0|3450|0|3450;総計|4650")>
     <InlineData("clsHPrintKyuushokuNisshi", "p_hKyuushokuNisshi", "2201;試験施設A;20220110;20220111;2201;試験常食;0;基本;yotei;予定", "夕|卵焼き|;入所者区分1|12|12|")>
     <InlineData("clsHPrintMasList", "p_hShokusyuList", "2022;2201;試験施設A", "2201|試験常食|常食|")>
+    <InlineData("clsHPrintMasList", "p_hSisetuInfo", "2022;2201;試験施設A", "|試験施設A|施設A|||グループ2201|")>
     <InlineData("clsHPrintNenreibetuSessyuAvg_2", "p_hNenreibetuSessyuAvg_2", "2202;試験施設B;2201;試験常食;0;1;excel_out", "|2|男|0|2,050|")>
     <InlineData("clsHPrintPFCGraph_Gen", "p_hPfcGraph", "2201;試験施設A;2050;1;1;2201;試験常食;0;基本;genan;原案", "エネルギー|kcal|1800|||137|||7.6;たんぱく質|g|65.0|||2.4|||3.7")>
     <InlineData("clsHPrintRyoMasList1", "p_hRyoList", "1;2050;2050;1;1;2050;2050", "試験主食-試験粥類|||2050||試験粥|137")>
@@ -45,7 +46,7 @@ Public Class FacilityJobReportTests
     <InlineData("clsHPrintShnKsiEiyoList", "p_hShnKouseiEiyoka", "2201;試験施設A;2201;試験常食;2050;試験構成;0;excel_out", "穀類|350")>
     <InlineData("clsHPrintShnKsiGraph", "p_hKouseiGraph", "2201;試験施設A;20220110;20220111;2201;試験常食;0;基本;yotei;予定;2050;試験構成", "予定|試験常食|基本|試験構成")>
     <InlineData("clsHPrintShnKsiGraph_Gen", "p_hKouseiGraph", "2201;試験施設A;2050;1;1;2201;試験常食;0;基本;genan;原案;2050;試験構成", "原案|試験常食|基本|試験構成")>
-    <InlineData("clsHPrintShnKsiList", "p_hShnKouseiList", "2201;試験施設A;2201;試験常食;2050;試験構成;0;excel_out", "穀類|200.00")>
+    <InlineData("clsHPrintShnKsiList", "p_hShnKouseiList", "2201;試験施設A;2201;試験常食;2050;試験構成;0;excel_out", "穀類|200.00|700;充　足　率||38.9")>
     <InlineData("clsHPrintTanaorosiList", "p_hTanaorosiList", "2201;試験グループ;20200701;20200731;excel_out", "試験米|g||500|g|500|")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         JobReportTests.subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, True)

@@ -152,4 +152,24 @@ Public Class FacilityReportTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub UsageSheetWithTwoTimesReadsTheSecond()
+        ' 時間区分を2つ選ぶと2つ目の夕食（4食 × 卵 50 g ＝ 0.2 kg）も読む
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        Dim db As New clsDbMain
+        db.fncDbExec({"INSERT INTO T_食数予定 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 人数, 学年番号, クラス番号, 設定区分, 性別) VALUES (2201, 5, 2201, 0, '20220110', 4, 0, 0, 1, 0)"})
+        key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_hShikomi3
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
+        Try
+            Dim lstRows = ReportTests.fncPrintBook(key, "clsHPrintShikomi3", "2201", "試験施設A", "20220110", "20220110", "2201", "試験常食", "0", "基本", "1,5", "False", "仕込", "excel_out", "False")
+            Assert.Contains("Page1!卵焼き|4食", lstRows)
+            Assert.Contains(lstRows, Function(s) s.StartsWith("Page1!　試験卵|||50|0.2|"))
+        Finally
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+            db.fncDbExec({"DELETE FROM T_食数予定 WHERE 施設番号 = 2201 AND 時間区分 = 5"})
+        End Try
+    End Sub
+
 End Class
