@@ -608,34 +608,34 @@ Public Class clsPrintMasList
 
                                     If sisaCode(int_j) = dt3.Rows(int_i).Item("施設区分") Then
 
-                                        subCellFormat(intCol(int_i), 5, intCol(int_i), 5, 2)
+                                        subCellFormat(intCol(int_j), 5, intCol(int_j), 5, 2)
                                         db_Val = CDbl(dt3.Rows(int_i).Item("一人分量"))
-                                        subDataItemSet(intCol(int_i), 5, db_Val, FORECOLOR_NOCHANGE)           ' 一人分量
+                                        subDataItemSet(intCol(int_j), 5, db_Val, FORECOLOR_NOCHANGE)           ' 一人分量
 
-                                        subDataItemSet(intCol(int_i) + 1, 5, pri_G_Mongon, False, FORECOLOR_NOCHANGE, FORECOLOR_NOCHANGE)
+                                        subDataItemSet(intCol(int_j) + 1, 5, pri_G_Mongon, False, FORECOLOR_NOCHANGE, FORECOLOR_NOCHANGE)
                                         ' In this report the row counter only tracks progress. The
                                         ' target rows are the fixed numbers 5 to 8 and int_k + 9.
                                         pro_intRowCnt = pro_intRowCnt + 1
 
-                                        subCellFormat(intCol(int_i), 6, intCol(int_i), 6, 0)
+                                        subCellFormat(intCol(int_j), 6, intCol(int_j), 6, 0)
                                         db_Val = CDbl(dt3.Rows(int_i).Item("P基準値"))
-                                        subDataItemSet(intCol(int_i), 6, db_Val, FORECOLOR_NOCHANGE)           'P基準値
+                                        subDataItemSet(intCol(int_j), 6, db_Val, FORECOLOR_NOCHANGE)           'P基準値
 
-                                        subDataItemSet(intCol(int_i) + 1, 6, pri_PFC_Mongon, False, FORECOLOR_NOCHANGE, FORECOLOR_NOCHANGE)
+                                        subDataItemSet(intCol(int_j) + 1, 6, pri_PFC_Mongon, False, FORECOLOR_NOCHANGE, FORECOLOR_NOCHANGE)
                                         pro_intRowCnt = pro_intRowCnt + 1
 
-                                        subCellFormat(intCol(int_i), 7, intCol(int_i), 7, 0)
+                                        subCellFormat(intCol(int_j), 7, intCol(int_j), 7, 0)
                                         db_Val = CDbl(dt3.Rows(int_i).Item("F基準値"))
-                                        subDataItemSet(intCol(int_i), 7, db_Val, FORECOLOR_NOCHANGE)          'F基準値
+                                        subDataItemSet(intCol(int_j), 7, db_Val, FORECOLOR_NOCHANGE)          'F基準値
 
-                                        subDataItemSet(intCol(int_i) + 1, 7, pri_PFC_Mongon, False, FORECOLOR_NOCHANGE, FORECOLOR_NOCHANGE)
+                                        subDataItemSet(intCol(int_j) + 1, 7, pri_PFC_Mongon, False, FORECOLOR_NOCHANGE, FORECOLOR_NOCHANGE)
                                         pro_intRowCnt = pro_intRowCnt + 1
 
-                                        subCellFormat(intCol(int_i), 8, intCol(int_i), 8, 0)
+                                        subCellFormat(intCol(int_j), 8, intCol(int_j), 8, 0)
                                         db_Val = CDbl(dt3.Rows(int_i).Item("C基準値"))
-                                        subDataItemSet(intCol(int_i), 8, db_Val, FORECOLOR_NOCHANGE)          'C基準値
+                                        subDataItemSet(intCol(int_j), 8, db_Val, FORECOLOR_NOCHANGE)          'C基準値
 
-                                        subDataItemSet(intCol(int_i) + 1, 8, pri_PFC_Mongon, False, FORECOLOR_NOCHANGE, FORECOLOR_NOCHANGE)
+                                        subDataItemSet(intCol(int_j) + 1, 8, pri_PFC_Mongon, False, FORECOLOR_NOCHANGE, FORECOLOR_NOCHANGE)
                                         pro_intRowCnt = pro_intRowCnt + 1
 
 
@@ -650,14 +650,14 @@ Public Class clsPrintMasList
                                             ' row count and the progress bar.
                                             If eiyoCode(int_k) > 0 Then
                                                 dec_Val = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, CDec(dt3.Rows(int_i).Item("栄養価" & CStr(eiyoCode(int_k)))), keta(int_k))
-                                                subCellFormat(intCol(int_i), int_k + 9, intCol(int_i), int_k + 9, keta(int_k))
-                                                subDataItemSet(intCol(int_i), int_k + 9, Convert.ToDouble(dec_Val), FORECOLOR_NOCHANGE)
+                                                subCellFormat(intCol(int_j), int_k + 9, intCol(int_j), int_k + 9, keta(int_k))
+                                                subDataItemSet(intCol(int_j), int_k + 9, Convert.ToDouble(dec_Val), FORECOLOR_NOCHANGE)
 
                                             ElseIf eiyoCode(int_k) = 0 Then
 
                                                 dec_Val = pro_clsCom.fncGetKj(CInt(dt3.Rows(int_i).Item("栄養価" & CStr(1))))
-                                                subCellFormat(intCol(int_i), int_k + 9, intCol(int_i), int_k + 9, 0)
-                                                subDataItemSet(intCol(int_i), int_k + 9, Convert.ToDouble(dec_Val), FORECOLOR_NOCHANGE)
+                                                subCellFormat(intCol(int_j), int_k + 9, intCol(int_j), int_k + 9, 0)
+                                                subDataItemSet(intCol(int_j), int_k + 9, Convert.ToDouble(dec_Val), FORECOLOR_NOCHANGE)
 
                                             End If
                                             pro_intRowCnt = pro_intRowCnt + 1

@@ -542,7 +542,7 @@ Public Class clsPrintShiyouSuii_Y
             prm_srtSRyou_M.decSRyou += decSRyou     '数量
             prm_srtSRyou_M.lngKingaku += decHKingaku   '金額
             '食品量_廃棄
-            prm_srtHRyou.decSRyou += decHRyou
+            prm_srtHRyou.decSRyou += decHRyou * (Decimal.Parse(prm_dtRow("使用量換算")) / 1000)
             prm_srtHRyou.lngKingaku += decSKingaku
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(MethodInfo.GetCurrentMethod.DeclaringType.ToString, MethodInfo.GetCurrentMethod.Name)

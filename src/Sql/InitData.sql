@@ -124,6 +124,14 @@ GO
 -- 主要栄養価用名称（献立画面の主要栄養価の帯の名前）と略称3文字（帳票の短い見出し）は略称から
 UPDATE M_栄養価 SET 主要栄養価用名称 = 略称, 略称3文字 = SUBSTRING(略称, 1, 3)
 GO
+-- M_出力栄養価設定: the nutrients of the monthly nutrition report (画面帳票番号 546 = p_EiyouHoukoku_M), which reads the rows of
+-- デフォルト区分 1 (デフォルト区分 0 are the initial values the setting screen restores): the school lunch standard items.
+INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序)
+SELECT 546, D.区分, E.番号, E.順序 FROM (SELECT 0 [区分] UNION ALL SELECT 1) D,
+(SELECT 1 [番号], 1 [順序] UNION ALL SELECT 3, 2 UNION ALL SELECT 7, 3 UNION ALL SELECT 54, 4 UNION ALL SELECT 15, 5 UNION ALL SELECT 16, 6
+UNION ALL SELECT 18, 7 UNION ALL SELECT 19, 8 UNION ALL SELECT 31, 9 UNION ALL SELECT 38, 10 UNION ALL SELECT 39, 11 UNION ALL SELECT 46, 12
+UNION ALL SELECT 53, 13) E
+GO
 -- M_食数設定区分: the one setting kind of a school's head counts (clsCommon.fncGetShs reads the grades through it).
 INSERT INTO M_食数設定区分 (設定区分, 設定区分名, 職員フラグ) VALUES (1, '児童生徒', 0)
 GO

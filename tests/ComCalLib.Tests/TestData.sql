@@ -26,10 +26,6 @@ DELETE FROM M_食品 WHERE 食品群 = 20 AND 食品コード IN (2001, 2002)
 GO
 INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 献立表用食品名, 週報用食品名, 単位1, 換算1, 単価1, 支払分類コード, 食品構成コード, 戻し率) VALUES (20, 2001, '', 20, 2001, '試験米', '試験米', '試験米', 'g', 1, 0.4, 20, 2101, 1), (20, 2002, '', 20, 2002, '試験牛乳', '試験牛乳', '試験牛乳', 'g', 1, 0.25, 20, 2102, 1)
 GO
-DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 = 546
-GO
-INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序) VALUES (546, 1, 1, 1), (546, 1, 3, 2)
-GO
 DELETE FROM M_食品成分 WHERE 食品成分群 = 20 AND 食品成分コード IN (2001, 2002)
 GO
 INSERT INTO M_食品成分 (食品成分群, 食品成分コード, 食品成分枝番, 食品名, 栄養価1, 栄養価3, 栄養価7) VALUES (20, 2001, '', '試験米', 358, 6.1, 0.9), (20, 2002, '', '試験牛乳', 67, 3.3, 3.8)
@@ -385,7 +381,7 @@ GO
 INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 連番, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) VALUES (2050, '', 1, 2201, 0, 1, 1, 1, 1, 2201, '0', 1, 1, 40, 40, 1)
 GO
 -- issue 20 master: masters for the master lists (codes 2101), food composition 2101/2102 (groups 0 and 1) for the issue 20 foods,
--- a dish 21-1-2101 of 試験米 100 g, and output nutrients (energy) for the monthly and weekly menus and the nutrition report (515, 517, 546)
+-- a dish 21-1-2101 of 試験米 100 g, and output nutrients (energy) for the monthly and weekly menus (515, 517; the nutrition report's 546 come from the seed)
 DELETE FROM M_産地 WHERE 産地コード = 2101
 GO
 INSERT INTO M_産地 (産地コード, 産地名, 産地略称) VALUES (2101, '試験産地', '試産')
@@ -495,4 +491,13 @@ GO
 INSERT INTO M_基準値 (施設番号, 食種区分, 施設区分, 棟番号, 一人分量, P基準値, F基準値, C基準値, 名称, 栄養価1, 栄養価3) VALUES (0, 0, 21, 0, 400, 15, 25, 60, '試験基準21', 600, 24)
 GO
 UPDATE T_献立予定食品 SET 納品日 = 献立日, 発注業者コード = 2101, 納品業者コード = 2101, 発注量 = 使用量1, 発注量単位 = 1, 発注量g = 使用量1, 発注量単価 = 使用量単価, 納品量 = 使用量1, 納品量単位 = 1, 納品単価 = 使用量単価 WHERE 施設番号 = 20
+GO
+-- g3: facility divisions 2501 and 2502 and a standard (施設番号 0, 食種区分 0) of division 2501 only, listed by the standard values list (p_Kijun)
+DELETE FROM M_施設区分 WHERE 施設区分 IN (2501, 2502)
+GO
+INSERT INTO M_施設区分 (施設区分, 施設区分名) VALUES (2501, '試験甲'), (2502, '試験乙')
+GO
+DELETE FROM M_基準値 WHERE 施設区分 = 2501
+GO
+INSERT INTO M_基準値 (施設番号, 食種区分, 施設区分, 棟番号, 一人分量, P基準値, F基準値, C基準値, 名称, 栄養価1, 栄養価3) VALUES (0, 0, 2501, 0, 250, 15, 25, 60, '試験基準2501', 2525, 25)
 GO
