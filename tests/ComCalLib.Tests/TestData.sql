@@ -496,6 +496,7 @@ GO
 DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 = 26061
 GO
 INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序) VALUES (26061, 1, 1, 1)
+GO
 -- g3: facility divisions 2501 and 2502 and a standard (施設番号 0, 食種区分 0) of division 2501 only, listed by the standard values list (p_Kijun)
 DELETE FROM M_施設区分 WHERE 施設区分 IN (2501, 2502)
 GO
