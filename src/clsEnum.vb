@@ -1373,8 +1373,8 @@ Public Class clsEnum
         dk_ryore = 5
         daigae = 6
         sel_continue = 7
-        ryo_load_mrs = 8
-        ryo_load_ms = 9
+        ryo_load_mrs = 4      'kanri_moveと同じ(料理番号順の空き番号入り一覧)
+        ryo_load_ms = 3       'kanri_nmchgと同じ(料理番号順の空き番号入り一覧)
         saihu = 10
         select_gun = 11
         select_kanri = 12

@@ -46,13 +46,16 @@ Public Class JobScreenTests
     ''' <summary>表示されたメッセージ（本文）</summary>
     Private Shared pri_msgs As New List(Of String)
 
+    ''' <summary>True の間に出るメッセージには二つ目のボタン（いいえ）で答える</summary>
+    Private Shared pri_blnNo As Boolean
+
     ''' <summary>開いているメッセージに先頭のボタン（はい／OK）で答え、本文を pri_msgs に残す。答えたら True</summary>
     Private Shared Function fncAnswer() As Boolean
         Const flg As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
                 pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
-                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(If(pri_blnNo, 1, 0)).PerformClick()
                 Return True
             End If
         Next
@@ -353,49 +356,55 @@ Public Class JobScreenTests
     End Sub
 
     ''' <summary>
-    ''' 料理登録（対話）：調理形態 2400（大）-1（小）の料理番号 2400 に「旧煮物」を置き、キーに登録する料理「登録煮物」（食品 20-2250 を 60）と
+    ''' 料理登録（対話）：調理形態 2400（大）-1（小）の料理番号 2 に「旧煮物」を置き、キーに登録する料理「登録煮物」（食品 20-2250 を 60）と
     ''' prm_ary_key を入れて名前でモーダルに開き、prm_sub をする。返ったキーを返す
     ''' </summary>
     Private Shared Function fncRyoSave(ByVal prm_ary_key() As Object, ByVal prm_sub As Action(Of frmBaseEditRyoSave), Optional ByVal prm_blnPreset As Boolean = False) As clsShard.srtPrmKey
         Dim key = fncKey()
         Call New clsDbMain().fncDbExec({"DELETE FROM M_調理形態 WHERE 調理形態大分類 = 2400", "DELETE FROM M_料理 WHERE 調理形態大分類 = 2400", "DELETE FROM M_料理明細 WHERE 調理形態大分類 = 2400",
             "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (2400, 0, 2400, '二四大', '二四大'), (2400, 1, 2401, '二四小', '二四小')",
-            "INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (2400, 1, 0, 0, 2400, '旧煮物', 0)"})
+            "INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (2400, 1, 0, 0, 2, '旧煮物', 0)"})
         Dim shn As New clsShard.srtRyoriShn With {.mei_no = 1, .shnGun = "20", .shnCode = "2250", .shnEda = "", .h_tani = 1, .u_tani = 1,
             .hitori = {New clsShard.srtRyoriHitori With {.h_bun = 60, .h_g = 60}, New clsShard.srtRyoriHitori}}
         key.ryori = New clsShard.srtRyori With {.name = "登録煮物", .kana = "", .tyori_siji = "", .memo = "", .img_id = "", .mei_cnt = 1, .shn = {shn}}
         '取込（再利用）では呼出元が元の料理のキーを入れ、その場所が開いて選ばれている
-        If prm_blnPreset Then key.ryori.t_dai = 2400 : key.ryori.t_sho = 1 : key.ryori.ryo_no = 2400
+        If prm_blnPreset Then key.ryori.t_dai = 2400 : key.ryori.t_sho = 1 : key.ryori.ryo_no = 2
         key.prm_ary_key = prm_ary_key
         Return fncDialog(Of frmBaseEditRyoSave)("frmEditRyoSave", key, prm_sub)
     End Function
 
-    ''' <summary>料理登録の一覧で調理形態 2400 を選び、「旧煮物」の行をクリックする（確認には「はい」）</summary>
-    Private Shared Sub subPickOldDish(ByVal prm_frm As frmBaseEditRyoSave)
+    ''' <summary>
+    ''' 料理登録の一覧で調理形態 2400-1 を選び（読込で先頭の番号が選ばれて出る登録の確認は断る）、
+    ''' prm_strText を含む行（料理名か空き番号）をクリックする（確認には「はい」）
+    ''' </summary>
+    Private Shared Sub subPickSlot(ByVal prm_frm As frmBaseEditRyoSave, ByVal prm_strText As String)
         Dim trv = ScreenTests.fncFind(Of TreeView)(prm_frm, "trvTkt")
-        trv.SelectedNode = trv.Nodes.Cast(Of TreeNode)().First(Function(n) n.Tag.ToString = "2400" & vbTab & "0")
-        subClickRow(ScreenTests.fncFind(Of uscComList)(prm_frm, "spdListRyo"), "旧煮物")
+        pri_blnNo = True
+        trv.SelectedNode = trv.Nodes.Cast(Of TreeNode)().First(Function(n) n.Tag.ToString = "2400" & vbTab & "0").Nodes(0)
+        pri_blnNo = False
+        subClickRow(ScreenTests.fncFind(Of uscComList)(prm_frm, "spdListRyo"), prm_strText)
     End Sub
 
     ''' <summary>料理画面からの登録：選んだ場所に上書きし、その場所のキーを呼出元へ返す</summary>
     <Fact>
     Public Sub DishRegistrationFromTheDishScreenOverwritesThePickedSlotAndHandsItsKeyBack()
-        Dim key = fncRyoSave({clsEnum.e_ryo_save_mode.ryo_save_ryo}, AddressOf subPickOldDish)
+        Dim key = fncRyoSave({clsEnum.e_ryo_save_mode.ryo_save_ryo}, Sub(frm) subPickSlot(frm, "旧煮物"))
         Dim db As New clsDbMain
-        Assert.True(db.fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録煮物' AND 調理形態大分類 = 2400 AND 調理形態小分類 = 1 AND 料理番号 = 2400").Rows.Count = 1, String.Join(" / ", pri_msgs))
-        Assert.Equal("20|2250|60", String.Join("|", db.fncGetQueryData("SELECT 食品群, 食品コード, 一人分量1 FROM M_料理明細 WHERE 料理番号 = 2400 AND 調理形態大分類 = 2400").Rows(0).ItemArray))
-        Assert.Equal("2400|1|2400", String.Join("|", key.ryori.t_dai, key.ryori.t_sho, key.ryori.ryo_no))
+        Assert.True(db.fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録煮物' AND 調理形態大分類 = 2400 AND 調理形態小分類 = 1 AND 料理番号 = 2").Rows.Count = 1, String.Join(" / ", pri_msgs))
+        Assert.Equal("20|2250|60", String.Join("|", db.fncGetQueryData("SELECT 食品群, 食品コード, 一人分量1 FROM M_料理明細 WHERE 料理番号 = 2 AND 調理形態大分類 = 2400").Rows(0).ItemArray))
+        Assert.Equal("2400|1|2", String.Join("|", key.ryori.t_dai, key.ryori.t_sho, key.ryori.ryo_no))
     End Sub
 
-    ''' <summary>献立画面からの登録：入れたメモも料理マスタに書く</summary>
+    ''' <summary>献立画面からの登録：一覧の空き番号 3 を選ぶと、新しい料理として入れたメモとともに料理マスタに書く</summary>
     <Fact>
-    Public Sub DishRegistrationFromTheMenuScreenSavesTheEnteredMemo()
+    Public Sub DishRegistrationFromTheMenuScreenPutsANewDishWithItsMemoIntoAFreeNumber()
         fncRyoSave({clsEnum.e_ryo_save_mode.ryo_save_kon},
             Sub(frm)
                 ScreenTests.fncFind(Of uscComText)(frm, "uscMemo").Prp_Text = "2400memo"
-                subPickOldDish(frm)
+                subPickSlot(frm, "3")
             End Sub)
-        Assert.True(New clsDbMain().fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録煮物' AND メモ = '2400memo' AND 調理形態大分類 = 2400 AND 料理番号 = 2400").Rows.Count = 1, String.Join(" / ", pri_msgs))
+        Assert.True(New clsDbMain().fncGetQueryData("SELECT * FROM M_料理 WHERE 料理名 = '登録煮物' AND メモ = '2400memo' AND 調理形態大分類 = 2400 AND 調理形態小分類 = 1 AND 料理番号 = 3").Rows.Count = 1, String.Join(" / ", pri_msgs))
+        Assert.Contains("新規登録", pri_msgs.Last())
     End Sub
 
     ''' <summary>料理の再利用（個々に確認）からの取込：登録は開いた場所に書いて dk_exec、スキップは書かずに dk_skip を返す（中止は次の再利用の試験）</summary>
@@ -405,7 +414,7 @@ Public Class JobScreenTests
     Public Sub DishImportSavesOnRegisterAndReturnsTheAnswer(ByVal prm_strBtn As String, ByVal prm_answer As clsEnum.e_dk_kakunin, ByVal prm_strName As String)
         Dim key = fncRyoSave({clsEnum.e_ryo_save_mode.ryo_save_dk, clsEnum.e_dk_kakunin.dk_exec}, Sub(frm) ScreenTests.fncFind(Of Button)(frm, prm_strBtn).PerformClick(), True)
         Assert.Equal(prm_answer, CType(key.prm_ary_key(0), clsEnum.e_dk_kakunin))
-        Assert.Equal(prm_strName, New clsDbMain().fncGetQueryData("SELECT 料理名 FROM M_料理 WHERE 調理形態大分類 = 2400 AND 調理形態小分類 = 1 AND 料理番号 = 2400").Rows(0)(0))
+        Assert.Equal(prm_strName, New clsDbMain().fncGetQueryData("SELECT 料理名 FROM M_料理 WHERE 調理形態大分類 = 2400 AND 調理形態小分類 = 1 AND 料理番号 = 2").Rows(0)(0))
     End Sub
 
     ''' <summary>料理の再利用を「個々に確認する」で実行し、最初の取込の確認で中止すると、残りの料理は確かめずに止める（どれも書かない）</summary>
