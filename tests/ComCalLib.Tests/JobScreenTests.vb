@@ -425,8 +425,8 @@ Public Class JobScreenTests
         Dim db As New clsDbMain
         Const strKey As String = "食種区分 = 2400 AND 調理形態大分類 = 2400"
         Dim strDel() As String = {"DELETE FROM M_料理 WHERE " & strKey, "DELETE FROM M_料理明細 WHERE " & strKey}
-        db.fncDbExec(strDel.Concat({"DELETE FROM M_調理形態 WHERE 調理形態大分類 = 2400",
-            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (2400, 0, 2400, '二四大', '二四大'), (2400, 1, 2401, '二四小', '二四小')",
+        db.fncDbExec(strDel.Concat({"DELETE FROM M_調理形態 WHERE 調理形態大分類 IN (2400, 2401)",
+            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (2400, 0, 2400, '二四大', '二四大'), (2400, 1, 2401, '二四小', '二四小'), (2401, 0, 2410, '二四次', '二四次')",
             "INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (2400, 1, 2400, 0, 2401, '再煮物一', 1), (2400, 1, 2400, 0, 2402, '再煮物二', 1)",
             "INSERT INTO M_料理明細 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 明細番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1) VALUES (2400, 1, 2400, 0, 2401, 1, 20, 2250, '', 1, 1, 60, 60), (2400, 1, 2400, 0, 2402, 1, 20, 2250, '', 1, 1, 60, 60)"}).ToArray())
         Dim seen As New HashSet(Of Form)

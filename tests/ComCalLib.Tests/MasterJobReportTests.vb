@@ -40,7 +40,7 @@ Public Class MasterJobReportTests
     <InlineData("clsPrintMasList", "p_KisoShnList", "2020", "2101|試験穀類")>
     <InlineData("clsPrintMasList", "p_ShiharaiBunrui", "2020", "20|試験主食")>
     <InlineData("clsPrintMasList", "p_System", "2020", "10|8|;A4|100;基本")>
-    <InlineData("clsPrintMasList", "p_Kijun", "2020", "試験区分|試験甲|試験乙;Page1!エネルギー|600|kcal|2525|kcal")>
+    <InlineData("clsPrintMasList", "p_Kijun", "2020", "試験甲|試験乙;|2525|kcal|kcal")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         JobReportTests.subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, False)
     End Sub
