@@ -203,6 +203,10 @@ Public Class frmBaseDkSaveRyo
             Call uscChoriDaiTo.subSetInit(pro_srtPrmkey)
             ' The default range spans every large category.
             Call uscChoriDaiTo.cmbCom.subSelectedLastItem()
+            ' 大分類が1件のみの場合は選択変更イベントが起きないため、ここで小分類（抽出範囲）を設定
+            If uscChoriDaiTo.cmbCom.Items.Count = 1 Then
+                Call uscChoriDai_evtSelectedIndexChanged()
+            End If
 
             ' The default folder name gets this suffix after the base form has set it.
             uscFolderName.Prp_Text &= "の料理"
