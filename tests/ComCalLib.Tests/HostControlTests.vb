@@ -194,4 +194,16 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    ''' <summary>レジストリ：書いた値を読み、消すと読めず、二度目の削除は False</summary>
+    <Fact>
+    Public Sub RegistryValueIsWrittenReadAndDeleted()
+        Dim reg As New clsRegist
+        Const strPath As String = "Software\ComCalLibTests"
+        reg.SetReg("id", "2301", strPath)
+        Assert.Equal("2301", reg.GetReg("id", strPath))
+        Assert.True(reg.DeleteReg("id", strPath))
+        Assert.True(String.IsNullOrEmpty(reg.GetReg("id", strPath)))
+        Assert.False(reg.DeleteReg("id", strPath))
+    End Sub
+
 End Class
