@@ -304,6 +304,10 @@ Partial Public Class clsCommon
 				'加工品移行処理区分
 				strItemData = {0, 1, 2}
 				strItemString = {"再利用しない", "再利用する", "調理形態毎の食数を設定"}
+			Case clsEnum.e_item_data_kbn.ryo_shokusuu_copy
+				'料理食数複写（並びは e_ryo_shokusyu_copy_sel_kind）
+				strItemData = {0, 1, 2}
+				strItemString = {"すべて", "料理単位", "食種単位"}
 
 		End Select
 
