@@ -506,3 +506,16 @@ DELETE FROM M_基準値 WHERE 施設区分 = 2501
 GO
 INSERT INTO M_基準値 (施設番号, 食種区分, 施設区分, 棟番号, 一人分量, P基準値, F基準値, C基準値, 名称, 栄養価1, 栄養価3) VALUES (0, 0, 2501, 0, 250, 15, 25, 60, '試験基準2501', 2525, 25)
 GO
+-- g8: school 4 and branch 8 (the print screens' check boxes hold schools 1..5 and branches 0..9), supplier 3001
+DELETE FROM M_施設 WHERE 施設番号 = 4
+GO
+INSERT INTO M_施設 (施設番号, 施設名, 施設略称, 献立枝番, 施設区分, 基準学年) VALUES (4, '試験八校', '八校', 8, 21, 1)
+GO
+DELETE FROM M_献立枝番 WHERE 献立枝番 = 8
+GO
+INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (8, '試験八枝')
+GO
+DELETE FROM M_業者 WHERE 業者コード = 3001
+GO
+INSERT INTO M_業者 (業者コード, 業者名, 業者略称) VALUES (3001, '試験八商店', '八商')
+GO
