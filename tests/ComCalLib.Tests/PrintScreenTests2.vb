@@ -84,4 +84,10 @@ Public Class PrintScreenTests2
             End Sub)
     End Sub
 
+    ''' <summary>業者が一件もなければ発注書の印刷実行は業者の未登録を告げて止まる</summary>
+    <Fact>
+    Public Sub OrderSlipScreenRefusesAnEmptySupplierList()
+        subOpenAndClick("frmPrintHacchu", "M_業者|1 = 1", Sub(frm) Assert.Equal("業者が登録されていません。", fncClickPrint(frm)))
+    End Sub
+
 End Class
