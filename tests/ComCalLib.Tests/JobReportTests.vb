@@ -26,6 +26,7 @@ Public Class JobReportTests
     <InlineData("clsPrintPFCGraph", "p_PfcGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "エネルギー|kcal|650|||496|||76.3;たんぱく質|g|25.0|||12.9|||51.6")>
     <InlineData("clsPrintGakkouEiyouHoukoku2_1", "p_GakkouEiyouHoukoku2", "20;二十小学校;20;二十枝;20200601;20200602;1", "0|0|0|0|650|478|73.5")>
     <InlineData("clsPrintGekkanKon", "p_GekkanKondate", "20;二十小学校;20;二十枝;202006;False", "予定献立|二十小学校;1日|2日;試験ミルク|試験ミルク")>
+    <InlineData("clsPrintGekkanKon_Gen", "p_GekkanKondate", "4;試験八校;8;試験八枝;203006;21;試験区分;2;False", "原案献立|試験八校;3日|4日;試験八めし|試験八粥;ｴﾈﾙｷﾞｰ|716|kcal|ｴﾈﾙｷﾞｰ|358|kcal")>  '原案の試験米 100 g・50 g × 358 kcal/100 g × 換算率 2
     <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "20;二十小学校;20;二十枝;20200601;20200602", "1日 (月)|2日 (火);    試験牛乳|206g|206|    試験牛乳|206g|206")>
     <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "20;二十小学校;20;二十枝;202006", "1|月|試験ごはん|試験ミルク;2|火|試験ごはん|試験ミルク")>
     <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;1", "ｴﾈﾙｷﾞｰ|たんぱく質;!306|496|12.9;!100|206")>
