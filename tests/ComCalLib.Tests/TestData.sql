@@ -550,6 +550,7 @@ GO
 DELETE FROM T_献立基本食品 WHERE 献立原案番号 = 3501
 GO
 INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 連番, 料理番号, 食品群, 食品コード, 食品枝番) VALUES (3501, '203506', 1, 3501, 0, 1, 2, 1, 1, 2201, '0'), (3501, '203506', 1, 3501, 0, 1, 5, 1, 1, 2202, '0')
+GO
 -- g8: school 4 and branch 8 (the print screens' check boxes hold schools 1..5 and branches 0..9), supplier 3001
 DELETE FROM M_施設 WHERE 施設番号 = 4
 GO
