@@ -521,7 +521,7 @@ Partial Public Class clsCommon
             '検索キーSQL文取得
             strWhereSqlKye = "{0}施設番号={1} AND {0}時間区分={2} AND {0}食種区分={3} "
             ' Passing "{0}" as the first argument keeps a placeholder for the table prefix.
-            ' "{0}施設番号=3" later becomes "KT.施設番号=3" or "施設番号=3".
+            ' "{0}施設番号=3" later becomes "KT.施設番号=3" or "JS.施設番号=3".
             strWhereSqlKye = String.Format(strWhereSqlKye, "{0}", prm_sisetu_no, prm_time_kbn, prm_ssyu_kbn)
             ' prm_eda_no and prm_date are paired by index, so prm_eda_no needs at least as many
             ' entries as prm_date. prm_date needs at least one entry, because the closing
@@ -540,7 +540,7 @@ Partial Public Class clsCommon
                 End If
             End Using
             '実績食数マスタ検索
-            strWhereSql = String.Format(strWhereSqlKye, "")
+            strWhereSql = String.Format(strWhereSqlKye, "JS.")
             Using dtSsmt As DataTable = clsDbMain.fncGetTblData(clsEnum.e_data_kind.s_shs9, "", strWhereSql)
                 If dtSsmt.Rows.Count > 0 Then
                     blnRec = True
