@@ -114,20 +114,21 @@ Public Class HostEntryTests
                       "INSERT INTO M_ユーザー (ユーザー名) VALUES ('U3300')",
                       "DELETE FROM M_業者 WHERE 業者コード = 3300", "INSERT INTO M_業者 (業者コード, 業者名) VALUES (3300, '試験業者')"})
         Dim com As New clsCommon
-        Assert.True(com.fncUserChk())
-        Assert.True(com.fncSisetuChk())
-        Assert.True(com.fncGyousyaChk())
-        Assert.Equal(3302, com.fncLoginSisetuChk(3302))
-        Assert.Equal(CInt(fncScalar("SELECT MIN(施設番号) FROM M_施設")), com.fncLoginSisetuChk(3399))
-        Assert.Equal(3301, com.fncGetFirstSisetuNo(3300))
-        '予算基本フラグの立つ施設（無ければ 1）
-        Dim intBase As Integer = CInt(fncScalar("SELECT COALESCE(MIN(施設番号), 1) FROM M_施設 WHERE 予算基本フラグ = 1"))
-        Assert.Equal(intBase, com.fncGetYosanBaseSisetu())
-        If intBase = 1 Then
+        Try
+            Assert.True(com.fncUserChk())
+            Assert.True(com.fncSisetuChk())
+            Assert.True(com.fncGyousyaChk())
+            Assert.Equal(3302, com.fncLoginSisetuChk(3302))
+            Assert.Equal(CInt(fncScalar("SELECT MIN(施設番号) FROM M_施設")), com.fncLoginSisetuChk(3399))
+            Assert.Equal(3301, com.fncGetFirstSisetuNo(3300))
+            '予算基本フラグの立つ最初の施設（無ければ 1）
+            Const strBase As String = "SELECT COALESCE(MIN(施設番号), 1) FROM M_施設 WHERE 予算基本フラグ = 1"
+            Assert.Equal(CInt(fncScalar(strBase)), com.fncGetYosanBaseSisetu())
             db.fncDbExec({"UPDATE M_施設 SET 予算基本フラグ = 1 WHERE 施設番号 = 3302"})
-            Assert.Equal(3302, com.fncGetYosanBaseSisetu())
-        End If
-        db.fncDbExec({"DELETE FROM M_施設 WHERE 施設番号 BETWEEN 3300 AND 3399", "DELETE FROM M_ユーザー WHERE ユーザー名 = 'U3300'", "DELETE FROM M_業者 WHERE 業者コード = 3300"})
+            Assert.Equal(CInt(fncScalar(strBase)), com.fncGetYosanBaseSisetu())
+        Finally
+            db.fncDbExec({"DELETE FROM M_施設 WHERE 施設番号 BETWEEN 3300 AND 3399", "DELETE FROM M_ユーザー WHERE ユーザー名 = 'U3300'", "DELETE FROM M_業者 WHERE 業者コード = 3300"})
+        End Try
     End Sub
 
     <Fact>
