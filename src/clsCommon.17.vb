@@ -133,7 +133,7 @@ Partial Public Class clsCommon
 
         Try
             Using tbl_data As DataTable = db.fncGetTblData(clsEnum.e_data_kind.m_sisetsu, "", where_str, "", "", "", clsEnum.e_db_kind.local)
-                If tbl_data.Rows.Count = 0 Then
+                If tbl_data.Rows.Count > 0 Then
                     Return False
                 End If
             End Using

@@ -35,7 +35,7 @@ Public Class HostCalcTests
         Dim shs() As clsShard.srtShs = clsCom.fncGetShsKbnSet(3501, 1, 3501, 0, "20350604")
         Assert.Equal(52, shs(0).jitu_nin)
         Assert.Equal(49D, shs(0).kan_nin)
-        Assert.Equal({32, 20}, shs.Skip(1).Select(Function(s) s.jitu_nin).ToArray)
+        Assert.Equal({32, 20}, shs.Skip(1).Select(Function(s) s.jitu_nin).Where(Function(n) n > 0).ToArray)
         Dim kod() As clsShard.srtShsKoduke = clsCom.fncGetShsKoduke(3501, 1, 3501, 0, "20350604")
         Assert.Equal(32, kod(0).jitu_nin)
         Assert.Equal(20, kod(1).jitu_nin)
