@@ -164,7 +164,8 @@ Public Class frmBaseListSelOrg
         ' select_inf holds the tab-separated text of the clicked row in column order.
         pro_srtPrmkey.selected = True
 
-        '選択時処理
+        '選択時処理（クリックの時点ではまだ前の行がアクティブなので、選択行をアクティブ行にしてから）
+        spdList.subSetActiveRow(prm_intRow)
         subOvrListSel()
 
         ' Closes only after subOvrListSel, so that hook can still use the filled pro_srtPrmkey.

@@ -10,7 +10,7 @@ Public Class FacilityPrintScreenTests
     ''' <summary>表示されたメッセージ（本文）</summary>
     Private pri_msgs As New List(Of String)
 
-    ''' <summary>メッセージには先頭のボタンで答え、献立一覧は開いた種別（1 予定、2 実績）と施設を読んで閉じる</summary>
+    ''' <summary>メッセージには先頭のボタンで答え、献立一覧は開いた種別（1 予定、2 実績）と施設を読んで閉じ、個人一覧では試験花子を選ぶ</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
         Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
@@ -20,6 +20,12 @@ Public Class FacilityPrintScreenTests
             ElseIf TypeOf frm Is frmBaseListSelKon AndAlso frm.Visible Then
                 pri_msgs.Add("LIST:" & ScreenTests.fncFind(Of uscComRadioGrp)(frm, "uscKonKind").Prp_rdoSelectedIdx & ":" & ScreenTests.fncFind(Of uscComCmb)(frm, "uscSisetuCmb").Prp_SelectedValue)
                 frm.Close()
+            ElseIf TypeOf frm Is frmHListSelKojin AndAlso frm.Visible AndAlso frm.Enabled Then
+                '個人一覧では「試験花子」の行を左クリックする
+                Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
+                Dim spd = ScreenTests.fncFind(Of FarPoint.Win.Spread.FpSpread)(lst, "spdList")
+                Dim rc = spd.GetCellRectangle(0, 0, Enumerable.Range(0, lst.Prp_RowCnt).First(Function(r) lst.fncGetText(r, 2) = "試験花子"), 2)
+                GetType(Control).GetMethod("OnMouseDown", flg).Invoke(spd, {New MouseEventArgs(MouseButtons.Left, 1, rc.X + 3, rc.Y + 3, 0)})
             End If
         Next
     End Sub
@@ -116,7 +122,7 @@ Public Class FacilityPrintScreenTests
             End Sub)
     End Sub
 
-    ''' <summary>個人帳票：施設の入所者区分が並び、棟を選ぶとその部屋が出る。入所者のいる施設は印刷実行が通り、いない施設では「該当するデータがありません」で断る</summary>
+    ''' <summary>個人帳票：施設の入所者区分が並び、棟を選ぶとその部屋が出る。入所者のいる施設は印刷実行が通り、個人一覧で選んだ人の氏名が出て、いない施設では「該当するデータがありません」で断る</summary>
     <Fact>
     Public Sub KojinListsRoomsAndRefusesAFacilityWithoutResidents()
         subRun(Of frmHPrintBaseKojin)("frmHPrintBaseKojin", "2201",
@@ -125,6 +131,9 @@ Public Class FacilityPrintScreenTests
                 Dim tou = ScreenTests.fncFind(Of uscComCmb)(frm, "uscCmbTou")
                 tou.Prp_SelectedValue = 22
                 Assert.Contains("101号", fncItems(frm, "uscCmbRoom"))
+                Assert.Equal("", fncPrint(frm))
+                ScreenTests.fncFind(Of Button)(frm, "btnList").PerformClick()
+                Assert.Equal("試験花子", ScreenTests.fncFind(Of Label)(frm, "lblKojinName").Text)
                 Assert.Equal("", fncPrint(frm))
                 ScreenTests.fncFind(Of uscComCmb)(frm, "uscCmbShisetsu").Prp_SelectedValue = 2202
                 Assert.Equal("該当するデータがありません。", fncPrint(frm))
