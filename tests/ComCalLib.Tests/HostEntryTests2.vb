@@ -1,0 +1,59 @@
+Imports System.Drawing
+
+''' <summary>
+''' ホストだけが呼ぶ clsCommon / clsDbMain の公開処理（更新用SQL、作業テーブル、ユーティリティ）を一つの仕事に一つ
+''' </summary>
+Public Class HostEntryTests2
+
+    Private ReadOnly key As clsShard.srtPrmKey
+    Private ReadOnly db As New clsDbMain
+    Private ReadOnly com As New clsCommon
+
+    Public Sub New()
+        key = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+    End Sub
+
+    Private Function fncCount(ByVal prm_sql As String) As Integer
+        Return CInt(db.fncGetQueryData("SELECT COUNT(*) " & prm_sql).Rows(0)(0))
+    End Function
+
+    ''' <summary>実績食品の一人分量を使用量と実績人数から計算し直す（学校版：試験校 1801、施設版：施設 2201）</summary>
+    <Fact>
+    Public Sub ActualPerPersonAmountsAreRecomputedFromUsage()
+        For Each blnSisetu As Boolean In {False, True}
+            ' 学校版は予定 1年 60・2年 40 食に実績の増減 30・20 食を足して 150 人、施設版は入所者区分 1・2 の実績 30・20 食で 50 人
+            Dim strKey As String = If(blnSisetu, "2201, 1, 2201, 0", "1801, 2, 1801, 1801")
+            Dim strWhere As String = " FROM T_献立実績食品 WHERE 施設番号 = " & strKey.Split(","c)(0) & " AND 献立日 = '20340601'"
+            Dim intKey() As Integer = strKey.Split(","c).Select(Function(x) CInt(x)).ToArray
+            ' 施設版は献立カレンダーで実施の日の予定献立だけを数える
+            Dim strDay As String = strWhere.Substring(strWhere.IndexOf(" WHERE"))
+            db.fncDbExec({"DELETE FROM T_食数実績" & strDay, "DELETE" & strWhere, "DELETE FROM T_献立予定" & strDay, "DELETE FROM T_献立カレンダー" & strDay,
+                          String.Format("INSERT INTO T_献立予定 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日) VALUES ({0}, '20340601')", strKey),
+                          String.Format("INSERT INTO T_献立カレンダー (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 実施フラグ) VALUES ({0}, 0, {1}, {2}, '20340601', 1)", intKey(0), intKey(2), intKey(3)),
+                          String.Format("INSERT INTO T_食数実績 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 人数, 学年番号, クラス番号, 設定区分, 食種番号) VALUES ({0}, '20340601', 30, {1}, 1, {2}), ({0}, '20340601', 20, {3}, {4}, {2})",
+                                        strKey, If(blnSisetu, "0, 0", "1, 1"), If(blnSisetu, "0", "1801"), If(blnSisetu, "0, 0", "2, 1"), If(blnSisetu, "2", "1")),
+                          String.Format("INSERT INTO T_献立実績食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 個付フラグ, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 使用量1) VALUES " &
+                                        "({0}, '20340601', 1, 0, 1, 0, 11, 1802, '', 1, 1, 1, 1, 3000), ({0}, '20340601', 2, 0, 1, 0, 6, 1801, '', 0, 1, 1, 1, 2000), ({0}, '20340601', 3, 0, 1, 1, 6, 1801, '', 1, 1, 7, 7, 2000)", strKey)})
+            Dim strSql() As String = Nothing
+            Dim intIdx As Integer = -1
+            clsShard.pub_PkgInfo.pkg_shohin_kind = If(blnSisetu, clsEnum.e_shohin_kind.sisetsu, clsEnum.e_shohin_kind.school)
+            Try
+                If blnSisetu Then
+                    com.subGetJskHbngUpdSqlSisetu(strSql, intIdx, intKey(0), intKey(1), intKey(2), intKey(3), "20340601")
+                Else
+                    com.subGetJskHbngUpdSql(clsEnum.e_db_kind.sqlcpt, strSql, intIdx, intKey(0), intKey(1), intKey(2), intKey(3), "20340601")
+                End If
+            Finally
+                clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.school
+            End Try
+            Assert.Equal(1, intIdx)
+            db.fncDbExec(strSql)
+            ' 豚肉 3000 g ÷ 人数、グラム単位のにんじんは分量 0・2000 g ÷ 人数 × (100 − 廃棄率 10)%、個付の行はそのまま
+            Dim dt = db.fncGetQueryData("SELECT 連番, 一人分量1, 一人分量g1" & strWhere & " ORDER BY 連番")
+            Assert.Equal(If(blnSisetu, {"1:60:60", "2:0:36", "3:7:7"}, {"1:20:20", "2:0:12", "3:7:7"}),
+                         dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray.Select(Function(o) CDec(o).ToString("0.##")))).ToArray)
+        Next
+    End Sub
+
+End Class
