@@ -1300,7 +1300,7 @@ Public Class clsDbMain
             ' returns 2.
             ReDim Preserve strSql(intSqlIdx)
 
-            strSql(intSqlIdx) = "DELETE FROM T_{0}献立 " & Environment.NewLine
+            strSql(intSqlIdx) = "DELETE FROM T_献立{0} " & Environment.NewLine
             strSql(intSqlIdx) += strWhere
 
             ' strWhere goes through String.Format with the table prefix, so a {0} in it becomes 実績
@@ -1311,7 +1311,7 @@ Public Class clsDbMain
             intSqlIdx += 1
             ReDim Preserve strSql(intSqlIdx)
 
-            strSql(intSqlIdx) = "DELETE FROM T_{0}献立料理 " & Environment.NewLine
+            strSql(intSqlIdx) = "DELETE FROM T_献立{0}料理 " & Environment.NewLine
             strSql(intSqlIdx) += strWhere
 
             strSql(intSqlIdx) = String.Format(strSql(intSqlIdx), zissai_yotei)
@@ -1320,7 +1320,7 @@ Public Class clsDbMain
             intSqlIdx += 1
             ReDim Preserve strSql(intSqlIdx)
 
-            strSql(intSqlIdx) = "DELETE FROM T_{0}献立食品 " & Environment.NewLine
+            strSql(intSqlIdx) = "DELETE FROM T_献立{0}食品 " & Environment.NewLine
             strSql(intSqlIdx) += strWhere
 
             strSql(intSqlIdx) = String.Format(strSql(intSqlIdx), zissai_yotei)

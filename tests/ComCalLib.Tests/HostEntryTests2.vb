@@ -56,4 +56,28 @@ Public Class HostEntryTests2
         Next
     End Sub
 
+    ''' <summary>実績献立・食数の削除SQL、予定食数の削除SQL、献立の削除SQL：指定の日（と時間区分）の行だけを消す（施設 3400）</summary>
+    <Fact>
+    Public Sub DeleteSqlRemovesOnlyTheGivenDay()
+        Dim strTbl() As String = {"T_献立実績", "T_献立実績料理", "T_献立実績食品", "T_食数実績", "T_食数予定", "T_献立予定", "T_献立予定料理", "T_献立予定食品"}
+        Dim lstSql As New List(Of String)
+        For Each strT As String In strTbl
+            lstSql.Add("DELETE FROM " & strT & " WHERE 施設番号 = 3400")
+            For Each strRow As String In {"1, 3400, 0, '20340602'", "2, 3400, 0, '20340602'", "1, 3400, 0, '20340603'"}
+                lstSql.Add(String.Format("INSERT INTO {0} (施設番号, 時間区分, 食種区分, 献立枝番, 献立日) VALUES (3400, {1})", strT, strRow))
+            Next
+        Next
+        db.fncDbExec(lstSql.ToArray)
+        Dim strSql() As String = Nothing
+        Dim intIdx As Integer = -1
+        ' 実績は時間区分を問わずその日を、予定食数は時間区分 1 だけを、予定献立は渡した WHERE で消す
+        com.subGetJskKonDelSql(strSql, intIdx, {3400}, Nothing, {3400}, {0}, {"20340602"})
+        com.subGetYtiSsuDelSql(strSql, intIdx, {3400}, {1}, {3400}, {0}, {"20340602"})
+        db.subMakeDelKonSql(clsEnum.e_kon_kind.yotei, strSql, intIdx, "WHERE 施設番号 = 3400 AND 献立日 = '20340603'")
+        Assert.Equal(7, intIdx)
+        db.fncDbExec(strSql)
+        Assert.Equal({"1:20340603", "1:20340603", "1:20340603", "1:20340603", "2:20340602|1:20340603", "2:20340602|1:20340602", "2:20340602|1:20340602", "2:20340602|1:20340602"},
+                     strTbl.Select(Function(t) String.Join("|", db.fncGetQueryData("SELECT 時間区分, 献立日 FROM " & t & " WHERE 施設番号 = 3400 ORDER BY 献立日, 時間区分 DESC").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & ":" & r(1).ToString))).ToArray)
+    End Sub
+
 End Class
