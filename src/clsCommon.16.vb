@@ -448,7 +448,7 @@ Partial Public Class clsCommon
         Dim objDB As New clsDbMain
         Dim strDrop(0) As String
 
-        If fncChkTableExists(prm_idx_name) Then
+        If fncChkTableExists(prm_tbl_name) Then
             ' Errors during the drop are swallowed, just as for tables.
             Try
                 strDrop(0) = String.Format("DROP INDEX [{0}.{1}]", prm_tbl_name, prm_idx_name)

@@ -80,4 +80,19 @@ Public Class HostEntryTests2
                      strTbl.Select(Function(t) String.Join("|", db.fncGetQueryData("SELECT 時間区分, 献立日 FROM " & t & " WHERE 施設番号 = 3400 ORDER BY 献立日, 時間区分 DESC").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & ":" & r(1).ToString))).ToArray)
     End Sub
 
+    ''' <summary>予定食品の作業テーブルの索引：5 つを作り、番号を指定して一つ、名前を指定して一つ、残りをまとめて消す</summary>
+    <Fact>
+    Public Sub WorkTableIndexesAreMadeAndDropped()
+        Const strTbl As String = "WK_T_献立予定食品"
+        Dim fncIdx = Function() String.Join(",", db.fncGetQueryData("SELECT name FROM sqlite_master WHERE type = 'index' AND name LIKE 'IDX_%' AND tbl_name = '" & strTbl & "' ORDER BY name").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString.Substring(strTbl.Length + 5)))
+        com.subMakeWkIdxWkShn(False)
+        com.subMakeWkIdxWkShn(True)
+        Assert.Equal("1,2,3,4,5", fncIdx())
+        com.subMakeWkIdxWkShn(False, 2)
+        com.subDropWkIdx(strTbl, "IDX_" & strTbl & "_3")
+        Assert.Equal("1,4,5", fncIdx())
+        com.subMakeWkIdxWkShn(False)
+        Assert.Equal("", fncIdx())
+    End Sub
+
 End Class
