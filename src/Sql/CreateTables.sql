@@ -527,19 +527,18 @@ CREATE TABLE [T_ステータス管理] (
 )
 GO
 CREATE TABLE [T_個人履歴] (
-    [施設番号] smallint DEFAULT 0 NOT NULL, [時間区分] smallint DEFAULT 0 NOT NULL, [食種区分] smallint DEFAULT 0,
-    [献立枝番] smallint DEFAULT 0, [献立日] nvarchar(8) DEFAULT '', [個人コード] smallint DEFAULT 0 NOT NULL,
-    [変更日] nvarchar(8) DEFAULT '' NOT NULL, [個人処理区分] smallint DEFAULT 0 NOT NULL, [棟番号] smallint DEFAULT 0,
-    [部屋番号] smallint DEFAULT 0, [入所者区分] smallint DEFAULT 0, [身体活動レベル] smallint DEFAULT 0, [調理形状番号] smallint DEFAULT 0,
-    [調理形態大分類朝] smallint DEFAULT 0, [調理形態大分類昼] smallint DEFAULT 0, [調理形態大分類夕] smallint DEFAULT 0,
-    [調理形態小分類朝] smallint DEFAULT 0, [調理形態小分類昼] smallint DEFAULT 0, [調理形態小分類夕] smallint DEFAULT 0,
-    [料理番号朝] smallint DEFAULT 0, [料理番号昼] smallint DEFAULT 0, [料理番号夕] smallint DEFAULT 0,
-    [特記事項朝] nvarchar(36) DEFAULT '', [特記事項昼] nvarchar(36) DEFAULT '', [特記事項夕] nvarchar(36) DEFAULT '',
+    [施設番号] smallint DEFAULT 0 NOT NULL, [個人コード] smallint DEFAULT 0 NOT NULL, [変更日] nvarchar(8) DEFAULT '' NOT NULL,
+    [時間区分] smallint DEFAULT 0 NOT NULL, [個人処理区分] smallint DEFAULT 0 NOT NULL, [棟番号] smallint DEFAULT 0,
+    [部屋番号] smallint DEFAULT 0, [入所者区分] smallint DEFAULT 0, [身体活動レベル] smallint DEFAULT 0, [疾病番号] smallint DEFAULT 0,
+    [食種区分] smallint DEFAULT 0, [調理形状番号] smallint DEFAULT 0, [献立枝番] smallint DEFAULT 0,
+    [給食曜日] nvarchar(7) DEFAULT '', [給食時間] nvarchar(7) DEFAULT '',
+    [調理形態大分類朝] smallint DEFAULT 0, [調理形態小分類朝] smallint DEFAULT 0, [料理番号朝] smallint DEFAULT 0, [特記事項朝] nvarchar(36) DEFAULT '',
+    [調理形態大分類昼] smallint DEFAULT 0, [調理形態小分類昼] smallint DEFAULT 0, [料理番号昼] smallint DEFAULT 0, [特記事項昼] nvarchar(36) DEFAULT '',
+    [調理形態大分類夕] smallint DEFAULT 0, [調理形態小分類夕] smallint DEFAULT 0, [料理番号夕] smallint DEFAULT 0, [特記事項夕] nvarchar(36) DEFAULT '',
     [特記事項1] nvarchar(36) DEFAULT '', [特記事項2] nvarchar(36) DEFAULT '', [特記事項3] nvarchar(36) DEFAULT '',
     [特記事項4] nvarchar(36) DEFAULT '', [特記事項5] nvarchar(36) DEFAULT '', [特記事項6] nvarchar(36) DEFAULT '',
     [アレルギー項目コード1] smallint DEFAULT 0, [アレルギー項目コード2] smallint DEFAULT 0, [アレルギー項目コード3] smallint DEFAULT 0,
     [アレルギー項目コード4] smallint DEFAULT 0, [アレルギー項目コード5] smallint DEFAULT 0, [アレルギー項目コード6] smallint DEFAULT 0,
-    [給食曜日] nvarchar(7) DEFAULT '', [給食時間] nvarchar(7) DEFAULT '', [疾病番号] smallint DEFAULT 0,
     [更新ユーザー名] nvarchar(30) DEFAULT '', [更新日付] nvarchar(14) DEFAULT '',
     CONSTRAINT [PK_T_個人履歴] PRIMARY KEY ([施設番号], [個人コード], [変更日], [時間区分], [個人処理区分])
 )

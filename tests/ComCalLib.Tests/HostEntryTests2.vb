@@ -95,4 +95,26 @@ Public Class HostEntryTests2
         Assert.Equal("", fncIdx())
     End Sub
 
+    ''' <summary>食事計画の個人履歴の作業テーブル：期間内の変更と、期間前の最後の入所・状況変更を一人一行（施設 3400、2034年1月）</summary>
+    <Fact>
+    Public Sub ResidentHistoryWorkTableHoldsTheRangeAndTheLastEarlierChange()
+        db.fncDbExec({"DELETE FROM M_個人処理区分 WHERE 個人処理区分 IN (3400, 3401)", "DELETE FROM T_個人履歴 WHERE 施設番号 = 3400",
+                      "INSERT INTO M_個人処理区分 (個人処理区分, 処理種別, 処理名) VALUES (3400, 1, '試験入所'), (3401, 2, '試験外出')",
+                      "INSERT INTO T_個人履歴 (施設番号, 個人コード, 変更日, 時間区分, 個人処理区分, 棟番号) VALUES (3400, 1, '20331201', 1, 3400, 1), (3400, 1, '20340110', 2, 3400, 2), " &
+                      "(3400, 2, '20331201', 1, 3400, 3), (3400, 2, '20331215', 2, 3400, 4), (3400, 2, '20331220', 1, 3401, 5)"})
+        com.subMakeWkSkjKojinRireki("" & vbTab & "M_個人情報.施設番号 = 3400" & vbTab & "20340101" & vbTab & "20340131")
+        ' 1 は期間内の 1/10 と期間前の 12/1、2 は期間前の入所・状況変更で最後の 12/15（外出の 12/20 は数えない）
+        Assert.Equal({"1:20340110:2:0", "1:20331201:1:1", "2:20331215:4:1"},
+                     db.fncGetQueryData("SELECT 個人コード, 変更日, 棟番号, 範囲外 FROM WK_W_食事計画個人履歴 WHERE 施設番号 = 3400 ORDER BY 個人コード, 範囲外").Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray)).ToArray)
+    End Sub
+
+    ''' <summary>料理食数の再利用設定を作業テーブルに：再利用先の施設の発注グループの基準食数を添える（施設 3400 は発注グループ 3400、3401 は無い施設）</summary>
+    <Fact>
+    Public Sub DishCountReuseSettingsGoToTheWorkTable()
+        db.fncDbExec({"DELETE FROM M_施設 WHERE 施設番号 = 3400", "DELETE FROM M_発注グループ設定 WHERE 発注グループ番号 = 3400",
+                      "INSERT INTO M_施設 (施設番号, 施設名, 発注グループ番号) VALUES (3400, '試験三四', 3400)", "INSERT INTO M_発注グループ設定 (発注グループ番号, 基準食数) VALUES (3400, 1)"})
+        com.subSetRyoSsuWkTbl({"3400", "3401"}, {"2", "1"}, {"5", "6"})
+        Assert.Equal({"3400:2:5:1"}, db.fncGetQueryData("SELECT * FROM WK_W_料理食数再利用設定").Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray)).ToArray)
+    End Sub
+
 End Class
