@@ -117,4 +117,59 @@ Public Class HostEntryTests2
         Assert.Equal({"3400:2:5:1"}, db.fncGetQueryData("SELECT * FROM WK_W_料理食数再利用設定").Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray)).ToArray)
     End Sub
 
+    ''' <summary>表と文字列の小道具：コンボ用の表を作り、複製し（削除行は除く）、並べ替え、区切り文字列から取り出し、配列から除き、デバッグ行を整える</summary>
+    <Fact>
+    Public Sub TableAndTextUtilitiesKeepTheirValues()
+        Dim dt As DataTable = Nothing
+        com.subSetCmbDt(dt, 2, "乙")
+        com.subSetCmbDt(dt, 1, "甲")
+        com.subSetCmbDt(dt, 3, "丙")
+        dt.AcceptChanges()
+        dt.Rows(2).Delete()
+        Assert.Equal({"2:乙", "1:甲"}, com.fncGetDtClone(dt).Rows.Cast(Of DataRow).Select(Function(r) r("ID") & ":" & r("名称")).ToArray)
+        Assert.Equal({1, 2}, db.fncGetSortData(dt, "ID").Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))).ToArray)
+        Assert.Equal("32,33", com.fncGetSepText("30,31:32,33:34,35", ":", 1))
+        Dim strArr() As String = {"a", "b", "c"}
+        com.subArrayRemove(strArr, 1)
+        Assert.Equal({"a", "c"}, strArr)
+        ' 全角 2 文字は 4 バイトなので、枠の中は - で 148 文字（150 バイト）に埋める
+        Using sw As New IO.StringWriter
+            Dim lsn As New TextWriterTraceListener(sw)
+            Trace.Listeners.Add(lsn)
+            Try
+                com.subDebugOutLine("試験")
+                com.subDebugOutLine("x", False)
+            Finally
+                Trace.Listeners.Remove(lsn)
+            End Try
+            Assert.Equal({"■■試験" & New String("-"c, 146) & "■■", "x"}, sw.ToString.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries))
+        End Using
+    End Sub
+
+    ''' <summary>画像を JPEG に圧縮して保存する（拡張子は .jpg に変わる）</summary>
+    <Fact>
+    Public Sub ImageIsSavedAsJpeg()
+        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath, "g12img")
+        IO.Directory.CreateDirectory(strDir)
+        Using bmp As New Bitmap(40, 30)
+            bmp.Save(IO.Path.Combine(strDir, "in.png"), Imaging.ImageFormat.Png)
+        End Using
+        com.SaveImage(IO.Path.Combine(strDir, "in.png"), IO.Path.Combine(strDir, "out.png"), 50)
+        Using img As Image = Image.FromFile(IO.Path.Combine(strDir, "out.jpg"))
+            Assert.Equal(Imaging.ImageFormat.Jpeg, img.RawFormat)
+            Assert.Equal(New Size(40, 30), img.Size)
+        End Using
+    End Sub
+
+    ''' <summary>データベースを最適化した複写を作る：複写に元の行がある</summary>
+    <Fact>
+    Public Sub CompactWritesACopyWithTheRows()
+        Dim strCopy As String = clsShard.pub_CnStr.Replace("CAL7SCHOOL.sdf", "g12copy.sdf")
+        Dim strPath As String = IO.Path.Combine(key.data_dir, "g12copy.sdf")
+        IO.File.Delete(strPath)
+        db.subDbCompact(clsShard.pub_CnStr, strCopy)
+        Assert.Equal("二十小学校", db.fncGetQueryData("SELECT 施設名 FROM M_施設 WHERE 施設番号 = 20", strCopy).Rows(0)(0))
+        IO.File.Delete(strPath)
+    End Sub
+
 End Class
