@@ -14,10 +14,6 @@ Public Class HostEntryTests2
         ReportTests.subLoadData()
     End Sub
 
-    Private Function fncCount(ByVal prm_sql As String) As Integer
-        Return CInt(db.fncGetQueryData("SELECT COUNT(*) " & prm_sql).Rows(0)(0))
-    End Function
-
     ''' <summary>実績食品の一人分量を使用量と実績人数から計算し直す（学校版：試験校 1801、施設版：施設 2201）</summary>
     <Fact>
     Public Sub ActualPerPersonAmountsAreRecomputedFromUsage()
