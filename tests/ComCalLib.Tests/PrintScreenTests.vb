@@ -1,0 +1,120 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' 印刷条件画面（料理一覧・食品一覧・報告・支払分類別）のテスト：名前で開き、条件の欄が試験データ（g7 の行、コード 29xx）から
+''' 埋まること、画面の入力チェックが断る場合と通す場合
+''' </summary>
+Public Class PrintScreenTests
+
+    ''' <summary>表示されたメッセージの本文</summary>
+    Private pri_msgs As New List(Of String)
+
+    ''' <summary>メッセージは本文を読んで先頭のボタンで答える</summary>
+    Private Sub subAnswer(sender As Object, e As EventArgs)
+        Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
+                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
+                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            End If
+        Next
+    End Sub
+
+    ''' <summary>試験データを入れて画面を名前で開き、メッセージに答えながら prm_sub を行う</summary>
+    Private Sub subRun(Of T As Form)(ByVal prm_strName As String, ByVal prm_sub As Action(Of T))
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        Using tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of T)(prm_strName, key)
+            Try
+                prm_sub(frm)
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>コンボの表示文字列</summary>
+    Private Shared Function fncTexts(ByVal prm_cmb As ComboBox) As List(Of String)
+        Return prm_cmb.Items.Cast(Of Object)().Select(Function(o) prm_cmb.GetItemText(o)).ToList()
+    End Function
+
+    Private Shared Function fncCmb(ByVal prm_frm As Form, ByVal prm_strName As String) As uscComCmb
+        Return ScreenTests.fncFind(Of uscComCmb)(prm_frm, prm_strName)
+    End Function
+
+    ''' <summary>料理一覧：大分類を一つに絞ると小分類が、小分類を一つに絞るとその料理が並び、料理のない小分類は断られる</summary>
+    <Fact>
+    Public Sub DishPrintNarrowsCategoriesToDishes()
+        subRun(Of frmBasePrintMasRyo)("frmPrintMasRyo",
+            Sub(frm)
+                Dim daiF = fncCmb(frm, "uscChoriDaiFrom"), shoF = fncCmb(frm, "uscChoriShoFrom"), shoT = fncCmb(frm, "uscChoriShoTo")
+                Assert.Contains("試験二九大", fncTexts(daiF.cmbCom))
+                Assert.False(shoF.Visible)
+                Assert.Equal({"たんぱく質"}, ScreenTests.fncFind(Of ListBox)(frm, "lstEiyo").Items.Cast(Of String)())
+                daiF.Prp_SelectedValue = 2901
+                fncCmb(frm, "uscChoriDaiTo").Prp_SelectedValue = 2901
+                Assert.True(shoF.Visible)
+                Assert.Equal({"試験二九汁", "試験二九空"}, fncTexts(shoF.cmbCom))
+                shoT.Prp_SelectedValue = 2902
+                Assert.True(fncCmb(frm, "uscRyoriTo").Visible)
+                Assert.Contains(fncTexts(fncCmb(frm, "uscRyoriFrom").cmbCom), Function(s) s.Contains("291:試験二九汁物"))
+                shoF.Prp_SelectedValue = 2903
+                Assert.Equal(2903, shoT.Prp_SelectedValue)
+                Assert.Contains("料理が登録されていません。", pri_msgs)
+            End Sub)
+    End Sub
+
+    ''' <summary>食品一覧：食品群の範囲は 1～99、出力栄養価は様式５でだけ選べ、様式が印刷の番号を決める</summary>
+    <Fact>
+    Public Sub FoodListPrintOffersNutrientsForFormat5()
+        subRun(Of frmBasePrintMasShnList)("frmPrintMasShnList",
+            Sub(frm)
+                Dim eiyo = ScreenTests.fncFind(Of uscEiyokaSel)(frm, "uscEiyoSelList")
+                Dim shn = ScreenTests.fncFind(Of uscShnCodeFromTo)(frm, "uscShnCode")
+                Assert.Equal({1, 99}, {shn.Prp_FromGunValue, shn.Prp_ToGunValue})
+                Assert.Equal({"脂質"}, ScreenTests.fncFind(Of ListBox)(eiyo, "lstEiyo").Items.Cast(Of String)())
+                Assert.False(eiyo.Enabled)
+                Dim rdo = ScreenTests.fncFind(Of uscRadioGrpEx)(frm, "UscRadioGrpEx")
+                rdo.Prp_BtnSelectedIdx = 4
+                Assert.True(eiyo.Enabled)
+                Assert.Equal(clsEnum.e_gmn_prt_no.p_ShnList5, frm.fncGetPrmkey().gmn_prt_no)
+                rdo.Prp_BtnSelectedIdx = 5
+                Assert.False(eiyo.Enabled)
+                Assert.Equal(clsEnum.e_gmn_prt_no.p_ShnList6, frm.fncGetPrmkey().gmn_prt_no)
+            End Sub)
+    End Sub
+
+    ''' <summary>報告：学校が並び、日付は今日からの１週間</summary>
+    <Fact>
+    Public Sub ReportPrintOffersSchoolsAndThisWeek()
+        subRun(Of frmBasePrintHoukoku)("frmPrintHoukoku",
+            Sub(frm)
+                Assert.Contains("20:二十小学校", fncTexts(fncCmb(frm, "uscSchoolCmb").cmbCom))
+                Dim dat = ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate")
+                Assert.Equal({Date.Today, Date.Today.AddDays(6)}, {dat.Prp_FromDate, dat.Prp_ToDate})
+            End Sub)
+    End Sub
+
+    ''' <summary>支払分類別：支払分類が並び、逆の範囲は印刷実行で断られ、正しい範囲は通る</summary>
+    <Fact>
+    Public Sub PaymentClassPrintChecksTheRange()
+        subRun(Of frmBasePrintSStkin)("frmPrintSStkin",
+            Sub(frm)
+                Dim cmb = ScreenTests.fncFind(Of uscComCmbFromTo)(frm, "uscShiharaiCmb")
+                Dim lst = fncTexts(ScreenTests.fncFind(Of ComboBox)(cmb, "cmbComF"))
+                Assert.Contains("試験二九主食", lst)
+                Assert.Contains("試験二九副食", lst)
+                cmb.Prp_SelectedValueF = 2902
+                cmb.Prp_SelectedValueT = 2901
+                ScreenTests.fncFind(Of Button)(frm, "btnPrint").PerformClick()
+                Assert.Contains(pri_msgs, Function(s) s.Contains("範囲が正しくありません"))
+                cmb.Prp_SelectedValueT = 2902
+                Assert.True(CBool(GetType(frmBasePrintSStkin).GetMethod("fncOvrChkInputData", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)))
+            End Sub)
+    End Sub
+
+End Class
