@@ -128,7 +128,7 @@ Public Class clsShard
             Case clsEnum.e_msg_no.w_no_set : strMsg = "{0}が設定されていません。" : icon = MessageBoxIcon.Warning
             Case clsEnum.e_msg_no.w_no_selected : strMsg = "{0}が選択されていません。" : icon = MessageBoxIcon.Warning
             Case clsEnum.e_msg_no.w_no_ryori : strMsg = "料理が登録されていません。" : icon = MessageBoxIcon.Warning
-            Case clsEnum.e_msg_no.w_ng_range : strMsg = "{0}の範囲が正しくありません。" : icon = MessageBoxIcon.Warning
+            Case clsEnum.e_msg_no.w_ng_range : strMsg = "範囲が正しくありません。" : icon = MessageBoxIcon.Warning
             Case clsEnum.e_msg_no.w_use_other_user : strMsg = "他のユーザーが使用中です。参照のみ可能です。" : icon = MessageBoxIcon.Warning
             Case clsEnum.e_msg_no.w_access_kyohi : strMsg = "{0}へのアクセスが拒否されました。" : icon = MessageBoxIcon.Warning
             Case clsEnum.e_msg_no.e_print : strMsg = "印刷中にエラーが発生しました。{0}" : icon = MessageBoxIcon.Error

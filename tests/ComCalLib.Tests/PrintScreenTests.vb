@@ -21,10 +21,11 @@ Public Class PrintScreenTests
         Next
     End Sub
 
-    ''' <summary>試験データを入れて画面を名前で開き、メッセージに答えながら prm_sub を行う</summary>
-    Private Sub subRun(Of T As Form)(ByVal prm_strName As String, ByVal prm_sub As Action(Of T))
+    ''' <summary>試験データを入れ（prm_strSql があればその後に流し）、画面を名前で開き、メッセージに答えながら prm_sub を行う</summary>
+    Private Sub subRun(Of T As Form)(ByVal prm_strName As String, ByVal prm_sub As Action(Of T), Optional ByVal prm_strSql As String = "")
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         ReportTests.subLoadData()
+        If prm_strSql <> "" Then Call New clsDbMain().fncDbExec({prm_strSql})
         Using tmr As New Timer With {.Interval = 200}
             AddHandler tmr.Tick, AddressOf subAnswer
             tmr.Start()
@@ -99,9 +100,15 @@ Public Class PrintScreenTests
             End Sub)
     End Sub
 
-    ''' <summary>支払分類別：支払分類が並び、逆の範囲は印刷実行で断られ、正しい範囲は通る</summary>
+    ''' <summary>支払分類別：支払分類がなければ印刷実行で断られ、あれば並び、逆の範囲は断られ、正しい範囲は通る</summary>
     <Fact>
     Public Sub PaymentClassPrintChecksTheRange()
+        subRun(Of frmBasePrintSStkin)("frmPrintSStkin",
+            Sub(frm)
+                ScreenTests.fncFind(Of Button)(frm, "btnPrint").PerformClick()
+                Assert.Equal({"支払分類が登録されていません。"}, pri_msgs)
+            End Sub, "DELETE FROM M_支払分類")
+        pri_msgs.Clear()
         subRun(Of frmBasePrintSStkin)("frmPrintSStkin",
             Sub(frm)
                 Dim cmb = ScreenTests.fncFind(Of uscComCmbFromTo)(frm, "uscShiharaiCmb")
@@ -111,7 +118,7 @@ Public Class PrintScreenTests
                 cmb.Prp_SelectedValueF = 2902
                 cmb.Prp_SelectedValueT = 2901
                 ScreenTests.fncFind(Of Button)(frm, "btnPrint").PerformClick()
-                Assert.Contains(pri_msgs, Function(s) s.Contains("範囲が正しくありません"))
+                Assert.Contains("範囲が正しくありません。", pri_msgs)
                 cmb.Prp_SelectedValueT = 2902
                 Assert.True(CBool(GetType(frmBasePrintSStkin).GetMethod("fncOvrChkInputData", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)))
             End Sub)
