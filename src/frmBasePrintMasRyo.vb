@@ -74,6 +74,10 @@ Public Class frmBasePrintMasRyo
             uscChoriDaiTo.subSetInit(pro_srtPrmkey, "", "", "", "")
             ' To selects the last item, so by default the range covers all major categories.
             uscChoriDaiTo.cmbCom.subSelectedLastItem()
+            ' 大分類が1件のみの場合は選択変更イベントが起きないため、ここで小分類・料理名を表示
+            If uscChoriDaiTo.cmbCom.Items.Count = 1 Then
+                uscChoriDai_evtSelectedIndexChanged()
+            End If
 
             '栄養価一覧
             uscEiyoSelList.Visible = True

@@ -34,6 +34,7 @@ Public Class PrintScreenTests
                 prm_sub(frm)
             Finally
                 frm.Close()
+                If prm_strSql <> "" Then ReportTests.subLoadData()
             End Try
         End Using
     End Sub
@@ -47,9 +48,12 @@ Public Class PrintScreenTests
         Return ScreenTests.fncFind(Of uscComCmb)(prm_frm, prm_strName)
     End Function
 
-    ''' <summary>料理一覧：大分類を一つに絞ると小分類が、小分類を一つに絞るとその料理が並び、料理のない小分類は断られる</summary>
+    ''' <summary>料理一覧：大分類が一つなら開いた時から、一つに絞ってもその小分類が、小分類を一つに絞るとその料理が並び、料理のない小分類は断られる</summary>
     <Fact>
     Public Sub DishPrintNarrowsCategoriesToDishes()
+        subRun(Of frmBasePrintMasRyo)("frmPrintMasRyo",
+            Sub(frm) Assert.True(fncCmb(frm, "uscChoriShoFrom").Visible AndAlso fncCmb(frm, "uscChoriShoTo").Prp_SelectedValue = 2903),
+            "DELETE FROM M_調理形態 WHERE 調理形態小分類 = 0 AND 調理形態大分類 <> 2901")
         subRun(Of frmBasePrintMasRyo)("frmPrintMasRyo",
             Sub(frm)
                 Dim daiF = fncCmb(frm, "uscChoriDaiFrom"), shoF = fncCmb(frm, "uscChoriShoFrom"), shoT = fncCmb(frm, "uscChoriShoTo")
