@@ -1919,9 +1919,9 @@ Public Class clsEnum
         y = 8               '年
         ym = 9              '年月
         yymm = 10
-        nendo_gesshi_nichi = 11     '年度・月・日
-        nendo_gesshi = 12   '年度・月
-        nendo = 13          '年度
+        nendo_gesshi_nichi = yyyymmdd     '年度・月・日
+        nendo_gesshi = yyyymm   '年度・月
+        nendo = yyyy          '年度
     End Enum
 
     Public Enum e_week_kind

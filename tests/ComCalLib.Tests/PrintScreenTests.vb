@@ -93,14 +93,15 @@ Public Class PrintScreenTests
             End Sub)
     End Sub
 
-    ''' <summary>報告：学校が並び、日付は今日からの１週間</summary>
+    ''' <summary>報告：学校が並び、日付の条件は今日からの１週間（年月日）</summary>
     <Fact>
     Public Sub ReportPrintOffersSchoolsAndThisWeek()
         subRun(Of frmBasePrintHoukoku)("frmPrintHoukoku",
             Sub(frm)
                 Assert.Contains("20:二十小学校", fncTexts(fncCmb(frm, "uscSchoolCmb").cmbCom))
-                Dim dat = ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate")
-                Assert.Equal({Date.Today, Date.Today.AddDays(6)}, {dat.Prp_FromDate, dat.Prp_ToDate})
+                'ホストの派生画面が読む条件（fncGetDateS / fncGetDateE）
+                Dim fnc = Function(s As String) CStr(GetType(frmBasePrintKon).GetMethod(s, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing))
+                Assert.Equal({Date.Today.ToString("yyyyMMdd"), Date.Today.AddDays(6).ToString("yyyyMMdd")}, {fnc("fncGetDateS"), fnc("fncGetDateE")})
             End Sub)
     End Sub
 
