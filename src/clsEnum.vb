@@ -1916,8 +1916,8 @@ Public Class clsEnum
         g
         gm              'y/mを入れる
         gmd             'y/m/dを入れる
-        y = 8               '年
-        ym = 9              '年月
+        y = yyyy               '年
+        ym = yyyymm              '年月
         yymm = 10
         nendo_gesshi_nichi = yyyymmdd     '年度・月・日
         nendo_gesshi = yyyymm   '年度・月

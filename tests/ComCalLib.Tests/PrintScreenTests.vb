@@ -44,6 +44,11 @@ Public Class PrintScreenTests
         Return prm_cmb.Items.Cast(Of Object)().Select(Function(o) prm_cmb.GetItemText(o)).ToList()
     End Function
 
+    ''' <summary>画面の Protected の関数（ホストの派生画面が呼ぶもの）を呼ぶ</summary>
+    Private Shared Function fncCall(ByVal prm_frm As Form, ByVal prm_strName As String) As Object
+        Return prm_frm.GetType().GetMethod(prm_strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(prm_frm, Nothing)
+    End Function
+
     Private Shared Function fncCmb(ByVal prm_frm As Form, ByVal prm_strName As String) As uscComCmb
         Return ScreenTests.fncFind(Of uscComCmb)(prm_frm, prm_strName)
     End Function
@@ -100,12 +105,11 @@ Public Class PrintScreenTests
             Sub(frm)
                 Assert.Contains("20:二十小学校", fncTexts(fncCmb(frm, "uscSchoolCmb").cmbCom))
                 'ホストの派生画面が読む条件（fncGetDateS / fncGetDateE）
-                Dim fnc = Function(s As String) CStr(GetType(frmBasePrintKon).GetMethod(s, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing))
-                Assert.Equal({Date.Today.ToString("yyyyMMdd"), Date.Today.AddDays(6).ToString("yyyyMMdd")}, {fnc("fncGetDateS"), fnc("fncGetDateE")})
+                Assert.Equal({Date.Today.ToString("yyyyMMdd"), Date.Today.AddDays(6).ToString("yyyyMMdd")}, {fncCall(frm, "fncGetDateS"), fncCall(frm, "fncGetDateE")})
             End Sub)
     End Sub
 
-    ''' <summary>支払分類別：支払分類がなければ印刷実行で断られ、あれば並び、逆の範囲は断られ、正しい範囲は通る</summary>
+    ''' <summary>支払分類別：支払分類がなければ印刷実行で断られ、あれば並び、逆の範囲は断られ、正しい範囲は通る。日付は年月</summary>
     <Fact>
     Public Sub PaymentClassPrintChecksTheRange()
         subRun(Of frmBasePrintSStkin)("frmPrintSStkin",
@@ -125,7 +129,11 @@ Public Class PrintScreenTests
                 ScreenTests.fncFind(Of Button)(frm, "btnPrint").PerformClick()
                 Assert.Contains("範囲が正しくありません。", pri_msgs)
                 cmb.Prp_SelectedValueT = 2902
-                Assert.True(CBool(GetType(frmBasePrintSStkin).GetMethod("fncOvrChkInputData", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)))
+                Assert.True(CBool(fncCall(frm, "fncOvrChkInputData")))
+                '日付は年月だけ（来月、１～３月なら年度の年）
+                Dim dtm = Date.Today.AddMonths(1).AddYears(If(Date.Today.AddMonths(1).Month <= 3, -1, 0))
+                Assert.Equal(dtm.ToString("yyyyMM"), fncCall(frm, "fncGetDateS"))
+                Assert.False(ScreenTests.fncFind(Of Control)(ScreenTests.fncFind(Of Control)(frm, "uscDateFrom"), "nudDText").Visible)
             End Sub)
     End Sub
 
