@@ -18,9 +18,7 @@ Public Class DataSaveTests
     Private Sub subAnswer(sender As Object, e As EventArgs)
         Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
-                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
             ElseIf frm.GetType().Name = "DialogForm" AndAlso frm.Visible Then
                 CType(GetType(FileDialog).GetField("fileNameComboBox", flg).GetValue(pri_dlg), ComboBox).Text = pri_strFile
                 CType(GetType(FileDialog).GetField("openSaveButton", flg).GetValue(pri_dlg), Button).PerformClick()

@@ -51,13 +51,8 @@ Public Class JobScreenTests
 
     ''' <summary>開いているメッセージに先頭のボタン（はい／OK）で答え、本文を pri_msgs に残す。答えたら True</summary>
     Private Shared Function fncAnswer() As Boolean
-        Const flg As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
-                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(If(pri_blnNo, 1, 0)).PerformClick()
-                Return True
-            End If
+            If ScreenTests.fncAnswerMsg(frm, pri_msgs, If(pri_blnNo, 1, 0)) Then Return True
         Next
         Return False
     End Function

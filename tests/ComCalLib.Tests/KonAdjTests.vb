@@ -12,11 +12,8 @@ Public Class KonAdjTests
 
     ''' <summary>開いたメッセージには先頭のボタン（はい／OK）で答える</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
-                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
             ElseIf TypeOf frm Is ComCalHost.frmEditKonSave AndAlso frm.Visible Then
                 frm.Close()  'ホストの保存画面は保存せずに閉じる
             End If

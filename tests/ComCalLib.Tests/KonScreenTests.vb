@@ -12,11 +12,8 @@ Public Class KonScreenTests
 
     ''' <summary>メッセージには先頭のボタンで答え、プレビューはセルを読んで閉じる</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
-                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
             ElseIf TypeOf frm Is frmBasePreview AndAlso frm.Visible Then
                 For Each grd In fncAll(frm).OfType(Of DataGridView)()
                     pri_msgs.AddRange(From r As DataGridViewRow In grd.Rows Select String.Join("|", From c As DataGridViewCell In r.Cells Select CStr(c.Value)))

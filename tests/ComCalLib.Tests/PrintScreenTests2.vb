@@ -12,11 +12,8 @@ Public Class PrintScreenTests2
 
     ''' <summary>メッセージには先頭のボタンで答える</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
-                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
             End If
         Next
     End Sub

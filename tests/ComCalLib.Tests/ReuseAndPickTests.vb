@@ -15,7 +15,6 @@ Public Class ReuseAndPickTests
     ''' 画面が残っていれば閉じる。返ったキーを返す
     ''' </summary>
     Private Function fncShow(Of T As Form)(ByVal prm_strName As String, ByVal prm_key As clsShard.srtPrmKey, ByVal prm_sub As Action(Of T), Optional ByVal prm_blnSisetsu As Boolean = False) As clsShard.srtPrmKey
-        Const flg As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Dim blnDone As Boolean = False
         Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
         '施設版の画面は施設版のホスト（商品種別 sisetsu）が開く
@@ -23,10 +22,8 @@ Public Class ReuseAndPickTests
         Using tmr As New Timer With {.Interval = 200}
             AddHandler tmr.Tick,
                 Sub(s, e)
-                    For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible).ToList()
-                        pri_msgs.Add(CStr(box.GetType().GetField("msgbox_text", flg).GetValue(box)))
-                        CType(box.GetType().GetField("buttons", flg).GetValue(box), Button())(0).PerformClick()
-                        Exit Sub
+                    For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                        If ScreenTests.fncAnswerMsg(box, pri_msgs) Then Exit Sub
                     Next
                     Dim frm = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Enabled)
                     If frm Is Nothing Then Exit Sub

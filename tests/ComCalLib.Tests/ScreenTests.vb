@@ -24,6 +24,17 @@ Public Class ScreenTests
         Return CType(prm_frm.Controls.Find(prm_strName, True)(0), T)
     End Function
 
+    ''' <summary>
+    ''' 見えているメッセージなら本文を prm_msgs に残し、prm_intBtn 番目のボタン（0 = はい／OK）で答える。答えたら True
+    ''' </summary>
+    Friend Shared Function fncAnswerMsg(ByVal prm_frm As Form, ByVal prm_msgs As List(Of String), Optional ByVal prm_intBtn As Integer = 0) As Boolean
+        If prm_frm.GetType().Name <> "MessageBoxForm" OrElse Not prm_frm.Visible Then Return False
+        Const flg As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        prm_msgs.Add(CStr(prm_frm.GetType().GetField("msgbox_text", flg).GetValue(prm_frm)))
+        CType(prm_frm.GetType().GetField("buttons", flg).GetValue(prm_frm), Button())(prm_intBtn).PerformClick()
+        Return True
+    End Function
+
     <Fact>
     Public Sub MasterListShowsTheRowsOfTheDatabase()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()

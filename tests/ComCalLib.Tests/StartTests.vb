@@ -13,11 +13,8 @@ Public Class StartTests
 
     ''' <summary>開いたメッセージには先頭のボタン（OK／はい）で答え、それ以外の開いた画面には pri_act を行う</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible Then
-                pri_msgs.Add(CStr(frm.GetType().GetField("msgbox_text", flg).GetValue(frm)))
-                CType(frm.GetType().GetField("buttons", flg).GetValue(frm), Button())(0).PerformClick()
+            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
             ElseIf frm.Visible Then
                 pri_act?.Invoke(frm)
             End If
