@@ -351,9 +351,9 @@ Public Class clsHPrintHacchuu_3
                                     Case 2, 3, 4, 5
                                         strShisetsu = strShisetsu & arrShisetsu(intFor).intShisetsuNo
                                 End Select
-                                ' Facility quantities are replaced by this row's values, while the
-                                ' line total below is added to.
-                                wkShisetsu(intFor).dblSuuryou = Double.Parse(CStr(dtrRecord.Item(strShisetsu)))
+                                ' Facility quantities add up every merged row (one row per facility
+                                ' of the group), as the line total below does.
+                                wkShisetsu(intFor).dblSuuryou = wkShisetsu(intFor).dblSuuryou + Double.Parse(CStr(dtrRecord.Item(strShisetsu)))
                                 wkShisetsu(intFor).strSuuryouTani = dtrRecord.Item("発注量単位名").ToString
 
                             Next intFor
@@ -449,7 +449,7 @@ Public Class clsHPrintHacchuu_3
                                     Case 2, 3, 4, 5
                                         strShisetsu = strShisetsu & arrShisetsu(intFor).intShisetsuNo
                                 End Select
-                                wkShisetsu(intFor).dblSuuryou = Double.Parse(CStr(dtrRecord.Item(strShisetsu)))
+                                wkShisetsu(intFor).dblSuuryou = wkShisetsu(intFor).dblSuuryou + Double.Parse(CStr(dtrRecord.Item(strShisetsu)))
                                 wkShisetsu(intFor).strSuuryouTani = dtrRecord.Item("発注量単位名").ToString
 
                             Next intFor

@@ -55,6 +55,14 @@ Public Class FacilityReportTests
     End Sub
 
     <Fact>
+    Public Sub OrderSheetAddsUpTheFacilitiesOfADay()
+        ' 二施設が発注した日は入所者区分ごとに二施設の合計、一施設の日はその施設の量
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hHacchuu2, "clsHPrintHacchuu_3", "2731", "試験二七", "20270301", "20270302", "2731", "False", "25342")
+        Assert.Contains(lstRows, Function(s) s.Contains("試験二七米||||7.5|kg|6|kg|1.5|kg|"))
+        Assert.Contains(lstRows, Function(s) s.Contains("試験二七米||||3.5|kg|3|kg|0.5|kg|"))
+    End Sub
+
+    <Fact>
     Public Sub MealCountDayListReadsTheCounts()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hShokusuuNikkei, "clsHPrintShokusuuNikkei", "2201", "試験施設A", "20220110", "20220111", "yotei", "予定")
         Assert.Contains(lstRows, Function(s) s.Contains("試験常食|入所者区分1|12|"))
