@@ -628,7 +628,7 @@ Public Class clsHPrintAlrShiyouKonList : Inherits clsBasePrint
                     strDate = dr1("献立日")
                     intSKbn = Integer.Parse(CStr(dr1("時間区分")))
                     intKon = dr1("献立枝番")
-                    strShnNm = dr1("主食料理名")
+                    strShnNm = dr1("料理名")
 
                     '料理番号の保存
                     intRyoNo = dr1("献立料理番号")
@@ -836,7 +836,7 @@ Public Class clsHPrintAlrShiyouKonList : Inherits clsBasePrint
                     strDate = dr1("献立日")
                     intSKbn = Integer.Parse(CStr(dr1("時間区分")))
                     intKon = dr1("献立枝番")
-                    strShnNm = dr1("主食料理名")
+                    strShnNm = dr1("料理名")
 
                     '料理番号の保存
                     intRyoNo = dr1("献立料理番号")

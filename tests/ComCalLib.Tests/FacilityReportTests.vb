@@ -128,7 +128,14 @@ Public Class FacilityReportTests
     Public Sub AllergyUseListFindsTheAllergenDish()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hKojinAlyShnUseKon, "clsHPrintAlrShiyouKonList", "2201", "試験施設A", "20220110", "20220110", "0", "0", "0", "2201", "False")
         ' 卵アレルギーの入所者の夕食（卵焼き）に印
-        Assert.Contains("Page1!夕|常食/基本||●", lstRows)
+        Assert.Contains("Page1!夕|常食/基本|卵焼き|●", lstRows)
+    End Sub
+
+    <Fact>
+    Public Sub AllergyUseListByFoodHeadsTheMenuDish()
+        ' 食品別の様式：見出し【…】は献立の料理名（入所者の主食の料理ではない）
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hKojinAlyShnUseKonShn, "clsHPrintAlrShiyouKonList", "2201", "試験施設A", "20220110", "20220110", "0", "0", "0", "2201", "False")
+        Assert.Contains("Page1!夕|常食/基本|【卵焼き】", lstRows)
     End Sub
 
     <Fact>
