@@ -287,9 +287,10 @@ Public Class clsHPrintShokusuuKanri
 
         End If
 
-        ' Five tab-separated fields in a fixed order: condition, the same condition again, first
+        ' Five tab-separated fields in a fixed order: condition, the condition again, first
         ' day, last day, category expression.
-        Return strWHERE & vbTab & strWHERE & vbTab & strDayS & vbTab & strDayE & vbTab & strExpression
+        ' 末尾日までの履歴が無い入所者は読まない（誰にも無い月は該当データ無し）
+        Return strWHERE & "AND T_個人履歴.個人コード IS NOT NULL " & vbTab & strWHERE & vbTab & strDayS & vbTab & strDayE & vbTab & strExpression
 
     End Function
 

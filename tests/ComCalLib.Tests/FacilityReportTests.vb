@@ -145,6 +145,13 @@ Public Class FacilityReportTests
     End Sub
 
     <Fact>
+    Public Sub MealCountSheetForAMonthBeforeAdmissionHasNoData()
+        ' 入所前の月（2021年12月）は誰の履歴も無いので、空の表でなく「該当するデータがありません」
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hKojinShokusuuKanri, "clsHPrintShokusuuKanri", "2201", "試験施設A", "202112", "0", "", "2201", "True", "excel_out")
+        Assert.Equal({"MSG:該当するデータがありません。"}, lstRows)
+    End Sub
+
+    <Fact>
     Public Sub CookingInstructionsWithTwoResidentClasses()
         ' 入所者区分が2つだけのとき、区分1・2の食数を出して止まらない
         ComCalHost.modStart.fncInitKey()
