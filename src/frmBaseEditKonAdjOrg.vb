@@ -200,7 +200,7 @@ Public Class frmBaseEditKonAdjOrg
                 Case e_col_no.gyo_name : strHead = "業者名" : intWidth = 120
                 Case e_col_no.tanka : strHead = "単価" : intWidth = 80 : intDeci = 2 : blnLock = False
                 Case e_col_no.tanka_tani : strHead = "単価" & vbTab & "単位" : intWidth = 50
-                Case e_col_no.tyouri_siji_txt : strHead = "調理指示" : intWidth = 300
+                Case e_col_no.tyouri_siji_txt : strHead = "調理指示" : intWidth = 180
                 Case e_col_no.deki_jyor_ryo : strHead = "出来上がり" & vbTab & "重量" : intDeci = 2 : intWidth = 80
                 Case e_col_no.zan_ryo_no, e_col_no.zan_dekiagari_kg : strHead = "残食量" : intDeci = 2 : intWidth = 70 : blnLock = False
                 Case e_col_no.zan_ryo_rt, e_col_no.zan_zanshoku_ritu : strHead = "残食率" : intDeci = 1 : intWidth = 60
@@ -508,10 +508,13 @@ Public Class frmBaseEditKonAdjOrg
         Next
     End Sub
 
-    ''' <summary>調理指示ボタン：料理行の調理指示を入力します。</summary>
+    ''' <summary>調理指示ボタン：料理行の調理指示を調理指示設定画面(frmThoriSijiSet)で入力します。閉じたときは元のままです。</summary>
     Private Sub spdList_evtButtonClicked(ByVal prm_intRow As Integer, ByVal prm_intCol As Integer, ByVal prm_btn_kind As e_spd_cell_type, ByVal prm_on As Boolean) Handles spdList.evtButtonClicked
         If prm_intCol <> e_col_no.tyouri_siji_btn OrElse fncOvrGetRowKind(prm_intRow) <> e_kon_row_kind.ryo Then Exit Sub
-        Dim strSiji As String = InputBox("調理指示", pro_strGmnNm, "" & spdList.fncGetTag(prm_intRow, e_col_no.tyouri_siji_btn))
+        pro_srtPrmkey.subSetPrmKey("" & spdList.fncGetTag(prm_intRow, e_col_no.tyouri_siji_btn))
+        pro_clsCom.subShowNextForm(Me, "frmThoriSijiSet", pro_srtPrmkey, False, True, True, True)
+        If pro_srtPrmkey.selected = False Then Exit Sub
+        Dim strSiji As String = "" & pro_srtPrmkey.prm_ary_key(0)
         spdList.subSetTag(prm_intRow, e_col_no.tyouri_siji_btn, strSiji)
         spdList.subSetText(prm_intRow, e_col_no.tyouri_siji_txt, strSiji)
         subOvrSetEditFlg(True)

@@ -147,4 +147,69 @@ Public Class KonAdjTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DraftMenuInstructionButtonOpensTheInstructionScreen()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "献立原案番号 = 2621"
+        db.fncDbExec({"DELETE FROM M_献立原案番号 WHERE " & strKey, "INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES (2621, '指示原案')",
+                      "DELETE FROM M_献立枝番 WHERE 献立枝番 = 2621", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (2621, '指示枝')",
+                      "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = 2621",
+                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, 2621, '', 96, 2621, '指示キャベツ', 'g', 1, 0.5)",
+                      "DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey,
+                      "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数) VALUES (2621, '202404', 2, 2621, 2621, 1, 1)",
+                      "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名, 調理指示) VALUES (2621, '202404', 2, 2621, 2621, 1, 1, 1, '指示野菜炒め', '炒める')",
+                      "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) " &
+                      "VALUES (2621, '202404', 2, 2621, 2621, 1, 1, 1, 96, 2621, '', 1, 1, 40, 40, 1)"})
+        key.kon_gen_no = 2621 : key.kon_day = "202404" : key.time_div = 2 : key.shokusyu_kbn = 2621 : key.eda = "2621" : key.kon_no = 1 : key.kon_kind = clsEnum.e_kon_kind.genan
+
+        Dim strAnswer As String = "煮る"    '調理指示設定画面で設定する文（Nothing は閉じる）
+        Dim intShown As Integer = 0
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            AddHandler tmr.Tick, Sub()
+                                     For Each dlg As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
+                                         If TypeOf dlg Is frmBaseThoriSijiSet Then
+                                             intShown += 1
+                                             If strAnswer Is Nothing Then ScreenTests.fncFind(Of Button)(dlg, "btnEnd").PerformClick() : Continue For
+                                             ScreenTests.fncFind(Of TextBox)(dlg, "txtThourisiji").Text = strAnswer
+                                             ScreenTests.fncFind(Of Button)(dlg, "btnExecute").PerformClick()
+                                         ElseIf dlg.GetType().Name <> "MessageBoxForm" Then
+                                             dlg.Close()  'ほかの入力画面は取り消す
+                                         End If
+                                     Next
+                                 End Sub
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjGen)("frmEditKonAdjGen", key)
+            Try
+                ScreenTests.fncFind(Of TabControl)(frm, "tabMain").SelectedIndex = 2
+                Application.DoEvents()
+                Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+                Dim intRow As Integer = Enumerable.Range(0, 4).First(Function(r) Enumerable.Range(0, lst.Prp_ColCnt).Any(Function(c) lst.fncGetText(r, c) = "炒める"))
+                Dim intCol As Integer = Enumerable.Range(0, lst.Prp_ColCnt).First(Function(c) lst.fncGetText(intRow, c) = "炒める")
+
+                '調理指示タブの指示ボタン列は一覧の見える範囲にあり、マウスで押せる
+                Dim rc As Drawing.Rectangle = spd.GetCellRectangle(0, 0, intRow, intCol + 1)
+                Assert.False(rc.IsEmpty)
+                Assert.InRange(rc.Right, 1, spd.ClientSize.Width - If(spd.VerticalScrollBar.Visible, spd.VerticalScrollBar.Width, 0))
+                GridTests.subClick(spd, intRow, intCol + 1)
+                Assert.Equal(1, intShown)
+                Assert.Equal("煮る", lst.fncGetText(intRow, intCol))
+
+                '閉じたときは元の調理指示のまま
+                strAnswer = Nothing
+                GridTests.subClick(spd, intRow, intCol + 1)
+                Assert.Equal(2, intShown)
+                Assert.Equal("煮る", lst.fncGetText(intRow, intCol))
+
+                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
+                Application.DoEvents()
+                Assert.Equal("煮る", CStr(db.fncGetQueryData("SELECT 調理指示 FROM T_献立基本料理 WHERE " & strKey).Rows(0)(0)))
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
 End Class
