@@ -254,6 +254,10 @@ Namespace FarPoint.Win.Spread
             Dim s As SheetView = ActiveSheet
             Dim rowsFit As Integer = fncFitCount(s.pri_rows, 0, ClientSize.Height - pro_header_h - HorizontalScrollBar.Height)
             Dim colsFit As Integer = fncFitCount(s.pri_cols, s.FrozenColumnCount, ClientSize.Width - pro_header_w - VerticalScrollBar.Width - s.pri_cols.Take(s.FrozenColumnCount).Where(Function(d) d.Visible).Sum(Function(d) CInt(d.Size)))
+            ' 上の二行はバーの場所を引いて数える。全行・全列がバーなしで収まれば（Always でなければ）バーは出ないので、全部が収まる
+            If VerticalScrollBarPolicy <> ScrollBarPolicy.Always AndAlso HorizontalScrollBarPolicy <> ScrollBarPolicy.Always AndAlso fncFitCount(s.pri_rows, 0, ClientSize.Height - pro_header_h) = s.pri_rows.Count AndAlso fncFitCount(s.pri_cols, 0, ClientSize.Width - pro_header_w) = s.pri_cols.Count Then
+                rowsFit = s.pri_rows.Count : colsFit = s.pri_cols.Count - s.FrozenColumnCount
+            End If
             subSetBar(VerticalScrollBar, VerticalScrollBarPolicy, s.pri_rows.Count - rowsFit, rowsFit, s.pri_top)
             subSetBar(HorizontalScrollBar, HorizontalScrollBarPolicy, s.pri_cols.Count - colsFit - s.FrozenColumnCount, colsFit, Math.Max(0, s.pri_left - s.FrozenColumnCount))
         End Sub

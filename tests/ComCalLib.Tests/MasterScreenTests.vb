@@ -175,15 +175,22 @@ Public Class MasterScreenTests
     End Sub
 
     <Fact>
-    Public Sub DayClickedInTheCalendarReachesTheCallback()
+    Public Sub WholeMonthShowsInTheCalendarAndAClickedSaturdayReachesTheCallback()
         Dim key = ComCalHost.modStart.fncInitKey()
         Dim strDay As String = ""
         Dim frm As New frmBaseCalen("201701", Sub(k, d) strDay = d, True)
         frm.subShowForm(New Form, key, False, False)
         Application.DoEvents()
         Try
-            subClickCell(fncSpread(frm.Controls.Find("uscCalender", True)(0)), 2, 3)
-            Assert.StartsWith("201701", strDay)
+            Dim ctl As Control = frm.Controls.Find("uscCalender", True)(0)
+            Dim spd = fncSpread(ctl)
+            ' 最後の週の土曜（右下のセル）までスクロールバーに掛からずに見え、カレンダーは画面に収まる
+            Dim rcView As New Drawing.Rectangle(0, 0, spd.ClientSize.Width - If(spd.VerticalScrollBar.Visible, spd.VerticalScrollBar.Width, 0), spd.ClientSize.Height - If(spd.HorizontalScrollBar.Visible, spd.HorizontalScrollBar.Height, 0))
+            Dim rc As Drawing.Rectangle = spd.GetCellRectangle(0, 0, 4, 6)
+            Assert.True(rc.Height > 0 AndAlso rcView.Contains(rc), rc.ToString & " / " & rcView.ToString)
+            Assert.True(frm.ClientRectangle.Contains(ctl.Bounds))
+            subClickCell(spd, 3, 6)
+            Assert.Equal("20170128", strDay)
         Finally
             frm.Close()
         End Try
