@@ -265,9 +265,9 @@ Dim pri_blnLoadFlg As Boolean = True
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_shokusyu_hatyu, "食種名", prm_strSelectKey, , strWhere, prm_strAllDisp)
             ElseIf cmbKind = clsEnum.e_cmb_kind.Timekbn OrElse cmbKind = clsEnum.e_cmb_kind.time_kbn Then
                 ' Unlike the meal-type kinds, this filter is always applied, so a facility
-                ' number of 0 becomes 施設番号=0.
+                ' number of 0 (or none) becomes 施設番号=0.
                 strWhere = "M_施設時間.施設番号={0}"
-                strWhere = String.Format(strWhere, prm_Key.sisetu)
+                strWhere = String.Format(strWhere, Val(prm_Key.sisetu))
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_timekbn, "時間区分名", prm_strSelectKey, , strWhere, prm_strAllDisp)
             ElseIf cmbKind = clsEnum.e_cmb_kind.Time OrElse cmbKind = clsEnum.e_cmb_kind.time_select Then
                 'コンボボックス初期設定（時間）

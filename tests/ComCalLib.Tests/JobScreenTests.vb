@@ -169,6 +169,28 @@ Public Class JobScreenTests
         Assert.Equal("2250|202008|0|0|2250|1", String.Join("|", key.select_inf).Replace(vbTab, "|"))
     End Sub
 
+    ''' <summary>施設なしの原案キーでも基本献立一覧が開き、時間区分は施設番号 0 の時間（試験データに無し）だけを並べる</summary>
+    <Fact>
+    Public Sub DraftListOpensWithoutASchool()
+        Dim key = fncKey()
+        key.sisetu = Nothing
+        Using tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick, Sub(s, e) fncAnswer()
+            tmr.Start()
+            Call New clsCommon().subShowNextForm(New Form, "frmHListSelGen", key, False, False, True, False)
+        End Using
+        Dim frm = Application.OpenForms.OfType(Of frmHListSelGen)().Single()
+        Try
+            Assert.Empty(pri_msgs)
+            Dim cmb = ScreenTests.fncFind(Of cmbCombobox)(ScreenTests.fncFind(Of uscComCmb)(frm, "uscTimeKbn"), "cmbCom")
+            Assert.Equal({"全ての時間区分"}, cmb.Items.Cast(Of Object).Select(Function(o) cmb.GetItemText(o)))
+            Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
+            Assert.Contains(Enumerable.Range(0, lst.Prp_RowCnt), Function(r) Enumerable.Range(0, lst.Prp_ColCnt).Any(Function(c) lst.fncGetText(r, c) = "原案カレー"))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub DraftListByDateShowsTheDayTheDraftWasSpreadTo()
         Dim key = fncPick(Of frmBaseListSelGenDate)("frmListSelGenDate", fncKey(), "8月 3日")
