@@ -623,9 +623,9 @@ Partial Public Class frmBaseEditKonAdjJsk
                             e_col_no.sanchi_cd, _
                             e_col_no.sanchi_name, _
                             e_col_no.biko, _
-                            e_col_no.zan_dekiagari_kg, _
-                            e_col_no.zan_zansyoku_kg, _
-                            e_col_no.zan_zanshoku_ritu)
+                            e_col_no.deki_jyor_ryo, _
+                            e_col_no.zan_ryo_no, _
+                            e_col_no.zan_ryo_rt)
 
     End Sub
 End Class

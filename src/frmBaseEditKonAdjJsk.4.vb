@@ -443,6 +443,11 @@ Partial Public Class frmBaseEditKonAdjJsk
 
                 ryo_data.tyori_siji = spdList.fncGetTag(prm_row_no, e_col_no.tyouri_siji_btn)
 
+                '残食：出来上がり重量・残食量・残食率
+                ryo_data.zan_dekiagari = spdList.fncGetValue(prm_row_no, e_col_no.deki_jyor_ryo, True)
+                ryo_data.zan_vol = spdList.fncGetValue(prm_row_no, e_col_no.zan_ryo_no, True)
+                ryo_data.zan_ritu = spdList.fncGetValue(prm_row_no, e_col_no.zan_ryo_rt, True)
+
                 intTbkRow = prm_row_no + 1
 
             Else

@@ -327,9 +327,10 @@ Partial Public Class frmBaseEditKonAdjJsk
     Private Sub spdList_evtEditModeOff(ByVal prm_intRow As Integer, ByVal prm_intCol As Integer, ByVal prm_edit_value As Object) Handles spdList.evtEditModeOff
         ''編集されたフラグをセット--------------------------->>>>>
         Select Case prm_intCol
-            ' Name, short name and seibun_more are text columns. They skip both the
-            ' blank-conversion clearing and the edit mark.
-            Case e_col_no_new.name, e_col_no_new.simple_name, e_col_no_new.seibun_more
+            ' Name, short name and seibun_more are text columns, and the leftover is typed on
+            ' the dish row, which has no conversion. They skip both the blank-conversion
+            ' clearing and the edit mark.
+            Case e_col_no_new.name, e_col_no_new.simple_name, e_col_no_new.seibun_more, e_col_no.zan_ryo_no
                 '数値入力以外編集除外
 
             Case Else

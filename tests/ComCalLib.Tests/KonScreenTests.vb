@@ -113,6 +113,51 @@ Public Class KonScreenTests
     End Sub
 
     <Fact>
+    Public Sub ServedMenuKeepsTheLeftoverOfItsDish()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subLoadMenu()
+        '出来上がり重量 10 kg の料理 1 と出来上がり重量のない料理 2（施設 2601）
+        Dim db As New clsDbMain
+        Dim lstSql As New List(Of String) From {"DELETE FROM M_施設 WHERE 施設番号 = 2601", "INSERT INTO M_施設 (施設番号, 施設名) VALUES (2601, '二六小学校')", "DELETE FROM T_献立実績 WHERE 施設番号 = 2601", "DELETE FROM T_献立実績料理 WHERE 施設番号 = 2601", "DELETE FROM T_献立実績食品 WHERE 施設番号 = 2601",
+                      "INSERT INTO T_献立実績 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (2601, 2, 16, 16, '20260410', 2)"}
+        For Each intRyo In {1, 2}
+            lstSql.AddRange({"INSERT INTO T_献立実績料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名, 出来上がり重量) VALUES (2601, 2, 16, 16, '20260410', " & intRyo & ", 1, '二六料理', " & (2 - intRyo) * 10 & ")",
+                             "INSERT INTO T_献立実績食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 使用量1, 料理内表示番号) " &
+                             "VALUES (2601, 2, 16, 16, '20260410', " & intRyo & ", 0, " & intRyo & ", 16, 1601, '', 1, 1, 80, 80, 8, 1)"})
+        Next
+        db.fncDbExec(lstSql.ToArray)
+        key.sisetu = "2601" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16" : key.kon_day = "20260410" : key.kon_kind = clsEnum.e_kon_kind.jisseki
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjJsk)("frmEditKonAdjJsk", key)
+            Try
+                '残食入力タブで、各料理の残食量（出来上がり重量の右）に 2 kg と 3 kg を入れる
+                frm.Controls.Find("tabMain", True).OfType(Of TabControl)().First().SelectedIndex = 3
+                Application.DoEvents()
+                Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
+                Dim intCol As Integer = Enumerable.Range(0, 80).First(Function(c) lst.fncGetText(1, c) = "10.00") + 1
+                For Each intRow In {1, 3}
+                    lst.subSetActiveCell(intRow, intCol)
+                    lst.subSetCellEditing(True)
+                    spd.EditingControl.Text = CStr(intRow \ 2 + 2)
+                    lst.subSetCellEditing(False)
+                Next
+                Assert.Equal("2.00|20.0|0.00|0.0", String.Join("|", {lst.fncGetText(1, intCol), lst.fncGetText(1, intCol + 1), lst.fncGetText(3, intCol), lst.fncGetText(3, intCol + 1)}))
+
+                '保存すると、出来上がり重量 10 kg はそのままに残食量と残食率が入る
+                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
+                Application.DoEvents()
+                Dim dt = db.fncGetQueryData("SELECT 出来上がり重量, 残食量, 残食率 FROM T_献立実績料理 WHERE 施設番号 = 2601 ORDER BY 料理番号")
+                Assert.Equal("10|2|20;0|0|0", String.Join(";", From r As DataRow In dt.Rows Select String.Join("|", r.ItemArray.Select(Function(v) CDec(v).ToString("0.##")))))
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PlannedMenuSumsTheNutrientsInTheMonthlyPlan()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         subLoadMenu()
