@@ -176,12 +176,12 @@ Public Class frmBaseEditKonAdjOrg
                                   e_alm_hzn.center, e_alm_vcl.center, 0, "", False, 0, False)
                     Exit Sub
                 Case e_col_no.netusonn
-                    .subSetInfCheck(-1, -1, e_spd_inf_act.column_add, "熱" & vbTab & "損耗", 40, False, True, Nothing, _
+                    .subSetInfCheck(-1, -1, e_spd_inf_act.column_add, "熱" & vbTab & "損耗", 25, False, True, Nothing, _
                                     e_alm_hzn.center, e_alm_vcl.center, 0, "", False, 0, False, Nothing, False)
                     Exit Sub
                 Case e_col_no.no : strHead = "No" : intWidth = 30
                 Case e_col_no.ryo_no : strHead = "料理" & vbTab & "番号" : intWidth = 40
-                Case e_col_no.name : strHead = "料理名・食品名" : intWidth = 240 : blnLock = False
+                Case e_col_no.name : strHead = "料理名・食品名" : intWidth = 160 : blnLock = False
                 Case e_col_no.haiki : strHead = "廃棄" & vbTab & "率" : intWidth = 45 : intDeci = 0
                 Case e_col_no.h_bun1_start To e_col_no.cut_cd - 1
                     Dim intGrp As Integer = (prm_col - e_col_no.h_bun1_start) \ (5 + pro_JskUseColCnt)
@@ -200,7 +200,7 @@ Public Class frmBaseEditKonAdjOrg
                 Case e_col_no.gyo_name : strHead = "業者名" : intWidth = 120
                 Case e_col_no.tanka : strHead = "単価" : intWidth = 80 : intDeci = 2 : blnLock = False
                 Case e_col_no.tanka_tani : strHead = "単価" & vbTab & "単位" : intWidth = 50
-                Case e_col_no.tyouri_siji_txt : strHead = "調理指示" : intWidth = 180
+                Case e_col_no.tyouri_siji_txt : strHead = "調理指示" : intWidth = 260
                 Case e_col_no.deki_jyor_ryo : strHead = "出来上がり" & vbTab & "重量" : intDeci = 2 : intWidth = 80
                 Case e_col_no.zan_ryo_no, e_col_no.zan_dekiagari_kg : strHead = "残食量" : intDeci = 2 : intWidth = 70 : blnLock = False
                 Case e_col_no.zan_ryo_rt, e_col_no.zan_zanshoku_ritu : strHead = "残食率" : intDeci = 1 : intWidth = 60

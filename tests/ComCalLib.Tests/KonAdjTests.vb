@@ -182,12 +182,15 @@ Public Class KonAdjTests
             tmr.Start()
             Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjGen)("frmEditKonAdjGen", key)
             Try
-                ScreenTests.fncFind(Of TabControl)(frm, "tabMain").SelectedIndex = 2
-                Application.DoEvents()
                 Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
                 Dim spd = ScreenTests.fncFind(Of FpSpread)(lst, "spdList")
                 Dim intRow As Integer = Enumerable.Range(0, 4).First(Function(r) Enumerable.Range(0, lst.Prp_ColCnt).Any(Function(c) lst.fncGetText(r, c) = "炒める"))
                 Dim intCol As Integer = Enumerable.Range(0, lst.Prp_ColCnt).First(Function(c) lst.fncGetText(intRow, c) = "炒める")
+                '献立原案作成タブの列（すべて固定列）も最後の単価単位まで一覧の見える範囲にある
+                Dim intLast As Integer = Enumerable.Range(0, spd.ActiveSheet.ColumnCount).Last(Function(c) spd.ActiveSheet.Columns(c).Visible)
+                Assert.InRange(spd.GetCellRectangle(0, 0, intRow, intLast).Right, 1, spd.ClientSize.Width - If(spd.VerticalScrollBar.Visible, spd.VerticalScrollBar.Width, 0))
+                ScreenTests.fncFind(Of TabControl)(frm, "tabMain").SelectedIndex = 2
+                Application.DoEvents()
 
                 '調理指示タブの指示ボタン列は一覧の見える範囲にあり、マウスで押せる
                 Dim rc As Drawing.Rectangle = spd.GetCellRectangle(0, 0, intRow, intCol + 1)
