@@ -140,3 +140,16 @@ INSERT INTO M_入所者区分 (入所者区分, 入所者区分名, 入所者区
 SELECT 1, '入所者区分1', '区分1', 0 UNION ALL SELECT 2, '入所者区分2', '区分2', 0 UNION ALL SELECT 3, '入所者区分3', '区分3', 0
 UNION ALL SELECT 4, '入所者区分4', '区分4', 0 UNION ALL SELECT 5, '入所者区分5', '区分5', 0
 GO
+-- M_時間区分: the meal times of clsEnum.e_time_kbn (1 朝食, 2 おやつ10時, 3 昼食, 4 おやつ15時, 5 夕食) and e_kon_time_code (6 軽食,
+-- 7 その他), the seven places of a resident's 給食時間; 略称 is the label the resident reports print for each place.
+INSERT INTO M_時間区分 (時間区分, 時間区分略称, 時間区分名, 時間区分名正式)
+SELECT 1, '朝', '朝食', '朝食' UNION ALL SELECT 2, '10', 'おやつ10時', 'おやつ10時' UNION ALL SELECT 3, '昼', '昼食', '昼食'
+UNION ALL SELECT 4, '３', 'おやつ15時', 'おやつ15時' UNION ALL SELECT 5, '夕', '夕食', '夕食' UNION ALL SELECT 6, '軽', '軽食', '軽食'
+UNION ALL SELECT 7, '他', 'その他', 'その他'
+GO
+-- M_個人処理区分: the codes of clsEnum.e_kojin_syori_kbn the reports compare (clsHPrintHaishoku, clsHPrintKasanShuukei, ...);
+-- 処理種別 as e_kojin_syori_kind (1 入所, 2 退所, 3 状況変更, 4 スポット), 給食フラグ 0 for the codes that stop the meal.
+INSERT INTO M_個人処理区分 (個人処理区分, 処理名, 処理種別, 給食フラグ)
+SELECT 1, '入所', 1, 1 UNION ALL SELECT 2, '給食継続', 3, 1 UNION ALL SELECT 11, '退所', 2, 0 UNION ALL SELECT 12, '食止め', 3, 0
+UNION ALL SELECT 20, 'スポット', 4, 1 UNION ALL SELECT 31, '欠食', 4, 0 UNION ALL SELECT 32, '外泊止め', 3, 0 UNION ALL SELECT 33, '禁食', 3, 0
+GO

@@ -57,6 +57,7 @@ Public Class FacilityJobReportTests
     <Theory>
     <InlineData("clsHPrintChouriShiji_2", "p_hChouriShiji_2", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;False", "12|3|0|0|0|15;　試験米|80|ｇ|1200|")>
     <InlineData("clsHPrintHaishoku", "p_hHaishokuList", "2201;試験施設A;0;基本;20220110;20220110;1,2,3,5", "配食数|2|")>
+    <InlineData("clsHPrintHaishoku", "p_hHaishokuList", "2701;試験施設27;0;基本;20270104;20270104;1", "!試験常食|1|1")>
     <InlineData("clsHPrintHaizen", "p_hHaizenList", "2201;試験施設A;0;基本;20220110;20220110;1,2,3,5;22;1;excel_out", "!試験棟|101号|試験一郎|試験常食|")>
     <InlineData("clsHPrintKasanShuukei", "p_hKasanHikasanKei", "2201;試験施設A;20220101;20220131;22;1;2201,2202;False;excel_out", "試験一郎|ID2201|試験棟|101号|")>
     <InlineData("clsHPrintKondate", "p_hKondate", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;yotei;予定;False", "【ごはん】|【卵焼き】;　試験米|80|　試験卵|50")>

@@ -150,6 +150,18 @@ Public Class MasterScreenTests
     End Sub
 
     <Fact>
+    Public Sub OutputNutrientsOfTheMonthlyMenuAreAsManyAsItsFourPlaces()
+        Dim key = ComCalHost.modStart.fncInitKey()
+        key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_GekkanKondate
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditEiyo)("frmEditEiyo", key)
+        Try
+            Assert.Equal("選択可能項目数： 4", ScreenTests.fncFind(Of lblLabel)(frm, "lblSelMaxSu").Text)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PasswordButtonOfUserManagementSetsANewPassword()
         Dim key = ComCalHost.modStart.fncInitKey()
         Dim frm = ScreenTests.fncOpen(Of frmBaseEditUserKanri)("frmEditUserKanri", key)
