@@ -56,8 +56,7 @@ Public Class KonAdjTests
                 lst.subSetCellEditing(True)
                 spd.EditingControl.Text = "45.5"
                 lst.subSetCellEditing(False)
-                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
-                Application.DoEvents()
+                StartTests.subToolClick(frm, "140")
 
                 '予定献立は作業場所のテーブルに書かれ、ホストの保存画面（frmEditKonSave）に渡される
                 Assert.Equal(45.5D, CDec(db.fncGetQueryData("SELECT 一人分量g1 FROM " & clsShard.pub_strWkPlace & "T_献立予定食品 WHERE " & strKey).Rows(0)(0)))
@@ -103,8 +102,7 @@ Public Class KonAdjTests
                 lst.subSetCellEditing(True)
                 spd.EditingControl.Text = "9.5"
                 lst.subSetCellEditing(False)
-                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
-                Application.DoEvents()
+                StartTests.subToolClick(frm, "140")
 
                 Assert.Equal({"保存します。よろしいですか？"}, pri_msgs)
                 Assert.Equal(9.5D, CDec(db.fncGetQueryData("SELECT 使用量1 FROM T_献立実績食品 WHERE " & strKey).Rows(0)(0)))
@@ -116,19 +114,7 @@ Public Class KonAdjTests
 
     <Fact>
     Public Sub DraftMenuShowsADraftDishFromTheDatabase()
-        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
-        Dim db As New clsDbMain
-        Const strKey As String = "献立原案番号 = 963"
-        db.fncDbExec({"DELETE FROM M_献立原案番号 WHERE " & strKey, "INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES (963, '試験原案')",
-                      "DELETE FROM M_献立枝番 WHERE 献立枝番 = 963", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (963, '原案枝')",
-                      "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = 963",
-                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, 963, '', 96, 963, '原案れんこん', 'g', 1, 0.5)",
-                      "DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey,
-                      "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数) VALUES (963, '202404', 2, 963, 963, 1, 1)",
-                      "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名) VALUES (963, '202404', 2, 963, 963, 1, 1, 1, '原案きんぴら')",
-                      "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) " &
-                      "VALUES (963, '202404', 2, 963, 963, 1, 1, 1, 96, 963, '', 1, 1, 25, 25, 1)"})
-        key.kon_gen_no = 963 : key.kon_day = "202404" : key.time_div = 2 : key.shokusyu_kbn = 963 : key.eda = "963" : key.kon_no = 1 : key.kon_kind = clsEnum.e_kon_kind.genan
+        Dim key As clsShard.srtPrmKey = fncLoadDraft(963, "原案きんぴら", "", "原案れんこん", 25)
 
         Using tmr As New Timer With {.Interval = 300}
             AddHandler tmr.Tick, AddressOf subAnswer
@@ -149,19 +135,9 @@ Public Class KonAdjTests
 
     <Fact>
     Public Sub DraftMenuInstructionButtonOpensTheInstructionScreen()
-        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim key As clsShard.srtPrmKey = fncLoadDraft(2621, "指示野菜炒め", "炒める", "指示キャベツ", 40)
         Dim db As New clsDbMain
         Const strKey As String = "献立原案番号 = 2621"
-        db.fncDbExec({"DELETE FROM M_献立原案番号 WHERE " & strKey, "INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES (2621, '指示原案')",
-                      "DELETE FROM M_献立枝番 WHERE 献立枝番 = 2621", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (2621, '指示枝')",
-                      "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = 2621",
-                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, 2621, '', 96, 2621, '指示キャベツ', 'g', 1, 0.5)",
-                      "DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey,
-                      "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数) VALUES (2621, '202404', 2, 2621, 2621, 1, 1)",
-                      "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名, 調理指示) VALUES (2621, '202404', 2, 2621, 2621, 1, 1, 1, '指示野菜炒め', '炒める')",
-                      "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) " &
-                      "VALUES (2621, '202404', 2, 2621, 2621, 1, 1, 1, 96, 2621, '', 1, 1, 40, 40, 1)"})
-        key.kon_gen_no = 2621 : key.kon_day = "202404" : key.time_div = 2 : key.shokusyu_kbn = 2621 : key.eda = "2621" : key.kon_no = 1 : key.kon_kind = clsEnum.e_kon_kind.genan
 
         Dim strAnswer As String = "煮る"    '調理指示設定画面で設定する文（Nothing は閉じる）
         Dim intShown As Integer = 0
@@ -206,13 +182,29 @@ Public Class KonAdjTests
                 Assert.Equal(2, intShown)
                 Assert.Equal("煮る", lst.fncGetText(intRow, intCol))
 
-                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
-                Application.DoEvents()
+                StartTests.subToolClick(frm, "140")
                 Assert.Equal("煮る", CStr(db.fncGetQueryData("SELECT 調理指示 FROM T_献立基本料理 WHERE " & strKey).Rows(0)(0)))
             Finally
                 frm.Close()
             End Try
         End Using
     End Sub
+
+    ''' <summary>原案 prm_intNo（2024年4月の昼、食種・枝番も同じ番号）に料理 1 品（調理指示つき）と食品 1 つを入れ、原案画面のキーを返す</summary>
+    Private Shared Function fncLoadDraft(ByVal prm_intNo As Integer, ByVal prm_strRyo As String, ByVal prm_strSiji As String, ByVal prm_strShn As String, ByVal prm_intHitori As Integer) As clsShard.srtPrmKey
+        Dim strKey As String = "献立原案番号 = " & prm_intNo
+        Call New clsDbMain().fncDbExec({"DELETE FROM M_献立原案番号 WHERE " & strKey, "INSERT INTO M_献立原案番号 (献立原案番号, 献立原案名) VALUES ({0}, '試験原案')",
+                      "DELETE FROM M_献立枝番 WHERE 献立枝番 = {0}", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES ({0}, '原案枝')",
+                      "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = {0}",
+                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, {0}, '', 96, {0}, '" & prm_strShn & "', 'g', 1, 0.5)",
+                      "DELETE FROM T_献立基本 WHERE " & strKey, "DELETE FROM T_献立基本料理 WHERE " & strKey, "DELETE FROM T_献立基本食品 WHERE " & strKey,
+                      "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数) VALUES ({0}, '202404', 2, {0}, {0}, 1, 1)",
+                      "INSERT INTO T_献立基本料理 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 明細数, 料理名, 調理指示) VALUES ({0}, '202404', 2, {0}, {0}, 1, 1, 1, '" & prm_strRyo & "', '" & prm_strSiji & "')",
+                      "INSERT INTO T_献立基本食品 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理番号, 連番, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 料理内表示番号) " &
+                      "VALUES ({0}, '202404', 2, {0}, {0}, 1, 1, 1, 96, {0}, '', 1, 1, {1}, {1}, 1)"}.Select(Function(q) String.Format(q, prm_intNo, prm_intHitori)).ToArray())
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        key.kon_gen_no = prm_intNo : key.kon_day = "202404" : key.time_div = 2 : key.shokusyu_kbn = prm_intNo : key.eda = CStr(prm_intNo) : key.kon_no = 1 : key.kon_kind = clsEnum.e_kon_kind.genan
+        Return key
+    End Function
 
 End Class

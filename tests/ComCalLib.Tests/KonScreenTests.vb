@@ -103,8 +103,7 @@ Public Class KonScreenTests
                 lst.subSetCellEditing(True)
                 spd.EditingControl.Text = "8500"
                 lst.subSetCellEditing(False)
-                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
-                Application.DoEvents()
+                StartTests.subToolClick(frm, "140")
                 Assert.Equal(8500D, CDec(New clsDbMain().fncGetQueryData("SELECT 使用量1 FROM T_献立実績食品 WHERE 施設番号 = 1601").Rows(0)(0)))
             Finally
                 frm.Close()
@@ -147,8 +146,7 @@ Public Class KonScreenTests
                 Assert.Equal("2.00|20.0|0.00|0.0", String.Join("|", {lst.fncGetText(1, intCol), lst.fncGetText(1, intCol + 1), lst.fncGetText(3, intCol), lst.fncGetText(3, intCol + 1)}))
 
                 '保存すると、出来上がり重量 10 kg はそのままに残食量と残食率が入る
-                frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = "140").PerformClick()
-                Application.DoEvents()
+                StartTests.subToolClick(frm, "140")
                 Dim dt = db.fncGetQueryData("SELECT 出来上がり重量, 残食量, 残食率 FROM T_献立実績料理 WHERE 施設番号 = 2601 ORDER BY 料理番号")
                 Assert.Equal("10|2|20;0|0|0", String.Join(";", From r As DataRow In dt.Rows Select String.Join("|", r.ItemArray.Select(Function(v) CDec(v).ToString("0.##")))))
             Finally

@@ -95,7 +95,7 @@ Public Class StartTests
     End Sub
 
     ''' <summary>画面のツールバーのボタン（Tag）を押す</summary>
-    Private Shared Sub subToolClick(ByVal prm_frm As Form, ByVal prm_strTag As String)
+    Friend Shared Sub subToolClick(ByVal prm_frm As Form, ByVal prm_strTag As String)
         prm_frm.Controls.Find("tlsToolStrip", True).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) CStr(i.Tag) = prm_strTag).PerformClick()
         Application.DoEvents()
     End Sub
