@@ -17,13 +17,13 @@ Public Class DataSaveTests
     ''' </summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
         Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
-            ElseIf frm.GetType().Name = "DialogForm" AndAlso frm.Visible Then
-                CType(GetType(FileDialog).GetField("fileNameComboBox", flg).GetValue(pri_dlg), ComboBox).Text = pri_strFile
-                CType(GetType(FileDialog).GetField("openSaveButton", flg).GetValue(pri_dlg), Button).PerformClick()
-            End If
-        Next
+        ScreenTests.subAnswerAll(pri_msgs,
+            Sub(frm)
+                If frm.GetType().Name = "DialogForm" AndAlso frm.Visible Then
+                    CType(GetType(FileDialog).GetField("fileNameComboBox", flg).GetValue(pri_dlg), ComboBox).Text = pri_strFile
+                    CType(GetType(FileDialog).GetField("openSaveButton", flg).GetValue(pri_dlg), Button).PerformClick()
+                End If
+            End Sub)
     End Sub
 
     ''' <summary>ボタンを押す（その間に出るメッセージ・ダイアログには subAnswer で答える）</summary>

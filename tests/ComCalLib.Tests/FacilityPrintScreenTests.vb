@@ -13,19 +13,19 @@ Public Class FacilityPrintScreenTests
     ''' <summary>メッセージには先頭のボタンで答え、献立一覧は開いた種別（1 予定、2 実績）と施設を読んで閉じ、個人一覧では試験花子を選ぶ</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
         Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
-            ElseIf TypeOf frm Is frmBaseListSelKon AndAlso frm.Visible Then
-                pri_msgs.Add("LIST:" & ScreenTests.fncFind(Of uscComRadioGrp)(frm, "uscKonKind").Prp_rdoSelectedIdx & ":" & ScreenTests.fncFind(Of uscComCmb)(frm, "uscSisetuCmb").Prp_SelectedValue)
-                frm.Close()
-            ElseIf TypeOf frm Is frmHListSelKojin AndAlso frm.Visible AndAlso frm.Enabled Then
-                '個人一覧では「試験花子」の行を左クリックする
-                Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
-                Dim spd = ScreenTests.fncFind(Of FarPoint.Win.Spread.FpSpread)(lst, "spdList")
-                Dim rc = spd.GetCellRectangle(0, 0, Enumerable.Range(0, lst.Prp_RowCnt).First(Function(r) lst.fncGetText(r, 2) = "試験花子"), 2)
-                GetType(Control).GetMethod("OnMouseDown", flg).Invoke(spd, {New MouseEventArgs(MouseButtons.Left, 1, rc.X + 3, rc.Y + 3, 0)})
-            End If
-        Next
+        ScreenTests.subAnswerAll(pri_msgs,
+            Sub(frm)
+                If TypeOf frm Is frmBaseListSelKon AndAlso frm.Visible Then
+                    pri_msgs.Add("LIST:" & ScreenTests.fncFind(Of uscComRadioGrp)(frm, "uscKonKind").Prp_rdoSelectedIdx & ":" & ScreenTests.fncFind(Of uscComCmb)(frm, "uscSisetuCmb").Prp_SelectedValue)
+                    frm.Close()
+                ElseIf TypeOf frm Is frmHListSelKojin AndAlso frm.Visible AndAlso frm.Enabled Then
+                    '個人一覧では「試験花子」の行を左クリックする
+                    Dim lst = ScreenTests.fncFind(Of uscComList)(frm, "spdList")
+                    Dim spd = ScreenTests.fncFind(Of FarPoint.Win.Spread.FpSpread)(lst, "spdList")
+                    Dim rc = spd.GetCellRectangle(0, 0, Enumerable.Range(0, lst.Prp_RowCnt).First(Function(r) lst.fncGetText(r, 2) = "試験花子"), 2)
+                    GetType(Control).GetMethod("OnMouseDown", flg).Invoke(spd, {New MouseEventArgs(MouseButtons.Left, 1, rc.X + 3, rc.Y + 3, 0)})
+                End If
+            End Sub)
     End Sub
 
     ''' <summary>施設版で画面を名前で開き（frmH* はホストと同じく名前を変えずに）、試験を行って閉じる</summary>

@@ -11,10 +11,7 @@ Public Class HostEntryTests
 
     ''' <summary>メッセージを読み、先頭のボタン（はい）で答える</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
-            End If
-        Next
+        ScreenTests.subAnswerAll(pri_msgs)
     End Sub
 
     ''' <summary>メッセージに答えながら処理を呼ぶ</summary>

@@ -12,12 +12,7 @@ Public Class KonAdjTests
 
     ''' <summary>開いたメッセージには先頭のボタン（はい／OK）で答える</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
-            ElseIf TypeOf frm Is ComCalHost.frmEditKonSave AndAlso frm.Visible Then
-                frm.Close()  'ホストの保存画面は保存せずに閉じる
-            End If
-        Next
+        ScreenTests.subAnswerAll(pri_msgs, Sub(frm) If TypeOf frm Is ComCalHost.frmEditKonSave AndAlso frm.Visible Then frm.Close()) 'ホストの保存画面は保存せずに閉じる
     End Sub
 
     <Fact>

@@ -12,15 +12,15 @@ Public Class KonScreenTests
 
     ''' <summary>メッセージには先頭のボタンで答え、プレビューはセルを読んで閉じる</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
-            ElseIf TypeOf frm Is frmBasePreview AndAlso frm.Visible Then
-                For Each grd In fncAll(frm).OfType(Of DataGridView)()
-                    pri_msgs.AddRange(From r As DataGridViewRow In grd.Rows Select String.Join("|", From c As DataGridViewCell In r.Cells Select CStr(c.Value)))
-                Next
-                frm.Close()
-            End If
-        Next
+        ScreenTests.subAnswerAll(pri_msgs,
+            Sub(frm)
+                If TypeOf frm Is frmBasePreview AndAlso frm.Visible Then
+                    For Each grd In fncAll(frm).OfType(Of DataGridView)()
+                        pri_msgs.AddRange(From r As DataGridViewRow In grd.Rows Select String.Join("|", From c As DataGridViewCell In r.Cells Select CStr(c.Value)))
+                    Next
+                    frm.Close()
+                End If
+            End Sub)
     End Sub
 
     Private Shared Function fncAll(ByVal prm_ctl As Control) As IEnumerable(Of Control)

@@ -12,10 +12,7 @@ Public Class PrintScreenTests
 
     ''' <summary>メッセージは本文を読んで先頭のボタンで答える</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
-            End If
-        Next
+        ScreenTests.subAnswerAll(pri_msgs)
     End Sub
 
     ''' <summary>試験データを入れ（prm_strSql があればその後に流し）、画面を名前で開き、メッセージに答えながら prm_sub を行う</summary>

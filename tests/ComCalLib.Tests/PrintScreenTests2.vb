@@ -12,10 +12,7 @@ Public Class PrintScreenTests2
 
     ''' <summary>メッセージには先頭のボタンで答える</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
-            End If
-        Next
+        ScreenTests.subAnswerAll(pri_msgs)
     End Sub
 
     Private Shared Function fncAll(ByVal prm_ctl As Control) As IEnumerable(Of Control)

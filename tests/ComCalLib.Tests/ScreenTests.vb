@@ -35,6 +35,15 @@ Public Class ScreenTests
         Return True
     End Function
 
+    ''' <summary>
+    ''' 開いている画面のうち、見えているメッセージには先頭のボタンで答えて本文を prm_msgs に残し、ほかの画面には prm_other を行う
+    ''' </summary>
+    Friend Shared Sub subAnswerAll(ByVal prm_msgs As List(Of String), Optional ByVal prm_other As Action(Of Form) = Nothing)
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not fncAnswerMsg(frm, prm_msgs) Then prm_other?.Invoke(frm)
+        Next
+    End Sub
+
     <Fact>
     Public Sub MasterListShowsTheRowsOfTheDatabase()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()

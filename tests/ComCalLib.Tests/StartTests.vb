@@ -13,12 +13,7 @@ Public Class StartTests
 
     ''' <summary>開いたメッセージには先頭のボタン（OK／はい）で答え、それ以外の開いた画面には pri_act を行う</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If ScreenTests.fncAnswerMsg(frm, pri_msgs) Then
-            ElseIf frm.Visible Then
-                pri_act?.Invoke(frm)
-            End If
-        Next
+        ScreenTests.subAnswerAll(pri_msgs, Sub(frm) If frm.Visible Then pri_act?.Invoke(frm))
     End Sub
 
     ''' <summary>ボタンを利用者のクリックと同じ道（ウィンドウのメッセージ：左ボタンの押し・離し）で押す</summary>
