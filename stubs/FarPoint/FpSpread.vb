@@ -277,7 +277,8 @@ Namespace FarPoint.Win.Spread
             prm_max = Math.Max(0, prm_max)
             prm_bar.Visible = prm_policy = ScrollBarPolicy.Always OrElse (prm_policy = ScrollBarPolicy.AsNeeded AndAlso prm_max > 0)
             prm_bar.pri_bar.LargeChange = Math.Max(1, prm_page)
-            prm_bar.pri_bar.Maximum = prm_max + prm_bar.pri_bar.LargeChange - 1
+            ' LargeChange は読み返すと元の Maximum で頭打ちになるので、頁の大きさから上限を出す
+            prm_bar.pri_bar.Maximum = prm_max + Math.Max(1, prm_page) - 1
             prm_bar.pri_bar.Value = Math.Max(0, Math.Min(prm_max, prm_value))
         End Sub
 

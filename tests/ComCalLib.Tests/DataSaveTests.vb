@@ -78,6 +78,36 @@ Public Class DataSaveTests
         Assert.Equal(1, db.fncGetQueryData("SELECT * FROM M_アレルギー項目 WHERE 表示フラグ = 1 AND アレルギー項目コード = " & clsShard.pub_AlrFukusuCd).Rows.Count)
     End Sub
 
+    ''' <summary>献立保存の献立一覧：料理 10 品の献立（学校 3150、2032年6月1日）の一覧は、横のバーの右矢印で 料理10 まで送れる</summary>
+    <Fact>
+    Public Sub MenuListOfTheSaveScreenScrollsWithItsBarToTheTenthDish()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        Dim strSeen As String = ""
+        Dim frm = ScreenTests.fncOpen(Of frmBaseDkSaveKon)("frmDkSaveKon", key)
+        Try
+            ScreenTests.fncFind(Of uscComCmb)(frm, "uscSisetuCmb").Prp_SelectedValue = 3150
+            Using tmr As New Timer With {.Interval = 200}
+                AddHandler tmr.Tick, Sub()
+                                         Dim frmList = Application.OpenForms.OfType(Of frmBaseListSelKon)().FirstOrDefault(Function(f) f.Visible)
+                                         If frmList Is Nothing Then Exit Sub
+                                         tmr.Stop()
+                                         Dim lst = ScreenTests.fncFind(Of uscComList)(frmList, "spdList")
+                                         Dim spd = ScreenTests.fncFind(Of FarPoint.Win.Spread.FpSpread)(lst, "spdList")
+                                         GridTests.subClickBarRight(spd, 10)
+                                         ' 料理10 は 14 列目
+                                         strSeen = lst.fncGetText(0, 14) & ":" & GridTests.fncColShown(spd, 14)
+                                         frmList.Close()
+                                     End Sub
+                tmr.Start()
+                ScreenTests.fncFind(Of Button)(ScreenTests.fncFind(Of Control)(frm, "uscDateFrom"), "btnList").PerformClick()
+            End Using
+        Finally
+            frm.Close()
+        End Try
+        Assert.Equal("試験料理10:True", strSeen)
+    End Sub
+
     ''' <summary>食品の再利用は作業テーブルを通る（全ての食品を保存し、消した食品が戻る）</summary>
     <Fact>
     Public Sub SavedFoodFileBringsADeletedFoodBack()

@@ -29,6 +29,22 @@ Public Class GridTests
         If Not prm_spd.IsDisposed Then subSend(prm_spd, WM_LBUTTONUP, 0, lp)
     End Sub
 
+    ''' <summary>横のスクロールバーの右矢印を prm_intCnt 回クリックする</summary>
+    Friend Shared Sub subClickBarRight(ByVal prm_spd As FpSpread, ByVal prm_intCnt As Integer)
+        Dim bar As Control = prm_spd.HorizontalScrollBar.Controls(0)
+        Dim lp As Integer = ((bar.Height \ 2) << 16) Or (bar.Width - 5)
+        For i As Integer = 1 To prm_intCnt
+            subSend(bar, WM_LBUTTONDOWN, 1, lp)
+            subSend(bar, WM_LBUTTONUP, 0, lp)
+        Next
+    End Sub
+
+    ''' <summary>列 prm_intCol の全体がグリッドの（縦のバーを除く）幅の中に見えているか</summary>
+    Friend Shared Function fncColShown(ByVal prm_spd As FpSpread, ByVal prm_intCol As Integer) As Boolean
+        Dim rc As Rectangle = prm_spd.GetCellRectangle(0, 0, prm_spd.GetViewportTopRow(0), prm_intCol)
+        Return Not rc.IsEmpty AndAlso rc.Right <= prm_spd.ClientSize.Width - If(prm_spd.VerticalScrollBar.Visible, prm_spd.VerticalScrollBar.Width, 0)
+    End Function
+
     ''' <summary>編集できる文字列列 2 列・3 行の一覧を載せたフォーム</summary>
     Private Shared Function fncEditList(ByRef prm_frm As Form) As uscComList
         prm_frm = New Form With {.Size = New Size(400, 300)}

@@ -172,6 +172,30 @@ Public Class ShnRyoScreenTests
         Assert.Equal("2kg", New clsDbMain().fncGetQueryData("SELECT 規格 FROM M_食品 WHERE 食品群 = 21 AND 食品コード = 1").Rows(0)(0))
     End Sub
 
+    ''' <summary>食品一括設定：群 21 を読み込んだすぐ後から、横のバーの右矢印で最後の列まで送れる</summary>
+    <Fact>
+    Public Sub BulkFoodSettingsScrollWithTheBarToTheLastColumnRightAfterReading()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subFoods()
+        Call New clsDbMain().fncDbExec({"DELETE FROM M_アレルギー項目 WHERE アレルギー項目コード > 50"})
+        Dim msgs As New List(Of String)
+        Dim tmr = fncMsgTimer(msgs)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditShnIkkatsu)("frmEditShnIkkatsu", key)
+        Try
+            ScreenTests.fncFind(Of uscShnCode)(frm, "uscShnCode").Prp_uscGunValue = 21
+            ScreenTests.fncFind(Of Button)(frm, "btnRead").PerformClick()
+            Application.DoEvents()
+            Dim spd = ScreenTests.fncFind(Of FpSpread)(fncList(frm), "spdList")
+            Dim intLast As Integer = Enumerable.Range(0, spd.ActiveSheet.ColumnCount).Last(Function(c) spd.ActiveSheet.GetColumnVisible(c))
+            GridTests.subClickBarRight(spd, 40)
+            Assert.True(GridTests.fncColShown(spd, intLast))
+        Finally
+            frm.Close()
+            tmr.Dispose()
+        End Try
+        Assert.Equal("", String.Join(vbLf, msgs))
+    End Sub
+
     <Fact>
     Public Sub DishMoveMovesADishAndAClickShowsItsFoods()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
