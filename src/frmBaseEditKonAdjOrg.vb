@@ -316,8 +316,8 @@ Public Class frmBaseEditKonAdjOrg
             End With
             If Not prm_keep_pos Then spdList.subSetLeftCol(0)
             subOvrTglClickSub(prm_Index)
-            '栄養価タブの合計行は一覧のすぐ下に置く
-            If tabMain.SelectedTab Is tabPageEiyoka Then spdListTotal.Top = spdList.Bottom - tabMain.Top - tabPageEiyoka.Top
+            '栄養価タブの合計行は一覧のすぐ下、固定列の右（一人分量の列）から一覧の右端までに置く
+            If tabMain.SelectedTab Is tabPageEiyoka Then spdListTotal.SetBounds(spdList.Left - tabMain.Left - tabPageEiyoka.Left + spdList.fncGetFrozenWidth, spdList.Bottom - tabMain.Top - tabPageEiyoka.Top, spdList.Width - spdList.fncGetFrozenWidth, spdListTotal.Height)
             If prm_focus AndAlso spdList.Visible Then spdList.Focus()
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, Reflection.MethodBase.GetCurrentMethod.Name)

@@ -429,6 +429,8 @@ Public Class frmBaseEditKonAdjYti
             '栄養価列数取得
             pro_EiyokaCnt = pro_clsKonEditOrg.fncAddColEiyoka(False, False)
 
+            '料理名までを固定する(栄養価タブの合計行はその右から一覧と同じ列を並べる)
+            Call spdList.subSetFrozonCol(e_col_no.kozuke)
             Call spdListTotal.subSetFrozonCol(0)
 
             ' Data is read only after all grids and columns are defined.

@@ -763,6 +763,17 @@ Partial Public Class uscComList
         Return CInt(Math.Ceiling(sngHeight))
     End Function
 
+    ''' <summary>表示中の固定列の幅の合計</summary>
+    Public Function fncGetFrozenWidth() As Integer
+        Dim sngWidth As Single = 0
+        With spdList_Sheet1
+            For i As Integer = 0 To .FrozenColumnCount - 1
+                If .Columns(i).Visible Then sngWidth += .Columns(i).Width
+            Next
+        End With
+        Return CInt(sngWidth)
+    End Function
+
     Public Function fncGetRowVisible(ByVal prm_intRow As Integer) As Boolean
         Return prm_intRow < spdList_Sheet1.RowCount AndAlso spdList_Sheet1.GetRowVisible(prm_intRow)
     End Function

@@ -226,6 +226,47 @@ Public Class KonScreenTests
     End Sub
 
     <Fact>
+    Public Sub NutrientTotalsStandUnderTheirHeadings()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        subLoadMenu()
+        Dim db As New clsDbMain
+        '栄養価列（101）に月報の 13 栄養価（先頭がエネルギー）：一覧は横に送れる
+        db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 = 101",
+                      "INSERT INTO M_出力栄養価設定 (画面帳票番号, デフォルト区分, 出力栄養価番号, 表示順序) SELECT 101, デフォルト区分, 出力栄養価番号, 表示順序 FROM M_出力栄養価設定 WHERE 画面帳票番号 = 546"})
+        key.kon_gen_no = 16 : key.kon_no = 5 : key.sisetu = "1601" : key.time_div = 2 : key.shokusyu_kbn = 16 : key.eda = "16"
+        Try
+            For Each strFrm In {"frmEditKonAdjGen", "frmEditKonAdjYti", "frmEditKonAdjJsk"}
+                key.kon_day = If(strFrm.EndsWith("Gen"), "201604", "20160410")
+                Using tmr As New Timer With {.Interval = 300}
+                    AddHandler tmr.Tick, AddressOf subAnswer
+                    tmr.Start()
+                    Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjOrg)(strFrm, key)
+                    Try
+                        frm.Controls.Find("tabMain", True).OfType(Of TabControl)().First().SelectedTab = ScreenTests.fncFind(Of TabPage)(frm, "tabPageEiyoka")
+                        Application.DoEvents()
+                        Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                        Dim tot = ScreenTests.fncFind(Of uscComList)(frm, "spdListTotal")
+                        '米の行の一人分量 80 g の列が合計の 0 列。合計の各列の左端は一覧の同じ列の左端と同じ x
+                        Dim intRow As Integer = Enumerable.Range(0, 4).First(Function(r) lst.fncGetText(r, 13).Trim = "十六米")
+                        Dim intHitori As Integer = Enumerable.Range(0, lst.Prp_ColCnt).First(Function(c) lst.fncGetColVisible(c) AndAlso lst.fncGetText(intRow, c) = "80")
+                        Dim fncX = Function(prm_lst As uscComList, prm_row As Integer, prm_col As Integer) prm_lst.PointToScreen(prm_lst.fncGetCellRectangle(prm_row, prm_col).Location).X
+                        For Each intLeft In {0, intHitori + 4}
+                            lst.subSetLeftCol(intLeft)
+                            Application.DoEvents()
+                            Dim intCol As Integer = Math.Max(intLeft, intHitori)
+                            Assert.Equal({strFrm, "280", fncX(lst, intRow, intCol), fncX(lst, intRow, intCol + 1)}, {strFrm, tot.fncGetText(0, 1), fncX(tot, 0, intCol - intHitori), fncX(tot, 0, intCol + 1 - intHitori)})
+                        Next
+                    Finally
+                        frm.Close()
+                    End Try
+                End Using
+            Next
+        Finally
+            db.fncDbExec({"DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 = 101"})
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DraftScreenReusesAServedOrPlannedMenu()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         subLoadMenu()
