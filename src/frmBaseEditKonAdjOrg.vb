@@ -317,7 +317,10 @@ Public Class frmBaseEditKonAdjOrg
             If Not prm_keep_pos Then spdList.subSetLeftCol(0)
             subOvrTglClickSub(prm_Index)
             '栄養価タブの合計行は一覧のすぐ下、固定列の右（一人分量の列）から一覧の右端までに置く
-            If tabMain.SelectedTab Is tabPageEiyoka Then spdListTotal.SetBounds(spdList.Left - tabMain.Left - tabPageEiyoka.Left + spdList.fncGetFrozenWidth, spdList.Bottom - tabMain.Top - tabPageEiyoka.Top, spdList.Width - spdList.fncGetFrozenWidth, spdListTotal.Height)
+            If tabMain.SelectedTab Is tabPageEiyoka Then
+                Dim intFrozenW As Integer = spdList.fncGetFrozenWidth
+                spdListTotal.SetBounds(spdList.Left - tabMain.Left - tabPageEiyoka.Left + intFrozenW, spdList.Bottom - tabMain.Top - tabPageEiyoka.Top, spdList.Width - intFrozenW, spdListTotal.Height)
+            End If
             If prm_focus AndAlso spdList.Visible Then spdList.Focus()
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, Reflection.MethodBase.GetCurrentMethod.Name)

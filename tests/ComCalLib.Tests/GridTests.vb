@@ -39,10 +39,15 @@ Public Class GridTests
         Next
     End Sub
 
+    ''' <summary>グリッドのセルが見える領域（スクロールバーを除く）</summary>
+    Friend Shared Function fncViewRect(ByVal prm_spd As FpSpread) As Rectangle
+        Return New Rectangle(0, 0, prm_spd.ClientSize.Width - If(prm_spd.VerticalScrollBar.Visible, prm_spd.VerticalScrollBar.Width, 0), prm_spd.ClientSize.Height - If(prm_spd.HorizontalScrollBar.Visible, prm_spd.HorizontalScrollBar.Height, 0))
+    End Function
+
     ''' <summary>列 prm_intCol の全体がグリッドの（縦のバーを除く）幅の中に見えているか</summary>
     Friend Shared Function fncColShown(ByVal prm_spd As FpSpread, ByVal prm_intCol As Integer) As Boolean
         Dim rc As Rectangle = prm_spd.GetCellRectangle(0, 0, prm_spd.GetViewportTopRow(0), prm_intCol)
-        Return Not rc.IsEmpty AndAlso rc.Right <= prm_spd.ClientSize.Width - If(prm_spd.VerticalScrollBar.Visible, prm_spd.VerticalScrollBar.Width, 0)
+        Return Not rc.IsEmpty AndAlso rc.Right <= fncViewRect(prm_spd).Right
     End Function
 
     ''' <summary>編集できる文字列列 2 列・3 行の一覧を載せたフォーム</summary>

@@ -159,14 +159,14 @@ Public Class KonAdjTests
                 Dim intCol As Integer = Enumerable.Range(0, lst.Prp_ColCnt).First(Function(c) lst.fncGetText(intRow, c) = "炒める")
                 '献立原案作成タブの列（すべて固定列）も最後の単価単位まで一覧の見える範囲にある
                 Dim intLast As Integer = Enumerable.Range(0, spd.ActiveSheet.ColumnCount).Last(Function(c) spd.ActiveSheet.Columns(c).Visible)
-                Assert.InRange(spd.GetCellRectangle(0, 0, intRow, intLast).Right, 1, spd.ClientSize.Width - If(spd.VerticalScrollBar.Visible, spd.VerticalScrollBar.Width, 0))
+                Assert.InRange(spd.GetCellRectangle(0, 0, intRow, intLast).Right, 1, GridTests.fncViewRect(spd).Right)
                 ScreenTests.fncFind(Of TabControl)(frm, "tabMain").SelectedIndex = 2
                 Application.DoEvents()
 
                 '調理指示タブの指示ボタン列は一覧の見える範囲にあり、マウスで押せる
                 Dim rc As Drawing.Rectangle = spd.GetCellRectangle(0, 0, intRow, intCol + 1)
                 Assert.False(rc.IsEmpty)
-                Assert.InRange(rc.Right, 1, spd.ClientSize.Width - If(spd.VerticalScrollBar.Visible, spd.VerticalScrollBar.Width, 0))
+                Assert.InRange(rc.Right, 1, GridTests.fncViewRect(spd).Right)
                 GridTests.subClick(spd, intRow, intCol + 1)
                 Assert.Equal(1, intShown)
                 Assert.Equal("煮る", lst.fncGetText(intRow, intCol))

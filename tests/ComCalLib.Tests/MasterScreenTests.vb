@@ -197,7 +197,7 @@ Public Class MasterScreenTests
             Dim ctl As Control = frm.Controls.Find("uscCalender", True)(0)
             Dim spd = fncSpread(ctl)
             ' 最後の週の土曜（右下のセル）までスクロールバーに掛からずに見え、カレンダーは画面に収まる
-            Dim rcView As New Drawing.Rectangle(0, 0, spd.ClientSize.Width - If(spd.VerticalScrollBar.Visible, spd.VerticalScrollBar.Width, 0), spd.ClientSize.Height - If(spd.HorizontalScrollBar.Visible, spd.HorizontalScrollBar.Height, 0))
+            Dim rcView As Drawing.Rectangle = GridTests.fncViewRect(spd)
             Dim rc As Drawing.Rectangle = spd.GetCellRectangle(0, 0, 4, 6)
             Assert.True(rc.Height > 0 AndAlso rcView.Contains(rc), rc.ToString & " / " & rcView.ToString)
             Assert.True(frm.ClientRectangle.Contains(ctl.Bounds))
