@@ -60,7 +60,7 @@ Public Class clsDbSqlShn
                 strSQL += "LEFT JOIN M_週報分類 WB ON WB.食品構成コード = SH.食品構成コード "
                 strSQL += "LEFT JOIN M_支払分類 SB ON SB.支払分類コード = SH.支払分類コード "
                 strSQL += "{0} "
-                strSQL += "ORDER BY MS.食品成分群, MS.食品成分コード"
+                strSQL += "ORDER BY SH.食品成分群, SH.食品成分コード"
 
                 strSQL = String.Format(strSQL, w_strSQLWhere, w_strFlg(0))
             Case clsEnum.e_data_kind.SS_SEIBUN_ALL
@@ -219,13 +219,13 @@ Public Class clsDbSqlShn
                 strSQL += " LEFT JOIN T_食品構成 TK ON (MK.食品構成コード = TK.食品構成コード) "
                 strSQL += " AND (MK.グループコード = TK.グループコード)"
                 If w_strSelect(0).Length = 0 Then
-                    strSQL += " AND (MK.グループコード = " + CStr(1) + ")"
+                    strSQL += " WHERE (MK.グループコード = " + CStr(1) + ")"
                 Else
-                    strSQL += " AND (MK.グループコード =" + w_strSelect(0) + ")"
+                    strSQL += " WHERE (MK.グループコード =" + w_strSelect(0) + ")"
                 End If
                 strSQL += " {0} "
 
-                strSQL = String.Format(strSQL, w_strSQLWhere)
+                strSQL = String.Format(strSQL, If(w_strSQLWhere.Length > 0, "AND (" & w_strWhere(0) & ")" & Environment.NewLine, ""))
 
             'ADD 2014/2/23
             '食品一覧最大表示用対応分
