@@ -561,8 +561,7 @@ Public Class clsHPrintKenshoku2
 
             For i As Integer = 0 To prm_dt.Rows.Count - 1
                 Dim drDataRow As DataRow = prm_dt.Rows(i)
-                ' These are read from the first row only and are used for every page heading and
-                ' every block label below.
+                ' These are read from the first row only.
                 If i = 0 Then
                     strKonCmp_Head = drDataRow.Item("献立日").ToString
                     intTimeKbn_Head = Integer.Parse(CStr(drDataRow.Item("時間区分")))
@@ -590,9 +589,8 @@ Public Class clsHPrintKenshoku2
                     If intKonCnt = 0 Then
                         '指定場所に日付名を出力
                         intCellNo = 3
-                        ' Every page heading shows the first row's date, not the date of the
-                        ' page's first block.
-                        strWork = pro_clsDate.fncGetYmdJp(strKonCmp_Head, True, True)
+                        ' Each page heading shows the date of the page's first block.
+                        strWork = pro_clsDate.fncGetYmdJp(strKondate, True, True)
 
                         subDataItemSet(1, intCellNo, strWork)
                     End If
@@ -602,7 +600,7 @@ Public Class clsHPrintKenshoku2
                     Me.pro_intRowCnt = 5 + intKonCnt * pro_intRowMax
 
                     '時間区分を指定場所に出力
-                    strWork = pri_TimeKbnNm.Item(intTimeKbn_Head).ToString
+                    strWork = pri_TimeKbnNm.Item(Integer.Parse(CStr(drDataRow.Item("時間区分")))).ToString
                     subDataItemSet(1, Me.pro_intRowCnt, strWork)
 
                     '日付を指定場所に出力
