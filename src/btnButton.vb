@@ -16,6 +16,7 @@ Public Class btnButton
 
     Private _Prp_ButtonSize As clsEnum.e_btn_size                                               'ボタンサイズ
     Private _Prp_GrdEndColor       As System.Drawing.Color                                      'グラデーション終了色
+    Private _imgGrd As Bitmap
 
     ''' <summary>
     ''' The size must be set before the gradient is built, because the background bitmap takes the
@@ -190,7 +191,10 @@ Public Class btnButton
         ' BackgroundImage.
         image.Dispose()
         'ボタンの表示イメージを指定
+        Dim imgOld As Bitmap = _imgGrd
         Me.BackgroundImage = imgBack
+        _imgGrd = imgBack
+        If imgOld IsNot Nothing Then imgOld.Dispose()
     End Sub
 
 #Region "プロパティ"
