@@ -2135,9 +2135,9 @@ Public Class clsBasePrint
 
             ' A column inserted left of the stamp column pushes the stamp one column to the right.
             ' The stored position follows, so later redraws, such as the header copies in
-            ' subNewPageLine, land on the moved cells. An insert at the stamp column itself leaves
-            ' the position unchanged.
-            If pri_srtHeader.srtOuinPos.blnPrint = True And prm_col_idx_ins < pri_srtHeader.srtOuinPos.intCol Then
+            ' subNewPageLine, land on the moved cells. An insert at the stamp column itself also
+            ' pushes the stamp one column to the right.
+            If pri_srtHeader.srtOuinPos.blnPrint = True And prm_col_idx_ins <= pri_srtHeader.srtOuinPos.intCol Then
 
                 pri_srtHeader.srtOuinPos.intCol = pri_srtHeader.srtOuinPos.intCol + 1
 
