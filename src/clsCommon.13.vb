@@ -243,7 +243,7 @@ Partial Public Class clsCommon
         'スタートの有効期間で代用する
 
 
-        For ii = 0 To prm_sisetu_no.Length - 1
+        For ii = 0 To If(prm_sisetu_no Is Nothing, 0, prm_sisetu_no.Length) - 1
             'スタート時点の有効期間
             sel_sql = String.Format("SELECT TOP (1) 適応開始日 FROM T_食数基本 WHERE 適応開始日<='{0}' AND 施設番号={1} ORDER BY 適応開始日 DESC ", Replace(prm_term_from, "'", "''"), prm_sisetu_no(ii))
             dt_yuko = dbm.fncGetQueryData(sel_sql)
