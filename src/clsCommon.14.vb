@@ -302,9 +302,9 @@ Partial Public Class clsCommon
 
                     Dim booAry As Boolean = False
 
-                    ' If all eight flags are set there is no day to move to, and the shifted date
-                    ' is returned as it is.
-                    For intRow = 0 To 7
+                    ' If all seven weekday flags are set there is no day to move to, and the shifted
+                    ' date is returned as it is.
+                    For intRow = 0 To 6
                         If Not booIsNotNouhinDay(intRow) Then
                             booAry = True
                             Exit For
