@@ -853,6 +853,7 @@ Partial Public Class clsCommon
         Try
             db.fncDbExec(com_sql, "", Nothing, 1, 10, )
         Catch ex As Exception
+            Throw
         End Try
 
 #End Region
