@@ -113,7 +113,11 @@ Partial Public Class clsCommon
         Try
             db.fncDbExec(sqlStr, "", Nothing, 1, 10, clsEnum.e_db_kind.local)
 
+        Catch ex As clsShard.ThrowException
+            ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name)
+            Throw
         Catch ex As Exception
+            Throw New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name, "")
         End Try
 
     End Sub
@@ -133,11 +137,12 @@ Partial Public Class clsCommon
 
         Try
             Using tbl_data As DataTable = db.fncGetTblData(clsEnum.e_data_kind.m_sisetsu, "", where_str, "", "", "", clsEnum.e_db_kind.local)
-                If tbl_data.Rows.Count > 0 Then
-                    Return False
+                If tbl_data.Rows.Count = 0 Then
+                    Return True
                 End If
             End Using
 
+            ret = False
             If prm_msg_disp = True Then
                 clsShard.fncShowMessage(clsEnum.e_msg_no.any, prm_gmn_name, msg_str, MessageBoxButtons.OK _
                                         , MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", False)
@@ -269,6 +274,7 @@ Partial Public Class clsCommon
     Public Sub SaveImage(ByVal fileName As String, ByVal prm_saveName As String, ByVal quality As Integer)
         Dim img As New Bitmap(fileName)
         Dim encoders As New System.Drawing.Imaging.EncoderParameters(1)
+        Try
         Dim encoder As New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, CLng(quality))
         encoders.Param(0) = encoder
         '拡張子
@@ -285,9 +291,11 @@ Partial Public Class clsCommon
         '保存する
         img.Save(saveName, jpgEncoder, encoders)
 
+        Finally
         '後処理
         img.Dispose()
         encoders.Dispose()
+        End Try
     End Sub
 
     'mineTypeで指定されたMimeTypeを返す

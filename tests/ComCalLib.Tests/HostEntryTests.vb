@@ -126,17 +126,18 @@ Public Class HostEntryTests
     End Sub
 
     <Fact>
-    Public Sub MealCountMethodCheckStopsOnlyWhenNoFacilityUsesIt()
+    Public Sub MealCountMethodCheckStopsWhenAFacilityUsesIt()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         Dim db As New clsDbMain
         db.fncDbExec({"DELETE FROM M_施設 WHERE 施設番号 = 3303", "INSERT INTO M_施設 (施設番号, 施設名, 基準食数) VALUES (3303, '試験三', 1)"})
         Try
-            '料理毎の施設があれば止めない
+            '料理毎の施設があれば止める
             Assert.False(fncAsk(Function() New clsCommon().fncChkKanriShokusuu("試験", True, True)))
-            Assert.Empty(pri_msgs)
+            Assert.Equal({"食数管理方法が料理毎の場合は使用できません。"}, pri_msgs)
+            pri_msgs.Clear()
             db.fncDbExec({"UPDATE M_施設 SET 基準食数 = 0 WHERE 施設番号 = 3303"})
             Assert.True(fncAsk(Function() New clsCommon().fncChkKanriShokusuu("試験", True, True)))
-            Assert.Equal({"食数管理方法が料理毎の場合は使用できません。"}, pri_msgs)
+            Assert.Empty(pri_msgs)
         Finally
             db.fncDbExec({"DELETE FROM M_施設 WHERE 施設番号 = 3303"})
         End Try
