@@ -105,7 +105,7 @@ Partial Public Class clsCommon
                         ' The day value is read by its length. 17 characters is a start day, one
                         ' separator and an end day. 8 characters is a single day, used as both
                         ' ends. 6 characters is a month: it starts at day 01 and ends with the
-                        ' text from fncGetMonthLastDay appended to it. Any other length leaves
+                        ' date returned by fncGetMonthLastDay. Any other length leaves
                         ' strDWhere2 and strWork2 as an earlier entry set them, or empty on the
                         ' first entry, and an empty value makes fncLockNumericValue throw.
                         Select Case Len(strDWhere1) - 6
@@ -117,7 +117,7 @@ Partial Public Class clsCommon
                                 strWork2 = strDWhere1
                             Case 0
                                 strDWhere2 = strDWhere1 & "01"
-                                strWork2 = strDWhere1 & clsDate.fncGetMonthLastDay(strDWhere1, clsEnum.e_date_type.text, "yyyyMMdd")
+                                strWork2 = clsDate.fncGetMonthLastDay(strDWhere1, clsEnum.e_date_type.text, "yyyyMMdd")
                         End Select
                         ' A stored 献立日 holds a start day in characters 1–8 and an end day in
                         ' characters 10–17. The NOT(...) keeps rows whose range overlaps the
