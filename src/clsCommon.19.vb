@@ -39,7 +39,7 @@ Partial Public Class clsCommon
                     ReDim Preserve strSql(stridx)
 
                     ' This tail is appended before String.Format runs, so braces in the user name
-                    ' or update time would be read as format items.
+                    ' or update time are doubled below to stay literal.
                     fncData = String.Format(",'{0}','{1}'" _
                                             , fncSqlText(prm_StatusKanri(c).user_nm) _
                                             , fncSqlText(updateDay)
@@ -62,7 +62,7 @@ Partial Public Class clsCommon
                     strSql(stridx) += "      , {11}  [調理形態小分類] " & Environment.NewLine
                     strSql(stridx) += "      , {12}  [料理番号] " & Environment.NewLine
                     strSql(stridx) += "      , {13}  [個人コード] " & Environment.NewLine
-                    strSql(stridx) += fncData
+                    strSql(stridx) += fncData.Replace("{", "{{").Replace("}", "}}")
 
                     With prm_StatusKanri(c)
                         ' Blank numeric keys are stored as 0, except kon_eda, which is stored as
@@ -166,7 +166,7 @@ Partial Public Class clsCommon
                                 Target_LDay = Target_Day
                             Case 6
                                 Target_FDay = Target_Day & "01"
-                                Target_LDay = Target_Day & objDate.fncGetMonthLastDay(Target_Day, clsEnum.e_date_type.text, "yyyyMMdd")
+                                Target_LDay = objDate.fncGetMonthLastDay(Target_Day, clsEnum.e_date_type.text, "yyyyMMdd")
                         End Select
 
                         ' Deletes stored locks whose date range overlaps the requested range,
@@ -243,7 +243,7 @@ Partial Public Class clsCommon
                 Case 8
                     rtnstr = rtnstr & "," & rtnstr
                 Case 6
-                    rtnstr = rtnstr & "01" & "," & rtnstr & objDate.fncGetMonthLastDay(rtnstr, clsEnum.e_date_type.text, "yyyyMMdd") '最初の日～最後の日
+                    rtnstr = rtnstr & "01" & "," & objDate.fncGetMonthLastDay(rtnstr, clsEnum.e_date_type.text, "yyyyMMdd") '最初の日～最後の日
             End Select
 
             Ret = rtnstr
