@@ -133,7 +133,7 @@ Partial Public Class clsCommon
                             '行が牛乳で、かつ旧量と新量が異なる場合は、牛乳単位の変更があった場合ということなので、Trueの状態を残す。
                             '（比較する量が違えばセルの値が更新中ではなく新規セット値になるので。）
 
-                            If (.Item("牛乳フラグ") = 0 AndAlso .Item("旧使用量1") = .Item("使用量1") AndAlso .Item("旧使用量2") = .Item("使用量2")) Then
+                            If (.Item("牛乳フラグ") = 0 AndAlso Not IsDBNull(.Item("旧使用量1")) AndAlso .Item("旧使用量1") = .Item("使用量1") AndAlso Not IsDBNull(.Item("旧使用量2")) AndAlso .Item("旧使用量2") = .Item("使用量2")) Then
                                 '単位が変わっていないので、再計算しない
                                 w_unitJdg = False
                             End If
