@@ -427,7 +427,7 @@ Partial Public Class clsCommon
             count = prm_eiyoka_inf.Length
         End If
 
-        ReDim values(count)
+        ReDim values(count - 1)
         If prm_type = 1 Then
             e_data_Kbn = clsEnum.e_data_kind.m_base_value
             ' Under the sisetsu package the facility's own row and the given meal type are read.
