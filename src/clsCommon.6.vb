@@ -302,6 +302,8 @@ Partial Public Class clsCommon
             ' Only InvalidOperationException is handled here. Other exceptions from Start reach
             ' the caller.
             MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK)
+        Finally
+            pProcess.Dispose()
         End Try
     End Sub
 #End Region
@@ -419,9 +421,9 @@ Partial Public Class clsCommon
 
             '納品OKの曜日が無い場合
             Dim blnHit As Boolean = False
-            ' If all eight flags, holiday included, are set, no day could ever be accepted. The
+            ' If all seven weekday flags are set, no day could ever be accepted. The
             ' arrival date is then returned unchanged instead of stepping back.
-            For intwk As Integer = 0 To 7
+            For intwk As Integer = 0 To 6
                 If blnNG(intwk) = False Then
                     blnHit = True
                     Exit For
