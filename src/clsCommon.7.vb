@@ -186,8 +186,8 @@ Partial Public Class clsCommon
 
 		Using dt As DataTable = cDB.fncGetQueryData(strSQL, "", clsEnum.e_db_kind.sqlcpt)
 			' MIN with no GROUP BY always returns one row, but it is NULL when the group has no
-			' facility. CInt then throws.
-			intSisetuNo = CInt(dt.Rows(0)("施設番号"))
+			' facility. 0 is then returned.
+			If Not IsDBNull(dt.Rows(0)("施設番号")) Then intSisetuNo = CInt(dt.Rows(0)("施設番号"))
 		End Using
 
 		Return intSisetuNo
