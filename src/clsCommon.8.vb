@@ -506,8 +506,15 @@ Partial Public Class clsCommon
                 dbMainWk.fncDbExec(strSQL, "", Nothing, 1, 10, e_db_kind.main)
             End If
 
+        Catch exTh As ThrowException
+            exTh.subAddKeiro _
+                (GetCurrentMethod.DeclaringType.ToString, GetCurrentMethod.Name)
+            Throw
+
         Catch ex As Exception
-            '何もしない
+            Throw New ThrowException _
+                (ex.Message, ex, GetCurrentMethod.DeclaringType.ToString, GetCurrentMethod.Name, "")
+
         Finally
             Try
                 ' The drop runs even after a failure, and a failure of the drop itself is
