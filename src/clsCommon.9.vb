@@ -128,7 +128,7 @@ Partial Public Class clsCommon
                                         , Integer.Parse("2")) & System.Environment.NewLine
 
         If prm_ikkatugassan_par_only Then
-            aryDelSQL(i_cnt) += "AND KS.一括合算=" + Integer.Parse("1").ToString()
+            aryDelSQL(i_cnt) += "AND KS.一括合算=" + Integer.Parse("1").ToString() & " " & System.Environment.NewLine
         End If
         ' The result has one row per order group year and number.
         aryDelSQL(i_cnt) += "GROUP BY KS.発注グループ年, KS.発注グループ番号 "
