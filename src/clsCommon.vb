@@ -482,13 +482,19 @@ Partial Public Class clsCommon
             Dim typSakiAss As System.Reflection.Assembly _
                  = System.Reflection.Assembly.LoadFile(prm_key.exec_dir & prm_key.asm_name & ".exe")
             Dim sakiInstance As System.Type = typSakiAss.GetType(prm_key.asm_name & "." & strSakiClassNm)
-            Dim objInstance As Object = sakiInstance.InvokeMember(Nothing, _
-                System.Reflection.BindingFlags.CreateInstance, _
-                Nothing, Nothing, Nothing)
+            Dim objInstance As Object = Nothing
+            For Each frmOpen As Form In Application.OpenForms
+                If frmOpen.GetType().FullName = sakiInstance.FullName Then
+                    objInstance = frmOpen
+                    Exit For
+                End If
+            Next
 
 
-            objInstance.Close()
-            objInstance.Dispose()
+            If Not IsNothing(objInstance) Then
+                objInstance.Close()
+                objInstance.Dispose()
+            End If
 
         Catch ex As clsShard.ThrowException
 
