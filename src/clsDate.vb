@@ -38,9 +38,9 @@ Public Class clsDate
                 Dim iHizuki, iWeekLine As Integer
 
                 iWeekday = getWeekday(dtHiduke)
-                iHizuki = DatePart(DateInterval.Day, dtHiduke, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
-                ' Row of the month grid from the day number and the 0-based weekday (0 = Sunday).
-                ' For a Sunday on day 12: 12 \ 7 = 1, and 0 < 12 Mod 7 = 5, so the row is 2.
+                iHizuki = DatePart(DateInterval.Day, dtHiduke, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) - 1
+                ' Row of the month grid from the 0-based day number and the 0-based weekday (0 = Sunday).
+                ' For a Sunday on day 12: 11 \ 7 = 1, and 0 < 11 Mod 7 = 4, so the row is 2.
                 If iWeekday >= iHizuki Mod 7 Then
                     iWeekLine = CInt(Int(iHizuki / 7))
                 Else
@@ -483,10 +483,10 @@ Public Class clsDate
         ' Formats take the first 1, 2 or 3 characters of the culture's full weekday name. kakko
         ' wraps one character in parentheses, and an unlisted format returns an empty string.
         Select Case prm_ret_week_fmt
-            Case clsEnum.e_week_fmt.kakko : fncbefore = "(" & WeekdayName(Weekday(dateval, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System).Substring(0, 1) & ")"
-            Case clsEnum.e_week_fmt.str1 : fncbefore = WeekdayName(Weekday(dateval, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System).Substring(0, 1)
-            Case clsEnum.e_week_fmt.str2 : fncbefore = WeekdayName(Weekday(dateval, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System).Substring(0, 2)
-            Case clsEnum.e_week_fmt.str3 : fncbefore = WeekdayName(Weekday(dateval, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System).Substring(0, 3)
+            Case clsEnum.e_week_fmt.kakko : fncbefore = "(" & WeekdayName(Weekday(dateval, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday).Substring(0, 1) & ")"
+            Case clsEnum.e_week_fmt.str1 : fncbefore = WeekdayName(Weekday(dateval, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday).Substring(0, 1)
+            Case clsEnum.e_week_fmt.str2 : fncbefore = WeekdayName(Weekday(dateval, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday).Substring(0, 2)
+            Case clsEnum.e_week_fmt.str3 : fncbefore = WeekdayName(Weekday(dateval, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday).Substring(0, 3)
         End Select
 
         Return fncBefore
