@@ -1798,9 +1798,9 @@ Public Class clsDbMain
         Catch ex As Exception
             Throw New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)
         Finally
-            dba.Dispose()
-            cmd.Dispose()
-            dbCon.Close()
+            If Not IsNothing(dba) Then dba.Dispose()
+            If Not IsNothing(cmd) Then cmd.Dispose()
+            If Not IsNothing(dbCon) Then dbCon.Close()
         End Try
 
         Return retResult
