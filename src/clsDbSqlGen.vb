@@ -138,7 +138,7 @@ Public Class clsDbSqlGen
                 strSql = strSql & "                 FROM M_複合食品 FS "
                 strSql = strSql & "                 INNER JOIN M_アレルギー食品 AL ON AL.食品群=FS.構成食品群 AND AL.食品コード=FS.構成食品コード AND AL.食品枝番=FS.構成食品枝番  "
                 strSql = strSql & "                 INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード=AL.アレルギー項目コード AND AK.表示フラグ=1 "
-                strSql = strSql & "                 WHERE SH.食品群 = FS.食品群 AND SH.食品コード = FS.食品コード AND SH.食品枝番 = FS.食品枝番 AND SS.食品成分枝番 = SH.食品成分枝番 ) "
+                strSql = strSql & "                 WHERE SH.食品群 = FS.食品群 AND SH.食品コード = FS.食品コード AND SH.食品枝番 = FS.食品枝番 ) "
                 strSql = strSql & "         THEN '1' ELSE '0' END [複合食品アレルギーフラグ] "
 
                 strSql = strSql & "	   , CASE WHEN SH.単位1 IS NULL THEN '' ELSE SH.単位1 END [単位1]" & _
@@ -475,7 +475,7 @@ Public Class clsDbSqlGen
                 strSql = strSql & "                 FROM M_複合食品 FS "
                 strSql = strSql & "                 INNER JOIN M_アレルギー食品 AL ON AL.食品群=FS.構成食品群 AND AL.食品コード=FS.構成食品コード AND AL.食品枝番=FS.構成食品枝番  "
                 strSql = strSql & "                 INNER JOIN M_アレルギー項目 AK ON AK.アレルギー項目コード=AL.アレルギー項目コード AND AK.表示フラグ=1 "
-                strSql = strSql & "                 WHERE SH.食品群 = FS.食品群 AND SH.食品コード = FS.食品コード AND SH.食品枝番 = FS.食品枝番 AND SS.食品成分枝番 = SH.食品成分枝番 ) "
+                strSql = strSql & "                 WHERE SH.食品群 = FS.食品群 AND SH.食品コード = FS.食品コード AND SH.食品枝番 = FS.食品枝番 ) "
                 strSql = strSql & "         THEN '1' ELSE '0' END [複合食品アレルギーフラグ] "
 
                 strSql = strSql & "	   , CASE WHEN SH.単位1 IS NULL THEN '' ELSE SH.単位1 END [単位1]" & _
