@@ -315,7 +315,7 @@ Public Class clsDbSqlJsk
                     ' the literal; % and _ still act as LIKE wildcards. This Format runs
                     ' first, so {0} and {1} of this fragment are filled before the outer
                     ' Format gives {1} to the WHERE clause.
-                    strTblNmShn = String.Format(strTblNmShn, strTables(0), strFlgArray(0).Replace("'", "''"))
+                    strTblNmShn = String.Format(strTblNmShn, strTables(0), strFlgArray(0).Replace("'", "''").Replace("{", "{{").Replace("}", "}}"))
 
                     strSql = strSql & strTblNmShn
                 End If
@@ -429,6 +429,7 @@ Public Class clsDbSqlJsk
                 strSql &= "LEFT  JOIN M_食品 SH ON KS.食品群= SH.食品群 AND KS.食品コード=SH.食品コード AND KS.食品枝番=SH.食品枝番 " & System.Environment.NewLine
                 strSql &= "LEFT  JOIN M_産地 S  ON S.産地コード=KS.納品産地コード " & System.Environment.NewLine
                 strSql &= "LEFT  JOIN M_業者 G  ON G.業者コード=KS.納品業者コード " & System.Environment.NewLine
+                strSql &= "LEFT  JOIN T_献立予定 KT ON KT.施設番号=KS.施設番号 AND KT.時間区分=KS.時間区分 AND KT.食種区分=KS.食種区分 AND KT.献立枝番=KS.献立枝番 AND KT.献立日=KS.献立日 " & System.Environment.NewLine
                 strSql &= "{0} "
                 strSql &= ") A " & System.Environment.NewLine
                 strSql &= "{1} "
