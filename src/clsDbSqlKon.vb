@@ -338,7 +338,7 @@ Public Class clsDbSqlKon
                     strSubSql = " INNER JOIN {0} KR2 ON KR.施設番号 = KR2.施設番号 AND KR.時間区分 = KR2.時間区分 AND KR.食種区分 = KR2.食種区分 AND KR.献立枝番 = KR2.献立枝番 AND KR.献立日 = KR2.献立日"
                     strSubSql = strSubSql & " AND (KR2.料理名 + ' ' LIKE '%{1}%' OR KR2.料理名かな + ' ' LIKE '%{1}%') "
                     strSubSql = String.Format(strSubSql, strTblNm(0), strFlg(0).Replace("'", "''"))
-                    strReturnSql = strReturnSql & strSubSql
+                    strReturnSql = strReturnSql & strSubSql.Replace("{", "{{").Replace("}", "}}")
                 End If
 
                 strReturnSql = strReturnSql & " {1} "
