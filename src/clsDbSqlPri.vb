@@ -85,10 +85,11 @@ Partial Public Class clsDbSqlPri
                 'インナージョイン句　択一指定
                 If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
                     ' In the sisetsu edition the first flag field is the food-composition group
-                    ' code for the M_食品構成割当 join, defaulting to 1 when empty. The same field is
+                    ' code for the M_食品構成割当 join, defaulting to 1 when empty or when it holds
+                    ' the sort option. The same field is
                     ' compared with "order:個付内容量" when the ORDER BY is built below, so both uses
                     ' share one field.
-                    Dim strFlgc As String = IIf(strArrFlg(0) <> "", strArrFlg(0), "1")
+                    Dim strFlgc As String = IIf(strArrFlg(0) <> "" AndAlso strArrFlg(0) <> "order:個付内容量", strArrFlg(0), "1")
                     strInnerT = " LEFT JOIN M_食品構成割当 SKW " + Environment.NewLine
                     strInnerT += "       ON KS.食品群 = SKW.食品群" + Environment.NewLine
                     strInnerT += "       AND KS.食品コード = SKW.食品コード" + Environment.NewLine
@@ -704,6 +705,14 @@ Partial Public Class clsDbSqlPri
                 strRet += "       ON KBS.食品群 = SM.食品群" + Environment.NewLine
                 strRet += "       AND KBS.食品コード = SM.食品コード" + Environment.NewLine
                 strRet += "       AND KBS.食品枝番 = SM.食品枝番" + Environment.NewLine
+                If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
+                    Dim strFlgc As String = IIf(strArrFlg(0) <> "" AndAlso strArrFlg(0) <> "order:個付内容量", strArrFlg(0), "1")
+                    strRet += " LEFT JOIN M_食品構成割当 SKW " + Environment.NewLine
+                    strRet += "       ON KBS.食品群 = SKW.食品群" + Environment.NewLine
+                    strRet += "       AND KBS.食品コード = SKW.食品コード" + Environment.NewLine
+                    strRet += "       AND KBS.食品枝番 = SKW.食品枝番" + Environment.NewLine
+                    strRet += "       AND SKW.食品構成グループコード = " + strFlgc + Environment.NewLine
+                End If
                 strRet += " LEFT JOIN M_食種 SKS " + Environment.NewLine
                 strRet += "       ON KBR.食種区分 = SKS.食種区分" + Environment.NewLine
                 strRet += " LEFT JOIN M_時間区分 JKN " + Environment.NewLine
