@@ -161,7 +161,7 @@ Public Class clsDbSqlShs
                 strSQL &= "	  ) SGC ON SGC.施設番号 = SSS.施設番号 " & Environment.NewLine
                 strSQL &= "  ) GC " & Environment.NewLine
                 strSQL &= "LEFT JOIN ( SELECT * FROM T_食数基本 WHERE 適応開始日 IN (SELECT MAX(適応開始日) 適応開始日 FROM T_食数基本 {0})) SB " & Environment.NewLine
-                strSQL &= " ON SB.施設番号 = GC.施設番号 AND SB.献立枝番 = GC.献立枝番 AND SB.学年番号 = GC.学年番号 AND SB.クラス番号 = GC.クラス番号 AND SB.設定区分 = GC.設定区分 " & Environment.NewLine
+                strSQL &= " ON SB.施設番号 = GC.施設番号 AND SB.時間区分 = GC.時間区分 AND SB.食種番号 = GC.食種番号 AND SB.献立枝番 = GC.献立枝番 AND SB.学年番号 = GC.学年番号 AND SB.クラス番号 = GC.クラス番号 AND SB.設定区分 = GC.設定区分 " & Environment.NewLine
                 strSQL &= "LEFT JOIN T_食数予定 SY " & Environment.NewLine
                 strSQL &= "     ON SY.施設番号 = GC.施設番号 AND SY.時間区分 = GC.時間区分 AND SY.食種番号 = GC.食種番号 AND SY.献立枝番 = GC.献立枝番 AND SY.献立日 = GC.献立日 " & Environment.NewLine
                 strSQL &= "    AND SY.学年番号 = GC.学年番号 AND SY.クラス番号 = GC.クラス番号 AND SY.設定区分 = GC.設定区分 AND SY.性別 = GC.性別 " & Environment.NewLine
