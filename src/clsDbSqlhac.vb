@@ -110,7 +110,7 @@ Public Class clsDbSqlhac
                 strSql = strSql & " {0} " & Environment.NewLine
                 strSql = strSql & " AND MS.ロット単位4 <>''"
                 strSql = strSql & " ORDER BY 施設番号,時間区分,食種区分,献立枝番,献立日,料理番号,連番,個付フラグ,個付番号,ロット番号" & Environment.NewLine
-                strSql = String.Format(strSql, strWk_where)
+                strSql = String.Format(strSql, If(strWk_where.Length > 0, strWk_where, "WHERE 1=1" & Environment.NewLine))
 
             Case clsEnum.e_data_kind.all_cmn_08_02
 
@@ -197,7 +197,7 @@ Public Class clsDbSqlhac
                 strSql = strSql & " {0} " & Environment.NewLine
                 strSql = strSql & " AND MS.ロット単位4 <>''"
                 strSql = strSql & " ORDER BY 施設番号,時間区分,食種区分,献立枝番,献立日,料理番号,連番,個付番号,ロット番号" & Environment.NewLine
-                strSql = String.Format(strSql, strWk_where)
+                strSql = String.Format(strSql, If(strWk_where.Length > 0, strWk_where, "WHERE 1=1" & Environment.NewLine))
 
             Case clsEnum.e_data_kind.all_cmn_05
                 strSql = "SELECT T_発注.* "
@@ -213,6 +213,7 @@ Public Class clsDbSqlhac
 
             Case clsEnum.e_data_kind.all_cmn_06
                 strSql = "SELECT * FROM T_献立予定食品 "
+                strSql = strSql & " {0} "
                 strSql = String.Format(strSql, strWk_where)
 
             Case clsEnum.e_data_kind.all_cmn_07
