@@ -71,7 +71,7 @@ Public Class clsFurigana
 
         ' After an error the context is still released and alen stays 0, so an empty string is
         ' returned.
-        If alen <> 0 Then
+        If alen > 0 Then
             '// 情報整形(byte型をstring型へ; シフトJIS)
 
             Return Encoding.GetEncoding("Shift_JIS").GetString(data, 0, alen)
