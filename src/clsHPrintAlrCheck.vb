@@ -338,7 +338,7 @@ Public Class clsHPrintAlrCheck
             '------------------------------------------------------------------------------------------------------------- '時間 食種名 2015.6.26
             For i As Integer = 0 To prm_dt.Rows.Count - 1
                 ' Default slot 6 text used by a slot 7 heading until a slot 6 row is seen. It is
-                ' reset per resident, not per date.
+                ' reset per resident and again per date.
                 strTimeKbnNmSeishiki = pri_TimeKbnNm(6) + "(なし)"
                 strTimeKbnToriatsukai = ""
                 Dim drKojin As DataRow = prm_dt.Rows(i)
@@ -395,6 +395,7 @@ Public Class clsHPrintAlrCheck
                             lngPageMeisaiUpCnt = 0
                             ' ReDim without Preserve zeroes all slot counts for the new page.
                             ReDim lngPageMaisuCnt(c_list_col.time_interval + 2)
+                            strTimeKbnNmSeishiki = pri_TimeKbnNm(6) + "(なし)"
                             'フラグ初期化
                             pri_ListPrintInfo.Clear()
                         End If
