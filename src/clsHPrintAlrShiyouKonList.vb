@@ -301,11 +301,13 @@ Public Class clsHPrintAlrShiyouKonList : Inherits clsBasePrint
 
         Try
 
-            ' Walks every code from 1 to the highest one read and writes each name on row 6 at
-            ' that code's column. With no allergen rows, pri_row_alr_pos(0) is 0 and the loop
+            ' Walks every code from 1 to the highest one read and writes the name of each code
+            ' that has a column on row 6 at that column. With no allergen rows, pri_row_alr_pos(0) is 0 and the loop
             ' writes nothing.
             For row_idx = 1 To pri_row_alr_pos(0)
-                subDataItemSet(pri_row_alr_pos(row_idx), c_list.row_start_header_m_y1, pri_row_alr_pos_nm(row_idx))
+                If pri_row_alr_pos(row_idx) > 0 Then
+                    subDataItemSet(pri_row_alr_pos(row_idx), c_list.row_start_header_m_y1, pri_row_alr_pos_nm(row_idx))
+                End If
             Next
 
         Catch ex As clsShard.ThrowException
@@ -663,7 +665,7 @@ Public Class clsHPrintAlrShiyouKonList : Inherits clsBasePrint
                         strBkKnNm = String.Empty
                         intDat = pro_intRowCnt
                         intTime = pro_intRowCnt
-                        intCntAll = 0
+                        intCntAll = tsKnKD.Rows.Count
                         intPageCnt = 0
                     End If
 
