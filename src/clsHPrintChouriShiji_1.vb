@@ -339,6 +339,20 @@ Public Class clsHPrintChouriShiji_1
             Next
 
             'for ループの最終処理
+            If intRyoNoPrev <> -1 Then
+
+                Do Until intPrintIdx = intMeisai
+
+                    '明細　空行追加
+                    prtInfo = Me.fncCreatePrintInfo("", c_data_kbn.spc)
+                    Me.pro_ListPrintInfo.Add(prtInfo)
+                    intChouriMeisai += 1
+                    intPrintIdx += 1
+
+                Loop
+
+            End If
+
             lngTotalRow = lngTotalRow + IIf(intChouriMeisai > intChouri, intChouriMeisai, intChouri)
 
             intChouriMeisai = 0
