@@ -605,9 +605,9 @@ Public Class clsHPrintGyoShiharai
 
                 '消費税区分に合わせて小計(税込)と小計(税抜き)に金額を加算
                 prm_srtSubTotal.decPrice(intTaxRateKbn, intnum) = prm_srtSubTotal.decPrice(intTaxRateKbn, intnum) + dblPrice(intnum)
-                ' Only rows whose 課税区分 equals hika_tax add to decSotoTax, the base
+                ' Only rows whose 課税区分 is soto_tax add to decSotoTax, the base
                 ' subOutputSubTotal applies the tax rate to. Every row adds to decPrice.
-                If intTaxKbn = clsEnum.e_tax_kbn.hika_tax Then
+                If intTaxKbn = clsEnum.e_tax_kbn.soto_tax Then
                     prm_srtSubTotal.decSotoTax(intTaxRateKbn, intnum) = prm_srtSubTotal.decSotoTax(intTaxRateKbn, intnum) + dblPrice(intnum)
                 End If
 
