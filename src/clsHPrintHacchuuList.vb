@@ -199,10 +199,10 @@ Public Class clsHPrintHacchuuList
             strQuery_sel &= "        WHEN GB.発注量単位 = 2 THEN (CASE WHEN SM.換算2 IS NULL THEN 1 ELSE SM.換算2 END) " & System.Environment.NewLine
             strQuery_sel &= "        WHEN GB.発注量単位 = 3 THEN (CASE WHEN SM.換算3 IS NULL THEN 1 ELSE SM.換算3 END) " & System.Environment.NewLine
             strQuery_sel &= "        WHEN GB.発注量単位 = 4 THEN (CASE WHEN SM.換算4 IS NULL THEN 1 ELSE SM.換算4 END) " & System.Environment.NewLine
-            strQuery_sel &= "        WHEN GB.発注量単位 = 5 THEN (CASE WHEN SM.ロット換算1 IS NULL THEN '' ELSE SM.ロット換算1 END) " & System.Environment.NewLine
-            strQuery_sel &= "        WHEN GB.発注量単位 = 6 THEN (CASE WHEN SM.ロット換算2 IS NULL THEN '' ELSE SM.ロット換算2 END) " & System.Environment.NewLine
-            strQuery_sel &= "        WHEN GB.発注量単位 = 7 THEN (CASE WHEN SM.ロット換算3 IS NULL THEN '' ELSE SM.ロット換算3 END) " & System.Environment.NewLine
-            strQuery_sel &= "        WHEN GB.発注量単位 = 8 THEN (CASE WHEN SM.ロット換算4 IS NULL THEN '' ELSE SM.ロット換算4 END) " & System.Environment.NewLine
+            strQuery_sel &= "        WHEN GB.発注量単位 = 5 THEN (CASE WHEN SM.ロット換算1 IS NULL THEN 1 ELSE SM.ロット換算1 END) " & System.Environment.NewLine
+            strQuery_sel &= "        WHEN GB.発注量単位 = 6 THEN (CASE WHEN SM.ロット換算2 IS NULL THEN 1 ELSE SM.ロット換算2 END) " & System.Environment.NewLine
+            strQuery_sel &= "        WHEN GB.発注量単位 = 7 THEN (CASE WHEN SM.ロット換算3 IS NULL THEN 1 ELSE SM.ロット換算3 END) " & System.Environment.NewLine
+            strQuery_sel &= "        WHEN GB.発注量単位 = 8 THEN (CASE WHEN SM.ロット換算4 IS NULL THEN 1 ELSE SM.ロット換算4 END) " & System.Environment.NewLine
             strQuery_sel &= "        ELSE 1 END AS 内容量 " & System.Environment.NewLine
             strQuery_sel &= " , CASE WHEN GYO.業者略称 IS NULL THEN '' ELSE GYO.業者略称 END [業者略称] " & System.Environment.NewLine
             strQuery_sel &= " , CASE WHEN SAN.産地略称 IS NULL THEN '' ELSE SAN.産地略称 END [産地略称] " & System.Environment.NewLine
