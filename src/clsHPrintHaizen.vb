@@ -554,7 +554,7 @@ Public Class clsHPrintHaizen
 
                         '前区分が0より大きい場合
                         If intNuHanger / 40 >= 1 Then
-                            Dim NHA As Double = (intNuHanger / 40)
+                            Dim NHA As Double = (intNuHanger \ 40)
                             Dim NHB As Double = CType((intNuHanger Mod 40), Double)
                             If NHB > 0 Then
                                 NHA = NHA + 1.0
@@ -650,7 +650,7 @@ Public Class clsHPrintHaizen
             ' The same closing as at a time kbn change, applied to the last section. With no rows
             ' at all intNuHanger is 0, so only the group line under pro_intRowCnt - 1 is drawn.
             If intNuHanger / 40 >= 1 Then
-                Dim NHA As Double = (intNuHanger / 40)
+                Dim NHA As Double = (intNuHanger \ 40)
                 Dim NHB As Double = CType((intNuHanger Mod 40), Double)
                 If NHB > 0 Then
                     NHA = NHA + 1.0
