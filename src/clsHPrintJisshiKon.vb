@@ -700,11 +700,12 @@ Public Class clsHPrintJisshiKon
                             strWhere = String.Format("時間区分={0} AND 食種区分={1} AND 献立日={2}", _
                                                     intHead, srtWkPrintInfo.intShokusyu, srtWkPrintInfo.strKonDate)
                             srtSks = pro_dtSks.Select(strWhere)
-                            ' When blnSks is set, pro_dtSks must hold a row for this time
-                            ' division, diet type and date. Otherwise srtSks(0) throws and the
-                            ' whole report fails.
-                            intYotei = Integer.Parse(srtSks(0).Item("予定食数"))
-                            intJtys = Integer.Parse(srtSks(0).Item("実績食数"))
+                            ' When pro_dtSks holds no row for this time division, diet type and
+                            ' date, both counts print as 0.
+                            If srtSks.Length > 0 Then
+                                intYotei = Integer.Parse(srtSks(0).Item("予定食数"))
+                                intJtys = Integer.Parse(srtSks(0).Item("実績食数"))
+                            End If
 
                             strData = String.Format(pro_strTextSks, intYotei, intJtys)
                             intColumn = 4 + intColumnAddCnt
