@@ -449,6 +449,7 @@ Public Class clsHPrintKyusyokuZairyoavg
 
             decKknNyusyoTtl = 0
             decAllTtl = 0
+            Me.pri_KondateDateCnt = 0
 
             '献立期間の期間（開始〜終了までの日付情報）
             dtKondate = Me.pro_clsDate.fncGetCalenDtEx(Me.pro_srtCdtn.srtDate.strS, Me.pro_srtCdtn.srtDate.strE, True)
