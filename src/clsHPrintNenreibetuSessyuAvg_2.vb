@@ -655,26 +655,26 @@ Public Class clsHPrintNenreibetuSessyuAvg_2
 
                                 Select Case pro_eiyoka(intCol + cnt).deci_keta
                                     Case 0
-                                        mei.strEiyouKa(intCol) = Format(price, "###0")
+                                        mei.strEiyouKa(intCol) = Format(price, "#,##0")
                                     Case 1
-                                        mei.strEiyouKa(intCol) = Format(price, "###0.0")
+                                        mei.strEiyouKa(intCol) = Format(price, "#,##0.0")
                                     Case 2
-                                        mei.strEiyouKa(intCol) = Format(price, "###0.00")
+                                        mei.strEiyouKa(intCol) = Format(price, "#,##0.00")
                                     Case 3
-                                        mei.strEiyouKa(intCol) = Format(price, "###0.000")
+                                        mei.strEiyouKa(intCol) = Format(price, "#,##0.000")
                                 End Select
 
                                 price = total_mei.dblTotalEiyouKaAvg(intCol)
 
                                 Select Case pro_eiyoka(intCol + cnt).deci_keta
                                     Case 0
-                                        mei.strEiyouKaSum(intCol) = Format(price, "###0")
+                                        mei.strEiyouKaSum(intCol) = Format(price, "#,##0")
                                     Case 1
-                                        mei.strEiyouKaSum(intCol) = Format(price, "###0.0")
+                                        mei.strEiyouKaSum(intCol) = Format(price, "#,##0.0")
                                     Case 2
-                                        mei.strEiyouKaSum(intCol) = Format(price, "###0.00")
+                                        mei.strEiyouKaSum(intCol) = Format(price, "#,##0.00")
                                     Case 3
-                                        mei.strEiyouKaSum(intCol) = Format(price, "###0.000")
+                                        mei.strEiyouKaSum(intCol) = Format(price, "#,##0.000")
                                 End Select
 
 
