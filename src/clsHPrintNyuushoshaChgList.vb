@@ -381,12 +381,15 @@ Public Class clsHPrintNyuushoshaChgList
 
                 Dim dtWork As DataTable = dt_result.Copy
 
+                ' 削除順 is 0 for 個人処理区分 11 rows and 1 for the rest, so removal lines lead each group.
+                dtWork.Columns.Add("削除順", GetType(Integer), "IIF([個人処理区分] = 11, 0, 1)")
+
                 Dim dvWork As DataView = New DataView(dtWork)
 
                 ' 時間区分 and 棟番号 lead the sort because subOvrDataSet starts a new page whenever
                 ' either changes; unsorted input would split one group across pages. Residents
                 ' with the same reading are ordered by 個人情報_個人コード.
-                Dim strSortWork As String = "時間区分, 棟番号, 出力順, 部屋番号, フリガナ, 個人情報_個人コード"
+                Dim strSortWork As String = "時間区分, 棟番号, 削除順, 出力順, 部屋番号, フリガナ, 個人情報_個人コード"
                 dvWork.Sort = strSortWork
                 '変更有異動ソート順にDataTable作成
                 For Each drw As DataRowView In dvWork
