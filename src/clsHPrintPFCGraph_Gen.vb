@@ -148,7 +148,7 @@ Public Class clsHPrintPFCGraph_Gen
             subHeadItemSetItem(c_header_col.kon_kind, intLineNo, pri_srtCdtn.strKonKindNm)
 
             subHeadItemSetItem(c_header_col.shokushu, intLineNo, pri_srtCdtn.srtShokushu.strNm)
-            subHeadItemSetItem(c_header_col.eda, intLineNo)
+            subHeadItemSetItem(c_header_col.eda, intLineNo, pri_srtCdtn.srtEda.strNm)
 
             subHeadItemSetPrintDate(c_header_col.print_date, intLineNo)
 
