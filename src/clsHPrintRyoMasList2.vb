@@ -396,8 +396,7 @@ Public Class clsHPrintRyoMasList2
                                     "料理番号 =" & CInt(prm_dt.Rows(prm_intRecCnt).Item("料理番号"))
 
                 ' The dish's ingredient rows are read again for every ingredient. The last row
-                ' with the same food group and code sets the mark; the branch number is not
-                ' compared.
+                ' with the same food group, code and branch number sets the mark.
                 Using dt As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_ryo_mei,
                                             "",
                                             strAllerWhere,
@@ -406,7 +405,8 @@ Public Class clsHPrintRyoMasList2
                                             "")
                     For intw As Integer = 0 To dt.Rows.Count - 1
                         If dt.Rows(intw).Item("食品群") = prm_dt.Rows(prm_intRecCnt).Item("食品群") And
-                            dt.Rows(intw).Item("食品コード") = prm_dt.Rows(prm_intRecCnt).Item("食品コード") Then
+                            dt.Rows(intw).Item("食品コード") = prm_dt.Rows(prm_intRecCnt).Item("食品コード") And
+                            CStr(dt.Rows(intw).Item("食品枝番")) = CStr(prm_dt.Rows(prm_intRecCnt).Item("食品枝番")) Then
                             ' When no row matches, strAllergi stays empty and the name gets no
                             ' prefix at all.
                             strAllergi = If(dt.Rows(intw).Item("アレルギーフラグ") = 1 OrElse dt.Rows(intw).Item("複合食品アレルギーフラグ") = 1, clsShard.pub_strAryMark, "　")
@@ -708,7 +708,7 @@ Public Class clsHPrintRyoMasList2
             ' Only after the last dish, template rows left below the final totals row are removed
             ' and its bottom edge is bordered.
             If prmblnPgfg = False Then
-                If pro_intRowCnt + intMaxStep <> pri_srtList.row_max Then
+                If pro_intRowCnt <> pri_srtList.row_max Then
                     Call subRowDelete(pri_srtList.row_start_item + pro_intRowCnt, pri_srtList.row_start_item + pri_srtList.row_del)
                     Call subSetLineBottom(c_list_ryosho.col_start, pri_srtList.col_max, pri_srtList.row_start_item + pro_intRowCnt - 1, BorderStyle.Thin, xlColor.BLACK_, False)
 
