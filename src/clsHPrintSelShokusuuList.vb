@@ -478,11 +478,12 @@ Public Class clsHPrintSelShokusuuList
                 If strPreSyk <> srtRowWrk.strShk_name Then
                     Call Me.subDataItemSet(intPrintMeisai, intRow, srtRowWrk.strShk_name)
                     strPreSyk = srtRowWrk.strShk_name
+                    strPreNss = ""
                 End If
 
                 intPrintMeisai = 2
-                ' strPreNss is not cleared when 食種名 changes, so a new 食種 that starts with the same
-                ' 入所者区分名 does not repeat it.
+                ' strPreNss is cleared when 食種名 changes, so a new 食種 always shows its first
+                ' 入所者区分名.
                 If strPreNss <> srtRowWrk.strNss_name Then
                     Call Me.subDataItemSet(intPrintMeisai, intRow, srtRowWrk.strNss_name)
                     strPreNss = srtRowWrk.strNss_name
@@ -553,6 +554,7 @@ Public Class clsHPrintSelShokusuuList
                                 If strPreSyk <> srtRowWrk.strShk_name Then
                                     Call Me.subDataItemSet(intPrintMeisai, intRow, srtRowWrk.strShk_name)
                                     strPreSyk = srtRowWrk.strShk_name
+                                    strPreNss = ""
                                 End If
 
                                 intPrintMeisai = 2
