@@ -737,7 +737,7 @@ Public Class clsHPrintShikomi
                 End If
 
                 '料理行の追加
-                If intShisetsu <> intShisetsuBk Or intTimeKbn <> intTimeKbnBk _
+                If intShisetsu <> intShisetsuBk Or strKonDate <> strKonDateBk Or intTimeKbn <> intTimeKbnBk _
                    Or intShokushu <> intShokushuBk Or intEda <> intEdaBk Or intRyoriNo <> intRyoriNoBk _
                    Or strRyoriNm <> strRyoriNmBk Then
                     ' The dish row is always the first entry of listRow. subSetTimekbnInfo relies
