@@ -394,10 +394,10 @@ Public Class clsHPrintShikomi2
                         strSQL_U = "UPDATE [{0}] " & System.Environment.NewLine
                         strSQL_U += "SET 集計用連番 = {1} " & System.Environment.NewLine
                         strSQL_U += "WHERE 施設番号 = '{2}' " & System.Environment.NewLine
-                        strSQL_U += "AND 時間区分 = {3} " & System.Environment.NewLine
+                        strSQL_U += "AND 使用時間区分 = {3} " & System.Environment.NewLine
                         strSQL_U += "AND 食種区分 = {4} " & System.Environment.NewLine
                         strSQL_U += "AND 献立枝番 = {5} " & System.Environment.NewLine
-                        strSQL_U += "AND 献立日 = '{6}' " & System.Environment.NewLine
+                        strSQL_U += "AND 使用日 = '{6}' " & System.Environment.NewLine
                         strSQL_U += "AND 料理番号 = {7} " & System.Environment.NewLine
                         strSQL_U += "AND 食品群 = {8} " & System.Environment.NewLine
                         strSQL_U += "AND 食品コード = {9} " & System.Environment.NewLine
@@ -485,7 +485,7 @@ Public Class clsHPrintShikomi2
                     ' Each dish/food group is kept contiguous, and within it rows follow facility,
                     ' branch and display order. The loop below relies on this to detect group
                     ' changes.
-                    strSQL += "ORDER BY b.献立日, b.時間区分, b.食種区分, b.施設番号, b.献立枝番, b.食品群, b.食品コード, b.食品枝番, b.料理内表示番号  " & System.Environment.NewLine
+                    strSQL += "ORDER BY b.献立日, b.時間区分, b.食種区分, b.調理形態表示順, b.料理名, b.食品群, b.食品コード, b.食品枝番, b.施設番号, b.献立枝番, b.料理内表示番号  " & System.Environment.NewLine
                     strSQL = String.Format(strSQL, wkCstm_B)
 
                     Dim wkDt2 As System.Data.DataTable = pro_clsDb.fncGetQueryData(strSQL)
@@ -504,11 +504,11 @@ Public Class clsHPrintShikomi2
                             wkBunryoDic(wkBunryoKey) = 1
                         End If
 
-                        For i As Integer = 1 To wkDt2.Rows.Count - 1
+                        For i As Integer = 0 To wkDt2.Rows.Count - 1
 
                             Dim wkRow As System.Data.DataRow = wkDt2.Rows(i)
 
-                            If wkDt2.Rows(i - 1)("献立日") = wkRow("献立日") AndAlso
+                            If i > 0 AndAlso wkDt2.Rows(i - 1)("献立日") = wkRow("献立日") AndAlso
                                wkDt2.Rows(i - 1)("時間区分") = wkRow("時間区分") AndAlso
                                wkDt2.Rows(i - 1)("食種区分") = wkRow("食種区分") AndAlso
                                wkDt2.Rows(i - 1)("調理形態表示順") = wkRow("調理形態表示順") AndAlso
@@ -532,16 +532,16 @@ Public Class clsHPrintShikomi2
                             ' one 集計用連番. For example, A 80 g/1 gets 1, B 0.5/2 gets 2, and C 80
                             ' g/1 gets 1 again.
                             If Not wkBunryoDic.ContainsKey(wkBunryoKey) Then
-                                wk_grp_cmp_count += 1
+                                wk_grp_cmp_count = wkBunryoDic.Count + 1
                                 wkBunryoDic(wkBunryoKey) = wk_grp_cmp_count
                             Else
                                 wk_grp_cmp_count = wkBunryoDic(wkBunryoKey)
                             End If
 
                             '料理名が同じで単位が違う同一レシピのみ対象
-                            If wk_grp_cmp_count > 1 Then
-                                ' Rows numbered 1 keep the value stored by the INSERT, and only
-                                ' they are left alone here.
+                            If wk_grp_cmp_count >= 1 Then
+                                ' Every row is written, including those numbered 1, so a number
+                                ' set by the earlier pass is replaced.
                                 wk_index += 1
                                 ReDim Preserve sql(wk_index)
                                 strSQL_U = "UPDATE [{0}] " & System.Environment.NewLine
@@ -978,10 +978,10 @@ Public Class clsHPrintShikomi2
                     Loop While iTime_kbn <= 7
 
                     ' Unused template rows below the data are deleted. For example, an output row
-                    ' count of 40 deletes 18 rows starting at row 48.
+                    ' count of 40 deletes rows 48 to 65 (the second argument is the last row, not a count).
                     If prm_strOutput.strOutPutData(strDataCnt).intOutRow > 0 And
                                 prm_strOutput.strOutPutData(strDataCnt).intOutRow < 57 Then
-                        Call subRowDelete(prm_strOutput.strOutPutData(strDataCnt).intOutRow + wkKsrCel + 1, 57 - prm_strOutput.strOutPutData(strDataCnt).intOutRow + 1)
+                        Call subRowDelete(prm_strOutput.strOutPutData(strDataCnt).intOutRow + wkKsrCel + 1, 57 + wkKsrCel + 1)
 
                         '最終行
                         Call subSetLineBottom(1, pro_intCol_max, prm_strOutput.strOutPutData(strDataCnt).intOutRow + wkKsrCel, AdvanceSoftware.VBReport7.BorderStyle.Thin, AdvanceSoftware.VBReport7.xlColor.Black, False)
@@ -1140,7 +1140,7 @@ Public Class clsHPrintShikomi2
             ' checked.
             If prm_strCompMoto.strRyouriNm <> prm_strCompSaki.strRyouriNm Then
                 wkReturn = e_RyouriComp22.NoMatchRyoNm
-                Exit Function
+                Return wkReturn
             End If
 
             ' Any pair with equal dish names is treated as a full match, and the amounts are then
