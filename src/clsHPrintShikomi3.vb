@@ -257,6 +257,9 @@ Public Class clsHPrintShikomi3
                                             Exit For
                                         End If
                                     Next
+                                    If intKosu > 0 Then
+                                        Exit For
+                                    End If
                                 Next
                                 strKosu = intKosu.ToString & "食"
 
@@ -424,11 +427,11 @@ Public Class clsHPrintShikomi3
 
                     Next
 
-                    ' Template rows past the printed data are deleted. With intOutRow 40, 18 rows
-                    ' are removed from row 48, and the bottom border goes under row 47. Values
+                    ' Template rows past the printed data are deleted. With intOutRow 40, rows 48 to
+                    ' 65 are removed (the second argument is the last row), and the bottom border goes under row 47. Values
                     ' outside 1 to 56 leave the rows in place.
                     If prm_strOutput.strOutPutData(k).intOutRow > 0 And prm_strOutput.strOutPutData(k).intOutRow < 57 Then
-                        Call subRowDelete((prm_strOutput.strOutPutData(k).intOutRow) + intStartRow + 1, (57) - prm_strOutput.strOutPutData(k).intOutRow + 1)
+                        Call subRowDelete((prm_strOutput.strOutPutData(k).intOutRow) + intStartRow + 1, 57 + intStartRow + 1)
 
                         Call subSetLineBottom(1, pro_intCol_max, prm_strOutput.strOutPutData(k).intOutRow + intStartRow)
                     End If
