@@ -157,8 +157,10 @@ Public Class clsHPrintShokusatu
                                    False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                 End If
-                intBaseRow = intBaseCol + c_list_col.id
-                subDataItemSet(intBaseRow, intCol, drTmp("個人情報_個人ID").ToString, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                If pro_srtCdtn.intPrintKoumoku(c_print_koumoku.id) = 1 Then
+                    intBaseRow = intBaseCol + c_list_col.id
+                    subDataItemSet(intBaseRow, intCol, drTmp("個人情報_個人ID").ToString, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                End If
 
 
                 '2行目
