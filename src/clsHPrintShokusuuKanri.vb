@@ -265,11 +265,14 @@ Public Class clsHPrintShokusuuKanri
 
         Dim strWHERE As String = String.Format("M_個人情報.施設番号={0} ", pro_srtCdtn.srtShisetsu.intNo)
 
-        ' Only a single code narrows the query; with two or more codes, every resident of the
-        ' facility is read.
+        ' One or more codes narrow the query; with no code, every resident of the facility is
+        ' read.
         If pro_srtCdtn.intKojinCode.Length = 1 Then
             ' 個人コード指定あり
             strWHERE &= String.Format("AND M_個人情報.個人コード={0} ", pro_srtCdtn.intKojinCode(0))
+        ElseIf pro_srtCdtn.intKojinCode.Length > 1 Then
+            strWHERE &= String.Format("AND M_個人情報.個人コード IN ({0}) ", _
+                                      String.Join(",", Array.ConvertAll(Of Integer, String)(pro_srtCdtn.intKojinCode, AddressOf Convert.ToString)))
         End If
 
         Dim strDayS As String = pro_srtCdtn.srtDate.strS    ' 先頭日
@@ -750,7 +753,9 @@ Public Class clsHPrintShokusuuKanri
 
 
             ' 明細行リストの要素を戻す。
-            list_mei.strTimeKubun.Item(kbn_time) = time_kbn
+            If kbn_time <= 7 Then
+                list_mei.strTimeKubun.Item(kbn_time) = time_kbn
+            End If
             pri_ListPrintInfo.Item(prm_intDay) = list_mei
 
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -891,8 +896,8 @@ Public Class clsHPrintShokusuuKanri
 
             Using dtPrint2
                 For iLoop As Integer = 0 To dtPrint2.Rows.Count - 1
-                    If dtPrint2.Rows(0).Item("個人処理区分") = clsEnum.e_kojin_syori_kbn.taisyo _
-                        And dtPrint2.Rows(0).Item("変更日") <> pro_srtCdtn.srtDate.strS Then
+                    If dtPrint2.Rows(iLoop).Item("個人処理区分") = clsEnum.e_kojin_syori_kbn.taisyo _
+                        And dtPrint2.Rows(iLoop).Item("変更日") <> pro_srtCdtn.srtDate.strS Then
                         Exit For
                     End If
 
@@ -901,7 +906,7 @@ Public Class clsHPrintShokusuuKanri
                     sShokushu = dtPrint2.Rows(iLoop).Item("食種名").ToString
 
                     If sKigen = pro_srtCdtn.srtDate.strS Then
-                        If iNyuityo = 1 And dtPrint2.Rows(0).Item("個人処理区分") <> clsEnum.e_kojin_syori_kbn.taisyo Then
+                        If iNyuityo = 1 And dtPrint2.Rows(iLoop).Item("個人処理区分") <> clsEnum.e_kojin_syori_kbn.taisyo Then
                             Exit For
                         End If
                     Else
