@@ -40,6 +40,7 @@ Public Class clsHPrintShokusuuList_M
             ReDim blnShs(7, prm_intDayCnt)
             ReDim lngShsSum_D(prm_intDayCnt)
             ReDim lngShsSum_T(7)
+            lngShsSum = 0
 
             For intR As Integer = 1 To 7
                 For intC As Integer = 1 To prm_intDayCnt
