@@ -149,7 +149,7 @@ Public Class clsHPrintShokusuuList_M_2
             End If
 
             If pri_intOutputShokuinCnt > 0 Then
-                intPage2Row = intPage1Row + pri_intOutputShokuinCnt * 8 '8行 = 献立表 7 行 + 小計1行
+                intPage2Row = If(intPage1Row > 0, intPage1Row, fncGetRowStart()) + pri_intOutputShokuinCnt * 8 '8行 = 献立表 7 行 + 小計1行
                 ' Skips the resident subtotal row itself. With 3 resident and 2 staff
                 ' categories, the staff subtotal sits 16 + 1 rows below the resident one.
                 If intPage1Row > 0 Then
