@@ -222,9 +222,9 @@ Public Class clsHPrintShuukanKon
             '合計LIST
             If pri_srtCdtn.blnEiyoDisp Then
 
-                ' Totals are kept only when the first selected branch is 0. This index needs
-                ' intEda to hold at least one element whenever nutrients are shown.
-                If pri_srtCdtn.intEda(0) <> 0 Then
+                ' Totals are kept only when the first selected branch is 0, or when the list
+                ' is empty and all branches are printed.
+                If pri_srtCdtn.intEda.Length > 0 AndAlso pri_srtCdtn.intEda(0) <> 0 Then
                     'また、強制基本以外のみ出力時、出力しない
                     pri_blnFlgOutEiyototal = False
 
