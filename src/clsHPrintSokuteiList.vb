@@ -184,14 +184,15 @@ Public Class clsHPrintSokuteiList
                             '画面で棟部屋が指定されているか
                             If pro_srtCdtn.intTouNo > 0 OrElse pro_srtCdtn.intHeyaNo > 0 Then
 
-                                ' A resident passes when either the given building or the given
-                                ' room matches. With neither given, every resident passes.
-                                If pro_srtCdtn.intTouNo > 0 And int_Tou = pro_srtCdtn.intTouNo Then
-                                    flg_TouHeya = True
+                                ' A resident passes when every given building and room matches.
+                                ' With neither given, every resident passes.
+                                flg_TouHeya = True
+                                If pro_srtCdtn.intTouNo > 0 And int_Tou <> pro_srtCdtn.intTouNo Then
+                                    flg_TouHeya = False
                                 End If
 
-                                If pro_srtCdtn.intHeyaNo > 0 And int_Heya = pro_srtCdtn.intHeyaNo Then
-                                    flg_TouHeya = True
+                                If pro_srtCdtn.intHeyaNo > 0 And int_Heya <> pro_srtCdtn.intHeyaNo Then
+                                    flg_TouHeya = False
                                 End If
                             Else
                                 flg_TouHeya = True
