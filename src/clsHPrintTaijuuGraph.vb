@@ -199,8 +199,7 @@ Public Class clsHPrintTaijuuGraph
                             blnPrt = False
                             Dim blnTaisyou As Integer
                             ' When neither a building nor a room is set, every resident prints.
-                            ' Otherwise a match on the building or on the room is enough, and the
-                            ' room number is compared without regard to building.
+                            ' Otherwise every given building and room must match.
                             If Me.pro_srtCdtn.intTouNo <= 0 AndAlso Me.pro_srtCdtn.intHeyaNo <= 0 Then
                                 blnTaisyou = 0
                             Else
@@ -209,11 +208,12 @@ Public Class clsHPrintTaijuuGraph
                             '対象出力可能判定
                             If blnTaisyou <> 0 Then
 
-                                If Me.pro_srtCdtn.intTouNo > 0 And int_Print_Tou = Me.pro_srtCdtn.intTouNo Then
-                                    blnPrt = True
+                                blnPrt = True
+                                If Me.pro_srtCdtn.intTouNo > 0 And int_Print_Tou <> Me.pro_srtCdtn.intTouNo Then
+                                    blnPrt = False
                                 End If
-                                If Me.pro_srtCdtn.intHeyaNo > 0 And int_Print_Heya = Me.pro_srtCdtn.intHeyaNo Then
-                                    blnPrt = True
+                                If Me.pro_srtCdtn.intHeyaNo > 0 And int_Print_Heya <> Me.pro_srtCdtn.intHeyaNo Then
+                                    blnPrt = False
                                 End If
                             Else
                                 blnPrt = True
