@@ -542,7 +542,7 @@ Public Class clsHPrintTokuteiEiyouHoukoku
             pro_intRowCnt = 39
 
             '施設の入所者区分名を出力する
-            NYUUSHO_KBN = Nothing
+            NYUUSHO_KBN = New String() {}
             Using dt As DataTable = pro_clsDb.fncGetTblData(e_data_kind.m_sisetu_nyuusyosya, "", "施設番号=" & pri_srtCdtn.srtShisetsu.intNo, "", "", "")
                 For intLoop As Integer = 0 To dt.Rows.Count - 1
                     ReDim Preserve NYUUSHO_KBN(intLoop)
@@ -958,9 +958,9 @@ Public Class clsHPrintTokuteiEiyouHoukoku
             End If
 
 
-            ' The total is the amounts without added tax, plus external-tax buckets 1 and 2,
-            ' plus their tax.
-            total_kingaku_bunki = pri_decTotalKingaku_Zei + pri_decTotalKingaku(1) + pri_decTotalKingaku(2) +
+            ' The total is the amounts without added tax, plus external-tax buckets 0 to 2,
+            ' plus the tax on buckets 1 and 2.
+            total_kingaku_bunki = pri_decTotalKingaku_Zei + pri_decTotalKingaku(0) + pri_decTotalKingaku(1) + pri_decTotalKingaku(2) +
                                                 kingaku_Zei
 
             decAveratge = 0
