@@ -350,11 +350,11 @@ Public Class clsHSelectMenuKei
                                             ' residents are met. The key has the form "<date>
                                             ' <献立枝番>", the same one subOutputData builds; empty
                                             ' names are also stored and skipped there.
-                                            strInter = String.Format("{0} {1} {2}", sKPInfo.Key, Integer.Parse(rowKojin.Row.Item("献立枝番")), strShushoku)
+                                            strInter = String.Format("{0} {1} {2}", sKPInfo.Key, CInt(srtPrtInfoTime.intEda), strShushoku)
                                             If lisKojinDate.Contains(strInter) = False Then
                                                 lisKojinDate.Add(strInter)
                                                 Dim arrShushoku As New ArrayList
-                                                Dim strKeyDate As String = String.Format("{0} {1}", sKPInfo.Key, Integer.Parse(rowKojin.Row.Item("献立枝番")))
+                                                Dim strKeyDate As String = String.Format("{0} {1}", sKPInfo.Key, CInt(srtPrtInfoTime.intEda))
                                                 If Me.pri_ListKojinShushoku.ContainsKey(strKeyDate) = True Then
                                                     arrShushoku = Me.pri_ListKojinShushoku.Item(strKeyDate)
                                                     arrShushoku.Add(strShushoku)
