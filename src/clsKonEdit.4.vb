@@ -133,6 +133,7 @@ Partial Public Class clsKonEdit
                                                  .Item("消費税率区分"))
                         intBHitosuTani = .Item("一人分量単位")
                         Dim strHitoriCnt As String = ""
+                        strUseTaniName = ""
 
                         ' This loop runs once only, with intCol 0 and strHitoriCnt "1". Only the
                         ' first per-person and usage columns are filled.
