@@ -378,6 +378,9 @@ Partial Public Class clsKonEdit
                 sqlWhere = "食品群 = {0} AND 食品コード = {1} AND 食品枝番 = '{2}'"
                 sqlWhere = String.Format(sqlWhere, Val(shn_inf(0)), Val(shn_inf(1)), shn_inf(2).Replace("'", "''"))
                 col_data = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_shokuhin, "", sqlWhere, "", "", "", clsEnum.e_db_kind.main)
+                tani_name = vbTab & vbTab & vbTab
+                kansan = vbTab & vbTab & vbTab
+                tani_tanka = vbTab & vbTab & vbTab
                 Try
                     If col_data.Rows.Count > 0 Then
                         ' Only the first matching master row is used.
