@@ -165,10 +165,10 @@ Public Class clsKonEditJsk
         For i As Integer = 0 To Me.pro_TaniCnt - 1
             Me.pro_intHitoriColStart(i) = e_col_no.hitori_start + (i * intUseColStep)
             Me.pro_intUseColStart(i) = If(Me.pro_UseColCnt > 0, Me.pro_intHitoriColStart(i) + Me.pro_HitoribunColCnt, -99)
-            ' The actual-use start is built from the planned-use start, so this line has to stay
-            ' after the one above. A block with no actual-use columns gets -99, which the > 0
-            ' guards elsewhere treat as absent.
-            Me.pro_intJskUseColStart(i) = If(Me.pro_JskUseColCnt > 0, Me.pro_intUseColStart(i) + Me.pro_UseColCnt, -99)
+            ' The actual-use start follows the per-person and planned-use columns of the block.
+            ' A block with no actual-use columns gets -99, which the > 0 guards elsewhere treat
+            ' as absent.
+            Me.pro_intJskUseColStart(i) = If(Me.pro_JskUseColCnt > 0, Me.pro_intHitoriColStart(i) + Me.pro_HitoribunColCnt + Me.pro_UseColCnt, -99)
         Next
         ''内訳欄なしの場合計算時に使用するカラムは実績使用量とする
         Me.pro_intCalcUseColNo = Me.pro_intJskUseColStart(0)
@@ -1582,7 +1582,7 @@ Public Class clsKonEditJsk
 
             Dim e_row_kind As e_kon_row_kind
 
-            For index As Integer = 1 To Me.spdList.Prp_RowCnt
+            For index As Integer = 1 To Me.spdList.Prp_RowCnt - 1
 
                 e_row_kind = Me.fncGetRowKind(index)
 
@@ -1623,7 +1623,7 @@ Public Class clsKonEditJsk
             Dim e_row_kind As e_kon_row_kind
             Dim blnConc As Boolean
 
-            For index As Integer = 1 To Me.spdList.Prp_RowCnt
+            For index As Integer = 1 To Me.spdList.Prp_RowCnt - 1
 
                 e_row_kind = Me.fncGetRowKind(index)
 
@@ -1764,7 +1764,7 @@ Public Class clsKonEditJsk
                     Me.spdList.subSetTag(prm_intRow, Me.pro_intHitoriColStart(index) + 1, intUseTani)
 
                     ''使用量単位
-                    If Me.pro_JskUseColCnt > 0 Then
+                    If Me.pro_UseColCnt > 0 Then
                         Call subYtiUseTaniSelect(prm_intRow, Me.pro_intUseColStart(index) + 1, intUseTani, strUseNm, prm_strTanka)
                     End If
 
@@ -2150,6 +2150,8 @@ Public Class clsKonEditJsk
             If Me.pro_srtPrmkey.shs_inf IsNot Nothing AndAlso Me.pro_srtPrmkey.shs_inf(0).jitu_nin > 0 Then
                 dec_shn_tanka = dec_sum_money / Me.pro_srtPrmkey.shs_inf(0).jitu_nin
                 dec_shn_tanka = Me.pro_clsCom.fncHasuShori(e_hasu_mode.sisyagonyu, dec_shn_tanka)
+            Else
+                dec_shn_tanka = 0
             End If
 
             ' Example: 1234567.5 is shown as "1,234,567.50".
