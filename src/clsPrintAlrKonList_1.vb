@@ -373,6 +373,7 @@ Public Class clsPrintAlrKonList_1
                     ' 7 is the first list row on every page. This literal and the 46 above
                     ' must stay 40 rows apart to match row_max.
                     intRowCnt = 7
+                    pro_intRowCnt = intRowCnt
 
                 End If
 
