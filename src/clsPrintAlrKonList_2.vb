@@ -411,7 +411,9 @@ Public Class clsPrintAlrKonList_2
                     Next
                     ' After the loop the last food is still pending and must be flushed before the
                     ' final write.
-                    subAddShnInfo(srtPrintInfo)
+                    If dtList.Rows.Count > 0 Then
+                        subAddShnInfo(srtPrintInfo)
+                    End If
 
                     ' The day's last dish is written here; pro_intRowCnt is not advanced because
                     ' the next day starts on a new sheet.
