@@ -316,7 +316,8 @@ Public Class clsPrintChouriTehai
             ' 個付 rows are kept only when their 個付番号 is in pri_strTargetKozukeNo, which
             ' fncOvrInitBefore fills through subGetTargetKozukeNo.
             strWhere = strWhere & "AND (T_献立予定食品.個付フラグ = 0 " & _
-                                  "OR (T_献立予定食品.個付フラグ = 1 AND T_献立予定食品.個付番号 IN (" & pri_strTargetKozukeNo & ")))" & Environment.NewLine
+                                  If(pri_strTargetKozukeNo = "", ")", _
+                                  "OR (T_献立予定食品.個付フラグ = 1 AND T_献立予定食品.個付番号 IN (" & pri_strTargetKozukeNo & ")))") & Environment.NewLine
 
             strOrder = ""
 
