@@ -860,7 +860,7 @@ Public Class clsPrintEiyoHoukoku_M
                     ' Clears the previous grade's value, so a grade without served meals adds 0.
                     dec_tanka = Nothing
                     '実食数がある場合は，単価を取得
-                    If pls_srtShokusu(ix).intJitu_nin > 0 Then
+                    If pls_srtShokusu(ix).intJitu_nin > 0 And pls_srtShokusu(0).dblKan_nin > 0 Then
                         ' The day's cost over the day's total completion count, scaled by this
                         ' grade's rate and rounded to two places. Example: 30,000 / 120 with rate
                         ' r gives 250 × r.
