@@ -48,9 +48,12 @@ Public Class clsPrintForm
         Dim pd As New System.Drawing.Printing.PrintDocument
         AddHandler pd.PrintPage, AddressOf PrintDocument1_PrintPage
         pd.DefaultPageSettings.Landscape = True
-        pd.Print()
-
-        memoryImage.Dispose()
+        Try
+            pd.Print()
+        Finally
+            memoryImage.Dispose()
+            pd.Dispose()
+        End Try
     End Sub
 
 #End Region
