@@ -638,7 +638,7 @@ Public Class clsPrintFunc
                             shiharaibun = DirectCast(prm_ListShnKsi(intShnKsiCd), srtShnKsi)
                             '合計値計算処理
                             '合計値を計算されたリストをハッシュテーブルにセットしなおす
-                            subSumData(prm_srtShnKey, decHitoriGram, prm_intEiyoMax, prm_srtEiyoInfo, prm_blnNetsu, shiharaibun)
+                            subSumData(srtKoseiShnKey, decHitoriGram, prm_intEiyoMax, prm_srtEiyoInfo, prm_blnNetsu, shiharaibun)
 
                             prm_ListShnKsi(intShnKsiCd) = shiharaibun
 
