@@ -282,7 +282,7 @@ Public Class clsPrintFuncEiyoHiritu
             End If
 
             ' Totals accumulate the values after fncEiyoDecKetaFormat, not the raw dblBuf.
-            Return pri_clsPrintFunc.fncEiyoDecKetaFormat(dblBuf, pri_srtHirituInfo)
+            Return pri_clsPrintFunc.fncEiyoDecKetaFormat(dblBuf, prm_srtEiyoInfo)
 
         Catch oExcept As clsShard.ThrowException
             oExcept.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)
