@@ -502,8 +502,8 @@ Public Class clsPrintGakkouEiyouHoukoku2_3
             Call subDataItemSet(c_list_col.heikin, inti, dblHeikin, AdvanceSoftware.VBReport7.xlColor.Transparent)
 
             ' Clears every template row below the total up to row 309. For example, with the total
-            ' on row 64, the 246 rows from 65 are deleted.
-            Call subRowDelete(inti + 1, c_list.row_max - inti + 1)
+            ' on row 64, rows 65 to 309 are deleted. The second argument is the last row, not a count.
+            Call subRowDelete(inti + 1, c_list.row_max)
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodInfo.GetCurrentMethod.Name)
