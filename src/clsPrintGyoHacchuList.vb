@@ -220,7 +220,7 @@ Public Class clsPrintGyoHacchuList
         Dim bolPrintGyo As Boolean
 
         Try
-            intGyoCdSave = 0
+            intGyoCdSave = Integer.MinValue
 
             For intRow As Integer = 0 To prm_dt.Rows.Count - 1
 
@@ -229,7 +229,7 @@ Public Class clsPrintGyoHacchuList
                     subNewPage("Sheet1")
 
                     '保管した業者コードを初期化
-                    intGyoCdSave = 0
+                    intGyoCdSave = Integer.MinValue
                 End If
 
 
