@@ -293,8 +293,9 @@ Public Class clsPrintHaifuKon_3
             End If
 
 
-            ' The count is row_footer - start + 1, e.g. 381 - 56 + 1 = 326.
-            subRowDelete(intRyoCnt, c_list.row_footer - intRyoCnt + 1)
+            ' Rows from the start up to the one above the footer are deleted, e.g. 56 to 380, so the
+            ' footer row is kept and moves up. The second argument is the last row, not a count.
+            subRowDelete(intRyoCnt, c_list.row_footer - 1)
             ' The bottom line goes on the last kept row.
             subSetLineBottom(c_list_col.day, c_list_col.eiyo_end, intRyoCnt - 1, CType(33554432, AdvanceSoftware.VBReport7.BorderStyle), CType(1879048200, AdvanceSoftware.VBReport7.xlColor), False)
 
