@@ -371,9 +371,9 @@ Public Class clsPrintKonGenList
             '料理一覧表
 
             intPage = pri_intYokoPage
-            ' Number of vertical blocks of up to row_max menus. For example, 30 menus give 30 \ 23
+            ' Number of vertical blocks of up to row_max menus. For example, 30 menus give (30 - 1) \ 23
             ' + 1 = 2 blocks: rows 0 to 22, then 23 to 29.
-            intRoop = IIf(pri_intOutputCnt <= c_list.row_max, 1, pri_intOutputCnt \ c_list.row_max + 1) '延べ回数の計算
+            intRoop = IIf(pri_intOutputCnt <= c_list.row_max, 1, (pri_intOutputCnt - 1) \ c_list.row_max + 1) '延べ回数の計算
             For ix As Integer = 1 To intRoop 'ページループ
 
                 For s As Integer = 1 To intPage
@@ -416,7 +416,7 @@ Public Class clsPrintKonGenList
                         'データセット 
                         For ie As Integer = 0 To 7
                             'インデックス確認
-                            intChk = Counter2 + (IIf(s = 1, 0, c_list.max_ryo_cnt))
+                            intChk = Counter2 + (c_list.max_ryo_cnt * (s - 1))
 
                             '最大数確認
                             If intChk > pri_intMaxRyoNo - 1 Then Exit For
@@ -488,13 +488,13 @@ Public Class clsPrintKonGenList
             Dim intRow As Integer
             Dim intStartNum As Integer
             '行
-            intStartNum = IIf(prm_intYokoPage = 1, 1, c_list.max_ryo_cnt + 1) '開始数
+            intStartNum = c_list.max_ryo_cnt * (prm_intYokoPage - 1) + 1 '開始数
 
             intRow = c_list.row_start_header_m
             intCol = 3
             For ii As Integer = intStartNum To pri_intMaxRyoNo
-                ' The first page labels dishes 1 to 8 only; a later page starts at 9.
-                If prm_intYokoPage = 1 AndAlso ii > c_list.max_ryo_cnt Then Exit For
+                ' Each page labels at most 8 dishes: 1 to 8, then 9 to 16, and so on.
+                If ii >= intStartNum + c_list.max_ryo_cnt Then Exit For
                 Dim strTmp As String = "料理" & CStr(ii)
                 subDataItemSet(intCol, intRow, strTmp)
 
