@@ -222,13 +222,19 @@ Public Class clsPrintKonList
                         pro_intRowCnt += 1
                         '月が変わるときに月を出力
                         If strKonYmd.Substring(0, 6) <> strNextKonYmd.Substring(0, 6) Then
+                            ' pro_intRowCnt - 1 is the previous day's subtotal row. The month is
+                            ' printed on the first row of each page and again when it changes, with
+                            ' a rule under the old month's last day.
+                            Call subSetLineBottom(c_list_col.konday, c_list_col.tanka, pro_intRowCnt - 1)
+                        End If
+                        If pro_intRowCnt = pro_intRowStartItem + pro_intRowMax Then
+                            Call subNewPage("Sheet1")
+                            Call subPageFormat()
+                            Call subDataItemSet(c_list_col.konday, pro_intRowCnt, Integer.Parse(strKonYmd.Substring(4, 2)))
+                            Call subOvrOutputFirstLine()
+                        ElseIf strKonYmd.Substring(0, 6) <> strNextKonYmd.Substring(0, 6) Then
                             '月が変わった時
                             Call subDataItemSet(c_list_col.konday, pro_intRowCnt, Integer.Parse(strKonYmd.Substring(4, 2)))
-
-                            ' pro_intRowCnt - 1 is the previous day's subtotal row. The month is
-                            ' printed on the first row and again only when it changes, with a rule
-                            ' under the old month's last day.
-                            Call subSetLineBottom(c_list_col.konday, c_list_col.tanka, pro_intRowCnt - 1)
                         End If
                     End If
                     ' Columns 2 and 3 equal pro_intCol_konday_d and pro_intCol_konday_w.
