@@ -901,7 +901,7 @@ Public Class clsPrintKondate
 
 					'　金額
 					shokusu_kin = 0
-					If arrShokusu(shId).intJitu_nin > 0 Then
+					If arrShokusu(shId).intJitu_nin > 0 AndAlso arrShokusu(0).dblKan_nin > 0 Then
 						' The cost per grade is the per-converted-person price times the grade's
 						' rate. For example, 50000 / 200 × 0.8 = 200.00.
 						shokusu_kin = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, prm_TotalKin / arrShokusu(0).dblKan_nin * arrShokusu(shId).decKan_ritu, 2)
