@@ -443,7 +443,7 @@ Public Class clsPrintRyoMasList2
             '今回印刷の行数が１ページに入らない場合は、ページ変え
             If intRowCnt > c_list_ryosho.row_max Then
                 If pro_intRowCnt > 0 Then
-                    If pro_intRowCnt + intRowCnt = pri_srtList.row_max Then
+                    If pro_intRowCnt = pri_srtList.row_max Then
                         ' 下罫線削除が行数追加の時に欄外になる行があるので削除する
                     Else
                         ' Template rows below the last printed row are removed before the border
@@ -464,7 +464,7 @@ Public Class clsPrintRyoMasList2
                 ' 行数追加
                 If pro_intRowCnt + intRowCnt > pri_srtList.row_max Then
                     If pro_intRowCnt > 0 Then
-                        If pro_intRowCnt + intRowCnt = pri_srtList.row_max Then
+                        If pro_intRowCnt = pri_srtList.row_max Then
                             ' 下罫線削除が行数追加の時に欄外になる行があるので削除する
                         Else
                             Call subRowDelete(pri_srtList.row_start_item + pro_intRowCnt, pri_srtList.row_start_item + pri_srtList.row_del)
@@ -642,7 +642,7 @@ Public Class clsPrintRyoMasList2
             ' 改ページ用
             If Not prmblnPgfg Then
                 '最後の行の下罫線
-                If pro_intRowCnt + intRowCnt <> pri_srtList.row_max Then
+                If pro_intRowCnt <> pri_srtList.row_max Then
                     ' Only the final dish trims the rows left below it. Earlier dishes are closed
                     ' by the page-break code before a new page.
                     Call subRowDelete(pri_srtList.row_start_item + pro_intRowCnt, pri_srtList.row_start_item + pri_srtList.row_del)
