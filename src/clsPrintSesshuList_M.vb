@@ -628,10 +628,9 @@ Public Class clsPrintSesshuList_M
                 '「日」の分だけ出力
                 intCol = pro_intCol_day_start
 
-                For intDayCnt As Integer = 0 To pri_intOutputDayCnt - 1
-                    ' Needs at least pri_intOutputDayCnt saved days in pri_ListSessyuRyou. The
-                    ' day count comes from fncGetKonCnt, but the entries come from the data
-                    ' rows, so a counted day with no rows makes this index fail.
+                For intDayCnt As Integer = 0 To pri_ListSessyuRyou.Count - 1
+                    ' Reads every saved day in pri_ListSessyuRyou, matching the date headers
+                    ' written from pri_ListKonDate; a counted day with no rows has no entry.
                     Dim oData() As Decimal = DirectCast(pri_ListSessyuRyou(intDayCnt), Decimal())
                     decRyou = oData(intRow)
                     '主な食品の使用量を設定する
@@ -719,7 +718,7 @@ Public Class clsPrintSesshuList_M
             End If
             intCol = 1
             ' Column 1 of the footer row is centered and labelled.
-            subCellAlignHzn(intCol, intRow, intCol, pro_intRowCnt, e_alm_hzn.center)
+            subCellAlignHzn(intCol, intRow, intCol, intRow, e_alm_hzn.center)
             subDataItemSet(intCol, intRow, "換　算　人", False)
             ' Head counts use the same columns as the day amounts, starting at 2.
             intCol = 2
