@@ -391,9 +391,9 @@ Public Class clsPrintShishutsuKingaku_M
                 intCol = 2
                 Dim decKingaku() As Decimal
                 Dim decVal As Decimal
-                ' Reads pri_ListKingaku by position for pri_intOutputDayCnt entries. This requires
-                ' one saved array per menu day, in date order.
-                For j As Integer = 0 To pri_intOutputDayCnt - 1
+                ' Reads every saved array in pri_ListKingaku by position, matching the date
+                ' headers written from pri_ListKonDate.
+                For j As Integer = 0 To pri_ListKingaku.Count - 1
 
                     decKingaku = pri_ListKingaku(j)
                     decVal = decKingaku(i)
@@ -441,7 +441,7 @@ Public Class clsPrintShishutsuKingaku_M
 
             Dim decKingaku() As Decimal
             intCol = 2
-            For i As Integer = 0 To pri_intOutputDayCnt - 1
+            For i As Integer = 0 To pri_ListKingaku.Count - 1
                 decTotalNas = 0
                 decKingaku = pri_ListKingaku(i)
                 For j As Integer = 0 To pri_intOutputCnt - 1
