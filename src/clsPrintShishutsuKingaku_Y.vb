@@ -377,9 +377,11 @@ Public Class clsPrintShishutsuKingaku_Y
 
                     decKingaku(intCnt) = srtShnKsi.decTotal
 
-                    ' This is the running total per category over all saved months, printed in
-                    ' the total column.
-                    pri_decListKingakuTotal(intCnt) += srtShnKsi.decTotal
+                    ' This is the running total per category over the saved months that have a
+                    ' column, printed in the total column.
+                    If pri_strListYM.Contains(prm_strKonYM) Then
+                        pri_decListKingakuTotal(intCnt) += srtShnKsi.decTotal
+                    End If
 
                     intCnt += 1
 
@@ -391,9 +393,11 @@ Public Class clsPrintShishutsuKingaku_Y
             pri_ListKonYM.Add(prm_strKonYM)
             pri_ListKonCnt.Add(prm_intKonCnt)
 
-            ' This is the sum of meals over all months and the divisor of every per-meal
-            ' average.
-            pri_intAllKonCnt += prm_intKonCnt
+            ' This is the sum of meals over all months that have a column and the divisor of
+            ' every per-meal average.
+            If pri_strListYM.Contains(prm_strKonYM) Then
+                pri_intAllKonCnt += prm_intKonCnt
+            End If
 
         Catch oExcept As clsShard.ThrowException
             oExcept.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name)
@@ -521,11 +525,12 @@ Public Class clsPrintShishutsuKingaku_Y
                 '１食平均
                 intCol = intStartCol + 2
 
-                ' Example: 10000 over 30 meals gives 333.333..., shown as 333.33. When no rows
-                ' were read the count is zero, Decimal division throws, and the error is
-                ' rethrown as a ThrowException.
-                Dim decPerKon As Decimal =
-                        decKingakuTotal / pri_intAllKonCnt
+                ' Example: 10000 over 30 meals gives 333.333..., shown as 333.33. When no meals
+                ' were counted the average is shown as zero.
+                Dim decPerKon As Decimal = 0
+                If pri_intAllKonCnt <> 0 Then
+                    decPerKon = decKingakuTotal / pri_intAllKonCnt
+                End If
 
                 decPerKonHyj = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decPerKon, 2)
 
@@ -596,8 +601,10 @@ Public Class clsPrintShishutsuKingaku_Y
             '１食平均
             intCol = intStartCol + 2
 
-            Dim decPerKon As Decimal =
-                    decTotal / pri_intAllKonCnt
+            Dim decPerKon As Decimal = 0
+            If pri_intAllKonCnt <> 0 Then
+                decPerKon = decTotal / pri_intAllKonCnt
+            End If
 
             decPerKonHyj = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decPerKon, 2)
 
