@@ -196,6 +196,7 @@ Public Class clsPrintShiyouSuii_Y
             '初期化
             Dim intKonNo_Bak As Integer = -1
             Dim strKonDt_Bak As String = ""
+            Dim htKonKey As New Hashtable
             ' These counters are reset so a repeated print does not add to earlier counts.
             pri_lngKonCnt = 0   '献立数はグローバル領域（帳票クラス(親)にも持っているが、別に持つ）
             pri_lngJNin = 0     '食数
@@ -214,9 +215,9 @@ Public Class clsPrintShiyouSuii_Y
                     Dim intKonNo As Integer = Integer.Parse(dtRow("献立枝番"))
                     Dim strKonDt As String = dtRow("献立日").ToString
 
-                    ' A menu is counted once for each run of consecutive rows with the same branch
-                    ' and date, so the date ordering from pri_conOrder matters.
-                    If intKonNo <> intKonNo_Bak Or strKonDt <> strKonDt_Bak Then
+                    ' A menu is counted once for each distinct pair of branch and date, whatever
+                    ' the row order.
+                    If Not htKonKey.ContainsKey(intKonNo & "," & strKonDt) Then
                         pri_lngKonCnt += 1
 
                         Dim ConReturn() As srtShs = pro_clsCom.fncGetShs(pri_srtCdtn.srtSchool.intNo, pro_timeKbn, pro_shokushuKbn, intKonNo, strKonDt, pri_srtCdtn.intKonKind)
@@ -229,6 +230,7 @@ Public Class clsPrintShiyouSuii_Y
 
                         intKonNo_Bak = intKonNo
                         strKonDt_Bak = strKonDt
+                        htKonKey.Add(intKonNo & "," & strKonDt, Nothing)
                     End If
                 Next
             End Using
