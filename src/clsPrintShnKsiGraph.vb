@@ -618,11 +618,11 @@ Public Class clsPrintShnKsiGraph
                 srtShnKsi = CType(pro_ListShnKsi.Item(intShnKsiCd), srtShnKsi)
 
                 ' Where the selected dishes add up to more than the menu total for a code, the
-                ' entry written back to pro_ListShnKsi carries the menu total.
+                ' entry written back to ListShnKsi_Sel carries the menu total.
                 If srtShnKsiSave.decTotal > srtShnKsi.decTotal Then
 
                     srtShnKsiSave.decTotal = srtShnKsi.decTotal
-                    pro_ListShnKsi.Item(intShnKsiCd) = srtShnKsiSave
+                    ListShnKsi_Sel.Item(intShnKsiCd) = srtShnKsiSave
 
                 End If
 
