@@ -200,8 +200,8 @@ Public Class clsPrintZanshoku
             Using dtbData
 
                 '配列の初期化
-                ReDim pri_ListSstNo(dtbData.Rows.Count - 1)
-                ReDim pri_ListSstNm(dtbData.Rows.Count - 1)
+                ReDim pri_ListSstNo(Math.Min(dtbData.Rows.Count, pri_conSstMax) - 1)
+                ReDim pri_ListSstNm(Math.Min(dtbData.Rows.Count, pri_conSstMax) - 1)
                 pri_ListSstIdx.Clear()
 
                 For ii As Integer = 0 To dtbData.Rows.Count - 1
@@ -546,10 +546,10 @@ Public Class clsPrintZanshoku
 
             'ゼロ割算避け
             pri_PrintInfoSst.PrintInfoTtl.decZRitsu = 0
-            ' With zero leftover the ratio stays 0 and no division happens. Example: 1.5 leftover
+            ' With zero cooked weight the ratio stays 0 and no division happens. Example: 1.5 leftover
             ' of 12.0 cooked gives 1.5 / 12.0 * 100 = 12.5, which fncHasuShori then rounds to 2
             ' decimals.
-            If pri_PrintInfoSst.PrintInfoTtl.decZRyou <> 0 Then
+            If pri_PrintInfoSst.PrintInfoTtl.decDRyou <> 0 Then
                 pri_PrintInfoSst.PrintInfoTtl.decZRitsu = _
                     pri_PrintInfoSst.PrintInfoTtl.decZRyou / pri_PrintInfoSst.PrintInfoTtl.decDRyou * 100
             End If
