@@ -256,7 +256,7 @@ Public Class clsShnkanetukakou
                 sTime = sTime & "," & prm_timekbn(i)
             End If
         Next
-        sWhere = sWhere & String.Format(" AND KR.時間区分 IN ({0}) ", sTime)
+        sWhere = sWhere & String.Format(" AND KR.調理時間区分 IN ({0}) ", sTime)
 
         Return sWhere
 
@@ -698,6 +698,7 @@ Public Class clsShnkanetukakou
                 'プログレスバーのカウントアップ
                 If Not fncPrgrsBarCountUp() Then
                     '印刷処理が終了なら処理を抜ける
+                    prm_intDtIdx = prm_dt.Rows.Count
                     Exit Try
                 End If
             Next
