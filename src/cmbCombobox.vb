@@ -30,6 +30,7 @@ Dim pri_blnLoadFlg As Boolean = True
     Dim pri_IniKey As clsShard.srtPrmKey
 
     Dim pri_strIniAllDisp As String '/*全解除の時に表示する内容*/
+    Dim pri_strIniSelectKey As String = ""
     ''' <summary>
     ''' コンボボックスのタイプ初期値
     ''' </summary>
@@ -117,6 +118,11 @@ Dim pri_blnLoadFlg As Boolean = True
         MaxDropDownItems = 10
     End Sub
 
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then pri_ttp.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
     Private Sub subEnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.EnabledChanged
         If Me.Enabled = False Then
             Me.BackColor = Drawing.Color.WhiteSmoke
@@ -199,6 +205,7 @@ Dim pri_blnLoadFlg As Boolean = True
     Public Sub subSetInit(ByVal prm_Key As clsShard.srtPrmKey, Optional ByVal prm_strSelectKey As String = "", Optional ByVal prm_strAllDisp As String = "", Optional ByVal prm_strSelectKey2 As String = "", Optional ByVal prm_strAllDisp2 As String = "")
         pri_IniKey = prm_Key
         pri_strIniAllDisp = prm_strAllDisp
+        pri_strIniSelectKey = prm_strSelectKey
         ' Only a full initialisation resets the saved index to 0. subReload keeps whatever was
         ' saved.
         pri_beforeSelectedIdx = 0
@@ -208,7 +215,15 @@ Dim pri_blnLoadFlg As Boolean = True
     Public Sub subReload()
         ' Rebuilds with the stored key and "all" text and reselects the current value. The
         ' second select key and "all" text are not passed, so no second extra row is added.
-        subCreateCmb(pri_IniKey, CStr(SelectedValue), pri_strIniAllDisp)
+        Dim objKey As Object = SelectedValue
+        subCreateCmb(pri_IniKey, pri_strIniSelectKey, pri_strIniAllDisp)
+        If Not IsNothing(objKey) AndAlso Not IsNothing(DataSource) Then
+            Dim intIdx As Integer = SelectedIndex
+            pri_blnLoadFlg = True
+            SelectedValue = objKey
+            If IsNothing(SelectedValue) Then SelectedIndex = intIdx
+            pri_blnLoadFlg = False
+        End If
     End Sub
     ''' <summary>
     ''' コンボ内容変更のため、loadフラグを変更する（コンボ選択なし）
@@ -281,6 +296,7 @@ Dim pri_blnLoadFlg As Boolean = True
                     dt_time.Rows.Add(i, ary_time(i))
                 Next
                 Call subSetDataSource(strIdNm, strNm, dt_time)
+                pri_blnLoadFlg = True
                 If prm_strSelectKey.Length > 0 Then SelectedValue = prm_strSelectKey
 
             ElseIf cmbKind = clsEnum.e_cmb_kind.Todofuken Then
@@ -310,11 +326,13 @@ Dim pri_blnLoadFlg As Boolean = True
             ElseIf cmbKind = clsEnum.e_cmb_kind.Zeikbn OrElse cmbKind = clsEnum.e_cmb_kind.kazei_kbn Then
                 ' These kinds use plain items without a value member. SelectedValue stays
                 ' Nothing and the item index is the only usable value.
+                Me.Items.Clear()
                 Me.Items.Add("外税")
                 Me.Items.Add("内税")
                 Me.Items.Add("非課税")
 
             ElseIf cmbKind = clsEnum.e_cmb_kind.Shouhinkbn OrElse cmbKind = clsEnum.e_cmb_kind.hachu_kbn Then
+                Me.Items.Clear()
                 Me.Items.Add("一般物資")
                 Me.Items.Add("一括物資")
                 Me.Items.Add("発注なし")
@@ -325,6 +343,7 @@ Dim pri_blnLoadFlg As Boolean = True
                 Call fncSetSelectCmb(clsEnum.e_data_kind.n_koduke_tani, "個付単位名", prm_strSelectKey, ,, prm_strAllDisp)
 
             ElseIf cmbKind = clsEnum.e_cmb_kind.Nakamaclass Then
+                Me.Items.Clear()
                 Me.Items.Add("赤の仲間")
                 Me.Items.Add("黄の仲間")
                 Me.Items.Add("緑の仲間")
@@ -485,8 +504,9 @@ Dim pri_blnLoadFlg As Boolean = True
                 Next
 
                 Call subSetDataSource(strIdNm, strNm, dt_rysyksu_copy)
-                ' The select key is assigned even when it is empty.
-                Me.SelectedValue = prm_strSelectKey
+                pri_blnLoadFlg = True
+                ' The select key is assigned only when it is given.
+                If prm_strSelectKey.Length > 0 Then Me.SelectedValue = prm_strSelectKey
 
             End If
         End If
@@ -585,8 +605,8 @@ Dim pri_blnLoadFlg As Boolean = True
         Me.DisplayMember = strDisplayMember
         Me.DataSource = dtDataSource
 
-        ' This clears the load flag itself. Any selection assigned after this call, as in the
-        ' Time and Ryo_shokusuu_copy branches, goes through the change handler.
+        ' This clears the load flag itself. The Time and Ryo_shokusuu_copy branches set it
+        ' again before assigning a selection after this call.
         pri_blnLoadFlg = False
     End Sub
 
