@@ -9,9 +9,11 @@ Public Class dtpDateTimePicker
     Private lbl As Label
     ''' <summary>
     ''' True by default and reset to True after every value change. Only a change right after a
-    ''' typed character, a key not matched in OnKeyDown, or subSetValue skips the carry-over check.
+    ''' typed character, a key not matched in OnKeyDown, subSetValue, or a pick made while the
+    ''' drop-down calendar is shown skips the carry-over check.
     ''' </summary>
     Private UpDownPressed As Boolean
+    Private DropDownShown As Boolean
     ''' <summary>
     ''' Guards against re-entry, because setting Value inside OnValueChanged raises the event again.
     ''' </summary>
@@ -45,6 +47,8 @@ Public Class dtpDateTimePicker
         lbl = New Label
         UpDownPressed = True
         ValueChanging = False
+        DropDownShown = False
+        oldValue = Value
         p_forcus = c_forcus.year
         lbl.ForeColor = Color.Gray
         lbl.BackColor = Color.WhiteSmoke
@@ -64,7 +68,7 @@ Public Class dtpDateTimePicker
         If Me.Enabled = False Then
             Me.BackColor = Color.WhiteSmoke
             lbl.Size = Me.Size
-            lbl.Location = New Point(Me.Location.X - 2, Me.Location.Y)
+            lbl.Location = New Point(-2, 0)
             ' The label text is only refreshed while the picker shows text. Otherwise the label
             ' keeps its previous text.
             If Me.Text.Length > 0 Then
@@ -115,6 +119,16 @@ Public Class dtpDateTimePicker
         MyBase.OnKeyPress(e)
     End Sub
 
+    Protected Overrides Sub OnDropDown(ByVal eventargs As System.EventArgs)
+        DropDownShown = True
+        MyBase.OnDropDown(eventargs)
+    End Sub
+
+    Protected Overrides Sub OnCloseUp(ByVal eventargs As System.EventArgs)
+        DropDownShown = False
+        MyBase.OnCloseUp(eventargs)
+    End Sub
+
     Protected Overrides Sub OnValueChanged(ByVal e As System.EventArgs)
         Dim undef As String
         Dim tmpDate As Date
@@ -127,7 +141,7 @@ Public Class dtpDateTimePicker
         ValueChanging = True
         Try
 
-            If UpDownPressed Then
+            If UpDownPressed AndAlso Not DropDownShown Then
 
                 ' The day went from 1 to a month end, i.e. Down wrapped within the month. Step to
                 ' the previous calendar day instead, so month and year carry back.
