@@ -336,13 +336,15 @@ Public Class frmBaseDkDelKon
                                ' It is skipped when no related order group produced a statement.
                                If Not IsNothing(strSqlHatRyoUpdKonGrp) Then
                                    Call pro_clsDb.fncDbExec(strSqlHatRyoUpdKonGrp, "", Nothing, 1, 10, Nothing)
+                                   strSqlHatRyoUpdKonGrp = Nothing
+                                   intSqlHatRyoUpdKonGrpCount = -1
                                End If
 
                            End Using
 
-                           ' The seven deletes are appended to the same array after any
-                           ' order-update statements built for this day, so the batch at 338
-                           ' starts with those statements and ends with the deletes.
+                           ' The seven deletes are collected in the same array, which is emptied
+                           ' once this day's order-update statements have run, so the batch
+                           ' below holds only the deletes.
                            intSqlHatRyoUpdKonGrpCount += 1
                            ReDim Preserve strSqlHatRyoUpdKonGrp(intSqlHatRyoUpdKonGrpCount)
                            strSqlHatRyoUpdKonGrp(intSqlHatRyoUpdKonGrpCount) = "DELETE FROM T_献立予定 WHERE " & strWhere
