@@ -481,7 +481,7 @@ Partial Public Class frmBaseDkOrg
                                 ElseIf blnIsVar Then
                                     sbSqlKakuteiUnion.Append(strItem).Append(pro_clsDb.fncStzSql(dr(strColName))).Append(strItem)
                                 Else
-                                    sbSqlKakuteiUnion.Append(dr(strColName))
+                                    sbSqlKakuteiUnion.Append(fncGetSqlValue(dr(strColName)))
                                 End If
                             End If
                             ' Each value is aliased with its destination column name in brackets.
@@ -682,7 +682,7 @@ Partial Public Class frmBaseDkOrg
                                     If blnIsVar Then
                                         sbSqlKakuteiUnion.Append(strItem).Append(pro_clsDb.fncStzSql(dr(strColName))).Append(strItem)
                                     Else
-                                        sbSqlKakuteiUnion.Append(dr(strColName))
+                                        sbSqlKakuteiUnion.Append(fncGetSqlValue(dr(strColName)))
                                     End If
                                 End If
                             End If
@@ -712,6 +712,15 @@ Partial Public Class frmBaseDkOrg
             Throw New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)
         End Try
     End Sub
+
+    Private Function fncGetSqlValue(ByVal prm_objVal As Object) As String
+        If IsDBNull(prm_objVal) OrElse prm_objVal Is Nothing Then
+            Return "NULL"
+        ElseIf TypeOf prm_objVal Is Date Then
+            Return "'" & CDate(prm_objVal).ToString("yyyy-MM-dd HH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture) & "'"
+        End If
+        Return prm_objVal.ToString()
+    End Function
 
     Private Function blnColumnPKeyIdx(ByVal prm_PKey() As String, _
                                       ByVal prm_strColumnName As String, _
