@@ -371,8 +371,8 @@ Public Class frmBaseDkReclData
 			intPrgrsBarCntMax = 0
 			' Keep each added amount in step with the tables read in its block below. For example,
 			' masters read 14 tables and add 14, and each school adds 10. With every box checked
-			' the maximum is 15 + 14 + 2 + 4 + 5 × 10 = 85.
-			If Me.uscObjSystem.Prp_Checked = True Then intPrgrsBarCntMax += 15
+			' the maximum is 17 + 14 + 2 + 4 + 5 × 10 = 87.
+			If Me.uscObjSystem.Prp_Checked = True Then intPrgrsBarCntMax += 17
 			If Me.uscObjMst.Prp_Checked = True Then intPrgrsBarCntMax += 14
 			If Me.uscObjRyo.Prp_Checked = True Then intPrgrsBarCntMax += 2
 			If Me.uscObjGen.Prp_Checked = True Then intPrgrsBarCntMax += 4
