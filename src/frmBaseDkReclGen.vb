@@ -456,15 +456,16 @@ Partial Public Class frmBaseDkReclGen
             End Select
 
             ' '献立基本基礎のみ'DELETE/INSERTをする
-            If pro_strMySerialNo = pro_strRcyMotoSerialNo AndAlso strGenPKeyFrom.KonYm = strGenPKeyTo.KonYm Then
+            If (pro_strMySerialNo = pro_strRcyMotoSerialNo AndAlso strGenPKeyFrom.KonYm = strGenPKeyTo.KonYm) _
+                OrElse (uscUwagakiGen.Prp_BtnSelectedIdx = 0 AndAlso strAddWhere.Length = 0) Then
                 '同じ環境で同じ年月であれば献立基本基礎更新発生期日は移行しない
             Else
                 Dim strUpdKonBase As String = ""
                 strUpdKonBase = "UPDATE T_献立基本 SET 反映年月日1 = '',反映年月日2 = '',反映年月日3 = '',反映年月日4 = ''"
                 strUpdKonBase &= "                    ,反映年月日5 = '',反映年月日6 = '',反映年月日7 = '',反映年月日8 = ''"
                 strUpdKonBase &= "WHERE {0} {1}"
-                ' strAddWhere is filled only when adding missing menus. If no menu was added, or
-                ' the overwrite option is chosen, it is empty and the update covers every T_献立基本
+                ' strAddWhere is filled only when adding missing menus. If the overwrite option is
+                ' chosen, it is empty and the update covers every T_献立基本
                 ' row of the destination key.
                 strUpdKonBase = String.Format(strUpdKonBase, fncGetBaseWhere(strGenPKeyTo), strAddWhere)
                 ' The index starts at -1 and is raised before each ReDim Preserve, so it always
@@ -575,18 +576,18 @@ Partial Public Class frmBaseDkReclGen
                                     , prm_strGenPKeyToAry, prm_strSql, prm_intSqlIdx, strKonKeyWhereBaseFrom)
             Dim strSelSql As String
 
-            ' With the missing-foods option, the query has no key filter. It lists every food
-            ' referenced by any T_献立基本食品 row, plus the component foods of compound foods. DISTINCT
+            ' With the missing-foods option, the query is filtered by the source key. It lists every food
+            ' referenced by the T_献立基本食品 rows of that key, plus the component foods of compound foods. DISTINCT
             ' applies to each half of the UNION ALL separately, so a key can appear twice.
             Select Case uscUwagakiShn.Prp_BtnSelectedIdx
                 Case 0 '未登録の食品のみを追加する
                     strSelSql = ""
                     strSelSql = "SELECT DISTINCT SH.食品群, SH.食品コード, SH.食品枝番 FROM M_食品 AS SH" _
-                              & " INNER JOIN T_献立基本食品 KS ON KS.食品群=SH.食品群 AND KS.食品コード=SH.食品コード AND KS.食品枝番 = SH.食品枝番" _
+                              & " INNER JOIN T_献立基本食品 KS ON KS.食品群=SH.食品群 AND KS.食品コード=SH.食品コード AND KS.食品枝番 = SH.食品枝番 " & strKonKeyWhereBaseFrom _
                               & " UNION ALL" _
                               & " SELECT DISTINCT SH.食品群, SH.食品コード, SH.食品枝番 FROM M_食品 AS SH " _
                               & "  INNER JOIN (SELECT 構成食品群,構成食品コード,構成食品枝番 " _
-                              & "  FROM M_複合食品 F INNER JOIN T_献立基本食品 K ON K.食品群=F.食品群 AND K.食品コード=F.食品コード AND K.食品枝番 = F.食品枝番) KS" _
+                              & "  FROM M_複合食品 F INNER JOIN T_献立基本食品 K ON K.食品群=F.食品群 AND K.食品コード=F.食品コード AND K.食品枝番 = F.食品枝番 " & strKonKeyWhereBaseFrom & ") KS" _
                               & " ON KS.構成食品群=SH.食品群 AND KS.構成食品コード=SH.食品コード AND KS.構成食品枝番 = SH.食品枝番" _
                               & " ORDER BY SH.食品群, SH.食品コード, SH.食品枝番 "
 
