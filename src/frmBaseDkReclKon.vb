@@ -310,7 +310,7 @@ Public Class frmBaseDkReclKon
             Dim strAryAdd As String = ",'{0}' [更新ユーザー名], '{1}' [更新日付] "
             ' pri_UserInfo must be set before fncGetMakeInsSql, because every INSERT builder
             ' appends it as the update-user and update-date columns.
-            pri_UserInfo = String.Format(strAryAdd, pro_srtPrmkey.user_nm, strSaveDateFrom)
+            pri_UserInfo = String.Format(strAryAdd, pro_clsDb.fncStzSql(pro_srtPrmkey.user_nm), strSaveDateFrom).Replace("{", "{{").Replace("}", "}}")
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             subCtrlAllDisabled()
 
@@ -735,7 +735,7 @@ Public Class frmBaseDkReclKon
             subPrgrsbarCountUp()
 
             ' 食品マスタのSQLを献立のSQLより先に並べる
-            If intMakeInsSqlIdx > 0 Then
+            If intMakeInsSqlIdx >= 0 Then
                 ReDim returnStr(intMakeInsSqlIdx)
                 For strg_idx As Integer = intSaveIdx To strMakeInsSql.Length - 1
                     returnStr(strg_idx - intSaveIdx) = strMakeInsSql(strg_idx)
