@@ -287,6 +287,7 @@ Public Class frmBaseDkSaveShn
             'INSERT対象:m_ary_shn
             strArlWhere = fncGetArlJoinSql(strShnWhere, strFkShnWhere)
             rtnCnt = fncGetInsSqlAnyTbl(pro_strDbConn, prm_strDbConnTo, clsEnum.e_tblId.m_ary_shn, strRets, intRetsCnt, strArlWhere, False, "")
+            CntTotal += rtnCnt
             'INSERT対象:m_ary_km
             rtnCnt = fncGetInsSqlAnyTbl(pro_strDbConn, prm_strDbConnTo, clsEnum.e_tblId.m_ary_km, strRets, intRetsCnt, "", False, "")
             CntTotal += rtnCnt
