@@ -439,7 +439,7 @@ Public Class frmBaseEditEiyo
                 '移動可否チェック
                 If prm_move = c_move_code.top Or prm_move = c_move_code.up Then
                     ' Row 0 has nothing above it.
-                    If fncSelectedRow() = 0 Then Exit Sub
+                    If fncSelectedRow() = 0 Or fncSelectedRow() >= pri_intSelListLastRow Then Exit Sub
                 End If
                 If prm_move = c_move_code.bottom Or prm_move = c_move_code.down Then
                     ' Only the first pri_intSelListLastRow rows hold items, so a move stops at the
