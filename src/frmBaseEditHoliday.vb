@@ -291,7 +291,8 @@ Public Class frmBaseEditHoliday
                     ' fiscal year in uscDate.
                     If prm_edit_value.ToString.Trim.Length < 8 Then
                         strFromDate = Date.Today.ToString("yyyy") & "/"
-                        spdList.subSetValue(prm_intRow, e_col_no.from_date, strFromDate & prm_edit_value)
+                        prm_edit_value = strFromDate & prm_edit_value
+                        spdList.subSetValue(prm_intRow, e_col_no.from_date, prm_edit_value)
                     End If
                 End If
 
