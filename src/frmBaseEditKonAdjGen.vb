@@ -652,7 +652,7 @@ Public Class frmBaseEditKonAdjGen
 
                             strSqlUpd(intNoCnt) = String.Format(strSqlUpd(intNoCnt), strSqlIns, .mei_no, .koduke_no, pro_srtPrmkey.kon(r).ryo_no, .koduke_flg, .koduke_naiyo _
                             , .shnGun, .shnCode, .shnEda, .h_tani, .u_tani _
-                            , strKoduke, .tanka, 0, .netu, .cut_cd _
+                            , strKoduke, .tanka, .gyo_cd, .netu, .cut_cd _
                             , .disp_no, pro_srtPrmkey.user_nm, strUpdTime)
                             ' String.Format has already replaced every placeholder in strKoduke,
                             ' so the template is restored here. Without this, each later food
@@ -755,7 +755,7 @@ Public Class frmBaseEditKonAdjGen
 
                 intDtRow = intDtRow + dtMeisai.Rows.Count
             Loop
-            spdList.subSetRowCnt(pro_DefRowCnt + 1)
+            spdList.subSetRowCnt(Math.Max(spdList.Prp_RowCnt, pro_DefRowCnt + 1))
             spdList.subSetTopRow(1)
 
             subSetThoSijiAll()
