@@ -179,7 +179,7 @@ Partial Public Class frmBaseEditKonAdjJsk
             strSQL(intKeyRcdCnt) += ",{0} [料理数] "
             strSQL(intKeyRcdCnt) += ",'{1}' [イメージファイル] "
             strSQL(intKeyRcdCnt) += ",{2} [献立区分] "
-            strSQL(intKeyRcdCnt) += strTenki      ' == 20090629 ==
+            strSQL(intKeyRcdCnt) += strTenki.Replace("{", "{{").Replace("}", "}}")      ' == 20090629 ==
             ' ==20090813== START
             strSQL(intKeyRcdCnt) += ",1 [実績登録フラグ] "
 
