@@ -599,8 +599,8 @@ Public Class frmBaseEditKonAdjYti
                                 ' Dish names are joined with tabs into one string that is handed
                                 ' to the selection form. Grid row 0 is skipped.
                                 strList = strList & If(intSno > 0, vbTab, "") & spdList.fncGetText(intIdx, e_col_no.name, True)
+                                intSno += 1
                             End If
-                            intSno += 1
                         Next
 
                         pro_srtPrmkey.subSetPrmKey(strList)
@@ -1096,8 +1096,8 @@ Public Class frmBaseEditKonAdjYti
                 sno = sno + tblRyo.Rows.Count
             Loop
 
-            ' Whatever was loaded, the visible row count is reset to pro_DefRowCnt + 1.
-            spdList.subSetRowCnt(pro_DefRowCnt + 1)
+            ' The visible row count is set to the same size the list was initialised with.
+            spdList.subSetRowCnt(If(i < pro_DefRowCnt, pro_DefRowCnt, i + 1) + 1)
             spdList.subSetTopRow(1)
 
             Call subSetThoSijiAll()
