@@ -170,6 +170,7 @@ Public Class frmBaseEditOrg
     Private _Prp_VisibleBtnRead As Boolean      '読込ボタン表示／非表示
     Private _Prp_VisibleBtnSelect As Boolean    '選択ボタン表示／非表示
     Private _Prp_UpdReload As Boolean           '保存時再読込実行有無
+    Private _btnReadHomeX As Integer            '読込ボタン退避前X座標
 #End Region
 
 #Region " コンストラクタ "
@@ -204,7 +205,7 @@ Public Class frmBaseEditOrg
             Return _Prp_VisibleBtnRead
         End Get
         Set(ByVal value As Boolean)
-            Dim adjustmentLocation As New Point(btnRead.Location.X, 37)
+            Dim adjustmentLocation As New Point(_btnReadHomeX, 37)
             If value Then
                 ' A negative X means the button was parked off-screen by a hide; only then is it
                 ' moved back to row 37.
@@ -216,6 +217,7 @@ Public Class frmBaseEditOrg
             Else
                 ' Hiding also moves the button off-screen, so it cannot take part in layout or be
                 ' reached by Tab even if Visible is set again elsewhere.
+                If btnRead.Location.X >= 0 Then _btnReadHomeX = btnRead.Location.X
                 btnRead.Location = New Point(-300, -300)
             End If
             btnRead.Visible = value
@@ -633,8 +635,11 @@ Public Class frmBaseEditOrg
                     ' The exec flag is raised around subOvrNew so that field changes made while
                     ' clearing do not mark the screen as edited through subEditChanged.
                     pro_blnExecFlg = True
-                    Call subOvrNew()
-                    pro_blnExecFlg = False
+                    Try
+                        Call subOvrNew()
+                    Finally
+                        pro_blnExecFlg = False
+                    End Try
                 Case e_tool_menu_kind.tool_delete
                     Call subOvrDelete() '削除
                 Case e_tool_menu_kind.tool_line_ins
