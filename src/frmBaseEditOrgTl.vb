@@ -25,6 +25,7 @@ Public Class frmBaseEditOrgTl
             subAddToolMenu(pro_menu_id.e_clear)
             subAddToolMenu(pro_menu_id.e_delete)
             subAddToolMenu(pro_menu_id.e_undo, , True)
+            subAddToolMenu(pro_menu_id.e_redo)
             subAddToolMenu(pro_menu_id.e_prj_open)
             subAddToolMenu(pro_menu_id.e_prj_save)
             subAddToolMenu(pro_menu_id.e_end_proc, , True)
