@@ -706,8 +706,8 @@ Partial Public Class frmBaseEditRyoMstCnv
                             strTaisho = strTempTaisho.Replace("""""", """")
 
                             ' 対象がある場合
-                            If strTaisho.Substring(0, 1) = """" _
-                            And strTaisho.Substring(Len(strTaisho) - 1, 1) = """" Then
+                            If Len(strTaisho) > 1 AndAlso strTaisho.Substring(0, 1) = """" _
+                            AndAlso strTaisho.Substring(Len(strTaisho) - 1, 1) = """" Then
 
                                 ' 貼付値がダブルクォーテーションで囲まれている場合は抜く
                                 strTempTaisho = strTaisho.Substring(1, Len(strTaisho) - 2)
