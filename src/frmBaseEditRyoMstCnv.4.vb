@@ -46,13 +46,14 @@ Partial Public Class frmBaseEditRyoMstCnv
     Private Sub btnReadRyoShn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadRyoShn.Click
         Try
 
-            ' Errors go up to the caller wrapped as ThrowException instead of being shown here.
+            ' Errors are shown here as an error message.
             subReadRyoShn()
 
         Catch ExThrow As clsShard.ThrowException
-            Throw
+            ExThrow.subErrMsgDisp(ExThrow.strClassName, ExThrow.strMethodName, pro_strGmnNm, ExThrow.Message, MessageBoxIcon.Error, "なし")
         Catch ex As Exception
-            Throw New clsShard.ThrowException(ex.Message, ex, Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "")
+            Dim tExThrow As New clsShard.ThrowException(ex.Message, ex, Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, "")
+            tExThrow.subErrMsgDisp(Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, Reflection.MethodBase.GetCurrentMethod().Name, pro_strGmnNm, ex.Message, MessageBoxIcon.Error, "なし")
         Finally
 
         End Try
