@@ -547,13 +547,20 @@ Partial Public Class frmBaseEditRyoMstCnv
                     strTaniName = ""
                 End If
 
-                ' Unlike the names, the conversion and price lists are indexed up to 3 without a
-                ' length check. Each must hold at least four parseable values, or the index or
-                ' Decimal.Parse throws. 1234.5 shows as "1,234.500".
-                decValue = Decimal.Parse(arrTaniKanzanValue(ii))
-                strTaniKanzanDisp = decValue.ToString("###,##0.000")
-                decValue = Decimal.Parse(arrTaniTankaValue(ii))
-                strTaniTankaDisp = decValue.ToString("###,##0.00")
+                ' Like the names, missing or empty conversion and price entries are shown
+                ' blank. 1234.5 shows as "1,234.500".
+                If arrTaniKanzanValue.Length > ii AndAlso arrTaniKanzanValue(ii).Trim.Length > 0 Then
+                    decValue = Decimal.Parse(arrTaniKanzanValue(ii))
+                    strTaniKanzanDisp = decValue.ToString("###,##0.000")
+                Else
+                    strTaniKanzanDisp = ""
+                End If
+                If arrTaniTankaValue.Length > ii AndAlso arrTaniTankaValue(ii).Trim.Length > 0 Then
+                    decValue = Decimal.Parse(arrTaniTankaValue(ii))
+                    strTaniTankaDisp = decValue.ToString("###,##0.00")
+                Else
+                    strTaniTankaDisp = ""
+                End If
 
                 '単位数量をひとり用単位を含めてセットする ------------------------------
                 spdTani.subSetValue(intI, 0, ii + 1)
