@@ -58,7 +58,7 @@ Partial Public Class frmBaseEditRyoMstCnv
                         ' strings, so a selected row whose name and kana are both empty, before
                         ' any group starts, keeps group 0.
                         If (strRyoriNm = spdList.fncGetText(ii, frmBaseEditRyoMstCnv.e_col_no.ryonm, True)) AndAlso _
-                           (strRyoriKana = spdList.fncGetText(ii, frmBaseEditRyoMstCnv.e_col_no.ryokana, True)) Then
+                           (strRyoriKana = Convert.ToString(spdList.fncGetTag(ii, frmBaseEditRyoMstCnv.e_col_no.ryokana))) Then
                             '料理名とかなが共に変わっていなければ同じ料理
                         Else
                             pri_ryo_ttl_cnt = pri_ryo_ttl_cnt + 1
@@ -66,7 +66,7 @@ Partial Public Class frmBaseEditRyoMstCnv
                             ' slot 0 is unused.
                             ReDim Preserve pri_srtRyoRename(pri_ryo_ttl_cnt)
                             strRyoriNm = spdList.fncGetText(ii, frmBaseEditRyoMstCnv.e_col_no.ryonm, True)
-                            strRyoriKana = spdList.fncGetTag(ii, frmBaseEditRyoMstCnv.e_col_no.ryokana)
+                            strRyoriKana = Convert.ToString(spdList.fncGetTag(ii, frmBaseEditRyoMstCnv.e_col_no.ryokana))
                             pri_srtRyoRename(pri_ryo_ttl_cnt).strRyoNm = strRyoriNm
                             pri_srtRyoRename(pri_ryo_ttl_cnt).strRyoKana = strRyoriKana
                         End If
@@ -171,14 +171,16 @@ Partial Public Class frmBaseEditRyoMstCnv
 
     Private Sub subRyoriRenameShowNext(ByVal intNowCnt As Integer)
 
-        ' Past the last group, every row gets its group's name and kana written to the display
+        ' Past the last group, every selected row gets its group's name and kana written to the display
         ' columns from pri_srtRyoRename, and then subOvrUpdate runs.
         If intNowCnt > pri_ryo_ttl_cnt Then
 
             pnlRename.Visible = False
             For rr As Integer = 0 To spdList.Prp_RowCnt - 1
-                spdList.subSetText(rr, frmBaseEditRyoMstCnv.e_col_no.ryonm_dsp, pri_srtRyoRename(pri_ryo_reno(rr)).strRyoNm)
-                spdList.subSetText(rr, frmBaseEditRyoMstCnv.e_col_no.ryokana_dsp, pri_srtRyoRename(pri_ryo_reno(rr)).strRyoKana)
+                If pri_ryo_reno(rr) > 0 Then
+                    spdList.subSetText(rr, frmBaseEditRyoMstCnv.e_col_no.ryonm_dsp, pri_srtRyoRename(pri_ryo_reno(rr)).strRyoNm)
+                    spdList.subSetText(rr, frmBaseEditRyoMstCnv.e_col_no.ryokana_dsp, pri_srtRyoRename(pri_ryo_reno(rr)).strRyoKana)
+                End If
             Next rr
 
             Call subOvrUpdate()
