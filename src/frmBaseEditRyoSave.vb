@@ -123,6 +123,7 @@ Public Class frmBaseEditRyoSave
                     pri_sel_ryori.ryo_no = pro_srtPrmkey.ryori.ryo_no
                     pri_sel_ryori.zai_kbn = pro_srtPrmkey.ryori.zai_kbn
                     pri_sel_ryori.ryo_kbn = pro_srtPrmkey.ryori.ryo_kbn
+                    pri_sel_ryori.img_id = pro_srtPrmkey.ryori.img_id
                     uscMemo.Prp_Text = pro_srtPrmkey.ryori.memo
                     Call subOvrUpdate()
 
