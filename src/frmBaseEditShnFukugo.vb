@@ -962,6 +962,8 @@ Public Class frmBaseEditShnFukugo
         subSetRowNo()
         '最終行読み取り専用設定
         spdList.subSetLock(e_col_no.cnt_max_row - 1, CInt(IIf(uscNyuryokuRdo.Prp_rdoSelectedIdx = CInt(e_nyuryoku_idx.jyuryo), e_col_no.ritu, e_col_no.juryo)), , , True, , )
+        '   量/率再計算
+        Call subReKeisan()
 
     End Sub
 
