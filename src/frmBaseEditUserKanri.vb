@@ -759,7 +759,7 @@ Public Class frmBaseEditUserKanri
                         arySQL(intSQLIdx) += "      ,{9} [献立原案作成] " & vbNewLine
                         arySQL(intSQLIdx) += "      ,{10} [表示順] " & vbNewLine
 
-                        arySQL(intSQLIdx) += strUpdDate
+                        arySQL(intSQLIdx) += strUpdDate.Replace("{", "{{").Replace("}", "}}")
 
                         arySQL(intSQLIdx) = String.Format(arySQL(intSQLIdx),
                                                           pro_clsDb.fncStzSql(Trim(spdList.fncGetText(intRow, e_col_no.user_name, True))),
