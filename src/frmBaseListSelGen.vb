@@ -10,7 +10,7 @@ Public Class frmBaseListSelGen
 
     ''' <summary>
     ''' Column indexes in the list. Dishes start at ryori and each takes the next column to the
-    ''' right. max_col_no + 1 columns are allocated when the list is filled.
+    ''' right. ryori + max_ryo_cnt columns are allocated when the list is filled.
     ''' </summary>
     Protected Enum e_col As Integer
         key = 0
@@ -75,7 +75,7 @@ Public Class frmBaseListSelGen
                 .subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "食種", 40, True, False, Nothing, clsEnum.e_alm_hzn.center, clsEnum.e_alm_vcl.center, 0, "", False, 0, False, Color.Black, 100, False, False, System.Windows.Forms.ImeMode.On)
                 .subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, "時間", 40, True, False, Nothing, clsEnum.e_alm_hzn.center, clsEnum.e_alm_vcl.center, 0, "", False, 0, False, Color.Black, 100, False, False, System.Windows.Forms.ImeMode.On)
 
-                For lcCol = 1 To e_col.ryori + pro_srtPrmkey.sys_inf.max_ryo_cnt - 1
+                For lcCol = 1 To pro_srtPrmkey.sys_inf.max_ryo_cnt
                     .subSetInfText(-1, -1, clsEnum.e_spd_inf_act.column_add, _
                                 "料理" + lcCol.ToString, 100, True, True, Nothing, clsEnum.e_alm_hzn.left, clsEnum.e_alm_vcl.center, 0, "", False, 0, False, Color.Black, 100, False, True, System.Windows.Forms.ImeMode.On)
                 Next
@@ -133,7 +133,7 @@ Public Class frmBaseListSelGen
                     wkRyo = ""
                     ' One list row per data row is the most that can be needed. The real count is
                     ' set after grouping.
-                    spdList.subSetListDataInit(.Rows.Count, e_col.max_col_no + 1, 2, 0, 0)
+                    spdList.subSetListDataInit(.Rows.Count, e_col.ryori + pro_srtPrmkey.sys_inf.max_ryo_cnt, 2, 0, 0)
                     For lcTRow As Integer = 0 To .Rows.Count - 1
                         ' Key for one list row. Only consecutive data rows with equal keys are
                         ' folded together. A key that reappears after a different one starts a new
