@@ -54,7 +54,7 @@ Public Class frmBaseListSelKon : Inherits frmBaseListSelOrg
 
             '料理名列追加
             Dim lngLoop As Integer
-            For lngLoop = 1 To 5 + pro_srtPrmkey.sys_inf.max_ryo_cnt - 1
+            For lngLoop = 1 To pro_srtPrmkey.sys_inf.max_ryo_cnt
                 spdList.subSetInfText(-1, -1, e_spd_inf_act.column_add, "料理" & lngLoop.ToString, 100, True, True, Nothing, e_alm_hzn.left, e_alm_vcl.center, 0, "", False, 0, False, Color.Black, 100, False, True, ImeMode.On)
             Next
 
