@@ -169,8 +169,8 @@ Public Class frmBaseListSelShsBase
                                 Call subSetListData(intDtCnt, srtSlItem)
                                 If intFirstTarget_Row = -1 Then
                                     ' This is a string comparison, so both dates must use the same
-                                    ' fixed-width form. It is checked only for groups flushed
-                                    ' inside the loop. If none match, -1 goes to subSetListTopRow.
+                                    ' fixed-width form. It is checked for every group, the last
+                                    ' one included. If none match, -1 goes to subSetListTopRow.
                                     If pro_srtPrmkey.kon_day <= strStartDay Then
                                         intFirstTarget_Row = intDtCnt
                                     End If
@@ -200,6 +200,9 @@ Public Class frmBaseListSelShsBase
                 Next intRowCnt
                 If strStartDay <> "" Then
                     Call subSetListData(intDtCnt, srtSlItem)
+                    If intFirstTarget_Row = -1 AndAlso pro_srtPrmkey.kon_day <= strStartDay Then
+                        intFirstTarget_Row = intDtCnt
+                    End If
                     intDtCnt += 1
                 End If
                 ' The row count is set here, so lblCnt shows the number of groups and not the
