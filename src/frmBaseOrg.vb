@@ -564,9 +564,8 @@ Public Class frmBaseOrg
     Protected Overridable Sub subOvrKeyPress(ByVal e As KeyPressEventArgs)
         Try
             'マルチラインテキスト ならば抜ける
-            If TypeOf Me.ActiveControl Is txtLengthTxt Then
-                ' The cast requires txtLengthTxt to be a TextBox. Other multiline TextBoxes do not
-                ' take this exit, so Enter is still marked handled for them.
+            If TypeOf Me.ActiveControl Is TextBox Then
+                ' Every multiline TextBox (txtLengthTxt included) keeps Enter, as in subOvrKeyDown.
                 If CType(Me.ActiveControl, TextBox).Multiline Then
                     Exit Sub
                 End If
@@ -607,6 +606,7 @@ Public Class frmBaseOrg
             'フラグが立っているならば
             If ec Then
                 Dim ctrl As Control = Me.ActiveControl
+                Dim ctrlStart As Control = ctrl
 
                 'フラグが倒れるまでループ
                 Do While ec
@@ -616,6 +616,9 @@ Public Class frmBaseOrg
                     If TypeOf Me.ActiveControl Is Button = False AndAlso _
                        TypeOf Me.ActiveControl Is uscEiyokaSel = False Then
                         'ボタンでも、ユーザーコントロールでもないならば
+                        ec = False
+                    ElseIf Me.ActiveControl Is ctrlStart OrElse Me.ActiveControl Is ctrl Then
+                        '一周した、または移動できない場合
                         ec = False
                     End If
 
