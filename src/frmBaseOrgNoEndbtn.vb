@@ -363,8 +363,10 @@ Public Class frmBaseOrgNoEndbtn
         Try
 
             'ENTERKey抑制 複数行のテキストボックスを除く
-            If TypeOf Me.ActiveControl Is txtLengthTxt Then
+            If TypeOf Me.ActiveControl Is TextBox Then
                 If CType(Me.ActiveControl, TextBox).Multiline = True Then Exit Sub
+            ElseIf TypeOf Me.ActiveControl Is RichTextBox Then
+                If CType(Me.ActiveControl, RichTextBox).Multiline = True Then Exit Sub
             End If
             ' Marking Enter (13) and Escape (27) as handled stops the default key-press handling,
             ' such as the beep in single-line text boxes.
