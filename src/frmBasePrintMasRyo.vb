@@ -183,9 +183,9 @@ Public Class frmBasePrintMasRyo
     ' 履歴 : 2016.01.  新規作成
     '******************************************************************************
     Protected Function fncGetRyouriS() As Integer
-        ' Returns 0 unless the minor From and To hold the same value. Dishes are only loaded for
-        ' one minor category, so otherwise the dish combos do not limit the range.
-        If uscChoriShoFrom.Prp_SelectedValue <> uscChoriShoTo.Prp_SelectedValue Then
+        ' Returns 0 unless the major and the minor From and To each hold the same value. Dishes
+        ' are only loaded for one minor category, so otherwise the dish combos do not limit the range.
+        If uscChoriDaiFrom.Prp_SelectedValue <> uscChoriDaiTo.Prp_SelectedValue OrElse uscChoriShoFrom.Prp_SelectedValue <> uscChoriShoTo.Prp_SelectedValue Then
             Return 0
         Else
             Return uscRyoriFrom.Prp_SelectedValue
@@ -198,7 +198,7 @@ Public Class frmBasePrintMasRyo
     ' 履歴 : 2016.01.  新規作成
     '******************************************************************************
     Protected Function fncGetRyouriE() As Integer
-        If uscChoriShoFrom.Prp_SelectedValue <> uscChoriShoTo.Prp_SelectedValue Then
+        If uscChoriDaiFrom.Prp_SelectedValue <> uscChoriDaiTo.Prp_SelectedValue OrElse uscChoriShoFrom.Prp_SelectedValue <> uscChoriShoTo.Prp_SelectedValue Then
             Return 0
         Else
             Return uscRyoriTo.Prp_SelectedValue
