@@ -237,10 +237,10 @@ Public Class frmBasePrintOrg
 
         Catch exTrn As clsShard.ThrowException
             ''例外処理の実行
-            Call subErrorProc(exTrn)
+            Me.Invoke(New Action(Of clsShard.ThrowException)(AddressOf subErrorProc), exTrn)
         Catch ex As Exception
             ''例外処理の実行
-            Call subErrorProc(ex)
+            Me.Invoke(New Action(Of Exception)(AddressOf subErrorProc), ex)
         End Try
 
     End Sub
