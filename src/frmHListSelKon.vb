@@ -42,8 +42,8 @@ Public Class frmHListSelKon
                                System.Reflection.MethodBase.GetCurrentMethod.Name, _
                                pro_strGmnNm, ex.Message, MessageBoxIcon.Error, "なし")
         Finally
-            ' This runs on every exit. If subOvrRead throws inside uscSerch_Changed, that method
-            ' never reaches its own cursor reset.
+            ' This runs on every exit. uscSerch_Changed also resets the cursor on every exit of its
+            ' own.
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -61,6 +61,7 @@ Public Class frmHListSelKon
 
         '***** データロード(カーソルクリア)
         '***** [autoカーソルクリア]
+        Try
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
         'subデータ表示
@@ -80,6 +81,18 @@ Public Class frmHListSelKon
                                 False, Nothing, _
                                 Nothing)
         Me.Cursor = System.Windows.Forms.Cursors.Default
+        Catch ex As clsShard.ThrowException
+            ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, pro_strGmnNm, _
+                             ex.Message, MessageBoxIcon.Error, ex.strBiko)
+        Catch ex As Exception
+            Dim exTh As New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, _
+                                Reflection.MethodBase.GetCurrentMethod.Name, "")
+            exTh.subErrMsgDisp(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, _
+                               System.Reflection.MethodBase.GetCurrentMethod.Name, _
+                               pro_strGmnNm, ex.Message, MessageBoxIcon.Error, "なし")
+        Finally
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+        End Try
     End Sub
 
     '----------------------------------------------------------------------------
