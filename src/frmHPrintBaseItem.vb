@@ -117,6 +117,8 @@ Public Class frmHPrintBaseItem
                 uscCmbShokushu.subSetInit(pro_srtPrmkey, "0", "全ての食種", "", "")         '食種コンボボックス初期化
             End If
 
+            subOvrChangedShisetsuCmb()
+
             Exit Sub
         Catch expThrow As clsShard.ThrowException
             expThrow.subErrMsgDisp(expThrow.strClassName, expThrow.strMethodName, pro_strGmnNm, expThrow.Message, MessageBoxIcon.Error, expThrow.strBiko)
