@@ -214,12 +214,13 @@ Public Class frmHPrintBaseKojin
             ' The result is read straight after subShowNextForm returns. If nothing was selected,
             ' the earlier person and filters stay as they were.
             If pro_srtPrmkey.selected = True Then
+                Dim intKojinCode As Integer = pro_srtPrmkey.select_inf(0)
+                Dim strKojinName As String = pro_srtPrmkey.prm_ary_key(0)
+                uscCmbShisetsu.Prp_SelectedValue = pro_srtPrmkey.sisetu
                 pro_kojin_code = Nothing
                 ' A person picked from the list always gives exactly one code.
                 ReDim pro_kojin_code(0)
-                pro_kojin_code(0) = pro_srtPrmkey.select_inf(0)
-                Dim strKojinName As String = pro_srtPrmkey.prm_ary_key(0)
-                uscCmbShisetsu.Prp_SelectedValue = pro_srtPrmkey.sisetu
+                pro_kojin_code(0) = intKojinCode
                 lblKojinName.Text = strKojinName
                 Call subOvrKojinEnable(True)
             End If
