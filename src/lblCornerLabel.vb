@@ -150,7 +150,7 @@ Public Class lblCornerLabel
 
             ' In vertical mode the first colour is at the top, so Prp_BackColor2 is the top and
             ' Prp_BackColor the bottom.
-            Using brush As New LinearGradientBrush(Me.ClientRectangle, Me._Prp_BackColor2, Me._Prp_BackColor, LinearGradientMode.Vertical)
+            Using brush As New LinearGradientBrush(Me.ClientRectangle, Me.Prp_BackColor2, Me.Prp_BackColor, LinearGradientMode.Vertical)
                 pevent.Graphics.FillPath(brush, path)
             End Using
 
@@ -196,11 +196,13 @@ Public Class lblCornerLabel
             ' right. Sizes other than 10, 12 and 14 get no adjustment.
             Select Case Me.Font.Size
                 Case 10
+                    newfont.Dispose()
                     newfont = New Font(Me.Font.Name, Me.Font.Size + 0.9F, FontStyle.Bold)
                     msgX = msgX + -2
                     msgY = msgY + -1
                 Case 12
 
+                    newfont.Dispose()
                     newfont = New Font(Me.Font.Name, Me.Font.Size + 0.35F, FontStyle.Bold)
                     msgX = msgX + 1
                     msgY = msgY + 0
@@ -221,6 +223,8 @@ Public Class lblCornerLabel
             e.Graphics.DrawString(Me.pri_strTitle, newfont, msgBrush, msgX, msgY, stringFormat)
 
             msgBrush.Dispose()
+            newfont.Dispose()
+            stringFormat.Dispose()
         End If
     End Sub
 
