@@ -71,7 +71,14 @@ Public Class mnsMenuStrip
                 Else '２階層目下位がある場合
                     Dim mnsS As New ToolStripMenuItem
                     mnsS = CType(mnsPa.DropDownItems(intSecondCNt), ToolStripMenuItem)
-                    mnsParentItem = CType(mnsS.DropDownItems.Add(strMenuNm), ToolStripMenuItem)
+                    If strMenuNm <> "-" Then
+                        mnsParentItem = CType(mnsS.DropDownItems.Add(strMenuNm), ToolStripMenuItem)
+                    Else
+                        Dim cld2 As New System.Windows.Forms.ToolStripSeparator
+                        cld2.Tag = intMenuId
+                        mnsS.DropDownItems.Add(cld2)
+                        mnsParentItem = mnsS
+                    End If
 
                 End If
                 ' Only the first top-level item with a matching first digit is used.
@@ -86,8 +93,10 @@ Public Class mnsMenuStrip
 
 
         ' The Tag holds the boxed Integer id, and subSelectMenu turns it back into a string.
-        mnsParentItem.Tag = intMenuId
-        AddHandler mnsParentItem.Click, AddressOf subSelectMenu 'クリックイベント追加
+        If strMenuNm <> "-" Then
+            mnsParentItem.Tag = intMenuId
+            AddHandler mnsParentItem.Click, AddressOf subSelectMenu 'クリックイベント追加
+        End If
     End Sub
     ''' <summary>
     ''' メニューの追加
