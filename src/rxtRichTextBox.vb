@@ -86,9 +86,9 @@ Public Class rxtRichTextBox
         ' A limit of 0 means no line check at all, including the paste check in WndProc.
         If _Prp_MaxCrlfCnt > 0 Then
             If e.KeyCode = Keys.Enter Then
-                Dim sCrlf() As String = Split(Me.Text, System.Environment.NewLine)
+                Dim sCrlf() As String = Split(Me.Text, vbLf)
                 ' The newline count is the number of parts minus one, so "a", "b", "c" joined
-                ' by NewLine gives 2. Enter is blocked once this count reaches the limit.
+                ' by vbLf gives 2. Enter is blocked once this count reaches the limit.
                 Dim iCrlfCnt As Integer = If(IsNothing(sCrlf) = True, 0, sCrlf.Length - 1)
                 If iCrlfCnt >= _Prp_MaxCrlfCnt Then
                     e.SuppressKeyPress = True
@@ -157,7 +157,7 @@ Public Class rxtRichTextBox
                     Dim sCrlfOrig As String = Me.Text
                     Dim sCrlfOrigs() As String = Split(sCrlfOrig, System.Environment.NewLine)
                     OnPaste(New System.EventArgs)
-                    Dim sCrlf() As String = Split(Me.Text, System.Environment.NewLine)
+                    Dim sCrlf() As String = Split(Me.Text, vbLf)
                     ' The limit counts newlines, so the number of lines allowed is the limit
                     ' plus 1.
                     If sCrlf.Length > _Prp_MaxCrlfCnt + 1 Then
@@ -186,7 +186,7 @@ Public Class rxtRichTextBox
                     Exit Sub
                 Else
                     'WndProc向け
-                    If Me.MaxLength * 2 > Prp_MaxByteLength Then
+                    If CLng(Me.MaxLength) * 2 > Prp_MaxByteLength Then
                         OnPaste(New System.EventArgs)
                         Exit Sub
                     End If
