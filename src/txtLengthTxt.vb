@@ -173,7 +173,7 @@ Public Class txtLengthTxt
 
                     Dim strValp() As String = Split(Me.Text, System.Environment.NewLine)
                     ' Length counts lines, one more than the line breaks the text holds.
-                    If strValp.Length > _Prp_MaxCrlfCnt Then
+                    If strValp.Length - 1 > _Prp_MaxCrlfCnt Then
                         If clsShard.fncShowMessage(clsEnum.e_msg_no.any, Me.FindForm.Text, String.Format("最大改行数({0}行)を超えた分の内容は切り捨てられます。" & System.Environment.NewLine & "よろしいですか？", _Prp_MaxCrlfCnt + 1).ToString, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, "", False) = System.Windows.Forms.DialogResult.Yes Then
                             preBefore = ""
 
