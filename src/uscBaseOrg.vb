@@ -128,6 +128,7 @@ Public Class uscBaseOrg
         End Set
     End Property
     Private i_intFontSize As clsEnum.e_font_size    'フォントサイズ
+    Private i_ScaledFontSize As clsEnum.e_font_size 'Size the current width was last scaled for
 
 #End Region
 
@@ -201,6 +202,9 @@ Public Class uscBaseOrg
         End If
         'ベースサイズの再設定 (現在のサイズを元に計算)
         Dim dblSize As Single = If(Prp_FontSize = clsEnum.e_font_size.fontsize_12, 0.87, 1.17)
+        ' The current width already fits a size it was last scaled for, so it is kept as it is.
+        If prm_intPanelSize <= 0 AndAlso Prp_FontSize = i_ScaledFontSize Then dblSize = 1
+        i_ScaledFontSize = Prp_FontSize
         ' Height is the row height plus the top spacer. For example, size 14 with a 12 spacer
         ' gives 28 + 12 = 40.
         Dim intHeight As Integer = If(Prp_FontSize = clsEnum.e_font_size.fontsize_12, pro_intRowHeight12, pro_intRowHeight14) + slcPanel.Panel1.Padding.Top
@@ -209,8 +213,8 @@ Public Class uscBaseOrg
         ' 12 with Width 960 and splitter 125: (960 - 125) × 0.87 = 726.45.
         Dim intWidth As Single = If(prm_intPanelSize > 0, prm_intPanelSize, Me.Width - Me.slcPanel.SplitterDistance) * dblSize
         With Me
-            ' CInt rounds to the nearest integer, so 125 + 726.45 gives 851. Because the width is
-            ' taken from the current size, each call applies the factor again.
+            ' CInt rounds to the nearest integer, so 125 + 726.45 gives 851. The width is taken
+            ' from the current size, so the factor is applied only when the size changes.
             .Size = New System.Drawing.Size(CInt(.slcPanel.SplitterDistance + intWidth), intHeight)
         End With
 
@@ -306,6 +310,7 @@ Public Class uscBaseOrg
         '現在のコントロールを取得
         Dim lt_cur_ctl          As Control = Me.ActiveControl
         Dim old_ctl             As Control = Me.ActiveControl
+        Dim lt_visited          As New System.Collections.Generic.List(Of Control)
 
         '現在のコントロールがuscHzからの分散コントロールの場合、該当コントロール内に次のコントロールがあるか確認
         Do Until lt_bln = False
@@ -337,7 +342,7 @@ Public Class uscBaseOrg
                 ' If either control is Nothing, .Name throws, and the catch returns False.
                 Try
                     '1巡した場合
-                    If old_ctl.Name = lt_cur_ctl.Name Then
+                    If old_ctl.Name = lt_cur_ctl.Name OrElse lt_visited.Contains(lt_cur_ctl) Then
                         ' Matching is by Name, so two controls with the same Name in different
                         ' containers count as a full circle.
                         Return True
@@ -352,6 +357,7 @@ Public Class uscBaseOrg
                 End Try
                 ' The next pass compares against the control just reached, so a run of buttons
                 ' ends only on a non-button or a repeat.
+                lt_visited.Add(lt_cur_ctl)
                 old_ctl = lt_cur_ctl
             End If
         Loop
