@@ -140,7 +140,8 @@ Public Class uscBaseOrgPnl
     '   備考        ：・
     '================================================================================
     Public Function fncNextCtl() As Boolean
-        ' Returns True when focus comes back to a control with the same Name, and False once it
+        ' Returns True when focus comes back to a control with the same Name or to one already
+        ' reached, and False once it
         ' stops on a control that is neither a Button nor a btnButton. There is no Try here, so a
         ' Nothing control makes the Name comparison throw to the caller.
         Dim lt_bln              As Boolean = True
@@ -148,6 +149,7 @@ Public Class uscBaseOrgPnl
         '現在のコントロールを取得
         Dim lt_cur_ctl          As Control = Me.ActiveControl
         Dim old_ctl             As Control = Me.ActiveControl
+        Dim lt_visited          As New System.Collections.Generic.List(Of Control)
 
         '現在のコントロールがuscBaseからの分散コントロールの場合、該当コントロール内に次のコントロールがあるか確認
         Do Until lt_bln = False
@@ -179,7 +181,7 @@ Public Class uscBaseOrgPnl
                     lt_cur_ctl = parent_ctl.ActiveControl
                 End If
                 '1巡した場合
-                If old_ctl.Name = lt_cur_ctl.Name Then
+                If old_ctl.Name = lt_cur_ctl.Name OrElse lt_visited.Contains(lt_cur_ctl) Then
                     Return True
                 ElseIf Not (TypeOf lt_cur_ctl Is System.Windows.Forms.Button _
                         OrElse TypeOf lt_cur_ctl Is btnButton) _
@@ -187,8 +189,9 @@ Public Class uscBaseOrgPnl
                     '無効・ボタン以外なら終了
                     lt_bln = False
                 End If
-                ' The next pass compares against the control just reached, so a run of buttons
-                ' ends only on a non-button or a repeat.
+                ' The next pass compares against the control just reached and every control
+                ' reached before, so a run of buttons ends only on a non-button or a repeat.
+                lt_visited.Add(lt_cur_ctl)
                 old_ctl = lt_cur_ctl
             End If
         Loop
