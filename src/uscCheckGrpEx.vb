@@ -16,7 +16,7 @@ Public Class uscCheckGrpEx
 
     Private Const pri_conBtnSizeWidth As String = "120"
     Private Const pri_conBtnSizeHeight As String = "23"
-    Private Const pri_conBtnSizeStr As String = "(120,23)"
+    Private Const pri_conBtnSizeStr As String = "120, 23"
     Private Const pri_conBtnHeight As Integer = 23
     Private Const pri_conPaddingLeft As Integer = 18
 
@@ -49,7 +49,7 @@ Public Class uscCheckGrpEx
     'デフォルト
     Private Const pri_conSpaceSizeWidth As String = "0"
     Private Const pri_conSpaceSizeHeight As String = "0"
-    Private Const pri_conSpaceSizeStr As String = "(120,23)"
+    Private Const pri_conSpaceSizeStr As String = pri_conSpaceSizeWidth & ", " & pri_conSpaceSizeHeight
 
     'デフォルト
     Private Const pri_conBorderLineVisible As Boolean = False
@@ -396,12 +396,13 @@ Public Class uscCheckGrpEx
             Dim clsDB As New clsDbMain
             Dim intCheckedVal(pri_conBtnMaxCnt - 1) As Integer
 
-            ' Values and check marks of all twenty boxes are cleared before the query. An empty or
-            ' failing query therefore leaves every value 0 and every box unchecked. Titles are not
-            ' cleared here; they change only for rows that are returned.
+            ' Values, check marks and titles of all twenty boxes are cleared before the query. An
+            ' empty or failing query therefore leaves every value 0 and every box unchecked. Boxes
+            ' without a returned row keep an empty title and stay hidden.
             For ii As Integer = 1 To pri_conBtnMaxCnt
                 Call subSetVal(ii, 0)
                 Call subSetChecked(ii, False)
+                Call subSetTitle(ii, "")
             Next
 
             ' prm_strWhere is passed through unchanged; the all kind passes an empty string.
@@ -1002,7 +1003,7 @@ Public Class uscCheckGrpEx
         DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked1() As Boolean
         Get
-            Return _Prp_BtnChecked1
+            Return chkBtn1.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked1 = value
@@ -1016,7 +1017,7 @@ Public Class uscCheckGrpEx
         DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked2() As Boolean
         Get
-            Return _Prp_BtnChecked2
+            Return chkBtn2.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked2 = value
@@ -1030,7 +1031,7 @@ Public Class uscCheckGrpEx
         DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked3() As Boolean
         Get
-            Return _Prp_BtnChecked3
+            Return chkBtn3.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked3 = value
@@ -1044,7 +1045,7 @@ Public Class uscCheckGrpEx
         DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked4() As Boolean
         Get
-            Return _Prp_BtnChecked4
+            Return chkBtn4.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked4 = value
@@ -1058,7 +1059,7 @@ Public Class uscCheckGrpEx
         DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked5() As Boolean
         Get
-            Return _Prp_BtnChecked5
+            Return chkBtn5.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked5 = value
@@ -1072,7 +1073,7 @@ Public Class uscCheckGrpEx
         DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked6() As Boolean
         Get
-            Return _Prp_BtnChecked6
+            Return chkBtn6.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked6 = value
@@ -1086,7 +1087,7 @@ Public Class uscCheckGrpEx
         DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked7() As Boolean
         Get
-            Return _Prp_BtnChecked7
+            Return chkBtn7.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked7 = value
@@ -1100,7 +1101,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked8() As Boolean
         Get
-            Return _Prp_BtnChecked8
+            Return chkBtn8.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked8 = value
@@ -1114,7 +1115,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked9() As Boolean
         Get
-            Return _Prp_BtnChecked9
+            Return chkBtn9.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked9 = value
@@ -1128,7 +1129,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked10() As Boolean
         Get
-            Return _Prp_BtnChecked10
+            Return chkBtn10.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked10 = value
@@ -1142,7 +1143,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked11() As Boolean
         Get
-            Return _Prp_BtnChecked11
+            Return chkBtn11.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked11 = value
@@ -1156,7 +1157,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked12() As Boolean
         Get
-            Return _Prp_BtnChecked12
+            Return chkBtn12.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked12 = value
@@ -1170,7 +1171,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked13() As Boolean
         Get
-            Return _Prp_BtnChecked13
+            Return chkBtn13.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked13 = value
@@ -1184,7 +1185,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked14() As Boolean
         Get
-            Return _Prp_BtnChecked14
+            Return chkBtn14.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked14 = value
@@ -1198,7 +1199,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked15() As Boolean
         Get
-            Return _Prp_BtnChecked15
+            Return chkBtn15.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked15 = value
@@ -1212,7 +1213,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked16() As Boolean
         Get
-            Return _Prp_BtnChecked16
+            Return chkBtn16.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked16 = value
@@ -1226,7 +1227,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked17() As Boolean
         Get
-            Return _Prp_BtnChecked17
+            Return chkBtn17.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked17 = value
@@ -1240,7 +1241,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked18() As Boolean
         Get
-            Return _Prp_BtnChecked18
+            Return chkBtn18.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked18 = value
@@ -1254,7 +1255,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked19() As Boolean
         Get
-            Return _Prp_BtnChecked19
+            Return chkBtn19.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked19 = value
@@ -1268,7 +1269,7 @@ Public Class uscCheckGrpEx
       DefaultValue(pri_conBtnChecked)> _
     Public Property Prp_BtnChecked20() As Boolean
         Get
-            Return _Prp_BtnChecked20
+            Return chkBtn20.Checked
         End Get
         Set(ByVal value As Boolean)
             _Prp_BtnChecked20 = value
@@ -1591,7 +1592,7 @@ Public Class uscCheckGrpEx
 
     Private _Prp_SpaceSize As Size
     <Description(""), _
-      DefaultValue(GetType(Size), pri_conBtnSizeStr)> _
+      DefaultValue(GetType(Size), pri_conSpaceSizeStr)> _
     Public Property Prp_SpaceSize() As Size
         Get
             Return _Prp_SpaceSize
