@@ -17,7 +17,7 @@ Public Class uscComChkGrp
     ''' <summary>
     ''' This is the string form of the box size, for the DefaultValue attribute of Prp_BtnSize.
     ''' </summary>
-    Private Const pri_conBtnSizeStr As String = "(" & pri_conBtnSizeWidth & "," & pri_conBtnSizeHeight & ")" 'Rdoボタンサイズ
+    Private Const pri_conBtnSizeStr As String = pri_conBtnSizeWidth & ", " & pri_conBtnSizeHeight 'Rdoボタンサイズ
     Private Const pri_conBtnHeight As Integer = 23                          'Rdoボタンサイズ（高さ）
     Private Const pri_conPaddingLeft As Integer = 18                         'Rdoボタン左マージン
     Private Const pri_conBtnSelectedIdx As Integer = 0                      '初期選択インデックス
@@ -141,19 +141,19 @@ Public Class uscComChkGrp
         Dim strTitle As String = ""
         Select Case Prp_BtnSelectedIdx
             Case 0
-                strTitle = Prp_BtnTitle1.Trim
+                strTitle = If(Prp_BtnTitle1, "").Trim
             Case 1
-                strTitle = Prp_BtnTitle2.Trim
+                strTitle = If(Prp_BtnTitle2, "").Trim
             Case 2
-                strTitle = Prp_BtnTitle3.Trim
+                strTitle = If(Prp_BtnTitle3, "").Trim
             Case 3
-                strTitle = Prp_BtnTitle4.Trim
+                strTitle = If(Prp_BtnTitle4, "").Trim
             Case 4
-                strTitle = Prp_BtnTitle5.Trim
+                strTitle = If(Prp_BtnTitle5, "").Trim
             Case 5
-                strTitle = Prp_BtnTitle6.Trim
+                strTitle = If(Prp_BtnTitle6, "").Trim
             Case 6
-                strTitle = Prp_BtnTitle7.Trim
+                strTitle = If(Prp_BtnTitle7, "").Trim
         End Select
 
         Return strTitle
