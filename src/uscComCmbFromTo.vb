@@ -123,6 +123,7 @@ Public Class uscComCmbFromTo
         Me.cmbComF.DisplayMember = strDisplayMember
         Me.cmbComF.DataSource = dtDataSource
 
+        Me.cmbComT.BindingContext = New BindingContext()
         Me.cmbComT.ValueMember = strValueMember
         Me.cmbComT.DisplayMember = strDisplayMember
         Me.cmbComT.DataSource = dtDataSource
