@@ -520,9 +520,9 @@ Public Class uscComDateFromTo : Inherits uscBaseOrg
         End If
 
         Dim strFromDate As Date
-        ' Taking the first 10 characters of the culture's default date text assumes the date part
-        ' comes first in yyyy/MM/dd form.
-        strFromDate = CDate(If(strInitDate = "", xStrInitDate.ToString.Substring(0, 10), pro_clsDate.fncSetYmdSlash(strInitDate, True)))
+        ' The culture's short date text holds no time of day, so CDate reads it back in any
+        ' culture.
+        strFromDate = CDate(If(strInitDate = "", xStrInitDate.ToShortDateString, pro_clsDate.fncSetYmdSlash(strInitDate, True)))
 
         '2013.1.11 原本修正）日付設定
         If Prp_VisibleTo And strInitDate = "" And Not Prp_InitDate = e_init_date.today Then
@@ -709,14 +709,14 @@ Public Class uscComDateFromTo : Inherits uscBaseOrg
         Dim returnDate As Date
         returnDate = Prp_FromDate
 
-        ' Year gives the start plus one year minus one month: 2024/04/01 gives 2025/03/01. Month
+        ' Year gives the start plus one year minus one day: 2024/04/01 gives 2025/03/31. Month
         ' gives the start plus one month minus one day: 2024/04/01 gives 2024/04/30, and
         ' 2024/01/31 gives 2024/02/28. Week adds 6 days, so 7 days are counted including the
         ' start.
         Select Case Prp_DateRange
             Case e_date_range.year
                 returnDate = Prp_FromDate.AddYears(1)
-                returnDate = returnDate.AddMonths(-1)
+                returnDate = returnDate.AddDays(-1)
             Case e_date_range.month
                 returnDate = Prp_FromDate.AddMonths(1)
                 returnDate = returnDate.AddDays(-1)
