@@ -75,6 +75,7 @@ Public Class uscComDateLarge
             ' so this property holds whatever the inner control kept.
             Me._Prp_FromDate = uscDateFrom.Prp_Date
             Call dtpDate_ValueChanged()
+            Me._Prp_FromDate = uscDateFrom.Prp_Date
             Call Me.Invalidate()
         End Set
         Get
@@ -296,9 +297,8 @@ Public Class uscComDateLarge
     Public Sub subSetInit(ByVal prmKey As clsShard.srtPrmKey, Optional ByVal strInitDate As String = "")
         Dim dateNow As Date
         If strInitDate = "" Then
-            ' This keeps the first 10 characters of today's text in the current culture and
-            ' converts them back to Date. Text shorter than 10 characters would throw.
-            dateNow = System.DateTime.Today.ToString().Substring(0, 10)
+            ' This takes today's date with no time of day, independent of the current culture.
+            dateNow = System.DateTime.Today
         Else
             dateNow = pri_clsDate.fncSetYmdSlash(strInitDate, True)
         End If
@@ -351,7 +351,7 @@ Public Class uscComDateLarge
             Else
                 '次のコントロールに移る
                 Call Me.SelectNextControl(ctl, True, True, True, False)
-                ctl = cast.ActiveControl
+                If cast IsNot Nothing Then ctl = cast.ActiveControl Else ctl = Nothing
                 If IsNothing(ctl) Then
                     ctl = Me.ActiveControl
                 End If
