@@ -221,7 +221,7 @@ Partial Public Class uscComList
                     ' Bounds are inclusive: a selection at column 2 with ColumnCount 3 covers
                     ' columns 2 to 4. A right-click inside the first selection keeps that
                     ' selection for the menu, and a right-click outside it clears it.
-                    If e.Column < objSel(0).Column OrElse e.Column > objSel(0).Column + objSel(0).ColumnCount - 1 OrElse _
+                    If (objSel(0).Column >= 0 AndAlso (e.Column < objSel(0).Column OrElse e.Column > objSel(0).Column + objSel(0).ColumnCount - 1)) OrElse _
                        e.Row < objSel(0).Row OrElse e.Row > objSel(0).Row + objSel(0).RowCount - 1 Then
                         subClearSelection()
                     End If
@@ -452,7 +452,9 @@ Partial Public Class uscComList
                     objSpan = spdList_Sheet1.GetSpanCell(intRow - 1, Prp_ColCnt - 1)
                     intSpanCol = If(IsNothing(objSpan), 0, objSpan.ColumnCount)
                     intEndCol = If(pri_edit_end_col_no = -1, Prp_ColCnt - 1, pri_edit_end_col_no)
-                    Me.subSetActiveCell(intRow - 1, intEndCol - If(intSpanCol = 0, 0, intSpanCol - 1), clsEnum.e_focus_set.fcs_none)
+                    intRow = intRow - 1
+                    intCol = intEndCol - If(intSpanCol = 0, 0, intSpanCol - 1)
+                    Me.subSetActiveCell(intRow, intCol, clsEnum.e_focus_set.fcs_none)
                 End If
             End If
         End If
