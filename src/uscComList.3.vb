@@ -321,12 +321,14 @@ Partial Public Class uscComList
                                 If single_reg.IsMatch(r_cp_tsv_z_value(i_col)) Then
                                     ' Cancelling here stops the normal paste of the first block
                                     ' only. Blocks already repeated above keep their new values.
+                                    pri_blnExecFlg = False
                                     e.Handled = True
                                     Exit Sub
                                 Else
                                     '単純貼付でのバイトカウント計算
                                     single_byte_cnt = System.Text.Encoding.GetEncoding("shift-jis").GetByteCount(r_cp_tsv_z_value(i_col))
                                     If single_byte_cnt <> r_cp_tsv_z_value(i_col).Length Then
+                                        pri_blnExecFlg = False
                                         e.Handled = True
                                         Exit Sub
                                     End If
