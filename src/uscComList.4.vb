@@ -19,7 +19,7 @@ Partial Public Class uscComList
     Public Sub subSetEnableForeColor(Optional ByVal prm_lock_fore_color As Color = Nothing)
         Try
             If Not spdList.Enabled Then
-				spdList_Sheet1.LockForeColor = If(IsNothing(prm_lock_fore_color), System.Drawing.Color.DarkGray, prm_lock_fore_color)
+				spdList_Sheet1.LockForeColor = If(prm_lock_fore_color.IsEmpty, System.Drawing.Color.DarkGray, prm_lock_fore_color)
             Else
                 ' When enabled, locked cells are always shown in black, whatever colour is passed.
                 spdList_Sheet1.LockForeColor = System.Drawing.Color.Black
