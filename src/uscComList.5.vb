@@ -79,7 +79,7 @@ Partial Public Class uscComList
         ' Trimming the trailing line break keeps a copy that ends in a newline from adding an
         ' empty last row, so "a\tb\r\nc\td\r\n" gives 2 rows, not 3. Clipboard.GetText returns an
         ' empty string when there is no text, so this never sees Nothing.
-        Dim data_clip As String = Clipboard.GetText().ToString().TrimEnd()
+        Dim data_clip As String = Clipboard.GetText().ToString().TrimEnd(ControlChars.Cr, ControlChars.Lf)
         Dim ri As Integer
         Dim ci As Integer
         ri = Me.spdList.ActiveSheet.ActiveRowIndex                                      'クリップボードデータのアクティブスプレッド位置（行）
