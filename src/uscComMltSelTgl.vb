@@ -1,7 +1,7 @@
 Public Class uscComMltSelTgl : Inherits uscBaseOrgPnl
 
     Private Const pri_conBtnHeight As Int32 = 23
-    Private Const pri_conBtnSizeStr As String = "(120,23)"
+    Private Const pri_conBtnSizeStr As String = "120, 23"
 
     Private Const pri_conBtnTitle1 As String = "Tbn1"
     Private Const pri_conBtnTitle2 As String = "Tbn2"
@@ -42,6 +42,7 @@ Public Class uscComMltSelTgl : Inherits uscBaseOrgPnl
             tbnBtn(i).MaximumSize = New Size(0, 0)
             AddHandler tbnBtn(i).EvtToggleBtn_Click, AddressOf subToggleBtn_Click
         Next
+        Prp_BtnSize = New Size(120, pri_conBtnHeight)
     End Sub
     Private Sub subToggleBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim iTest As System.Int32 = 0
