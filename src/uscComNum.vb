@@ -149,14 +149,14 @@ Public Class uscComNum
             ' callers must keep to that range.
             nudNum.Value = value
 
-            _Prp_Value = value
-            _Prp_Text = value.ToString
+            _Prp_Value = nudNum.Value
+            _Prp_Text = nudNum.Value.ToString
             nudNum.Text = _Prp_Text
             Invalidate()
         End Set
     End Property
 
-    <System.ComponentModel.DefaultValue(pri_conValue), _
+    <System.ComponentModel.DefaultValue(pri_conText), _
     System.ComponentModel.Description("テキスト値を取得・設定します。") _
     > _
     Public Property Prp_Text() As String
@@ -165,10 +165,11 @@ Public Class uscComNum
         End Get
         Set(ByVal value As String)
             Dim cu_dblValue As Double = 0
-            ' Empty text counts as 0, and text that does not parse is ignored without error. The
+            ' Empty text counts as 0, or the minimum when it is above 0, and text that does not
+            ' parse is ignored without error. The
             ' raw text is written after Prp_Value so it is shown as typed.
             If value.Length = 0 Or Double.TryParse(value, cu_dblValue) = True Then
-                Prp_Value = CDec(If(value.Length = 0, 0, cu_dblValue))
+                Prp_Value = If(value.Length = 0, Math.Max(nudNum.Minimum, 0D), CDec(cu_dblValue))
                 nudNum.Text = value
                 _Prp_Text = value
                 Invalidate()
@@ -228,6 +229,7 @@ Public Class uscComNum
             ' size 12 give 24 + 25 = 49 px. Later font, separator or decimal changes do not
             ' recompute the width.
             nudNum.Width = CInt(cu_intWidth * Prp_FontSize + 50 / cu_intWidth)   'スピンボタン 34
+            If value < nudNum.Value Then Prp_Value = value
             nudNum.Maximum = value
             Call subSpinVisible()
 
