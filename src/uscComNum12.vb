@@ -224,8 +224,8 @@ Partial Public Class uscComNum12
         End Get
         Set(ByVal Value As Decimal)
             Me.nudNum.Value = Value
-            Me._Prp_Value = Value
-            Me._Prp_Text = Value.ToString
+            Me._Prp_Value = Me.nudNum.Value
+            Me._Prp_Text = Me._Prp_Value.ToString
             Me.nudNum.Text = Me._Prp_Text
             Me.Invalidate()
         End Set
@@ -237,7 +237,7 @@ Partial Public Class uscComNum12
     ''' </summary>
     ''' <value>テキスト</value>
     ''' <remarks></remarks>
-    <Description("テキスト値を取得・設定します。"), DefaultValue(pri_conValue)> _
+    <Description("テキスト値を取得・設定します。"), DefaultValue(pri_conText)> _
     Public Property Prp_Text() As String
         Get
             Return nudNum.Text
@@ -246,9 +246,9 @@ Partial Public Class uscComNum12
             '数値以外の文字列も入力できていたため、数値のみに限定
             Dim voutValue As Double = 0D
             ' Text that is neither empty nor numeric is ignored without error. Empty text gives
-            ' value 0 while the field stays blank.
+            ' value 0, or the minimum when it is above 0, while the field stays blank.
             If Value.Length = 0 Or Double.TryParse(Value, voutValue) Then
-                Me.Prp_Value = CDec(If(Value.Length = 0, 0D, voutValue))
+                Me.Prp_Value = If(Value.Length = 0, Math.Max(Me.nudNum.Minimum, 0D), CDec(voutValue))
                 ' Replaces the text Prp_Value just wrote, so the caller's own string is shown, for
                 ' example "12.50" instead of "12.5".
                 Me.nudNum.Text = Value
