@@ -23,8 +23,8 @@ Public Class uscComText
 
         'プロパティのデフォルト値を設定
         Prp_MaxByteLength = pri_conMaxByteLength
-        ' Must come after Prp_MaxByteLength, because that setter fills the box with a digit
-        ' preview, which setting the text here clears again.
+        ' Must come after Prp_MaxByteLength, because that setter may fill the box with a digit
+        ' preview in the designer, which setting the text here clears again.
         Prp_Text = pri_conText
         Prp_CharNumOnly = pri_conCharNumOnly
         Prp_ImeMode = pri_conImeMode
@@ -81,12 +81,14 @@ Public Class uscComText
             Return _Prp_MaxByteLength
         End Get
         Set(ByVal value As Integer)                         '※プロパティの BrowsableAttribute(False) を削除し、標準プロパティとする
-            ' The box shows the first value digits of this string as a preview of the limit,
+            ' In the designer, the box shows the first value digits of this string as a preview of the limit,
             ' capped at 100. For example, 10 shows "1234567890" and 150 shows all 100 characters.
             Dim mstr As String = "1234567890123456789012345678901234567890123456789012345678901234567890123456789012345678901234567890"
             '上記文字列は100Byte
             txtCom.Prp_MaxByteLength = value       'テキストボックスの最大入力バイト数
-            txtCom.Text = mstr.Substring(0, If(value > 100, 100, value))
+            If Me.DesignMode Then
+                txtCom.Text = mstr.Substring(0, If(value > 100, 100, value))
+            End If
             _Prp_MaxByteLength = value
             Me.Invalidate()                                 '再描画
         End Set
