@@ -146,9 +146,9 @@ Partial Public Class uscEiyokaGraph
         Try
 
             ' Only ten label pairs exist, so pro_intCategryCnt must be 10 or less; a larger count
-            ' reaches a slot that holds Nothing. The extra slot from ReDim is never filled.
-            ReDim pri_lblBase(pro_intCategryCnt)
-            ReDim pri_lblData(pro_intCategryCnt)
+            ' reaches a slot that holds Nothing. Slots past the tenth are never filled.
+            ReDim pri_lblBase(Math.Max(pro_intCategryCnt, 9))
+            ReDim pri_lblData(Math.Max(pro_intCategryCnt, 9))
 
             pri_lblBase(0) = lblBase1
             pri_lblBase(1) = lblBase2
