@@ -124,7 +124,7 @@ Public Class uscGraphImg
         pro_intCategryCnt = pro_strCategoryList.Length
 
         '基本線の配列を作成
-        ReDim pro_decValueBList(pro_intCategryCnt)
+        ReDim pro_decValueBList(pro_intCategryCnt - 1)
         ' Every category gets a baseline value of 100.
         For intX As Integer = 1 To pro_intCategryCnt
             pro_decValueBList(intX - 1) = New Decimal(100)
@@ -171,11 +171,15 @@ Public Class uscGraphImg
         End If
 
         Dim sp_image As Bitmap
-        ' The image is rendered from the first chart on the sheet.
-        Dim sp_img2 As SpreadChart = spdListImg.ActiveSheet.Charts(0)
+        ' The image is rendered from the chart just built.
+        Dim sp_img2 As SpreadChart = sp_Chart
 
         sp_image = sp_img2.RenderImage()
-        sp_image.Save(pro_strImgFileName)
+        Try
+            sp_image.Save(pro_strImgFileName)
+        Finally
+            sp_image.Dispose()
+        End Try
 
         Return pro_strImgFileName
 
