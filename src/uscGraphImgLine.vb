@@ -112,6 +112,7 @@ Public Class uscGraphImgLine
             'チャートモデルにプロットグラフ追加(データ系列は既に追加済み)
             Dim objChartModel As New ChartModel()
             objChartModel.PlotAreas.Add(objPlotArea)
+            objChartModel.LabelAreas.Add(fncCreateLabelArea())
             'SpreadChartの作成
             Dim objSpreadChart As New FarPoint.Win.Spread.Chart.SpreadChart()
             objSpreadChart.Size = New Size(pro_ChartAreaW, pro_ChartAreaH)  '幅, 高さ
