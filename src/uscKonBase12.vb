@@ -167,10 +167,10 @@ Public Class uscKonBase12
             Return _Prp_VisibleListBtn
         End Get
         Set(ByVal value As Boolean)
-            ' This also shows btnListTo when To is hidden. The constructor therefore sets
+            ' btnListTo is shown only while To is visible. The constructor sets
             ' Prp_VisibleKonNoTo first and this property second.
             Me.btnListFrom.Visible = value
-            Me.btnListTo.Visible = value
+            Me.btnListTo.Visible = value AndAlso _Prp_VisibleKonNoTo
             _Prp_VisibleListBtn = value
             Me.Invalidate()
         End Set
