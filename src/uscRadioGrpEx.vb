@@ -7,7 +7,7 @@ Public Class uscRadioGrpEx
 
     Private Const pri_conBtnSizeWidth As String = "120"
     Private Const pri_conBtnSizeHeight As String = "23"
-    Private Const pri_conBtnSizeStr As String = "(120,23)"
+    Private Const pri_conBtnSizeStr As String = "120, 23"
     Private Const pri_conBtnHeight As Integer = 23
     Private Const pri_conPaddingLeft As Integer = 18
     Private Const pri_conMultiSelMode As Boolean = False
@@ -28,7 +28,7 @@ Public Class uscRadioGrpEx
     Private Const pri_conBtnEvtRaise As Boolean = False
     Private Const pri_conSpaceSizeWidth As String = "0"
     Private Const pri_conSpaceSizeHeight As String = "0"
-    Private Const pri_conSpaceSizeStr As String = "(120,23)"
+    Private Const pri_conSpaceSizeStr As String = "0, 0"
     Private Const pri_conBorderLineVisible As Boolean = False
 
 
@@ -130,7 +130,13 @@ Public Class uscRadioGrpEx
                 If rdoBtn(intIdx).Equals(sender) Then Exit For
             Next
             ' Writes the field rather than the property. That avoids re-running the selection
-            ' setter, which would set Checked again and redraw the toggle buttons.
+            ' setter, which would set Checked again; the toggle buttons are brought in line here.
+            If _Prp_BtnSelectedIdx > -1 Then
+                tbnBtn(_Prp_BtnSelectedIdx).Prp_Selected = False
+                tbnBtn(_Prp_BtnSelectedIdx).TabStop = False
+            End If
+            tbnBtn(intIdx).Prp_Selected = True
+            tbnBtn(intIdx).TabStop = True
             _Prp_BtnSelectedIdx = intIdx   'index取得
             RaiseEvent evtCheckedChanged(intIdx)
             RaiseEvent evtCheckedChangedSender(Me, intIdx)
@@ -338,7 +344,7 @@ Public Class uscRadioGrpEx
     Private _Prp_BtnSize As Size
     ''' <summary>ボタンの完全サイズの取得／設定</summary>
     ''' <remarks></remarks>
-    <System.ComponentModel.DefaultValue(GetType(Size), "(120,23)"), _
+    <System.ComponentModel.DefaultValue(GetType(Size), pri_conBtnSizeStr), _
      System.ComponentModel.Description("")> _
     Public Property Prp_BtnSize() As Size
         Set(ByVal value As Size)
@@ -717,7 +723,7 @@ Public Class uscRadioGrpEx
     Private _Prp_SpaceSize As System.Drawing.Size
     ''' <summary>ボタン間スペースの「サイズ」の 取得／設定</summary>
     ''' <remarks></remarks>
-    <System.ComponentModel.DefaultValue(GetType(Size), "(120,23)"), _
+    <System.ComponentModel.DefaultValue(GetType(Size), pri_conSpaceSizeStr), _
      System.ComponentModel.Description("")> _
     Public Property Prp_SpaceSize() As System.Drawing.Size
         Set(ByVal value As System.Drawing.Size)
