@@ -13,9 +13,9 @@ Public Class uscRadioGrpEx12
     Private Const pri_conBtnSizeWidth = "120"
     Private Const pri_conBtnSizeHeight = "23"
     ''' <summary>
-    ''' DefaultValue converts this text, "(120,23)", to a Size for the designer.
+    ''' DefaultValue converts this text, "120, 23", to a Size for the designer.
     ''' </summary>
-    Private Const pri_conBtnSizeStr = "(" & pri_conBtnSizeWidth & "," & pri_conBtnSizeHeight & ")"
+    Private Const pri_conBtnSizeStr = pri_conBtnSizeWidth & ", " & pri_conBtnSizeHeight
     Private Const pri_conBtnHeight = 23
     Private Const pri_conPaddingLeft = 18
     Private Const pri_conMultiSelMode = False
@@ -36,7 +36,7 @@ Public Class uscRadioGrpEx12
     Private Const pri_conBtnEvtRaise = False
     Private Const pri_conSpaceSizeWidth = "0"
     Private Const pri_conSpaceSizeHeight = "0"
-    Private Const pri_conSpaceSizeStr = "(" & pri_conBtnSizeWidth & "," & pri_conBtnSizeHeight & ")"
+    Private Const pri_conSpaceSizeStr = pri_conSpaceSizeWidth & ", " & pri_conSpaceSizeHeight
     Private Const pri_conBorderLineVisible = False
     Private Const pri_conFontSize = clsEnum.e_font_size.fontsize_12
 #End Region
@@ -146,7 +146,13 @@ Public Class uscRadioGrpEx12
             If rdoBtn(i).Equals(sender) Then Exit For
         Next
         ' This writes the field rather than the property, so the setter does not run again from
-        ' inside its own Checked assignment.
+        ' inside its own Checked assignment; the toggle buttons are brought in line here.
+        If _Prp_BtnSelectedIdx > -1 Then
+            Me.tbnBtn(_Prp_BtnSelectedIdx).Prp_Selected = False
+            Me.tbnBtn(_Prp_BtnSelectedIdx).TabStop = False
+        End If
+        Me.tbnBtn(i).Prp_Selected = True
+        Me.tbnBtn(i).TabStop = True
         _Prp_BtnSelectedIdx = i
         RaiseEvent evtCheckedChanged(i)
         ' The sender passed is this group, not the radio button.
