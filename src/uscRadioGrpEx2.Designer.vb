@@ -544,7 +544,7 @@ Partial Class uscRadioGrpEx2
         '
         'rdoBtn8
         '
-        Me.rdoBtn8.Checked = True
+        Me.rdoBtn8.Checked = False
         Me.rdoBtn8.Location = New System.Drawing.Point(639, 69)
         Me.rdoBtn8.Name = "rdoBtn8"
         Me.rdoBtn8.RightToLeft = System.Windows.Forms.RightToLeft.No
