@@ -327,6 +327,7 @@ Partial Public Class uscRyoBtn
             pri_blnEvent = False
             ' prm_decSesshuRyou is read at indexes 1 to 12, so it needs at least 13 elements.
             For intIdx = 1 To pub_conRyoNoMax
+                intSelIdx = e_sesshu_ryou.all
                 For intIdxCnt = 0 To 3
                     ' Decimal values are compared exactly, so callers should pass back the values
                     ' fncGetSesshuRyou returned, e.g. 0.333333333333333 for a third.
