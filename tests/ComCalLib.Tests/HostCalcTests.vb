@@ -43,6 +43,13 @@ Public Class HostCalcTests
         Assert.Equal(0, clsCom.fncGetKijunGakunen(3599))
     End Sub
 
+
+    <Fact>
+    Public Sub HeadCountsTakeOnlyTheBaseOfTheirMealTime()
+        '学校 3410 の 1年1組：朝（時間区分 1）30 人、昼（時間区分 2）40 人の食数基本。朝は 30 人だけ
+        Dim shs() As clsShard.srtShs = New clsCommon().fncGetShs(3410, 1, 3410, 0, "20290110")
+        Assert.Equal(30, shs(0).jitu_nin)
+    End Sub
     <Fact>
     Public Sub BaseMenuFoodSerialIsTheLargestOfItsMenu()
         Dim clsCom As New clsCommon
