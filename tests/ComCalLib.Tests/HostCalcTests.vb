@@ -29,6 +29,15 @@ Public Class HostCalcTests
     End Sub
 
     <Fact>
+    Public Sub DeliveryDateOfASupplierClosedOnEveryWeekdayIsNotSearched()
+        '業者 3410 は日～土すべて納品なし（休日は納品可）：探さずに返す
+        Dim clsCom As New clsCommon
+        Dim tsk = Threading.Tasks.Task.Run(Function() {clsCom.fncGetNouhinbiSisetu("20290110", 1, 3410), clsCom.fncGetNouhinbi("20290110", 1, 3410)})
+        Assert.True(tsk.Wait(TimeSpan.FromSeconds(20)))
+        Assert.Equal({"20290109", "20290110"}, tsk.Result)
+    End Sub
+
+    <Fact>
     Public Sub HeadCountsOfAMealTypeAndPerPortionGroup()
         Dim clsCom As New clsCommon
         '1年 30+予定 2、2年 20（換算率 0.85 で 17）
