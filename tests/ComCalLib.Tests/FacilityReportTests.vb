@@ -48,6 +48,14 @@ Public Class FacilityReportTests
         Assert.Contains("Page1!試験卵|750|g|2|1500|1500|0|0|0|0", lstRows)
     End Sub
 
+    ''' <summary>外税の品だけに税がかかる：外税 300 円の 10% 30 円、内税 200 円には足さず、支払計 530 円</summary>
+    <Fact>
+    Public Sub SupplierPaymentTaxesOnlyTheOutsideTaxRows()
+        Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hGyoShiharai, "clsHPrintGyoShiharai", "3430", "試験三四", "20290301", "20290301", "3430")
+        Assert.Contains("Page1!|消費税計||||||30|-|-|-|-||-|", lstRows)
+        Assert.Contains("Page1!|支　払　小　計||||||530|-|-|-|-||-|", lstRows)
+    End Sub
+
     <Fact>
     Public Sub OrderSheetForSeveralFacilitiesShowsFacilityQuantities()
         Dim lstRows = fncPrint(clsEnum.e_gmn_prt_no.p_hHacchuu2, "clsHPrintHacchuu_3", "2201", "試験グループ", "20220110", "20220111", "2201", "False", "25342")
