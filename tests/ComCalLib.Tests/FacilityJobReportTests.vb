@@ -52,6 +52,25 @@ Public Class FacilityJobReportTests
         JobReportTests.subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, True)
     End Sub
 
+    ''' <summary>棟と部屋を指定した測定一覧・体重推移は、棟が同じでも部屋が違う入所者を出さない（試験一郎は 22 棟 1 号室）</summary>
+    <Fact>
+    Public Sub RoomConditionLeavesOutResidentsOfOtherRooms()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
+        Try
+            key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_hTukibetuSokutei
+            Dim lstRows = ReportTests.fncPrintBook(key, "clsHPrintSokuteiList", "2201;試験施設A;202201;202212;22;2;2201;0;excel_out".Split(";"c))
+            Assert.Equal({"MSG:該当するデータがありません。"}, lstRows)
+            key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_hTaijuuSuiiGraph
+            lstRows = ReportTests.fncPrintBook(key, "clsHPrintTaijuuGraph", "2201;試験施設A;202201;202212;22;2;2201;40;80".Split(";"c))
+            Assert.Equal({"MSG:該当するデータがありません。"}, lstRows)
+        Finally
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+        End Try
+    End Sub
+
     ''' <summary>配列の条件（カンマ区切り）を起動が配列にして渡す帳票。
     ''' 区分1 12×80 g ＝ 960、区分2 3×80 g ＝ 240。試験一郎 165 cm・60.5 kg → BMI 22.2、体重は 1 月 60.5・2 月 59。</summary>
     <Theory>
