@@ -10,7 +10,7 @@ Public Class uscRadioGrpEx2
     Private Const pri_conBtnSizeWidth As String = "120"       '各ボタンデフォルトの幅
     Private Const pri_conBtnSizeHeight As String = "23"      '各ボタンデフォルトの高さ
 
-    Private Const pri_conBtnSizeStr As String = "(120,23)"
+    Private Const pri_conBtnSizeStr As String = "120, 23"
     Private Const pri_conBtnHeight As Integer = 23            'ボタン高さ
     Private Const pri_conPaddingLeft As Integer = 18
     Private Const pri_conMultiSelMode As Boolean = False      '複数選択モード
@@ -40,7 +40,7 @@ Public Class uscRadioGrpEx2
     Private Const pri_conBtnEvtRaise As Boolean = False           '押下したボタンよりもイベントを上げるかを
     Private Const pri_conSpaceSizeWidth As String = "0"
     Private Const pri_conSpaceSizeHeight As String = "0"
-    Private Const pri_conSpaceSizeStr As String = "(120,23)"
+    Private Const pri_conSpaceSizeStr As String = pri_conSpaceSizeWidth & ", " & pri_conSpaceSizeHeight
 
     Private Const pri_conBorderLineVisible As Boolean = False
 
@@ -739,7 +739,7 @@ Public Class uscRadioGrpEx2
         End Set
     End Property
     <ComponentModel.Description("")> _
-    <ComponentModel.DefaultValue(GetType(Size), pri_conBtnSizeStr)> _
+    <ComponentModel.DefaultValue(GetType(Size), pri_conSpaceSizeStr)> _
     Public Property Prp_SpaceSize As Size
         Get
             Return _Prp_SpaceSize
