@@ -374,7 +374,7 @@ Public Class uscComDate
     Public Sub subSetInit(ByVal prmKey As clsShard.srtPrmKey, Optional ByVal strInitDate As String = "")
 
         ' An empty strInitDate means today. Otherwise the string goes through fncSetYmdSlash.
-        Dim dateFrom As Date = If(strInitDate = "", System.DateTime.Today.ToString.Substring(0, 10), Me.pri_clsDate.fncSetYmdSlash(strInitDate, True))
+        Dim dateFrom As Date = If(strInitDate = "", System.DateTime.Today.ToShortDateString, Me.pri_clsDate.fncSetYmdSlash(strInitDate, True))
 
         Me.pri_srtPrmkey = prmKey
 
