@@ -94,6 +94,22 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    ''' <summary>大きい日付：ホストが変更を取り消すと、値も元の日付のまま</summary>
+    <Fact>
+    Public Sub LargeDateKeepsItsDateWhenTheHostCancelsTheChange()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        Dim dte = fncHost(New uscComDateLarge)
+        Try
+            dte.subSetInit(key, "20290401")
+            AddHandler dte.evtBeforeYmdChanged, Sub(ByRef c As Boolean) c = True
+            dte.Prp_FromDate = New Date(2029, 4, 10)
+            Assert.Equal(New Date(2029, 4, 1), dte.Prp_FromDate)
+        Finally
+            dte.FindForm.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FoodCodeBoxGivesTheNextFreeCodeOfTheGroup()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
