@@ -110,6 +110,22 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    ''' <summary>数値：最小が1なら空の文字で最小になり、最大を値より下げると値もそこまで下がる</summary>
+    <Fact>
+    Public Sub NumberBoxesTakeEmptyTextAndALowerMaximum()
+        Dim num12 = fncHost(New uscComNum12 With {.Prp_MinValue = 1})
+        Dim num = fncHost(New uscComNum With {.Prp_Value = 50})
+        Try
+            num12.Prp_Text = ""
+            Assert.Equal(1D, num12.Prp_Value)
+            num.Prp_MaxValue = 10
+            Assert.Equal(10D, num.Prp_Value)
+        Finally
+            num12.FindForm.Close()
+            num.FindForm.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FoodCodeBoxGivesTheNextFreeCodeOfTheGroup()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
