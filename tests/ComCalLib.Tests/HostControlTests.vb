@@ -126,6 +126,23 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    ''' <summary>範囲コンボ：一つの表を渡しても、開始と終了は別々に選べる</summary>
+    <Fact>
+    Public Sub ComboRangeOnOneTableKeepsFromAndToApart()
+        Dim cmb = fncHost(New uscComCmbFromTo)
+        Try
+            Dim dt As New DataTable
+            dt.Columns.Add("ID", GetType(Integer)) : dt.Columns.Add("NM")
+            For i As Integer = 3441 To 3443 : dt.Rows.Add(i, "試験" & i) : Next
+            cmb.subSetDataSource("ID", "NM", dt)
+            cmb.Prp_SelectedValueF = 3441
+            cmb.Prp_SelectedValueT = 3443
+            Assert.Equal({3441, 3443}, {cmb.Prp_SelectedValueF, cmb.Prp_SelectedValueT})
+        Finally
+            cmb.FindForm.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FoodCodeBoxGivesTheNextFreeCodeOfTheGroup()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
