@@ -145,8 +145,13 @@ Public Class uscRadioGrpEx2
                 Exit For
             End If
         Next
-        ' The field is written, not the property, so the toggle buttons' Prp_Selected is left as
-        ' it is.
+        ' The field is written, not the property; the toggle buttons are brought in line here.
+        If _Prp_BtnSelectedIdx > -1 Then
+            tbnBtn(_Prp_BtnSelectedIdx).Prp_Selected = False
+            tbnBtn(_Prp_BtnSelectedIdx).TabStop = False
+        End If
+        tbnBtn(I).Prp_Selected = True
+        tbnBtn(I).TabStop = True
         _Prp_BtnSelectedIdx = I
         RaiseEvent evtCheckedChanged(I)
         ' This event passes the group control itself, not the radio button.
