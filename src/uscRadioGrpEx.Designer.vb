@@ -532,7 +532,7 @@ Partial Class uscRadioGrpEx
         '
         'rdoBtn8
         '
-        Me.rdoBtn8.Checked = True
+        Me.rdoBtn8.Checked = False
         Me.rdoBtn8.Location = New System.Drawing.Point(533, 69)
         Me.rdoBtn8.Name = "rdoBtn8"
         Me.rdoBtn8.RightToLeft = System.Windows.Forms.RightToLeft.No
