@@ -496,7 +496,7 @@ Partial Class uscRadioGrpEx12
         '
         'rdoBtn8
         '
-        Me.rdoBtn8.Checked = True
+        Me.rdoBtn8.Checked = False
         Me.rdoBtn8.Location = New System.Drawing.Point(321, 129)
         Me.rdoBtn8.Name = "rdoBtn8"
         Me.rdoBtn8.RightToLeft = System.Windows.Forms.RightToLeft.No
