@@ -35,6 +35,25 @@ Public Class ComboTests
         End Try
     End Sub
 
+    ''' <summary>枝番コンボ：「全て」行の下で選んだ枝番は、一覧を読み直しても選ばれたまま</summary>
+    <Fact>
+    Public Sub ReloadKeepsThePickedRowUnderTheAllRow()
+        Dim key = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        Dim frm As New Form
+        Dim usc As New uscComCmb With {.Name = "uscEda", .Prp_CmbKind = clsEnum.e_cmb_kind.eda}
+        frm.Controls.Add(usc)
+        frm.Show()
+        Try
+            usc.subSetInit(key, "", "全て")
+            subPick(frm, "uscEda", "二十枝")
+            usc.subReload()
+            Assert.EndsWith("二十枝", usc.fncGetSelectedText())
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
     ''' <summary>献立再利用：献立保存のファイルを既定のまま再利用すると、献立は元の学校・枝番に戻る</summary>
     <Fact>
     Public Sub ReclKonPutsTheMenusBackUnderTheirSchoolAndBranch()
