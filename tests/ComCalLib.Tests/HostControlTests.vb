@@ -32,6 +32,22 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    ''' <summary>摂取量の倍率が四つのどれでもない料理は、前の料理の選択でなく「全部」になる</summary>
+    <Fact>
+    Public Sub DishWithAnUnknownIntakeGetsAllNotTheDishBefore()
+        Dim usc = fncHost(New uscRyoBtn)
+        Try
+            usc.subSetInit()
+            usc.subSetRyoInfo(3, {"", "ごはん", "みそ汁", "お茶"})
+            Dim decRyou(12) As Decimal
+            decRyou(1) = 1D : decRyou(2) = 0.5D
+            usc.subSetSesshuSelected(decRyou)
+            Assert.Equal({1D, 0.5D, 1D}, usc.fncGetSesshuRyou().Skip(1).Take(3).ToArray)
+        Finally
+            usc.FindForm.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CheckGroupAndToggleGroupReportTheirChoice()
         Dim chk = fncHost(New uscComChkGrp With {.Prp_BtnTitle1 = "朝", .Prp_BtnTitle2 = "昼", .Prp_BtnTitle3 = "夕"})
