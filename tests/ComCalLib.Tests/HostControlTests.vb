@@ -48,6 +48,18 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    ''' <summary>栄養価グラフ：項目が十より少なくても初期化できる</summary>
+    <Fact>
+    Public Sub NutrientGraphTakesFewerThanTenItems()
+        Dim usc = fncHost(New uscEiyokaGraph)
+        Try
+            usc.subSetInit({"エネルギー", "たんぱく質", "脂質"}, 1, 1, 1)
+            Assert.Equal(3, usc.fncGetCategryCnt())
+        Finally
+            usc.FindForm.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CheckGroupAndToggleGroupReportTheirChoice()
         Dim chk = fncHost(New uscComChkGrp With {.Prp_BtnTitle1 = "朝", .Prp_BtnTitle2 = "昼", .Prp_BtnTitle3 = "夕"})
