@@ -103,6 +103,19 @@ Public Class HostControlTests
         End Try
     End Sub
 
+    ''' <summary>作ったばかりの日付ピッカーの年を一つ上げると、その日付になる</summary>
+    <Fact>
+    Public Sub FreshDatePickerTakesTheFirstChange()
+        Dim dtp = fncHost(New dtpDateTimePicker)
+        Try
+            Dim datNext As Date = dtp.Value.Date.AddYears(1)
+            dtp.Value = datNext
+            Assert.Equal(datNext, dtp.Value.Date)
+        Finally
+            dtp.FindForm.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub LargeDateTakesItsStartDateAndTimeComboListsTheMealTimes()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
