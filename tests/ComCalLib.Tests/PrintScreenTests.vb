@@ -72,6 +72,22 @@ Public Class PrintScreenTests
             End Sub)
     End Sub
 
+    ''' <summary>料理一覧：料理まで絞った後で大分類を広げると、隠れた料理の範囲は条件に残らない（料理は 0～0 で全て）</summary>
+    <Fact>
+    Public Sub DishPrintDropsTheHiddenDishRangeWhenTheMajorWidens()
+        subRun(Of frmBasePrintMasRyo)("frmPrintMasRyo",
+            Sub(frm)
+                Dim daiF = fncCmb(frm, "uscChoriDaiFrom")
+                daiF.Prp_SelectedValue = 2901
+                fncCmb(frm, "uscChoriDaiTo").Prp_SelectedValue = 2901
+                fncCmb(frm, "uscChoriShoTo").Prp_SelectedValue = 2902
+                Assert.NotEqual(0, CInt(fncCall(frm, "fncGetRyouriS")))
+                daiF.cmbCom.SelectedIndex = 0
+                Assert.NotEqual(2901, daiF.Prp_SelectedValue)
+                Assert.Equal({0, 0}, {CInt(fncCall(frm, "fncGetRyouriS")), CInt(fncCall(frm, "fncGetRyouriE"))})
+            End Sub)
+    End Sub
+
     ''' <summary>食品一覧：食品群の範囲は 1～99、出力栄養価は様式５でだけ選べ、様式が印刷の番号を決める</summary>
     <Fact>
     Public Sub FoodListPrintOffersNutrientsForFormat5()
