@@ -45,7 +45,9 @@ Public Class DataSaveTests
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         key.db_version = New clsCommon().fncGetNowVersion(clsEnum.e_now_ver_kind.db, clsShard.pub_CnStr)
         Dim db As New clsDbMain
-        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード = 951", "INSERT INTO M_業者 (業者略称, 業者名, 業者コード) VALUES ('保存', '保存試験業者', 951)"})
+        '数値の欄が空（NULL）の業者 3460 も保存・再利用できる
+        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード IN (951, 3460)", "INSERT INTO M_業者 (業者略称, 業者名, 業者コード) VALUES ('保存', '保存試験業者', 951)",
+                      "INSERT INTO M_業者 (業者略称, 業者名, 業者コード, 月) VALUES ('空欄', '空欄試験業者', 3460, NULL)"})
         Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "dksave" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(strDir)
 
@@ -60,7 +62,7 @@ Public Class DataSaveTests
         Dim strFiles() As String = IO.Directory.GetFiles(strDir, "*.calmst")
         Assert.True(strFiles.Length = 1, String.Join(" / ", pri_msgs))
 
-        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード = 951"})
+        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード IN (951, 3460)"})
         Assert.Equal(0, fncGyoCount(db))
 
         '再利用
@@ -73,7 +75,10 @@ Public Class DataSaveTests
         Finally
             frmRecl.Close()
         End Try
+        Dim intNullCnt As Integer = db.fncGetQueryData("SELECT * FROM M_業者 WHERE 業者コード = 3460 AND 月 IS NULL").Rows.Count
+        db.fncDbExec({"DELETE FROM M_業者 WHERE 業者コード = 3460"})
         Assert.True(fncGyoCount(db) = 1, String.Join(" / ", pri_msgs))
+        Assert.Equal(1, intNullCnt)
         'bit 列の True は 1 で戻る（アレルギー色設定は表示フラグ=1 の行を読む）
         Assert.Equal(1, db.fncGetQueryData("SELECT * FROM M_アレルギー項目 WHERE 表示フラグ = 1 AND アレルギー項目コード = " & clsShard.pub_AlrFukusuCd).Rows.Count)
     End Sub
