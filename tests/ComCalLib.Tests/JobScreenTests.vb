@@ -287,6 +287,28 @@ Public Class JobScreenTests
         Assert.Equal(30D, CDec(db.fncGetQueryData("SELECT 一人分量1 FROM T_献立基本食品 WHERE 料理番号 = 2 AND " & strKey).Rows(0)(0)))
     End Sub
 
+    ''' <summary>原案の再利用（未登録の原案のみ追加）で再利用先 2029年6月に同じ献立番号が既にあり何も追加されないと、その原案の反映年月日は消えない</summary>
+    <Fact>
+    Public Sub DraftReuseThatAddsNothingKeepsTheReflectionDates()
+        Dim key = fncKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "献立原案番号 = 2250 AND 献立年月 = '202906'"
+        db.fncDbExec({"DELETE FROM T_献立基本 WHERE " & strKey,
+                      "INSERT INTO T_献立基本 (献立原案番号, 献立年月, 時間区分, 食種区分, 献立枝番, 献立番号, 料理数, 反映年月日1) VALUES (2250, '202906', 0, 0, 2250, 1, 1, '20290601')"})
+        subSaveRecl(key, "Gen", "calgen",
+            Sub(frm)
+                ScreenTests.fncFind(Of uscComCmb)(frm, "uscEdaCmb").Prp_SelectedValue = 2250
+                ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate").Prp_FromDate = #8/1/2020#
+            End Sub, Sub() Return,
+            Sub(frm)
+                ScreenTests.fncFind(Of uscComChk)(frm, "uscReclChk").Prp_Checked = True
+                ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDateSaki").Prp_FromDate = #6/1/2029#
+            End Sub)
+        Dim strDates As String = String.Join(",", db.fncGetQueryData("SELECT 反映年月日1 FROM T_献立基本 WHERE " & strKey).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        db.fncDbExec({"DELETE FROM T_献立基本 WHERE " & strKey})
+        Assert.True(strDates = "20290601", strDates & " / " & String.Join(" / ", pri_msgs))
+    End Sub
+
     <Fact>
     Public Sub SavedDishFileBringsTheDeletedDishBack()
         Dim key = fncKey()
