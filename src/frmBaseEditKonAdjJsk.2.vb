@@ -289,7 +289,7 @@ Partial Public Class frmBaseEditKonAdjJsk
                 End If
             End Try
 
-            spdList.subSetRowCnt(pro_DefRowCnt + 1)
+            spdList.subSetRowCnt(If(intRecNo < pro_DefRowCnt, pro_DefRowCnt, intRecNo + 1) + 1)
 
             spdList.subSetTopRow(1)
             spdList.subSetLeftCol(0)
