@@ -108,6 +108,39 @@ Public Class KonAdjTests
     End Sub
 
     <Fact>
+    Public Sub ServedMenuSavesAWeatherNoteWithBraces()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        Const strKey As String = "施設番号 = 3470"
+        db.fncDbExec({"DELETE FROM M_施設 WHERE " & strKey, "INSERT INTO M_施設 (施設番号, 施設名) VALUES (3470, '天気試験施設')",
+                      "DELETE FROM M_献立枝番 WHERE 献立枝番 = 3470", "INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (3470, '天気枝')",
+                      "DELETE FROM M_食種 WHERE 食種区分 = 3470", "INSERT INTO M_食種 (食種区分, 食種名, 食種番号) VALUES (3470, '天気食', 3470)",
+                      "DELETE FROM M_食品 WHERE 食品群 = 96 AND 食品コード = 3470",
+                      "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 食品成分群, 食品成分コード, 呼び名, 単位1, 換算1, 単価1) VALUES (96, 3470, '', 96, 3470, '天気たまねぎ', 'g', 1, 0.5)",
+                      "DELETE FROM T_献立実績 WHERE " & strKey, "DELETE FROM T_献立実績料理 WHERE " & strKey, "DELETE FROM T_献立実績食品 WHERE " & strKey,
+                      "INSERT INTO T_献立実績 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (3470, 2, 3470, 3470, '20290702', 1)",
+                      "INSERT INTO T_献立実績料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (3470, 2, 3470, 3470, '20290702', 1, 1, '天気スープ')",
+                      "INSERT INTO T_献立実績食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 使用量1, 料理内表示番号) " &
+                      "VALUES (3470, 2, 3470, 3470, '20290702', 1, 0, 1, 96, 3470, '', 1, 1, 20, 20, 4, 1)"})
+        key.sisetu = "3470" : key.time_div = 2 : key.shokusyu_kbn = 3470 : key.eda = "3470" : key.kon_day = "20290702" : key.kon_kind = clsEnum.e_kon_kind.jisseki
+
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjJsk)("frmEditKonAdjJsk", key)
+            Try
+                '天気欄に括弧 { } を含むメモを書いて保存すると、そのまま保存される
+                ScreenTests.fncFind(Of uscComText)(frm, "uscEnvTenTenki").Prp_Text = "晴れ{午後くもり}"
+                StartTests.subToolClick(frm, "140")
+                Assert.Equal({"保存します。よろしいですか？"}, pri_msgs)
+                Assert.Equal("晴れ{午後くもり}", db.fncGetQueryData("SELECT 天気 FROM T_献立実績 WHERE " & strKey).Rows(0)(0).ToString)
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DraftMenuShowsADraftDishFromTheDatabase()
         Dim key As clsShard.srtPrmKey = fncLoadDraft(963, "原案きんぴら", "", "原案れんこん", 25)
 
