@@ -162,6 +162,29 @@ Public Class KonAdjTests
     End Sub
 
     <Fact>
+    Public Sub DraftMenuSavesTheVendorOfAFood()
+        Dim key As clsShard.srtPrmKey = fncLoadDraft(3471, "業者汁", "", "業者だいこん", 30)
+        Dim db As New clsDbMain
+
+        Using tmr As New Timer With {.Interval = 300}
+            AddHandler tmr.Tick, AddressOf subAnswer
+            tmr.Start()
+            Dim frm = ScreenTests.fncOpen(Of frmBaseEditKonAdjGen)("frmEditKonAdjGen", key)
+            Try
+                Dim lst = frm.Controls.Find("spdList", True).OfType(Of uscComList)().First()
+                Dim intRow As Integer = Enumerable.Range(0, 4).First(Function(r) lst.fncGetText(r, 13).Trim = "業者だいこん")
+                '食品の業者欄に業者 3471 を入れて保存すると、献立基本食品の業者コードに書かれる
+                Dim intCol As Integer = CInt([Enum].Parse(GetType(frmBaseEditKonAdjOrg).GetNestedType("e_col_no", BindingFlags.NonPublic), "gyo_cd"))
+                lst.subSetValue(intRow, intCol, 3471)
+                StartTests.subToolClick(frm, "140")
+                Assert.Equal(3471, CInt(db.fncGetQueryData("SELECT 業者コード FROM T_献立基本食品 WHERE 献立原案番号 = 3471").Rows(0)(0)))
+            Finally
+                frm.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DraftMenuInstructionButtonOpensTheInstructionScreen()
         Dim key As clsShard.srtPrmKey = fncLoadDraft(2621, "指示野菜炒め", "炒める", "指示キャベツ", 40)
         Dim db As New clsDbMain
