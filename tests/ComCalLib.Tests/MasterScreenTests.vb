@@ -150,6 +150,33 @@ Public Class MasterScreenTests
     End Sub
 
     <Fact>
+    Public Sub MovingAnEmptyOutputRowToTheTopKeepsTheChosenNutrients()
+        Dim key = ComCalHost.modStart.fncInitKey()
+        Dim db As New clsDbMain
+        db.fncDbExec({"DELETE FROM M_画面帳票 WHERE 画面帳票番号 = 3472", "INSERT INTO M_画面帳票 (画面帳票番号, 画面帳票名, 出力栄養価数, 栄養価数) VALUES (3472, '試験帳票3472', 10, 10)",
+                      "DELETE FROM M_出力栄養価設定 WHERE 画面帳票番号 = 3472"})
+        key.gmn_prt_no = 3472
+        Dim lstMsg As New List(Of String)
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick, Sub() ScreenTests.subAnswerAll(lstMsg)
+        tmr.Start()
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditEiyo)("frmEditEiyo", key)
+        Try
+            ScreenTests.fncFind(Of uscEiyokaList)(frm, "spdListEiyo").subEiyokaSelChecked(CInt(clsEnum.e_eiyo_no.KCAL), True, True)
+            ScreenTests.fncFind(Of uscEiyokaList)(frm, "spdListEiyo").subEiyokaSelChecked(CInt(clsEnum.e_eiyo_no.TANPAKU), True, True)
+            '選んだ 2 項目の下の空き行で「先頭へ」を押しても、空き行は先頭に来ない
+            ScreenTests.fncFind(Of uscComList)(frm, "spdListSelect").subSetActiveRow(3)
+            ScreenTests.fncFind(Of Button)(frm, "btnMoveTop").PerformClick()
+            EditScreenTests.subUpdate(frm)
+        Finally
+            frm.Close()
+            tmr.Stop()
+        End Try
+        Assert.Empty(lstMsg)
+        Assert.Equal("1|3", String.Join("|", db.fncGetQueryData("SELECT 出力栄養価番号 FROM M_出力栄養価設定 WHERE 画面帳票番号 = 3472 ORDER BY 表示順序").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString)))
+    End Sub
+
+    <Fact>
     Public Sub OutputNutrientsOfTheMonthlyMenuAreAsManyAsItsFourPlaces()
         Dim key = ComCalHost.modStart.fncInitKey()
         key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_GekkanKondate
