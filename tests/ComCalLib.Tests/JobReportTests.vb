@@ -17,6 +17,7 @@ Public Class JobReportTests
     <InlineData("clsPrintVisualKon", "p_VisualKon", "20;二十小学校;20;二十枝;20200601;20200602", "1.試験ごはん;2.試験ミルク")>
     <InlineData("clsPrintShnMasList", "p_ShnList1", "1;20;20;2001;2002;;", "20-2001-||試験米|")>
     <InlineData("clsPrintKondate", "p_KondateYotei", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "91.5|91.5|91.5;試験牛乳|||206|g|206;0.4|2000;!|4575;10.4|15.8")>
+    <InlineData("clsPrintKondate", "p_KondateYotei", "3420;試験三四小学校;3420;三四枝;20290201;20290202;jisseki;実施;no", "試験三四ごはん")>
     <InlineData("clsPrintKonList", "p_KondateList", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;True", "小      計|306||||||||||||||||91.5;!612|183")>
     <InlineData("clsPrintEiyoList_M", "p_EiyouListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no", "1|月|試験ごはん, 試験ミルク;306|496|12.9|8.7")>
     <InlineData("clsPrintChouriTehai", "p_ChouriTehai1", "20;二十小学校;20;二十枝;20200601;20200602;False;False", "試験牛乳|206|g|10300|g;!50|50|50")>
