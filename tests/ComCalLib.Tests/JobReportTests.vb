@@ -22,6 +22,7 @@ Public Class JobReportTests
     <InlineData("clsPrintEiyoList_M", "p_EiyouListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no", "1|月|試験ごはん, 試験ミルク;306|496|12.9|8.7")>
     <InlineData("clsPrintChouriTehai", "p_ChouriTehai1", "20;二十小学校;20;二十枝;20200601;20200602;False;False", "試験牛乳|206|g|10300|g;!50|50|50")>
     <InlineData("clsPrintShishutsuKingaku_M", "p_ShishutsuKingaku_M", "20;二十小学校;20;二十枝;202006;0;9999", "試験主食|4575|4575|9150|4575")>
+    <InlineData("clsPrintShishutsuKingaku_M", "p_ShishutsuKingaku_M", "3420;試験三四小学校;3420;三四枝;202902;0;9999", "試験主食|2000|2000|1000")>
     <InlineData("clsPrintKyuushokuJininDaichou", "p_KyuushokuJininDaichou", "20;二十小学校;20;二十枝;202006;jisseki;実施", "1年|50|50|100")>
     <InlineData("clsPrintEiyoList_Y", "p_EiyouListY", "20;二十小学校;20;二十枝;202004;202103;jisseki;実施;no", "!6|2|612")>
     <InlineData("clsPrintPFCGraph", "p_PfcGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "エネルギー|kcal|650|||496|||76.3;たんぱく質|g|25.0|||12.9|||51.6")>
