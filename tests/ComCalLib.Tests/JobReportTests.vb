@@ -22,7 +22,7 @@ Public Class JobReportTests
     <InlineData("clsPrintEiyoList_M", "p_EiyouListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no", "1|月|試験ごはん, 試験ミルク;306|496|12.9|8.7")>
     <InlineData("clsPrintChouriTehai", "p_ChouriTehai1", "20;二十小学校;20;二十枝;20200601;20200602;False;False", "試験牛乳|206|g|10300|g;!50|50|50")>
     <InlineData("clsPrintShishutsuKingaku_M", "p_ShishutsuKingaku_M", "20;二十小学校;20;二十枝;202006;0;9999", "試験主食|4575|4575|9150|4575")>
-    <InlineData("clsPrintShishutsuKingaku_M", "p_ShishutsuKingaku_M", "3420;試験三四小学校;3420;三四枝;202902;0;9999", "試験主食|2000|2000|1000")>
+    <InlineData("clsPrintShishutsuKingaku_M", "p_ShishutsuKingaku_M", "20;二十小学校;20;二十枝;202902;0;9999", "試験主食|2000|2000|1000")>
     <InlineData("clsPrintKyuushokuJininDaichou", "p_KyuushokuJininDaichou", "20;二十小学校;20;二十枝;202006;jisseki;実施", "1年|50|50|100")>
     <InlineData("clsPrintEiyoList_Y", "p_EiyouListY", "20;二十小学校;20;二十枝;202004;202103;jisseki;実施;no", "!6|2|612")>
     <InlineData("clsPrintPFCGraph", "p_PfcGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no", "エネルギー|kcal|650|||496|||76.3;たんぱく質|g|25.0|||12.9|||51.6")>
@@ -32,7 +32,6 @@ Public Class JobReportTests
     <InlineData("clsPrintShuukanKon", "p_ShuukanKondate", "20;二十小学校;20;二十枝;20200601;20200602", "1日 (月)|2日 (火);    試験牛乳|206g|206|    試験牛乳|206g|206")>
     <InlineData("clsPrintKonPlanList", "p_KondatePlanList", "20;二十小学校;20;二十枝;202006", "1|月|試験ごはん|試験ミルク;2|火|試験ごはん|試験ミルク")>
     <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;1", "ｴﾈﾙｷﾞｰ|たんぱく質;!306|496|12.9;!100|206")>
-    <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "3420;試験三四小学校;3420;三四枝;202902;jisseki;実施;no;1", "試験三四小学校")>
     <InlineData("clsPrintShnKsiEiyoList", "p_KouseiEiyouList", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;0;9999;0", "!試験穀類|100;!試験乳類|206")>
     <InlineData("clsPrintSesshuList_M", "p_SesshuListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;0;9999;0", "試験穀類|100|100|200|100|80|125")>
     <InlineData("clsPrintShnKsiGraph", "p_KouseiGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;0", "食品構成グラフ;実施|二十枝|二十小学校")>

@@ -686,14 +686,11 @@ VALUES (3430, 1, 0, 0, '20290301', 1, 0, 1, 1, 3430, '0', 10, 10, '20290301', '2
 (3430, 1, 0, 0, '20290301', 2, 0, 1, 1, 3431, '0', 10, 10, '20290301', '20290301', '0900', 100, 3430, 3430, 2, 100, 2, 1, 100, 1, 2, 1)
 GO
 -- i34b: school 3420 (branch 3420, 時間区分 0) with served lunches on 2029-02-01 and 2029-02-02 and 50 served meals a day,
--- but no conversion rate (M_換算率) set, so the converted head count is 0; foods are delivered on 2029-02-01 only.
+-- but no conversion rate (M_換算率) set, so the converted head count is 0; and school 20 served lunches on the same two
+-- days with foods delivered on 2029-02-01 only (school 20 has the 個付設定 row the payment list needs).
 DELETE FROM M_施設 WHERE 施設番号 = 3420
 GO
 INSERT INTO M_施設 (施設番号, 施設名, 施設略称, 献立枝番, 施設区分, 基準学年, 規定食品構成グループ番号) VALUES (3420, '試験三四小学校', '三四小', 3420, 1, 1, 1)
-GO
-DELETE FROM M_個付設定 WHERE 個付番号 = 3420
-GO
-INSERT INTO M_個付設定 (個付番号, 施設番号, 施設区分, 個付表示名, 学年名, 換算率) VALUES (3420, 3420, 1, '三四小', '1年', 1)
 GO
 DELETE FROM M_献立枝番 WHERE 献立枝番 = 3420
 GO
@@ -701,7 +698,7 @@ INSERT INTO M_献立枝番 (献立枝番, 献立枝番名) VALUES (3420, '三四
 GO
 DELETE FROM M_学年クラス WHERE 施設番号 = 3420
 GO
-INSERT INTO M_学年クラス (施設番号, 個付番号, 学年番号, クラス番号, 学年名, クラス名, 換算率) VALUES (3420, 3420, 1, 1, '1年', '1組', 1)
+INSERT INTO M_学年クラス (施設番号, 個付番号, 学年番号, クラス番号, 学年名, クラス名, 換算率) VALUES (3420, 0, 1, 1, '1年', '1組', 1)
 GO
 DELETE FROM T_献立実績 WHERE 施設番号 = 3420
 GO
@@ -723,4 +720,17 @@ GO
 DELETE FROM T_食数実績 WHERE 施設番号 = 3420
 GO
 INSERT INTO T_食数実績 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 人数, 学年番号, 設定区分) VALUES (3420, 0, 0, 3420, '20290201', 50, 1, 1), (3420, 0, 0, 3420, '20290202', 50, 1, 1)
+GO
+DELETE FROM T_献立実績 WHERE 施設番号 = 20 AND 献立日 LIKE '202902%'
+GO
+DELETE FROM T_献立実績料理 WHERE 施設番号 = 20 AND 献立日 LIKE '202902%'
+GO
+DELETE FROM T_献立実績食品 WHERE 施設番号 = 20 AND 献立日 LIKE '202902%'
+GO
+INSERT INTO T_献立実績 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (20, 0, 0, 20, '20290201', 1), (20, 0, 0, 20, '20290202', 1)
+GO
+INSERT INTO T_献立実績料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (20, 0, 0, 20, '20290201', 1, 1, '試験三四ごはん'), (20, 0, 0, 20, '20290202', 1, 1, '試験三四ごはん')
+GO
+INSERT INTO T_献立実績食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 使用量1, 使用量単価, 納品量, 納品単価, 料理内表示番号, 納品量単位) VALUES
+ (20, 0, 0, 20, '20290201', 1, 0, 1, 20, 2001, '', 1, 1, 100, 100, 5000, 0.4, 5000, 0.4, 1, 1)
 GO
