@@ -34,6 +34,7 @@ Public Class JobReportTests
     <InlineData("clsPrintEiyoHoukoku_M", "p_EiyouHoukoku_M", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;1", "ｴﾈﾙｷﾞｰ|たんぱく質;!306|496|12.9;!100|206")>
     <InlineData("clsPrintShnKsiEiyoList", "p_KouseiEiyouList", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;0;9999;0", "!試験穀類|100;!試験乳類|206")>
     <InlineData("clsPrintSesshuList_M", "p_SesshuListM", "20;二十小学校;20;二十枝;202006;jisseki;実施;no;0;9999;0", "試験穀類|100|100|200|100|80|125")>
+    <InlineData("clsPrintSesshuList_M", "p_SesshuListM", "20;二十小学校;20;二十枝;202902;jisseki;実施;no;0;9999;0", "試験穀類|100|100|50")>
     <InlineData("clsPrintShnKsiGraph", "p_KouseiGraph", "20;二十小学校;20;二十枝;20200601;20200602;jisseki;実施;no;0", "食品構成グラフ;実施|二十枝|二十小学校")>
     Public Sub ReportPrintsTheFiguresOfTheTestData(ByVal prm_strClass As String, ByVal prm_strPrtNo As String, ByVal prm_strCond As String, ByVal prm_strExpect As String)
         subPrintAndCheck(prm_strClass, prm_strPrtNo, prm_strCond, prm_strExpect, False)
