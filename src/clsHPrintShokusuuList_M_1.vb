@@ -230,10 +230,10 @@ Public Class clsHPrintShokusuuList_M_1
             '出力した食種数が出力すべき食種数または5に満たなければ余った行を削除
             If pri_intOutputShokushuCnt > intCnt OrElse intCnt < 5 Then
                 ' Rows are kept only when every expected type printed and there were at least 5.
-                ' For example, 3 types from row 7 end at row 31 with the footer at 47, so 47 + 1 -
-                ' 31 = 17 rows go from row 31.
+                ' For example, 3 types from row 7 end at row 31 with the footer at 47, so rows 31 to
+                ' 47 go (the second argument is the last row, not a count).
                 intDeleteCnt = intRowData + 1 - intRowFooterTotal '合計が押し上げたから +1する
-                subRowDelete(intRowFooterTotal, intDeleteCnt)
+                subRowDelete(intRowFooterTotal, intRowFooterTotal + intDeleteCnt - 1)
             End If
 
         Catch ex As clsShard.ThrowException
