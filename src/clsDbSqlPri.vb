@@ -706,7 +706,7 @@ Partial Public Class clsDbSqlPri
                 strRet += "       AND KBS.食品コード = SM.食品コード" + Environment.NewLine
                 strRet += "       AND KBS.食品枝番 = SM.食品枝番" + Environment.NewLine
                 If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
-                    Dim strFlgc As String = IIf(strArrFlg(0) <> "" AndAlso strArrFlg(0) <> "order:個付内容量", strArrFlg(0), "1")
+                    Dim strFlgc As String = IIf(strArrFlg(0) <> "", strArrFlg(0), "1")
                     strRet += " LEFT JOIN M_食品構成割当 SKW " + Environment.NewLine
                     strRet += "       ON KBS.食品群 = SKW.食品群" + Environment.NewLine
                     strRet += "       AND KBS.食品コード = SKW.食品コード" + Environment.NewLine
