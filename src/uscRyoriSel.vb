@@ -1316,71 +1316,74 @@ Public Class uscRyoriSel
         ' This flag stops the text and checkbox handlers from starting their own read while the
         ' node is applied, including the uncheck of chkSerchAll below.
         pri_node_sel_flg = True
+        Try
 
-        'ノードを選択した場合図と栄養価を初期化
-        picPicture.BackgroundImage = Nothing
+            'ノードを選択した場合図と栄養価を初期化
+            picPicture.BackgroundImage = Nothing
 
-        uscEiyokaMain.subSetEiyouka(0, 0, 0, 0, 0, 0)
-        Me.lblRyoCnt.Text = "0 件"
+            uscEiyokaMain.subSetEiyouka(0, 0, 0, 0, 0, 0)
+            Me.lblRyoCnt.Text = "0 件"
 
-        Me.spdListRyo.TabStop = False
-        'すべて検索から調理形態をクリックした場合、すべて検索のチェックボックスを戻す
-        Me.chkSerchAll.Checked = False
+            Me.spdListRyo.TabStop = False
+            'すべて検索から調理形態をクリックした場合、すべて検索のチェックボックスを戻す
+            Me.chkSerchAll.Checked = False
 
-        '現在データのノードを退避
-        pri_active_node = prm_node
+            '現在データのノードを退避
+            pri_active_node = prm_node
 
-        Dim blnSub_flg As Boolean = False
+            Dim blnSub_flg As Boolean = False
 
-        '調理形態大小分類情報を得る
-        If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
-            ' The 大分類 and 小分類 are kept only for sisetsu, where the name search uses them.
-            pri_chouri_dai = prm_node.Tag.ToString.Split(Chr(9))(0)
-            pri_chouri_sho = prm_node.Tag.ToString.Split(Chr(9))(1)
-        End If
-
-        ' A parent node clears both lists and expands itself. The kanri modes stop there with an
-        ' empty list and report the row count, while other modes read the whole 大分類.
-        If prm_node.Tag.ToString.Split(Chr(9))(1) = "0" Then
-            'データ件数クリア
-            Call spdListRyo.subSetListDataInit(0, -1, 0, 0, 0)          '表示を消す
-
-            '件数クリア
-            Call spdListShn.subSetListDataInit(0, -1, 0, 0, 0)          '表示を消す
-
-            'クリック時サブノードが閉じている場合開く
-            If prm_node.IsExpanded = False Then
-                prm_node.Toggle()
+            '調理形態大小分類情報を得る
+            If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
+                ' The 大分類 and 小分類 are kept only for sisetsu, where the name search uses them.
+                pri_chouri_dai = prm_node.Tag.ToString.Split(Chr(9))(0)
+                pri_chouri_sho = prm_node.Tag.ToString.Split(Chr(9))(1)
             End If
 
-            Select Case _Prp_RyoriSelMode
-                Case clsEnum.e_ryo_sel_mode.kanri_nmchg,
-                     clsEnum.e_ryo_sel_mode.kanri_move
-                    If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
-                        btnRyoNameSearch.Enabled = False
-                    End If
-                    RaiseEvent evtRowCountChanged(Me.spdListRyo.Prp_RowCnt)
-                Case Else
-                    Call subOvrRead()
-            End Select
-        Else
-            blnSub_flg = True
+            ' A parent node clears both lists and expands itself. The kanri modes stop there with an
+            ' empty list and report the row count, while other modes read the whole 大分類.
+            If prm_node.Tag.ToString.Split(Chr(9))(1) = "0" Then
+                'データ件数クリア
+                Call spdListRyo.subSetListDataInit(0, -1, 0, 0, 0)          '表示を消す
 
-            Call subOvrRead()
+                '件数クリア
+                Call spdListShn.subSetListDataInit(0, -1, 0, 0, 0)          '表示を消す
 
-            If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
+                'クリック時サブノードが閉じている場合開く
+                If prm_node.IsExpanded = False Then
+                    prm_node.Toggle()
+                End If
+
                 Select Case _Prp_RyoriSelMode
                     Case clsEnum.e_ryo_sel_mode.kanri_nmchg,
                          clsEnum.e_ryo_sel_mode.kanri_move
-                        ' pri_flg_Serch enables an exact-name search here, which jumps to the dish
-                        ' whose name is in txtRyoNameSearch within the selected category.
-                        If pri_flg_Serch Then subRyoNameSearch(pri_chouri_dai, pri_chouri_sho, True)
-                        btnRyoNameSearch.Enabled = True
+                        If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
+                            btnRyoNameSearch.Enabled = False
+                        End If
+                        RaiseEvent evtRowCountChanged(Me.spdListRyo.Prp_RowCnt)
+                    Case Else
+                        Call subOvrRead()
                 End Select
-            End If
-        End If
+            Else
+                blnSub_flg = True
 
-        pri_node_sel_flg = False
+                Call subOvrRead()
+
+                If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then
+                    Select Case _Prp_RyoriSelMode
+                        Case clsEnum.e_ryo_sel_mode.kanri_nmchg,
+                             clsEnum.e_ryo_sel_mode.kanri_move
+                            ' pri_flg_Serch enables an exact-name search here, which jumps to the dish
+                            ' whose name is in txtRyoNameSearch within the selected category.
+                            If pri_flg_Serch Then subRyoNameSearch(pri_chouri_dai, pri_chouri_sho, True)
+                            btnRyoNameSearch.Enabled = True
+                    End Select
+                End If
+            End If
+
+        Finally
+            pri_node_sel_flg = False
+        End Try
     End Sub
 
     Private Sub subRyoriSelected(ByVal prm_intRow As Integer)
@@ -1424,7 +1427,9 @@ Public Class uscRyoriSel
                 If IsNothing(bytImage(prm_intRow).bt) OrElse
                     bytImage(prm_intRow).bt.Length = 0 Then
                     '写真削除
+                    Dim oldImg As System.Drawing.Image = picPicture.BackgroundImage
                     Me.picPicture.BackgroundImage = Nothing
+                    If oldImg IsNot Nothing Then oldImg.Dispose()
                     pri_img = Nothing
                 Else
                     OBJ = New clsCommon
@@ -1432,7 +1437,10 @@ Public Class uscRyoriSel
                     ' pri_img keeps a full-size copy for fncGetActivePic, while the picture box
                     ' gets a copy scaled to its own size.
                     Me.pri_img = New Bitmap(img)
+                    Dim oldImg As System.Drawing.Image = picPicture.BackgroundImage
                     picPicture.BackgroundImage = New Bitmap(img, picPicture.Width, picPicture.Height)
+                    If oldImg IsNot Nothing Then oldImg.Dispose()
+                    img.Dispose()
                 End If
             End If
 
@@ -1604,10 +1612,10 @@ Public Class uscRyoriSel
                     If blnFindData Then
                         If Not prm_blnAllMatch Then
                             ' The tree is rebuilt only when the hit lies in a different category
-                            ' from the last hit. Hits in the same category just move within the
+                            ' from the one shown. Hits in the shown category just move within the
                             ' current list.
-                            If pri_chouri_dai_bk = .intChouriDai AndAlso
-                                pri_chouri_sho_bk = .intChouriSho Then
+                            If pri_chouri_dai = .intChouriDai AndAlso
+                                pri_chouri_sho = .intChouriSho Then
                                 'ツリー更新無し
                             Else
                                 ' Clearing pri_flg_Serch around the jump stops subNodeSelect from
