@@ -1605,66 +1605,69 @@ Partial Public Class uscRyoriSelSisetu
         Dim blnAfterRead As Boolean
 
         pri_node_sel_flg = True
+        Try
 
-        picPicture.BackgroundImage = Nothing
-        uscEiyokaMain.subSetEiyouka(New String() {0, 0, 0, 0, 0, 0})
-        lblRyoCnt.Text = "0 件"
-        spdListRyo.TabStop = False
-        chkSerchAll.Checked = False
+            picPicture.BackgroundImage = Nothing
+            uscEiyokaMain.subSetEiyouka(New String() {0, 0, 0, 0, 0, 0})
+            lblRyoCnt.Text = "0 件"
+            spdListRyo.TabStop = False
+            chkSerchAll.Checked = False
 
-        pri_active_node = prm_node
-        blnAfterRead = False
+            pri_active_node = prm_node
+            blnAfterRead = False
 
-        pri_chouri_dai = prm_node.Tag.ToString.Split(vbTab)(0)
-        pri_chouri_sho = prm_node.Tag.ToString.Split(vbTab)(1)
+            pri_chouri_dai = prm_node.Tag.ToString.Split(vbTab)(0)
+            pri_chouri_sho = prm_node.Tag.ToString.Split(vbTab)(1)
 
-        ' On a major node the lists are emptied and the node expanded. Kanri modes then show no
-        ' dishes until a subcategory is picked, and other modes list every dish under the major.
-        If prm_node.Tag.ToString.Split(vbTab)(1) = "0" Then
+            ' On a major node the lists are emptied and the node expanded. Kanri modes then show no
+            ' dishes until a subcategory is picked, and other modes list every dish under the major.
+            If prm_node.Tag.ToString.Split(vbTab)(1) = "0" Then
 
-            spdListRyo.subSetListDataInit()
-            spdListShn.subSetListDataInit()
+                spdListRyo.subSetListDataInit()
+                spdListShn.subSetListDataInit()
 
-            If Not prm_node.IsExpanded Then
-                prm_node.Toggle()
+                If Not prm_node.IsExpanded Then
+                    prm_node.Toggle()
+                End If
+
+                Select Case CInt(_Prp_RyoriSelMode)
+
+                    Case clsEnum.e_ryo_sel_mode.kanri _
+                        , clsEnum.e_ryo_sel_mode.kanri_nmchg
+                        btnRyoNameSearch.Enabled = False
+
+                        RaiseEvent evtRowCountChanged(spdListRyo.Prp_RowCnt)
+
+                    Case Else
+
+                        subOvrRead()
+
+                End Select
+
+            Else
+
+                blnAfterRead = True
+
+                subOvrRead()
+
+                Select Case CInt(_Prp_RyoriSelMode)
+                    Case clsEnum.e_ryo_sel_mode.kanri _
+                                        , clsEnum.e_ryo_sel_mode.kanri_nmchg
+
+                        ' In kanri modes, after a subcategory loads, the dish named in the search box
+                        ' is located by exact name.
+                        If pri_flg_Serch = True Then
+                            subRyoNameSearch(pri_chouri_dai, pri_chouri_sho, True)
+                        End If
+
+                        btnRyoNameSearch.Enabled = True
+                End Select
+
             End If
 
-            Select Case CInt(_Prp_RyoriSelMode)
-
-                Case clsEnum.e_ryo_sel_mode.kanri _
-                    , clsEnum.e_ryo_sel_mode.kanri_nmchg
-                    btnRyoNameSearch.Enabled = False
-
-                    RaiseEvent evtRowCountChanged(spdListRyo.Prp_RowCnt)
-
-                Case Else
-
-                    subOvrRead()
-
-            End Select
-
-        Else
-
-            blnAfterRead = True
-
-            subOvrRead()
-
-            Select Case CInt(_Prp_RyoriSelMode)
-                Case clsEnum.e_ryo_sel_mode.kanri _
-                                    , clsEnum.e_ryo_sel_mode.kanri_nmchg
-
-                    ' In kanri modes, after a subcategory loads, the dish named in the search box
-                    ' is located by exact name.
-                    If pri_flg_Serch = True Then
-                        subRyoNameSearch(pri_chouri_dai, pri_chouri_sho, True)
-                    End If
-
-                    btnRyoNameSearch.Enabled = True
-            End Select
-
-        End If
-
-        pri_node_sel_flg = False
+        Finally
+            pri_node_sel_flg = False
+        End Try
 
     End Sub
 
@@ -1709,14 +1712,19 @@ Partial Public Class uscRyoriSelSisetu
             If (IsNothing(bytImage(intMeisaiNo).bt) = False AndAlso bytImage(intMeisaiNo).bt.Length) Then
 
                 Dim clsCom As New clsCommon
-                Dim tmpImg As Image = clsCom.ByteArrayToImage(bytImage(intMeisaiNo).bt)
-                ' pri_img keeps a full-size copy for fncGetActivePic, while the background gets a
-                ' copy scaled to the box.
-                pri_img = New Bitmap(tmpImg)
-                picPicture.BackgroundImage = New Bitmap(tmpImg, picPicture.Width, picPicture.Height)
+                Using tmpImg As Image = clsCom.ByteArrayToImage(bytImage(intMeisaiNo).bt)
+                    ' pri_img keeps a full-size copy for fncGetActivePic, while the background gets a
+                    ' copy scaled to the box.
+                    pri_img = New Bitmap(tmpImg)
+                    Dim oldBgImg As Image = picPicture.BackgroundImage
+                    picPicture.BackgroundImage = New Bitmap(tmpImg, picPicture.Width, picPicture.Height)
+                    If oldBgImg IsNot Nothing Then oldBgImg.Dispose()
+                End Using
 
             Else
+                Dim oldBgImg As Image = picPicture.BackgroundImage
                 picPicture.BackgroundImage = Nothing
+                If oldBgImg IsNot Nothing Then oldBgImg.Dispose()
                 pri_img = Nothing
             End If
 
@@ -1874,8 +1882,8 @@ Partial Public Class uscRyoriSelSisetu
                     If blnIncludeFlg Then
                         If Not prm_blnAllMatch Then
                             ' The tree node is changed only when the hit lies in a different form
-                            ' from the previous jump.
-                            If Not pri_chouri_dai_bk = .intChouriDai OrElse Not pri_chouri_sho_bk = .intChouriSho Then
+                            ' from the one shown.
+                            If Not pri_chouri_dai = .intChouriDai OrElse Not pri_chouri_sho = .intChouriSho Then
                                 ' Clearing pri_flg_Serch stops subNodeSelect from running the
                                 ' exact-name search again while the node changes.
                                 pri_flg_Serch = False
