@@ -208,13 +208,14 @@ Public Class uscShnCode
             btnList.Text = pri_conShnName
             btnListDown.Text = pri_conShnName
             'shnEda非表示
-            Me._Prp_VisibleEda = False
+            Me.Prp_VisibleEda = False
         Else
             btnList.Text = pri_conShnName
             btnListDown.Text = pri_conShnName
             'shnEda表示
-            Me._Prp_VisibleEda = True
+            Me.Prp_VisibleEda = True
         End If
+        Me.Prp_VisibleListBtn = Me._Prp_VisibleListBtn
 
 
     End Sub

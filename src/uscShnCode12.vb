@@ -295,11 +295,11 @@ Public Class uscShnCode12
         If prm_sei = True Then
             btnList.Text = pri_conShnSeibunName
             btnListDown.Text = pri_conShnSeibunName
-            _Prp_VisibleEda = False
+            Prp_VisibleEda = False
         Else
             btnList.Text = pri_conShnName
             btnListDown.Text = pri_conShnName
-            _Prp_VisibleEda = True
+            Prp_VisibleEda = True
         End If
     End Sub
     Public Sub subSetFocus(prm_ctl As Control)
