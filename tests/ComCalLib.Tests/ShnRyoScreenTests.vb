@@ -225,6 +225,44 @@ Public Class ShnRyoScreenTests
     End Sub
 
     <Fact>
+    Public Sub DishNameSearchOpensTheCategoryOfTheHit()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ' 調理形態 1 は木の先頭（名前検索は 大分類 - 1 番目の節へ移る）。他の試験の木を変えないよう終わりに消す
+        Dim strDelete = {"DELETE FROM M_調理形態 WHERE 調理形態大分類 = 1", "DELETE FROM M_料理 WHERE 調理形態大分類 = 1"}
+        Call New clsDbMain().fncDbExec(strDelete.Concat({
+            "INSERT INTO M_調理形態 (調理形態大分類, 調理形態小分類, 表示順, 調理形態表示名, 調理形態名) VALUES (1, 0, 0, '試験一大', '試験一大'), (1, 1, 0, '試験一小1', '試験一小1'), (1, 2, 0, '試験一小2', '試験一小2')",
+            String.Format("INSERT INTO M_料理 (調理形態大分類, 調理形態小分類, 食種区分, 代替番号, 料理番号, 料理名, 明細数) VALUES (1, 1, {0}, 0, 1, '試験探す料理', 0), (1, 2, {0}, 0, 1, '試験別料理', 0)", key.shokusyu_kbn)}).ToArray)
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
+        Dim msgs As New List(Of String)
+        Dim tmr = fncMsgTimer(msgs)
+        Dim frm = ScreenTests.fncOpen(Of frmBaseEditRyoKanri)("frmEditRyoKanri", key)
+        Try
+            Dim usc = ScreenTests.fncFind(Of uscRyoriSel)(frm, "uscRyoriSel")
+            subSelectNode(usc, "trvTkt", "試験一小1")
+            ScreenTests.fncFind(Of Button)(frm, "btnRyoNmChg").PerformClick()
+            usc.Controls.Find("txtRyoNameSearch", True)(0).Text = "探す"
+            Dim btnSearch = ScreenTests.fncFind(Of Button)(usc, "btnRyoNameSearch")
+            btnSearch.PerformClick()
+            ' 戻って別の分類を開き、もう一度探すと、当たった料理の分類へ戻ってその料理を指す
+            ScreenTests.fncFind(Of Button)(frm, "btnBack").PerformClick()
+            subSelectNode(usc, "trvTkt", "試験一小2")
+            ScreenTests.fncFind(Of Button)(frm, "btnRyoNmChg").PerformClick()
+            btnSearch.PerformClick()
+            Application.DoEvents()
+            Assert.Equal("試験一小1", usc.Controls.Find("trvTkt", True).OfType(Of TreeView)().First().SelectedNode.Text)
+            Dim lst = fncList(usc, "spdListRyo")
+            Assert.Equal("試験探す料理", lst.fncGetText(lst.fncGetActiveRowIndex(), 3))
+        Finally
+            frm.Close()
+            tmr.Dispose()
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+            Call New clsDbMain().fncDbExec(strDelete)
+        End Try
+        Assert.Equal("", String.Join(vbLf, msgs))
+    End Sub
+
+    <Fact>
     Public Sub DishListShowsSearchesPointsAndPicksOnANewDatabase()
         Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
         subDishes(key.shokusyu_kbn)
