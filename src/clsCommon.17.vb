@@ -275,26 +275,26 @@ Partial Public Class clsCommon
         Dim img As New Bitmap(fileName)
         Dim encoders As New System.Drawing.Imaging.EncoderParameters(1)
         Try
-        Dim encoder As New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, CLng(quality))
-        encoders.Param(0) = encoder
-        '拡張子
-        Dim ext As String
-        Dim jpgEncoder As System.Drawing.Imaging.ImageCodecInfo = GetEncoderInfo("image/jpeg")
-        ext = jpgEncoder.FilenameExtension.Split(";"c)(0)
+            Dim encoder As New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, CLng(quality))
+            encoders.Param(0) = encoder
+            '拡張子
+            Dim ext As String
+            Dim jpgEncoder As System.Drawing.Imaging.ImageCodecInfo = GetEncoderInfo("image/jpeg")
+            ext = jpgEncoder.FilenameExtension.Split(";"c)(0)
 
-        '拡張子を小文字にする
-        ext = System.IO.Path.GetExtension(ext).ToLower()
+            '拡張子を小文字にする
+            ext = System.IO.Path.GetExtension(ext).ToLower()
 
-        '保存名
-        Dim saveName As String = System.IO.Path.ChangeExtension(prm_saveName, ext)
+            '保存名
+            Dim saveName As String = System.IO.Path.ChangeExtension(prm_saveName, ext)
 
-        '保存する
-        img.Save(saveName, jpgEncoder, encoders)
+            '保存する
+            img.Save(saveName, jpgEncoder, encoders)
 
         Finally
-        '後処理
-        img.Dispose()
-        encoders.Dispose()
+            '後処理
+            img.Dispose()
+            encoders.Dispose()
         End Try
     End Sub
 

@@ -198,18 +198,11 @@ Public Class clsHPrintChouriShiji_1
 
                     If intRyoNoPrev <> -1 Then
 
-                        ' Pads the closed dish with blank rows up to its 明細数. This loop and the
+                        ' Pads the closed dish with blank rows up to its 明細数. This padding and the
                         ' one before each material row stop only when the counter equals the
                         ' target, so 料理内表示番号 must rise within a dish and never exceed 明細数.
-                        Do Until intPrintIdx = intMeisai
-
-                            '明細　空行追加
-                            prtInfo = Me.fncCreatePrintInfo("", c_data_kbn.spc)
-                            Me.pro_ListPrintInfo.Add(prtInfo)
-                            intChouriMeisai += 1
-                            intPrintIdx += 1
-
-                        Loop
+                        '明細　空行追加
+                        Call subAddSpcRows(intPrintIdx, intMeisai, intChouriMeisai)
 
                         ' A dish takes as many sheet rows as the larger of its list rows and its
                         ' cooking-instruction lines, because the instructions print beside the
@@ -283,15 +276,8 @@ Public Class clsHPrintChouriShiji_1
                 End If
 
                 'データの出力行までの空行
-                Do Until intPrintIdx = (Integer.Parse(dt_row("料理内表示番号")) - 1)
-
-                    '明細　空行追加
-                    prtInfo = Me.fncCreatePrintInfo("", c_data_kbn.spc)
-                    Me.pro_ListPrintInfo.Add(prtInfo)
-                    intChouriMeisai += 1
-                    intPrintIdx += 1
-
-                Loop
+                '明細　空行追加
+                Call subAddSpcRows(intPrintIdx, Integer.Parse(dt_row("料理内表示番号")) - 1, intChouriMeisai)
 
                 '材料情報を格納するデータ作成
                 prtInfo = Me.fncCreatePrintInfo(dt_row("呼び名").ToString, c_data_kbn.shn)
@@ -340,17 +326,8 @@ Public Class clsHPrintChouriShiji_1
 
             'for ループの最終処理
             If intRyoNoPrev <> -1 Then
-
-                Do Until intPrintIdx = intMeisai
-
-                    '明細　空行追加
-                    prtInfo = Me.fncCreatePrintInfo("", c_data_kbn.spc)
-                    Me.pro_ListPrintInfo.Add(prtInfo)
-                    intChouriMeisai += 1
-                    intPrintIdx += 1
-
-                Loop
-
+                '明細　空行追加
+                Call subAddSpcRows(intPrintIdx, intMeisai, intChouriMeisai)
             End If
 
             lngTotalRow = lngTotalRow + IIf(intChouriMeisai > intChouri, intChouriMeisai, intChouri)
@@ -388,6 +365,18 @@ Public Class clsHPrintChouriShiji_1
     '================================================
     'Override Sub subOvrDataSet で使用する固有ルーチン
     '================================================
+
+    ''' <summary>
+    ''' Adds blank list rows until the dish's row counter reaches prm_intTarget; each blank row
+    ''' also counts as a dish row for the sheet height.
+    ''' </summary>
+    Private Sub subAddSpcRows(ByRef prm_intPrintIdx As Integer, ByVal prm_intTarget As Integer, ByRef prm_intChouriMeisai As Integer)
+        Do Until prm_intPrintIdx = prm_intTarget
+            Me.pro_ListPrintInfo.Add(Me.fncCreatePrintInfo("", c_data_kbn.spc))
+            prm_intChouriMeisai += 1
+            prm_intPrintIdx += 1
+        Loop
+    End Sub
 
     Private Sub subPageFormat(ByVal prm_RowCnt As Long)     '料理の行数を計算して空の行を挿入
 

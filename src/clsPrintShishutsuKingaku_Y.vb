@@ -344,6 +344,17 @@ Public Class clsPrintShishutsuKingaku_Y
 
     End Sub
 
+    ''' <summary>
+    ''' The per-meal average of prm_decTotal over all counted meals, rounded to 2 places. Example:
+    ''' 10000 over 30 meals gives 333.333..., shown as 333.33. When no meals were counted the
+    ''' average is shown as zero.
+    ''' </summary>
+    Private Function fncGetPerKonHyj(ByVal prm_decTotal As Decimal) As Decimal
+        Dim decPerKon As Decimal = 0
+        If pri_intAllKonCnt <> 0 Then decPerKon = prm_decTotal / pri_intAllKonCnt
+        Return pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decPerKon, 2)
+    End Function
+
     '
     'Function   :   金額データ保存
     'Arg        :   
@@ -354,6 +365,8 @@ Public Class clsPrintShishutsuKingaku_Y
 
             Dim decKingaku(pri_intOutputCnt - 1) As Decimal '支払分類の集計額
             Dim intCnt As Integer = 0
+            ' Only months that have a column count towards the totals.
+            Dim blnHasCol As Boolean = pri_strListYM.Contains(prm_strKonYM)
 
             ' Position intCnt follows the order of pri_intShnKsiCdList and counts only codes
             ' within the chosen range. That count must equal pri_intOutputCnt, which sized
@@ -379,7 +392,7 @@ Public Class clsPrintShishutsuKingaku_Y
 
                     ' This is the running total per category over the saved months that have a
                     ' column, printed in the total column.
-                    If pri_strListYM.Contains(prm_strKonYM) Then
+                    If blnHasCol Then
                         pri_decListKingakuTotal(intCnt) += srtShnKsi.decTotal
                     End If
 
@@ -395,7 +408,7 @@ Public Class clsPrintShishutsuKingaku_Y
 
             ' This is the sum of meals over all months that have a column and the divisor of
             ' every per-meal average.
-            If pri_strListYM.Contains(prm_strKonYM) Then
+            If blnHasCol Then
                 pri_intAllKonCnt += prm_intKonCnt
             End If
 
@@ -525,14 +538,7 @@ Public Class clsPrintShishutsuKingaku_Y
                 '１食平均
                 intCol = intStartCol + 2
 
-                ' Example: 10000 over 30 meals gives 333.333..., shown as 333.33. When no meals
-                ' were counted the average is shown as zero.
-                Dim decPerKon As Decimal = 0
-                If pri_intAllKonCnt <> 0 Then
-                    decPerKon = decKingakuTotal / pri_intAllKonCnt
-                End If
-
-                decPerKonHyj = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decPerKon, 2)
+                decPerKonHyj = fncGetPerKonHyj(decKingakuTotal)
 
                 Call subDataItemSet(intCol, pro_intRowCnt, decPerKonHyj)
 
@@ -601,12 +607,7 @@ Public Class clsPrintShishutsuKingaku_Y
             '１食平均
             intCol = intStartCol + 2
 
-            Dim decPerKon As Decimal = 0
-            If pri_intAllKonCnt <> 0 Then
-                decPerKon = decTotal / pri_intAllKonCnt
-            End If
-
-            decPerKonHyj = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decPerKon, 2)
+            decPerKonHyj = fncGetPerKonHyj(decTotal)
 
             ' pro_intRowCnt equals intRow here, so the average lands on the totals row.
             Call subDataItemSet(intCol, pro_intRowCnt, decPerKonHyj)

@@ -507,7 +507,6 @@ Partial Public Class frmBaseEditRyoMstCnv
         Dim intTaniMax As Integer = 4
         Dim intTaniAll As Integer
         Dim intListHeigh As Integer
-        Dim decValue As Decimal
 
         Try
             '単位名をタブ区切でバラす
@@ -549,18 +548,8 @@ Partial Public Class frmBaseEditRyoMstCnv
 
                 ' Like the names, missing or empty conversion and price entries are shown
                 ' blank. 1234.5 shows as "1,234.500".
-                If arrTaniKanzanValue.Length > ii AndAlso arrTaniKanzanValue(ii).Trim.Length > 0 Then
-                    decValue = Decimal.Parse(arrTaniKanzanValue(ii))
-                    strTaniKanzanDisp = decValue.ToString("###,##0.000")
-                Else
-                    strTaniKanzanDisp = ""
-                End If
-                If arrTaniTankaValue.Length > ii AndAlso arrTaniTankaValue(ii).Trim.Length > 0 Then
-                    decValue = Decimal.Parse(arrTaniTankaValue(ii))
-                    strTaniTankaDisp = decValue.ToString("###,##0.00")
-                Else
-                    strTaniTankaDisp = ""
-                End If
+                strTaniKanzanDisp = fncGetTaniValueDisp(arrTaniKanzanValue, ii, "###,##0.000")
+                strTaniTankaDisp = fncGetTaniValueDisp(arrTaniTankaValue, ii, "###,##0.00")
 
                 '単位数量をひとり用単位を含めてセットする ------------------------------
                 spdTani.subSetValue(intI, 0, ii + 1)
@@ -600,6 +589,17 @@ Partial Public Class frmBaseEditRyoMstCnv
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' The entry at prm_intIdx formatted with prm_strFmt, or "" when the list is shorter or the
+    ''' entry is empty.
+    ''' </summary>
+    Private Function fncGetTaniValueDisp(ByVal prm_arrValue() As String, ByVal prm_intIdx As Integer, ByVal prm_strFmt As String) As String
+        If prm_arrValue.Length > prm_intIdx AndAlso prm_arrValue(prm_intIdx).Trim.Length > 0 Then
+            Return Decimal.Parse(prm_arrValue(prm_intIdx)).ToString(prm_strFmt)
+        End If
+        Return ""
+    End Function
 #End Region
 
 #Region "単位選択一覧のセルクリック"

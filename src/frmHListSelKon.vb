@@ -62,25 +62,24 @@ Public Class frmHListSelKon
         '***** データロード(カーソルクリア)
         '***** [autoカーソルクリア]
         Try
-        Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-        'subデータ表示
-        subOvrRead()
+            'subデータ表示
+            subOvrRead()
 
-        '----------------------------------------------------
-        ' 上段検索条件：共通項目設定（呼出元へ設定する。）
-        '----------------------------------------------------
-        'KEYオブジェクト設定（献立予定・実績区分）
-        pro_srtPrmkey.subSetKey(Nothing, _
-                                Nothing, _
-                                Nothing, Nothing, _
-                                Nothing, Nothing, _
-                                Nothing, _
-                                CType(If(uscKonKind.Prp_rdoSelectedIdx = 1, 2, 3), clsEnum.e_kon_kind), Nothing, _
-                                Nothing, Nothing, _
-                                False, Nothing, _
-                                Nothing)
-        Me.Cursor = System.Windows.Forms.Cursors.Default
+            '----------------------------------------------------
+            ' 上段検索条件：共通項目設定（呼出元へ設定する。）
+            '----------------------------------------------------
+            'KEYオブジェクト設定（献立予定・実績区分）
+            pro_srtPrmkey.subSetKey(Nothing, _
+                                    Nothing, _
+                                    Nothing, Nothing, _
+                                    Nothing, Nothing, _
+                                    Nothing, _
+                                    CType(If(uscKonKind.Prp_rdoSelectedIdx = 1, 2, 3), clsEnum.e_kon_kind), Nothing, _
+                                    Nothing, Nothing, _
+                                    False, Nothing, _
+                                    Nothing)
         Catch ex As clsShard.ThrowException
             ex.subErrMsgDisp(ex.strClassName, ex.strMethodName, pro_strGmnNm, _
                              ex.Message, MessageBoxIcon.Error, ex.strBiko)

@@ -138,8 +138,6 @@ Public Class uscRyoriSel
     Private pri_chouri_dai As Integer = 0           ' 調理形態大
     Private pri_chouri_sho As Integer = 0           ' 調理形態小
     Private pri_ryoname_bk As String = ""           ' 料理名検索（バックアップ）
-    Private pri_chouri_dai_bk As Integer = 0        ' 調理形態大（料理名検索バックアップ）
-    Private pri_chouri_sho_bk As Integer = 0        ' 調理形態小（料理名検索バックアップ）
     Private pri_RyoriInfo() As strRyoriInfo         ' 検索料理情報
     Private pri_RyoriCnt As Integer = 0             ' 検索料理数
     Private pri_index_seach As Integer = 0          ' 今まで表示した数をカウント
@@ -1607,7 +1605,7 @@ Public Class uscRyoriSel
 
             If pri_RyoriCnt > 0 Then
                 ' With pri_index_seach 0 this reads the empty slot. blnFindData is False, so
-                ' nothing moves and only the backups drop to 0.
+                ' nothing moves.
                 With pri_RyoriInfo(pri_index_seach)
                     If blnFindData Then
                         If Not prm_blnAllMatch Then
@@ -1635,8 +1633,6 @@ Public Class uscRyoriSel
                         '料理選択時と同じ処理（再表示）を行う
                         subRyoriSelected(.intRyoriNo - 1)
                     End If
-                    pri_chouri_dai_bk = .intChouriDai
-                    pri_chouri_sho_bk = .intChouriSho
                 End With
             Else
                 If Not prm_blnAllMatch Then

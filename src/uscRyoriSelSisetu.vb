@@ -166,8 +166,6 @@ Partial Public Class uscRyoriSelSisetu
     Private pri_chouri_dai As Integer = 0
     Private pri_chouri_sho As Integer = 0
     Private pri_ryoname_bk As String = ""
-    Private pri_chouri_dai_bk As Integer = 0
-    Private pri_chouri_sho_bk As Integer = 0
 
     ''' <summary>
     ''' Filled from index 1, and index 0 stays unused.
@@ -1907,8 +1905,6 @@ Partial Public Class uscRyoriSelSisetu
                         spdListRyo.subSetActiveRow(.intRyoriNo - 1)
                         subRyoriSelected(.intRyoriNo - 1)
                     End If
-                    pri_chouri_dai_bk = .intChouriDai
-                    pri_chouri_sho_bk = .intChouriSho
                 End With
             Else
                 Dim strPgName As String
