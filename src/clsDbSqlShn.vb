@@ -118,7 +118,7 @@ Public Class clsDbSqlShn
                 strSQL += "LEFT JOIN M_食品構成 SK ON "
                 'プルダウン化されているため、空の場合が考えられる為
                 'インターフェース側でチェックし、IDがなければプルダウンは入っていない。
-                If Not IsNothing(w_strFlg(0)) AndAlso CInt(w_strFlg(0).Length) > 0 Then
+                If Not IsNothing(w_strFlg(0)) AndAlso w_strFlg(0).Length > 0 Then
                     strSQL += String.Format("SK.食品構成グループコード={0} ", w_strFlg(0))
                 Else
                     'グループコードの値が取得できなかったら、構成なし
