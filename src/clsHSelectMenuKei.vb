@@ -302,7 +302,7 @@ Public Class clsHSelectMenuKei
 
                         For Each sKPInfo As KeyValuePair(Of String, clsHSelectMenuKei.srtPrintMeisai) In pri_ListPrintInfo
                             Dim strWhere As srtPrintMeisai
-                            strWhere = CType(sKPInfo.Value, srtPrintMeisai)
+                            strWhere = sKPInfo.Value
 
                             Dim srtPrtInfoTime As srtPrintMeisaiTime
 
@@ -316,7 +316,7 @@ Public Class clsHSelectMenuKei
                                     '選択された食事区分の時
                                     If iTime = Me.pro_srtCdtn.srtTimekbn.intNo Then
                                         '食種区分が合致しなければ、データ作成しない
-                                        srtPrtInfoTime = CType(srtTime.Value, clsHSelectMenuKei.srtPrintMeisaiTime)
+                                        srtPrtInfoTime = srtTime.Value
                                         ' VB string comparison treats Nothing as "", so slots
                                         ' never filled by a change also fail this test.
                                         If srtPrtInfoTime.strShokuji <> "" AndAlso srtTime.Value.intShokushu = pro_srtCdtn.srtShokushu.intNo Then
@@ -324,7 +324,7 @@ Public Class clsHSelectMenuKei
                                             rowNew.Item("年月日") = sKPInfo.Key
                                             Dim strInter As String
                                             srtPrtInfoTime = srtTime.Value
-                                            rowNew.Item("献立枝番") = CInt(srtPrtInfoTime.intEda)
+                                            rowNew.Item("献立枝番") = srtPrtInfoTime.intEda
                                             rowNew.Item("個人名") = rowKojin.Row.Item("氏名").ToString
                                             '主食名設定
                                             Dim strShushoku As String
@@ -343,18 +343,18 @@ Public Class clsHSelectMenuKei
                                                     strShushoku = ""
                                             End Select
                                             rowNew.Item("主食名") = strShushoku
-                                            rowNew.Item("調理形状番号") = CInt(srtPrtInfoTime.intChoriKeijo)
+                                            rowNew.Item("調理形状番号") = srtPrtInfoTime.intChoriKeijo
                                             pri_TableKojinInfo.Rows.Add(rowNew)
                                             ' lisKojinDate makes each staple name appear once per
                                             ' date and 献立枝番 in pri_ListKojinShushoku, in the order
                                             ' residents are met. The key has the form "<date>
                                             ' <献立枝番>", the same one subOutputData builds; empty
                                             ' names are also stored and skipped there.
-                                            strInter = String.Format("{0} {1} {2}", sKPInfo.Key, CInt(srtPrtInfoTime.intEda), strShushoku)
+                                            strInter = String.Format("{0} {1} {2}", sKPInfo.Key, srtPrtInfoTime.intEda, strShushoku)
                                             If lisKojinDate.Contains(strInter) = False Then
                                                 lisKojinDate.Add(strInter)
                                                 Dim arrShushoku As New ArrayList
-                                                Dim strKeyDate As String = String.Format("{0} {1}", sKPInfo.Key, CInt(srtPrtInfoTime.intEda))
+                                                Dim strKeyDate As String = String.Format("{0} {1}", sKPInfo.Key, srtPrtInfoTime.intEda)
                                                 If Me.pri_ListKojinShushoku.ContainsKey(strKeyDate) = True Then
                                                     arrShushoku = Me.pri_ListKojinShushoku.Item(strKeyDate)
                                                     arrShushoku.Add(strShushoku)
@@ -473,7 +473,7 @@ Public Class clsHSelectMenuKei
 
             dateDate = pro_clsDate.fncSetYmdSlash(prm_Date)
             strYobi = pro_clsDate.fncGetYoubiName(dateDate, clsEnum.e_week_fmt.kakko)
-            strDate = pro_clsDate.fncGetYmdJp(CStr(prm_Date))
+            strDate = pro_clsDate.fncGetYmdJp(prm_Date)
             Return String.Format("{0} {1}", strDate, strYobi)
 
         Catch ex As clsShard.ThrowException
