@@ -104,7 +104,7 @@ Partial Public Class clsKonEdit
                         Select Case rowKind
                             'DO 食材 画面の一人当りを計算 ---------------------------------------------
                             Case clsEnum.e_kon_row_kind.shn_ryo
-                                If CDec(tanka_wk) > 0 Then
+                                If tanka_wk > 0 Then
                                     '一人量取得
                                     heikin_ryo = CDec(Me.spdList.fncGetValue(intRow, pro_intUseColStart(0), True))
                                     ' The price is rounded half-up to 2 places before tax, and tax
@@ -518,7 +518,7 @@ Partial Public Class clsKonEdit
                                         col_no = col_no / ((100 - haikiert) / 100)
                                         col_no = Me.pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, col_no, 2)
                                     Else
-                                        refTani = CStr(spdList.fncGetText(intRow, Me.e_col_no.s_tani_kanzan, True)).Split(vbTab)
+                                        refTani = spdList.fncGetText(intRow, Me.e_col_no.s_tani_kanzan, True).Split(vbTab)
                                         ' Unit slots are 1-based into the four tab-separated
                                         ' conversion factors. Slot 0 takes the waste-rate path
                                         ' instead.
@@ -534,7 +534,7 @@ Partial Public Class clsKonEdit
                                     ' 100, and a price slot factor of 1000 makes the usage 0.10. A
                                     ' zero factor leaves the usage as entered.
                                     If use_col_no <> use_col_no_bef Then
-                                        refTani = CStr(spdList.fncGetText(intRow, Me.e_col_no.s_tani_kanzan, True)).Split(vbTab)
+                                        refTani = spdList.fncGetText(intRow, Me.e_col_no.s_tani_kanzan, True).Split(vbTab)
                                         kanzan = Decimal.Parse(refTani(use_col_no_bef - 1))
                                         If kanzan > 0 Then
                                             use = col_no / kanzan

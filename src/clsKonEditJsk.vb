@@ -537,7 +537,7 @@ Public Class clsKonEditJsk
                                         ' A stored use unit of 0 is read as unit 1, so the unit
                                         ' lookup never gets position 0.
                                         If .Item("使用量単位") = 0 Then
-                                            intUseTani = CInt(1)
+                                            intUseTani = 1
                                         Else
                                             intUseTani = .Item("使用量単位")
                                         End If
@@ -1121,7 +1121,7 @@ Public Class clsKonEditJsk
                     Call Me.subCalcHitori( _
                         prm_intRow, _
                         CDec(spdList.fncGetValue(prm_intRow, prm_intCol, True)), _
-                        CInt(Me.pro_intJskUseColStart(0)))
+                        Me.pro_intJskUseColStart(0))
 
                     ' An emptied quantity is stored as 0 before subSetUseNhnG reads it, so the
                     ' gram tag becomes 0 rather than failing on an empty value.
@@ -1230,7 +1230,7 @@ Public Class clsKonEditJsk
                     Call Me.subSetHitori_g( _
                          prm_intRow, _
                          Me.pro_intHitoriColStart(0) + 2, _
-                         CDec(dec_hitori), CBool(spdList.fncGetValue(prm_intRow, Me.e_col_no.netusonn, True)), True)
+                         dec_hitori, CBool(spdList.fncGetValue(prm_intRow, Me.e_col_no.netusonn, True)), True)
                 End If
                 blnOvrCalc = True
             End If
@@ -1250,7 +1250,7 @@ Public Class clsKonEditJsk
                     Call Me.subCalcHitori( _
                         prm_intRow, _
                         CDec(spdList.fncGetValue(prm_intRow, prm_intCol - 1, True)), _
-                        CInt(Me.pro_intJskUseColStart(0)))
+                        Me.pro_intJskUseColStart(0))
 
                     ''個付なしの場合「g」は非表示
                     If prm_edit_value = 1 Then
