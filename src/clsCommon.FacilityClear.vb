@@ -695,12 +695,12 @@ Partial Public Class clsCommon
 
         ' Kind 3 is always included, 2 is added when prm_taisyo_komi is set, and 4 when
         ' prm_spot_komi is set. With both set the list is "3,2,4".
-        w_shorisyubetu = CInt(3).ToString
+        w_shorisyubetu = 3.ToString
         If prm_taisyo_komi = True Then
-            w_shorisyubetu = w_shorisyubetu + "," + CInt(2).ToString
+            w_shorisyubetu = w_shorisyubetu + "," + 2.ToString
         End If
         If prm_spot_komi = True Then
-            w_shorisyubetu = w_shorisyubetu + "," + CInt(4).ToString
+            w_shorisyubetu = w_shorisyubetu + "," + 4.ToString
         End If
 #Region "2011/5/23 欠食スポットデータを対象外に"
         kjnWhere = kjnWhere & String.Format(" AND M_個人処理区分.処理種別 IN ({0}) ", w_shorisyubetu)
@@ -730,12 +730,12 @@ Partial Public Class clsCommon
 
             If prm_kyuusyoku_flg <> -1 Then
                 kjnWhere = kjnWhere & "AND ("
-                kjnWhere = kjnWhere & String.Format(" M_個人処理区分.処理種別={0} ", CInt(4).ToString)
+                kjnWhere = kjnWhere & String.Format(" M_個人処理区分.処理種別={0} ", 4.ToString)
                 ' A kind 3 person is kept only if the 給食曜日 character at the weekday of the date is
                 ' '1' and the 給食時間 character at position prm_time_kbn is '1'. For example,
                 ' time_kbn 2 checks the second character. DATEPART(DW) depends on the server's
                 ' DATEFIRST setting. Kind 4 rows need no such check.
-                kjnWhere = kjnWhere & String.Format(" OR (M_個人処理区分.処理種別={0} AND SUBSTRING(M_個人履歴.給食曜日,DATEPART(DW, '{1}'),1)='1' AND SUBSTRING(M_個人履歴.給食時間,{2},1)='1') ", CInt(3).ToString, w_date, prm_time_kbn)
+                kjnWhere = kjnWhere & String.Format(" OR (M_個人処理区分.処理種別={0} AND SUBSTRING(M_個人履歴.給食曜日,DATEPART(DW, '{1}'),1)='1' AND SUBSTRING(M_個人履歴.給食時間,{2},1)='1') ", 3.ToString, w_date, prm_time_kbn)
                 kjnWhere = kjnWhere & ")"
             End If
 
@@ -775,7 +775,7 @@ Partial Public Class clsCommon
                 If w_kjnWhere_taisyo.Length > 0 Then w_kjnWhere_taisyo = w_kjnWhere_taisyo + " AND "
                 ' The literal is "2", then the date, then "1". With an 8-character date it is 10
                 ' characters, the same length as SUBSTRING(変更日時,1,10).
-                w_kjnWhere_taisyo = w_kjnWhere_taisyo + String.Format("(SUBSTRING(変更日時,11,1)<>{0} OR SUBSTRING(変更日時,1,10)='{1}')", CInt(2).ToString, "2" + w_date + "1")
+                w_kjnWhere_taisyo = w_kjnWhere_taisyo + String.Format("(SUBSTRING(変更日時,11,1)<>{0} OR SUBSTRING(変更日時,1,10)='{1}')", 2.ToString, "2" + w_date + "1")
             End If
             kjnWhere = kjnWhere + vbTab + w_kjnWhere_taisyo
 
