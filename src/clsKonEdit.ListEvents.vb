@@ -397,7 +397,7 @@ Partial Public Class clsKonEdit
 
         sql = "M_出力栄養価設定.画面帳票番号 = {0} AND M_出力栄養価設定.デフォルト区分 = {1} "
         ' Selects the output nutrient settings with デフォルト区分 1 for screen number 100.
-        sql = String.Format(sql, CInt(100).ToString, CInt(1))
+        sql = String.Format(sql, CInt(clsEnum.e_gmn_prt_no.g_eiyoka_main).ToString, 1)
 
         dtEiyokaMain = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka, "", sql, "", "", "", CType(0, clsEnum.e_db_kind))
         Try

@@ -46,7 +46,7 @@ Partial Public Class clsKonEdit
             Dim stCndEiyoDef As String = "画面帳票番号 IN ({0}) AND デフォルト区分 = {1} "
             ' This builds the condition text passed to the master query, filling the IN list
             ' and the default flag.
-            stCndEiyoDef = String.Format(stCndEiyoDef, Integer.Parse(CStr(101)), Integer.Parse(CStr(1)))
+            stCndEiyoDef = String.Format(stCndEiyoDef, CInt(clsEnum.e_gmn_prt_no.g_eiyoka_sel), 1)
             Dim odtblData01 As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka_all, , stCndEiyoDef)
             With Me
                 Try
