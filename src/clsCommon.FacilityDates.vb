@@ -608,7 +608,7 @@ Partial Public Class clsCommon
             ' The second lookup finds the facility-wide row, with time slot 0 and weekday 99. Its
             ' 調理日設定 is what goes into prm_tyori_time_kbn, and the view's filter is left set to
             ' this lookup on return.
-            prm_dv_thoribi.RowFilter = String.Format(strWhere, prm_sisetu, Integer.Parse(CStr(0)), Integer.Parse(CStr(99)), prm_konday)
+            prm_dv_thoribi.RowFilter = String.Format(strWhere, prm_sisetu, 0, 99, prm_konday)
 
             Dim dtMst2 As DataTable = prm_dv_thoribi.ToTable
 

@@ -403,16 +403,16 @@ Public Class clsHShokusyuKanjaList
         End If
 
         '処理種別
-        intShoriKbn = Integer.Parse(CStr(3))
+        intShoriKbn = 3
         tmp = intShoriKbn.ToString
         ' Processing kind 3 is always included, and kinds 2 and 4 are added by the flags. With
         ' both flags True the list is "3,2,4".
         If prm_taisyo_komi Then
-            intShoriKbn = Integer.Parse(CStr(2))
+            intShoriKbn = 2
             tmp = tmp & "," & intShoriKbn.ToString
         End If
         If prm_spot_komi Then
-            intShoriKbn = Integer.Parse(CStr(4))
+            intShoriKbn = 4
             tmp = tmp & "," & intShoriKbn.ToString
         End If
         strWhere += String.Format(" AND M_個人処理区分.処理種別 IN ({0}) ", tmp)

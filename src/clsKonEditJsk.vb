@@ -457,12 +457,12 @@ Public Class clsKonEditJsk
                             ' Rows read from the schedule get update flag "0" and rows from a dish
                             ' read get "1". subSetKodukeUpdFlg later writes "1" or "2" into the
                             ' same tag.
-                            strKodukeUpd &= If(IsNothing(strKodukeUpd), "", vbTab) & Integer.Parse(CStr(0)).ToString
+                            strKodukeUpd &= If(IsNothing(strKodukeUpd), "", vbTab) & 0.ToString
                             ' The order quantities of all koduke rows in the dish are summed and
                             ' written to htu_start at the break.
                             decHtuVol += .Item("発注量")
                         Else
-                            strKodukeUpd &= If(IsNothing(strKodukeUpd), "", vbTab) & Integer.Parse(CStr(1)).ToString
+                            strKodukeUpd &= If(IsNothing(strKodukeUpd), "", vbTab) & 1.ToString
                         End If
                     Else
                         If prm_read_mode = e_konmei_read_mode.read_kon Then
