@@ -196,7 +196,7 @@ Partial Public Class clsCommon
             ' bounds. Literal braces added earlier must be doubled, as is done for the supplier
             ' code.
             ArrSql(sip_cnt) = String.Format(INSsql, prm_hachu_grp_no, Replace(prm_term_from, "'", "''"), Replace(prm_term_to, "'", "''"))
-            objDB.fncDbExec(ArrSql, "", Nothing, 1, 10, CType(0, clsEnum.e_db_kind))
+            objDB.fncDbExec(ArrSql, "", Nothing, 1, 10, clsEnum.e_db_kind.none)
 
         Catch ex As clsShard.ThrowException
             ' An exception that is already wrapped gets this method added to its route and is
@@ -296,7 +296,7 @@ Partial Public Class clsCommon
 
             Sql = String.Format(Sql, prm_sisetu_no, Replace(prm_term_from, "'", "''"), Replace(prm_term_to, "'", "''"), strWk_basic_ssu)
 
-            DsData = New DataView(objDB.fncGetQueryData(Sql, "", CType(0, clsEnum.e_db_kind)))
+            DsData = New DataView(objDB.fncGetQueryData(Sql, "", clsEnum.e_db_kind.none))
 
             Return DsData
 
@@ -307,7 +307,7 @@ Partial Public Class clsCommon
         Catch ex As Exception
             Throw New clsShard.ThrowException(ex.Message, ex, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), System.Reflection.MethodBase.GetCurrentMethod().Name, "")
         Finally
-            subDropWkTable(strWk_basic_ssu, "", CType(0, clsEnum.e_db_kind))
+            subDropWkTable(strWk_basic_ssu, "", clsEnum.e_db_kind.none)
         End Try
 
     End Function

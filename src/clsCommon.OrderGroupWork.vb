@@ -133,7 +133,7 @@ Partial Public Class clsCommon
         ' The result has one row per order group year and number.
         aryDelSQL(i_cnt) += "GROUP BY KS.発注グループ年, KS.発注グループ番号 "
         ' The DELETE and the INSERT are sent together in one array, with the DELETE first.
-        db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, CType(0, clsEnum.e_db_kind))
+        db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, clsEnum.e_db_kind.none)
     End Sub
 #End Region
 
@@ -176,7 +176,7 @@ Partial Public Class clsCommon
             ' work location prefix. DROP must build the same name that CREATE did.
             aryDelSQL(i_cnt) = String.Format(aryDelSQL(i_cnt), strWkShn)
 
-            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, CType(0, clsEnum.e_db_kind))
+            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, clsEnum.e_db_kind.none)
         Catch ex As Exception
 
         End Try
@@ -206,7 +206,7 @@ SkipIdx1:
             End If
             aryDelSQL(i_cnt) = String.Format(aryDelSQL(i_cnt), strWkShn)
 
-            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, CType(0, clsEnum.e_db_kind))
+            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, clsEnum.e_db_kind.none)
         Catch ex As Exception
 
         End Try
@@ -235,7 +235,7 @@ SkipIdx2:
 
             End If
             aryDelSQL(i_cnt) = String.Format(aryDelSQL(i_cnt), strWkShn)
-            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, CType(0, clsEnum.e_db_kind))
+            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, clsEnum.e_db_kind.none)
         Catch ex As Exception
 
         End Try
@@ -264,7 +264,7 @@ SkipIdx3:
 
             End If
             aryDelSQL(i_cnt) = String.Format(aryDelSQL(i_cnt), strWkShn)
-            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, CType(0, clsEnum.e_db_kind))
+            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, clsEnum.e_db_kind.none)
         Catch ex As Exception
 
         End Try
@@ -293,7 +293,7 @@ SkipIdx4:
 
             End If
             aryDelSQL(i_cnt) = String.Format(aryDelSQL(i_cnt), strWkShn)
-            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, CType(0, clsEnum.e_db_kind))
+            db.fncDbExec(aryDelSQL, "", Nothing, 1, 10, clsEnum.e_db_kind.none)
         Catch ex As Exception
 
         End Try

@@ -69,7 +69,7 @@ Partial Public Class clsCommon
 
             ' The remaining settings come from a second query with an empty connection string and
             ' kind 0, not from the file above.
-            tbl = dbMain.fncGetTblData(clsEnum.e_data_kind.m_system, "", "", "", "", "", 0)
+            tbl = dbMain.fncGetTblData(clsEnum.e_data_kind.m_system, "", "", "", "", "", clsEnum.e_db_kind.none)
             Using tbl
                 'データを保存する
                 prm_key.sys_inf.eiyoushi = tbl.Rows(0)("栄養士名")
@@ -125,7 +125,7 @@ Partial Public Class clsCommon
                 End If
             End Using
 
-            tbl = dbMain.fncGetTblData(clsEnum.e_data_kind.m_koduke_base, "", "", "", "", "", 0)
+            tbl = dbMain.fncGetTblData(clsEnum.e_data_kind.m_koduke_base, "", "", "", "", "", clsEnum.e_db_kind.none)
             Using tbl
                 ' An empty table gives 0 instead of throwing.
                 If tbl.Rows.Count > 0 Then
