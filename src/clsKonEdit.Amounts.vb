@@ -276,7 +276,7 @@ Partial Public Class clsKonEdit
         Try
             Dim dtTemp As DataTable
             ' No matching row gives a blank name and code 0.
-            dtTemp = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_kozuke, "", "個付単位コード=" & prm_tani.ToString, "", "", "", 0)
+            dtTemp = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_kozuke, "", "個付単位コード=" & prm_tani.ToString, "", "", "", clsEnum.e_db_kind.main)
 
             Dim dblKanzan As Double '単位の換算
             Dim strTani As String '単位の表示

@@ -167,7 +167,7 @@ Partial Public Class clsKonEdit
                     If IsNothing(prm_edit_value) = False AndAlso prm_edit_value.ToString.Length > 0 Then
                         '取得用テキスト生成
                         strWHERE = String.Format("切り方コード={0}", Integer.Parse(CStr(prm_edit_value)).ToString)
-                        Using dtKirikata As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_kirikata, "", strWHERE, "", "", "", CType(0, clsEnum.e_db_kind))
+                        Using dtKirikata As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_kirikata, "", strWHERE, "", "", "", clsEnum.e_db_kind.main)
                             list_nam = CStr(If(dtKirikata.Rows.Count > 0, dtKirikata.Rows(0)("切り方名"), ""))
                         End Using
 
@@ -184,7 +184,7 @@ Partial Public Class clsKonEdit
                     If IsNothing(prm_edit_value) = False AndAlso prm_edit_value.ToString.Length > 0 Then
                         '取得用テキスト生成
                         strWHERE = String.Format("業者コード={0}", Integer.Parse(CStr(prm_edit_value)).ToString)
-                        Using dtGyousya As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_gyousha, "", strWHERE, "", "", "", CType(0, clsEnum.e_db_kind))
+                        Using dtGyousya As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_gyousha, "", strWHERE, "", "", "", clsEnum.e_db_kind.main)
                             list_nam = CStr(If(dtGyousya.Rows.Count > 0, dtGyousya.Rows(0)("業者略称"), ""))
                         End Using
 
@@ -399,7 +399,7 @@ Partial Public Class clsKonEdit
         ' Selects the output nutrient settings with デフォルト区分 1 for screen number 100.
         sql = String.Format(sql, CInt(clsEnum.e_gmn_prt_no.g_eiyoka_main).ToString, 1)
 
-        dtEiyokaMain = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka, "", sql, "", "", "", CType(0, clsEnum.e_db_kind))
+        dtEiyokaMain = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka, "", sql, "", "", "", clsEnum.e_db_kind.main)
         Try
             For icnt = 0 To dtEiyokaMain.Rows.Count - 1
                 ' pro_main_eiyoka must already hold at least as many entries as rows returned.
