@@ -327,11 +327,8 @@ Partial Public Class clsCommon
     Public Function ByteArrayToImage(b As Byte()) As System.Drawing.Image
 
         Dim imgc As New System.Drawing.ImageConverter
-        Dim retImg As System.Drawing.Image
 
-        retImg = DirectCast(imgc.ConvertFrom(b), System.Drawing.Image)
-
-        Return retImg
+        Return DirectCast(imgc.ConvertFrom(b), System.Drawing.Image)
     End Function
 
     ''' <summary>
@@ -342,11 +339,9 @@ Partial Public Class clsCommon
     Public Function ImageToByteArray(ByVal img As System.Drawing.Image) As Byte()
 
         Dim imgc As New System.Drawing.ImageConverter
-        Dim byteAry() As Byte
 
-        byteAry = DirectCast(imgc.ConvertTo(img, GetType(Byte())), Byte())
         '戻り値を返す
-        Return byteAry
+        Return DirectCast(imgc.ConvertTo(img, GetType(Byte())), Byte())
 
     End Function
 

@@ -255,13 +255,10 @@ Partial Public Class clsCommon
     '	更新履歴：　2004/11/18   作成
     Public Function fncGetLenB(ByVal stTarget As String) As Integer
         Try
-            Dim nReturnValue As Integer
             Dim sjisEnc As Encoding = Encoding.GetEncoding("Shift_JIS")
 
             ' Full-width characters count 2 bytes and ASCII counts 1, so "あA" gives 3.
-            nReturnValue = sjisEnc.GetByteCount(stTarget)
-
-            Return nReturnValue
+            Return sjisEnc.GetByteCount(stTarget)
 
 
         Catch ex As clsShard.ThrowException
