@@ -308,9 +308,7 @@ Public Class clsDate
         Return ret_val
     End Function
     Function fncCnvDateTime(ByVal prm_ymd As String) As DateTime
-        Dim ret_val As DateTime
-        ret_val = CDate(fncSetYmdSlash(prm_ymd))
-        Return ret_val
+        Return CDate(fncSetYmdSlash(prm_ymd))
     End Function
     ''' <summary>数値文字列をスラッシュ(/)で区切る</summary>
     ''' <param name="strDate">対象日付(yyyyMMdd,yyyyMM, MMdd)</param>

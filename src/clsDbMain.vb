@@ -28,16 +28,13 @@ Public Class clsDbMain
         Try
 
             Dim work1 As Integer
-            Dim retGyoumu_kind As clsEnum.e_gyoumu_kind
 
             work1 = CType(prm_data_kind, Integer)
             ' The business kind is the first two decimal digits of the data kind value. For
             ' example, 1203 gives "12", so kind 12. A value below 10 has only one digit, so
             ' Substring raises and the error comes back wrapped. A negative value keeps its minus
             ' sign as the first character, so -123 gives -1.
-            retGyoumu_kind = CType(CType(work1.ToString.Substring(0, 2), Integer), clsEnum.e_gyoumu_kind)
-
-            Return retGyoumu_kind
+            Return CType(CType(work1.ToString.Substring(0, 2), Integer), clsEnum.e_gyoumu_kind)
 
         Catch ex As clsShard.ThrowException
             ' An exception that is already wrapped gets this method added to its route and is
