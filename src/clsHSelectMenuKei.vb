@@ -301,12 +301,12 @@ Public Class clsHSelectMenuKei
                         '献立帳票出力処理用一時テーブルへの追加処理
 
                         For Each sKPInfo As KeyValuePair(Of String, clsHSelectMenuKei.srtPrintMeisai) In pri_ListPrintInfo
-                            Dim strWhere As srtPrintMeisai
-                            strWhere = sKPInfo.Value
+                            Dim srtPrtInfo As srtPrintMeisai
+                            srtPrtInfo = sKPInfo.Value
 
                             Dim srtPrtInfoTime As srtPrintMeisaiTime
 
-                            With strWhere
+                            With srtPrtInfo
                                 '該当の食事区分のレコードが取得されているか判定
                                 Dim iTime As Integer
                                 ' Only the selected time division is taken for each date. The Exit

@@ -442,7 +442,7 @@ Public Class clsShnkanetukakou
             '調理形態設定取得
             '************************************
             sSql = "SELECT * FROM M_出力調理形態設定 " & Environment.NewLine
-            Dim srtJytKST As String = ""
+            Dim strJytKST As String = ""
             Dim intShisetuNo As Integer = pri_srtCdtn.srtShisetu.intNo    '施設番号
             Dim intChouKeiType As Integer = 0   '調理形態番号
             dvDataView1 = pro_clsDb.fncGetQueryDataView(sSql)
@@ -464,19 +464,19 @@ Public Class clsShnkanetukakou
                                 ' Codes are zero-padded to two digits each and joined. For
                                 ' example, 大分類 3 and 小分類 12 give "0312", the same form built from
                                 ' each data row below.
-                                srtJytKST = Int32.Parse(.Item("調理形態大分類")).ToString("00") + Int32.Parse(.Item("調理形態小分類")).ToString("00")
+                                strJytKST = Int32.Parse(.Item("調理形態大分類")).ToString("00") + Int32.Parse(.Item("調理形態小分類")).ToString("00")
 
                                 Select Case i
                                     Case 1
                                         ' 設定番号 is used as the array slot, so a value above 3
                                         ' (above 4 for StrHead4) raises an index error.
-                                        StrHead1(intChouKeiType) = srtJytKST
+                                        StrHead1(intChouKeiType) = strJytKST
                                     Case 2
-                                        StrHead2(intChouKeiType) = srtJytKST
+                                        StrHead2(intChouKeiType) = strJytKST
                                     Case 3
-                                        StrHead3(intChouKeiType) = srtJytKST
+                                        StrHead3(intChouKeiType) = strJytKST
                                     Case 4
-                                        StrHead4(intChouKeiType) = srtJytKST
+                                        StrHead4(intChouKeiType) = strJytKST
                                 End Select
                             End With
                         Next
@@ -556,11 +556,11 @@ Public Class clsShnkanetukakou
                     rs_HeadName = Int32.Parse(StrHead.Substring(0, 2)).ToString()
                     cyohyoumei = Int32.Parse(StrHead.Substring(2, 2)).ToString()
 
-                    srtJytKST = Int32.Parse(rowDt("調理形態大分類")).ToString("00") + Int32.Parse(rowDt("調理形態小分類")).ToString("00")
+                    strJytKST = Int32.Parse(rowDt("調理形態大分類")).ToString("00") + Int32.Parse(rowDt("調理形態小分類")).ToString("00")
                     ryouy = rowDt("料理名")
 
-                    Select Case srtJytKST
-                        ' Unset slots stay Nothing. srtJytKST is always four digits, so it never
+                    Select Case strJytKST
+                        ' Unset slots stay Nothing. strJytKST is always four digits, so it never
                         ' matches them, and rows with unregistered codes are skipped without
                         ' output. Slot 0, and slot 4 of StrHead4, can be filled by 設定番号 but are
                         ' never matched.
@@ -589,7 +589,7 @@ Public Class clsShnkanetukakou
                     ' The first matching Case wins, so a code set up in two sections is printed
                     ' only in the earlier one. The counters keep rising past the cap, and every
                     ' dish is counted in prm_intOutPut.
-                    Select Case srtJytKST
+                    Select Case strJytKST
                         Case StrHead1(1), StrHead1(2), StrHead1(3)
                             If MaxyouryouAry(1) > youryouCntAry(1) Then
                                 '一回目の枠を作る
