@@ -356,9 +356,9 @@ Public Class clsDbSqlKon
 
                 strWhere = strWhere.Replace("M_食品", "SH")
 
-                Dim strSisetu As Integer
+                Dim intSisetu As Integer
 
-                strSisetu = strWhereArray(3)
+                intSisetu = strWhereArray(3)
 
                 'SELECT句を変更
                 strReturnSql = "SELECT KS.施設番号, KS.時間区分, KS.食種区分, KS.献立枝番, KS.献立日, KS.連番 " & Environment.NewLine
@@ -444,9 +444,9 @@ Public Class clsDbSqlKon
                             & "," & CInt(clsEnum.e_status_kind.k_status_jisseki) _
                             & ") "
                 strWhere = strWhere & addWhere
-                strWhere = String.Format(strWhere, strSisetu)
+                strWhere = String.Format(strWhere, intSisetu)
 
-                strReturnSql = String.Format(strReturnSql, strWhere, strSisetu)
+                strReturnSql = String.Format(strReturnSql, strWhere, intSisetu)
 
             Case Else
                 If clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu Then

@@ -2121,13 +2121,13 @@ Partial Public Class clsDbSqlPri
 
 
             Case clsEnum.e_data_kind.SisetsuSize_taika_syuukei, clsEnum.e_data_kind.p_Print21_jsk
-                Dim strNouhinRyou_Arari As Boolean
+                Dim blnNouhinRyou_Arari As Boolean
                 ' Any first flag field other than "0", including an empty one, adds 献立枝番 to the
                 ' grouping and sort, so totals are split per branch.
                 If strArrFlg(0) = "0" Then
-                    strNouhinRyou_Arari = False
+                    blnNouhinRyou_Arari = False
                 Else
-                    strNouhinRyou_Arari = True
+                    blnNouhinRyou_Arari = True
                 End If
 
                 strRet = "SELECT KS.施設番号 " + Environment.NewLine
@@ -2194,7 +2194,7 @@ Partial Public Class clsDbSqlPri
                 strRet += " GROUP BY KS.施設番号" + Environment.NewLine
                 strRet += "        , KS.時間区分" + Environment.NewLine
                 strRet += "        , KS.食種区分" + Environment.NewLine
-                If strNouhinRyou_Arari Then
+                If blnNouhinRyou_Arari Then
                     strRet += "        , KS.献立枝番" + Environment.NewLine
                 End If
                 strRet += "        , KS.納品業者コード" + Environment.NewLine
@@ -2228,7 +2228,7 @@ Partial Public Class clsDbSqlPri
                 strRet += " ORDER BY KS.施設番号" + Environment.NewLine
                 strRet += "        , KS.時間区分" + Environment.NewLine
                 strRet += "        , KS.食種区分" + Environment.NewLine
-                If strNouhinRyou_Arari Then
+                If blnNouhinRyou_Arari Then
                     strRet += "        , KS.献立枝番" + Environment.NewLine
                 End If
                 strRet += "        , KS.納品業者コード" + Environment.NewLine
@@ -2245,11 +2245,11 @@ Partial Public Class clsDbSqlPri
                 strRet = String.Format(strRet, strSelectr(0), strpub_Where)
 
             Case clsEnum.e_data_kind.SisetuSize_taikaiKikan_syuukei, clsEnum.e_data_kind.p_Print21_yti
-                Dim strNouhinRyou_Arari As Boolean
+                Dim blnNouhinRyou_Arari As Boolean
                 If strArrFlg(0) = "0" Then
-                    strNouhinRyou_Arari = False
+                    blnNouhinRyou_Arari = False
                 Else
-                    strNouhinRyou_Arari = True
+                    blnNouhinRyou_Arari = True
                 End If
 
                 strRet = "SELECT KS.施設番号 " + Environment.NewLine
@@ -2311,7 +2311,7 @@ Partial Public Class clsDbSqlPri
                 strRet += " GROUP BY KS.施設番号" + Environment.NewLine
                 strRet += "        , KS.時間区分" + Environment.NewLine
                 strRet += "        , KS.食種区分" + Environment.NewLine
-                If strNouhinRyou_Arari Then
+                If blnNouhinRyou_Arari Then
                     strRet += "        , KS.献立枝番" + Environment.NewLine
                 End If
                 strRet += "        , KS.発注業者コード" + Environment.NewLine
@@ -2347,7 +2347,7 @@ Partial Public Class clsDbSqlPri
                 strRet += " ORDER BY KS.施設番号" + Environment.NewLine
                 strRet += "        , KS.時間区分" + Environment.NewLine
                 strRet += "        , KS.食種区分" + Environment.NewLine
-                If strNouhinRyou_Arari Then
+                If blnNouhinRyou_Arari Then
                     strRet += "        , KS.献立枝番" + Environment.NewLine
                 End If
                 strRet += "        , KS.発注業者コード" + Environment.NewLine
