@@ -193,9 +193,9 @@ Partial Public Class clsKonEdit
             Dim strTanka As String = "" '単価
             Dim strKanzan As String = "" '換算
 
-            Dim dblTaniCnt As Integer = 4 '単位数
+            Dim intTaniCnt As Integer = 4 '単位数
 
-            Dim intRowCnt As Integer = dblTaniCnt + If(prm_hitori_flg, 1, 0) '行数
+            Dim intRowCnt As Integer = intTaniCnt + If(prm_hitori_flg, 1, 0) '行数
 
             '単位リストを作成（半角名称-換算-単価の展開始点、横幅を考慮）
             spdTani.subSetListDataInit(intRowCnt, -1, 0, 0, 0)
@@ -213,7 +213,7 @@ Partial Public Class clsKonEdit
 
             ' The conversion and price strings must hold at least four tab-separated numbers;
             ' missing names just show blank.
-            For intTani As Integer = 0 To dblTaniCnt - 1
+            For intTani As Integer = 0 To intTaniCnt - 1
                 If arrTaniNm.Length > intTani Then
                     intName = pro_clsCom.fncGetLenB(arrTaniNm(intTani))
                     strTani = If(intName = 2, "", " ") & arrTaniNm(intTani)

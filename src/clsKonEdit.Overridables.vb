@@ -420,7 +420,7 @@ Partial Public Class clsKonEdit
     '○備考      ：ADD_20140228_障害一覧No61(No8)の対応
     '================================================================================
     Public Sub subKodukeMeiReset(Optional ByVal prm_row As Integer = -1)
-        Dim strChk As Boolean
+        Dim blnChk As Boolean
         Dim kodukeNai As Decimal
         ' Only a positive prm_row limits the run to one row. Both 0 and the default -1 rebuild
         ' every row, so row 0 cannot be targeted alone.
@@ -445,7 +445,7 @@ Partial Public Class clsKonEdit
                 koduke_hbun = spdList.fncGetText(if_row, Me.e_col_no.k_h_bun, True)       '子付分量
                 koduke_naiyo = spdList.fncGetText(if_row, Me.e_col_no.k_naiyo, True)      '子付内容
                 koduke_tanka = spdList.fncGetText(if_row, Me.e_col_no.k_tanka, True)      '子付単価
-                strChk = CBool(Me.spdList.fncGetValue(if_row, Me.e_col_no.netusonn, True))
+                blnChk = CBool(Me.spdList.fncGetValue(if_row, Me.e_col_no.netusonn, True))
                 ' Rebuilds the row from its own stored side-dish texts.
                 Me.subOvrSetKodukeParent(if_row, col_no, koduke_no, koduke_hbun, koduke_naiyo, koduke_tanka)
 
