@@ -338,27 +338,27 @@ Public Class clsDate
     Public Function fncGetYmdJp(ByVal prm_strDate As String _
                                 , Optional ByVal prm_blnWeek As Boolean = True _
                                 , Optional ByVal prm_blnYear As Boolean = True) As String
-        Dim bytYear, bytMonth, bytDay As Integer
+        Dim intYear, intMonth, intDay As Integer
         Dim strWk As String = ""
         Dim youbi_dt As Date
 
         '年月日を数値に置き換え
         With prm_strDate
-            bytYear = CInt(.Substring(0, 4))
-            bytMonth = CInt(.Substring(4, 2))
-            bytDay = 0
+            intYear = CInt(.Substring(0, 4))
+            intMonth = CInt(.Substring(4, 2))
+            intDay = 0
             ' A six-character yyyyMM leaves the day at 0, so no day or weekday is added.
-            If .Length = 8 Then bytDay = CInt(.Substring(6, 2))
+            If .Length = 8 Then intDay = CInt(.Substring(6, 2))
         End With
 
         If prm_blnYear Then
-            strWk = strWk & CStr(bytYear) & "年"
+            strWk = strWk & CStr(intYear) & "年"
         End If
         ' Month and day are padded with a space to width 2: 20240305 gives 2024年 3月 5日.
-        strWk = strWk & bytMonth.ToString.PadLeft(2) & "月"
+        strWk = strWk & intMonth.ToString.PadLeft(2) & "月"
 
-        If bytDay <> 0 Then
-            strWk = strWk & bytDay.ToString.PadLeft(2) & "日"
+        If intDay <> 0 Then
+            strWk = strWk & intDay.ToString.PadLeft(2) & "日"
             If prm_blnWeek Then
                 youbi_dt = DateTime.ParseExact(prm_strDate, "yyyyMMdd", Nothing)
                 strWk = strWk & " " & fncGetYoubiName(youbi_dt, clsEnum.e_week_fmt.str3)
