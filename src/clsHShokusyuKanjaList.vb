@@ -165,7 +165,7 @@ Public Class clsHShokusyuKanjaList
             pri_OutFlg_Heya = True
 
             'index0-7:不明、朝、昼、夕、補食、介食、おやつ、外食
-            ReDim pri_TimeKbnCnt(7)
+            ReDim pri_TimeKbnCnt(pri_TimeKbnMax)
 
 
             Return True
@@ -895,7 +895,7 @@ Public Class clsHShokusyuKanjaList
 
             ' Indexes 0 to 7. Index 0 stays Nothing because only times above 0 are read, and a
             ' master time above 7 would be out of range.
-            ReDim pri_TimeKbnNm(7)
+            ReDim pri_TimeKbnNm(pri_TimeKbnMax)
             Using dt As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_timekbn, "", sSearch, "", "")
                 For intNum = 0 To dt.Rows.Count - 1 Step 1
                     pri_TimeKbnNm(dt.Rows(intNum)("時間区分")) = dt.Rows(intNum)("時間区分名")
