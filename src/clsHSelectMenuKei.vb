@@ -1101,11 +1101,11 @@ Public Class clsHSelectMenuKei
                         subDataItemSet(c_list_col.shushoku, row, strDate, False)
                         '食種名
                         strDate = pro_srtCdtn.srtShokushu.strNm
-                        subDataItemSet(4, row, strDate, False)
+                        subDataItemSet(c_header_col.shokushu, row, strDate, False)
                         '時間区分
                         strDate = pro_srtCdtn.srtTimekbn.strNm
 
-                        subDataItemSet(5, row, strDate, False)
+                        subDataItemSet(c_header_col.timekbn, row, strDate, False)
 
                         '献立枝番
                         Select Case iListCnt

@@ -739,7 +739,7 @@ Public Class clsShnkanetukakou
             'Sheet1にタイトル
             subHeadItemSetTitle(c_header_col.title, row - 2, "")
             'Sheet1に押印欄
-            subHeadItemSetOuin_S(c_header_col.ouin, row - 2, 0, 0)
+            subHeadItemSetOuin_S(c_header_col.ouin, row - 2, c_header_col.ouin_offx, 0)
             'Sheet1に施設名
             subHeadItemSetItem(c_header_col.shisetsu, row, pri_srtCdtn.srtShisetu.strNm, False)
             'Sheet1に印刷日
