@@ -90,8 +90,7 @@ Public Class clsHShokusyuKanjaList
         ''' <summary>１ページ最大行数</summary>
         row_max = 40
         ''' <summary>
-        ''' The page ruling in subOvrDataSet uses this value as the literal 45, so the two must
-        ''' change together.
+        ''' The page ruling in subOvrDataSet uses this value.
         ''' </summary>
         row_max_All = 45
         ''' <summary>１ページ最大桁数</summary>
@@ -555,9 +554,8 @@ Public Class clsHShokusyuKanjaList
                     ' Skips the first row of all, when there is no earlier group to close.
                     If strWdateYmd <> "" Or intTimeKbn_Befor > 0 Then
 
-                        ' Only a date and time group of 40 rows or more gets page ruling here. The
-                        ' literal 40 equals c_list.row_max and must change with it.
-                        If intPrntRowCnt \ 40 >= 1 Then
+                        ' Only a date and time group of 40 rows or more gets page ruling here.
+                        If intPrntRowCnt \ c_list.row_max >= 1 Then
                             '印刷全体行数が40行を超える場合の最終ページの罫線をつけるように設定する
                             pagebuf = (intPrntRowCnt \ c_list.row_max)
                             nmod = intPrntRowCnt Mod c_list.row_max
@@ -578,9 +576,9 @@ Public Class clsHShokusyuKanjaList
                                 '罫線
                                 If pro_srtCdtn.ePrintKind = clsEnum.e_print_kind.preview Then
                                     '画面プレビューの場合
-                                    nTotal = intForTo * (45)
+                                    nTotal = intForTo * (c_list.row_max_All)
                                 Else
-                                    nTotal = 45 + (40 * (intForTo - 1))
+                                    nTotal = c_list.row_max_All + (c_list.row_max * (intForTo - 1))
                                 End If
 
                                 subSetLineBottom(c_list.col_start_pos, c_list.col_max, nTotal, BorderStyle.DoubleHorizontal)
@@ -607,7 +605,7 @@ Public Class clsHShokusyuKanjaList
                     '献立日は名寄せされている関係上、日付と食種のブレイクは必要
                     subDataItemSet(c_list.col_start_pos, 3, String.Format("{0}{1}", pro_clsDate.fncGetYmdJp(strDateYmd, False, True), pro_clsDate.fncGetYoubiName(strDateYmd, clsEnum.e_week_fmt.kakko)))
                     '時間区分
-                    subDataItemSet(4, 3, pri_TimeKbnNm(intTimeKbn))
+                    subDataItemSet(c_header_col.timekbn, 3, pri_TimeKbnNm(intTimeKbn))
                 End If
                 'countaddtime献立は食種を戻さない
                 If intShokushuKbn <> intShokushuKbn_Befor Then
@@ -674,7 +672,7 @@ Public Class clsHShokusyuKanjaList
             Next
             ' Same ruling as at a group break, applied to the last date and time group, which no
             ' later break closes. Example: 40 rows gives 0 breaks and draws no double rule.
-            If intPrntRowCnt \ 40 >= 1 Then
+            If intPrntRowCnt \ c_list.row_max >= 1 Then
                 '印刷全体行数が40行を超える場合の最終ページの罫線をつけるように設定する
                 pagebuf_tot = (intPrntRowCnt \ c_list.row_max)
                 nmod_tot = intPrntRowCnt Mod c_list.row_max
@@ -689,9 +687,9 @@ Public Class clsHShokusyuKanjaList
                     '罫線
                     If pro_srtCdtn.ePrintKind = clsEnum.e_print_kind.preview Then
                         '画面プレビューの場合
-                        nTotal = intForTo_tot * (45)
+                        nTotal = intForTo_tot * (c_list.row_max_All)
                     Else
-                        nTotal = 45 + (40 * (intForTo_tot - 1))
+                        nTotal = c_list.row_max_All + (c_list.row_max * (intForTo_tot - 1))
                     End If
 
                     subSetLineBottom(c_list.col_start_pos, c_list.col_max, nTotal, BorderStyle.DoubleHorizontal)
