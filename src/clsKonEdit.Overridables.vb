@@ -465,11 +465,11 @@ Partial Public Class clsKonEdit
             Dim taxRate As clsEnum.e_tax_rate_kbn = clsEnum.e_tax_rate_kbn.tax1
             Dim use_col_no, use_col_no_bef As Integer
             Dim refTani As String()
-            Dim ryou, use, col_no, kanzan As Decimal
+            Dim ryou, use, hitori_g, kanzan As Decimal
             ryou = 0
             sumAll = 0
             taxTtl = 0
-            col_no = 0
+            hitori_g = 0
             tax = CDec(0.00000)
             use_col_no = 0
             use_col_no_bef = 0
@@ -508,23 +508,23 @@ Partial Public Class clsKonEdit
                                     ' per-person weight that both paths below start from.
                                     use_col_no = CInt(spdList.fncGetTag(intRow, Me.e_col_no.hitori_start + 1))
 
-                                    col_no = CDec(spdList.fncGetValue(intRow, Me.e_col_no.hitori_start + 2, True))
+                                    hitori_g = CDec(spdList.fncGetValue(intRow, Me.e_col_no.hitori_start + 2, True))
                                     If use_col_no = 0 Then
                                         Dim haikiert As Integer = CInt(spdList.fncGetValue(intRow, Me.e_col_no.haiki, True))
                                         haikiert = If((haikiert = 100), 0, haikiert)
                                         ' Grams are grossed up for waste: 50 with a waste rate of
                                         ' 20 becomes 50 / 0.8 = 62.50. A rate of 100 is treated as
                                         ' 0 just above, so the divisor never reaches zero.
-                                        col_no = col_no / ((100 - haikiert) / 100)
-                                        col_no = Me.pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, col_no, 2)
+                                        hitori_g = hitori_g / ((100 - haikiert) / 100)
+                                        hitori_g = Me.pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, hitori_g, 2)
                                     Else
                                         refTani = spdList.fncGetText(intRow, Me.e_col_no.s_tani_kanzan, True).Split(vbTab)
                                         ' Unit slots are 1-based into the four tab-separated
                                         ' conversion factors. Slot 0 takes the waste-rate path
                                         ' instead.
                                         kanzan = Decimal.Parse(refTani(use_col_no - 1))
-                                        col_no = use * kanzan
-                                        col_no = Me.pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, col_no, 2)
+                                        hitori_g = use * kanzan
+                                        hitori_g = Me.pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, hitori_g, 2)
                                     End If
                                     use_col_no_bef = CInt(spdList.fncGetTag(intRow, Me.pro_intCalcUseColNo + 1))
 
@@ -537,7 +537,7 @@ Partial Public Class clsKonEdit
                                         refTani = spdList.fncGetText(intRow, Me.e_col_no.s_tani_kanzan, True).Split(vbTab)
                                         kanzan = Decimal.Parse(refTani(use_col_no_bef - 1))
                                         If kanzan > 0 Then
-                                            use = col_no / kanzan
+                                            use = hitori_g / kanzan
                                             use = Me.pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, use, 2)
 
                                         End If
