@@ -448,9 +448,9 @@ Public Class clsBasePrint
         pro_form = prm_form
         pro_clsDb = prm_clsDb
         pro_printNo = prm_srtPrmkey.gmn_prt_no
-        pro_konGenNo = CInt(prm_srtPrmkey.kon_gen_no)           ' 献立世代
-        pro_timeKbn = CInt(prm_srtPrmkey.time_div)        ' 時間区分
-        pro_shokushuKbn = CInt(prm_srtPrmkey.shokusyu_kbn)     ' 食種区分
+        pro_konGenNo = prm_srtPrmkey.kon_gen_no           ' 献立世代
+        pro_timeKbn = prm_srtPrmkey.time_div        ' 時間区分
+        pro_shokushuKbn = prm_srtPrmkey.shokusyu_kbn     ' 食種区分
         pro_picDir = prm_srtPrmkey.pic_dir
         pro_sys_inf = prm_srtPrmkey.sys_inf
         pro_strUserNm = prm_srtPrmkey.user_nm
@@ -949,7 +949,7 @@ Public Class clsBasePrint
         ' When the check is off, strValue stays Nothing, and subDataItemSet leaves the cell as it
         ' is.
         If wkDatePrintChk = True Then
-            pri_srtHeader.srtPrintDate.strValue = Format(Today, "yyyy-MM-dd").ToString & " 印刷"          '印刷日付
+            pri_srtHeader.srtPrintDate.strValue = Format(Today, "yyyy-MM-dd") & " 印刷"          '印刷日付
         End If
 
     End Sub
@@ -985,7 +985,7 @@ Public Class clsBasePrint
         srtItem.blnPrint = True                                 '印刷有り
         srtItem.intRow = prm_row_idx                            '行
         srtItem.intCol = prm_col_idx                            '列
-        srtItem.strValue = CStr(prm_strVal)                     'データ値
+        srtItem.strValue = prm_strVal                     'データ値
         srtItem.blnNumFlg = prm_blnNumFlg                       '数値フラグ
 
         srtTmp = pri_srtHeader.srtItemNm
