@@ -423,7 +423,7 @@ Public Class clsPrintGyoShiharai
     Private Sub subWriteLine(ByVal prm_intColS As Integer, ByVal prm_intRowS As Integer)
         ' This is the last row of the supplier block. For example, 10 rows with a 3-row footer
         ' gives 7 - 1 + 10 + 3 = 19.
-        Dim intRow As Integer = CInt(c_list.row_start_item) - 1 + pro_intOutputCnt + CInt(pri_footer_line_cnt)
+        Dim intRow As Integer = CInt(c_list.row_start_item) - 1 + pro_intOutputCnt + pri_footer_line_cnt
 
         ''-- 罫線 --'
         ''右方向に罫線を描画

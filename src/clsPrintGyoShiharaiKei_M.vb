@@ -152,7 +152,7 @@ Public Class clsPrintGyoShiharaiKei_M
 				strWhere = strWhere & "AND T_献立予定食品.発注業者コード BETWEEN " & pro_srtCdtn.intGyoCdS & " AND " & pro_srtCdtn.intGyoCdE & Environment.NewLine
 			End If
 
-			Return pro_clsDb.fncGetTblData(e_kind, CStr(pro_sys_inf.tax), strWhere, "", pro_strEdaGrouping, "")
+			Return pro_clsDb.fncGetTblData(e_kind, pro_sys_inf.tax, strWhere, "", pro_strEdaGrouping, "")
 
 		Catch ex As clsShard.ThrowException
 			ex.subAddKeiro(GetCurrentMethod.DeclaringType.ToString, GetCurrentMethod.Name)

@@ -256,7 +256,7 @@ Public Class clsPrintGyoShiharaiKei_Y
                 ' Each month is rounded on its own, the amount by sisyagonyu and the tax by
                 ' kirisute, before they are added. Row and grand totals are then sums of the
                 ' printed cells.
-                For intRowWrk As Integer = 0 To CInt(pri_conMonthMax)
+                For intRowWrk As Integer = 0 To pri_conMonthMax
                     '端数処理
                     decTotalH = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, srtWork.decKingaku_M(intRowWrk))
                     decTotalT = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.kirisute, srtWork.decTax_M(intRowWrk))
@@ -292,7 +292,7 @@ Public Class clsPrintGyoShiharaiKei_Y
             intCol = CInt(c_list_col.month_start)
             decTotal = 0
 
-            For intRowWrk As Integer = 0 To CInt(pri_conMonthMax)
+            For intRowWrk As Integer = 0 To pri_conMonthMax
                 decWrk = decTotalM(intRowWrk)
                 Call subDataItemSet(intCol, pro_intRowCnt, decWrk)
                 decTotal += decWrk

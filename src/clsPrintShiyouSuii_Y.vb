@@ -801,7 +801,7 @@ Public Class clsPrintShiyouSuii_Y
             Dim lngSourceRowIndex As Integer = 2 + fncGetRowStart
             Dim lngcolIndex As Integer = 38
             Dim lngSourceRowIndex2 As Integer = 4 + fncGetRowStart - 1
-            For ii As Integer = 1 To CInt(prm_intAddRowCnt)
+            For ii As Integer = 1 To prm_intAddRowCnt
 
                 ' With a row start of 7, the target rows are 7 + 2(1+ii): 11, 13, 15 and so on.
                 ' Each paste fills one inserted two-row block with rows 9 to 10 across columns 1
