@@ -721,7 +721,7 @@ Public Class clsPrintAlrKonList_2
                             ' Each constituent's share is its 構成比率 percent of the parent's grams,
                             ' rounded to 2 decimals, e.g. 10.00 g at 33.3 % gives 3.33 g.
                             decTmp = decGlm * (Decimal.Parse(CStr(drRow.Item("構成比率"))) / 100)
-                            decTmp = CDec(pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decTmp, 2))
+                            decTmp = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decTmp, 2)
                             decTotal = decTotal + decTmp
                         Else
                             ' The last constituent takes the remainder instead of its own ratio,

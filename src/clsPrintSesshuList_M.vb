@@ -413,7 +413,7 @@ Public Class clsPrintSesshuList_M
                     'ブレークが発生した場合
                     If strKonDatePre <> "" Then
                         '主な食品使用量格納処理
-                        Call subSaveSesshuData(CType(Int32.Parse(strKonDatePre.Substring(6, 2)), Integer))
+                        Call subSaveSesshuData(Int32.Parse(strKonDatePre.Substring(6, 2)))
                     End If
 
                     '献立比率クリア
@@ -456,7 +456,7 @@ Public Class clsPrintSesshuList_M
             '最終ブレーク時の処理
             If strKonDatePre <> "" Then
                 '主な食品使用量格納処理
-                Call subSaveSesshuData(CType(Int32.Parse(strKonDatePre.Substring(6, 2)), Integer))
+                Call subSaveSesshuData(Int32.Parse(strKonDatePre.Substring(6, 2)))
             End If
 
             'EXCELに書き込み
@@ -657,7 +657,7 @@ Public Class clsPrintSesshuList_M
                 ' Monthly total divided by the day count. For example, 1234.5 over 20 days
                 ' gives 61.725 before fncHasuShori with 2. With a day count of zero this
                 ' Decimal division throws.
-                decRitu = CType(decRyouSw / Me.pri_intOutputDayCnt, Decimal)
+                decRitu = decRyouSw / Me.pri_intOutputDayCnt
                 decRitu = pro_clsCom.fncHasuShori(e_hasu_mode.sisyagonyu, decRitu, 2)
                 subDataItemSet(intCol, pro_intRowCnt, CType(decRitu, Double))
                 ' From here on decRyouSw holds the processed average, not the monthly total,
@@ -739,7 +739,7 @@ Public Class clsPrintSesshuList_M
             'M列
             intCol = prm_intColSumM + 1
             ' Same division as the food average. A day count of zero throws.
-            decKanzan = CType(decKanzanH / Me.pri_intOutputDayCnt, Decimal)
+            decKanzan = decKanzanH / Me.pri_intOutputDayCnt
             decKanzan = pro_clsCom.fncHasuShori(e_hasu_mode.sisyagonyu, decKanzan, 2)
             subDataItemSet(intCol, intRow, CType(decKanzan, Double))
 

@@ -410,7 +410,7 @@ Public Class clsPrintShishutsuKingaku_M
                 ' The daily average divides by menu days, not by days with data. For example,
                 ' 12345.67 over 20 days is 617.2835, which is shown as 617.28. Decimal division by
                 ' zero days throws.
-                Dim decVal2 As Decimal = CType(decTotal, Decimal) / pri_intOutputDayCnt
+                Dim decVal2 As Decimal = decTotal / pri_intOutputDayCnt
                 decVal = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decVal2, 2)
                 Call subDataItemSet(intCol, pro_intRowCnt, decVal, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
@@ -460,7 +460,7 @@ Public Class clsPrintShishutsuKingaku_M
             Call subDataItemSet(intCol, intRowCnt, decTotal, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
             intCol = prm_intColSumM + 1
-            Dim decVal1 As Decimal = CType(decTotal, Decimal) / pri_intOutputDayCnt
+            Dim decVal1 As Decimal = decTotal / pri_intOutputDayCnt
             decVal = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decVal1, 2)
             Call subDataItemSet(intCol, pro_intRowCnt, decVal, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
