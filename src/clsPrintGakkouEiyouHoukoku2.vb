@@ -115,7 +115,7 @@ Public Class clsPrintGakkouEiyouHoukoku2
 			intRow = intRow + 2
 			Dim aryTodo() As String = pro_clsCom.fncGetTodofukenList
 			''ここは、元々は、都道府県名をセットしていたので、新たに、都道府県Ｎｏから県名を引き当てる処理は不要だが、流用型なので残しておく。
-			subHeadItemSetItem(CType(pro_intCol_todofuken, Integer), CType(intRow, Integer), aryTodo(CType(pro_sys_inf.todofuken, Integer)), False)
+			subHeadItemSetItem(pro_intCol_todofuken, intRow, aryTodo(pro_sys_inf.todofuken), False)
 
 			intRow = intRow + 1
 			' A date column index of 0 or less means the sheet has no date cell, so the date is
@@ -124,9 +124,9 @@ Public Class clsPrintGakkouEiyouHoukoku2
 				Dim strZen As String = fncGetYmdJp(pro_srtCdtn.srtDate, False, True)
 				subHeadItemSetItem(pro_intCol_date, intRow, strZen, False)
 			End If
-			subHeadItemSetItem(CType(pro_intCol_school, Integer), CType(intRow, Integer), pro_srtCdtn.srtSchool.strNm, False)
+			subHeadItemSetItem(pro_intCol_school, intRow, pro_srtCdtn.srtSchool.strNm, False)
 			intRow = intRow + 1
-			subHeadItemSetItem(CType(pro_intCol_eda, Integer), CType(intRow, Integer), pro_srtCdtn.srtEda.strNm, False)
+			subHeadItemSetItem(pro_intCol_eda, intRow, pro_srtCdtn.srtEda.strNm, False)
 		Catch cthEx As clsShard.ThrowException
 			cthEx.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)
 			Throw
