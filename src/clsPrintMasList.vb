@@ -446,7 +446,7 @@ Public Class clsPrintMasList
                     End If
 
 
-                    subDataItemSet("**牛乳番号", CStr(pro_srtPrmkey.sys_inf.milk_ryo_no))
+                    subDataItemSet("**牛乳番号", pro_srtPrmkey.sys_inf.milk_ryo_no)
 
                     ' The raw number is written first and then replaced by the size name for A4,
                     ' A3 and B4. Any other value keeps the number.
@@ -464,7 +464,7 @@ Public Class clsPrintMasList
                             subDataItemSet("**サイズ", pri_SizuB4_Mongon)
                     End Select
 
-                    subDataItemSet("**倍率", CStr(pro_srtPrmkey.sys_inf.paper_ritsu))
+                    subDataItemSet("**倍率", pro_srtPrmkey.sys_inf.paper_ritsu)
 
                     subDataItemSet("**プリンター名", pro_srtPrmkey.sys_inf.printer_name)
 

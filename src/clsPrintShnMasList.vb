@@ -415,7 +415,7 @@ Public Class clsPrintShnMasList
                         strPrintWork = String.Format(String.Format("{0 :D2}", prm_dt.Rows(intDtRow)("食品群")) & "-" & _
                                         String.Format("{0 :D3}", prm_dt.Rows(intDtRow)("食品コード")) & strItem)
 
-                        subDataItemSet(intColNo, intRowCur, strPrintWork.ToString, False, xlColor.Automatic, xlColor.Automatic)
+                        subDataItemSet(intColNo, intRowCur, strPrintWork, False, xlColor.Automatic, xlColor.Automatic)
                         intColNo += 1
                         subDataItemSet(intColNo, intRowCur, prm_dt.Rows(intDtRow)("管理コード").ToString, False, xlColor.Automatic, xlColor.Automatic)
                         intColNo += 1
@@ -490,7 +490,7 @@ Public Class clsPrintShnMasList
                         strPrintWork = String.Format(String.Format("{0 :D2}", prm_dt.Rows(intDtRow)("食品群")) & "-" & _
                                         String.Format("{0 :D3}", prm_dt.Rows(intDtRow)("食品コード")) & strItem)
 
-                        subDataItemSet(intColNo, intRowCur, strPrintWork.ToString, False, xlColor.Automatic, xlColor.Automatic)
+                        subDataItemSet(intColNo, intRowCur, strPrintWork, False, xlColor.Automatic, xlColor.Automatic)
                         intColNo += 1
                         subDataItemSet(intColNo, intRowCur, prm_dt.Rows(intDtRow)("呼び名").ToString, False, xlColor.Automatic, xlColor.Automatic)
                         ' Each of the four unit sets takes three columns: unit, conversion and
@@ -621,7 +621,7 @@ Public Class clsPrintShnMasList
                         strItem = IIf(prm_dt.Rows(intDtRow)("食品枝番").ToString = "_", "", "-" & prm_dt.Rows(intDtRow)("食品枝番").ToString)
                         strPrintWork = String.Format(String.Format("{0 :D2}", prm_dt.Rows(intDtRow)("食品群")) & "-" & _
                                         String.Format("{0 :D3}", prm_dt.Rows(intDtRow)("食品コード")) & strItem)
-                        subDataItemSet(intColNo, intRowCur, strPrintWork.ToString, False, xlColor.Automatic, xlColor.Automatic)
+                        subDataItemSet(intColNo, intRowCur, strPrintWork, False, xlColor.Automatic, xlColor.Automatic)
                         intColNo += 1
                         subDataItemSet(intColNo, intRowCur, prm_dt.Rows(intDtRow)("呼び名").ToString, False, xlColor.Automatic, xlColor.Automatic)
                         intColNo += 1
@@ -693,7 +693,7 @@ Public Class clsPrintShnMasList
                             strPrintWork = String.Format(String.Format("{0 :D2}", prm_dt.Rows(intDtRow)("食品群")) & "-" & _
                                             String.Format("{0 :D3}", prm_dt.Rows(intDtRow)("食品コード")) & strItem)
 
-                            subDataItemSet(intColNo, intRowCur, strPrintWork.ToString, False, xlColor.Automatic, xlColor.Automatic)
+                            subDataItemSet(intColNo, intRowCur, strPrintWork, False, xlColor.Automatic, xlColor.Automatic)
                             intColNo += 1
                             subDataItemSet(intColNo, intRowCur, prm_dt.Rows(intDtRow)("呼び名").ToString, False, xlColor.Automatic, xlColor.Automatic)
                             strTentaiKs = strZenhanKs
@@ -743,7 +743,7 @@ Public Class clsPrintShnMasList
                         strPrintWork = String.Format(String.Format("{0 :D2}", prm_dt.Rows(intDtRow)("食品群")) & "-" & _
                                         String.Format("{0 :D3}", prm_dt.Rows(intDtRow)("食品コード")) & strItem)
 
-                        subDataItemSet(intColNo, intRowCur, strPrintWork.ToString, False, xlColor.Automatic, xlColor.Automatic)
+                        subDataItemSet(intColNo, intRowCur, strPrintWork, False, xlColor.Automatic, xlColor.Automatic)
                         intColNo += 1
                         subDataItemSet(intColNo, intRowCur, prm_dt.Rows(intDtRow)("呼び名").ToString, False, xlColor.Automatic, xlColor.Automatic)
                         intColNo += 1
@@ -1042,13 +1042,13 @@ Public Class clsPrintShnMasList
                     ' For example, group 1, code 23, branch "A" gives "001023A". The SQL side
                     ' builds the same string per row, so the range test is a plain string compare,
                     ' and both bounds are inclusive.
-                    strFromGun = CStr("000" & pri_srtCdtn.strShokuS.intGun.ToString)
-                    strFromCod = CStr("000" & pri_srtCdtn.strShokuS.intCode.ToString)
+                    strFromGun = "000" & pri_srtCdtn.strShokuS.intGun.ToString
+                    strFromCod = "000" & pri_srtCdtn.strShokuS.intCode.ToString
                     strFrom = strFromGun.Substring(strFromGun.Length - 3) & strFromCod.Substring(strFromCod.Length - 3) _
                                 & pri_srtCdtn.strShokuS.strEda
 
-                    strFromGun = CStr("000" & pri_srtCdtn.strShokuE.intGun.ToString)
-                    strFromCod = CStr("000" & pri_srtCdtn.strShokuE.intCode.ToString)
+                    strFromGun = "000" & pri_srtCdtn.strShokuE.intGun.ToString
+                    strFromCod = "000" & pri_srtCdtn.strShokuE.intCode.ToString
                     strTo = strFromGun.Substring(strFromGun.Length - 3) & strFromCod.Substring(strFromCod.Length - 3) _
                                 & pri_srtCdtn.strShokuE.strEda
 
@@ -1068,12 +1068,12 @@ Public Class clsPrintShnMasList
                 Case Else
                     ' This form compares only group and code of M_食品成分, without a branch. Its
                     ' parts are digits only, so no quoting is needed.
-                    strFromGun = CStr("000" & pri_srtCdtn.strShokuS.intGun.ToString)
-                    strFromCod = CStr("000" & pri_srtCdtn.strShokuS.intCode.ToString)
+                    strFromGun = "000" & pri_srtCdtn.strShokuS.intGun.ToString
+                    strFromCod = "000" & pri_srtCdtn.strShokuS.intCode.ToString
                     strFrom = strFromGun.Substring(strFromGun.Length - 3) & strFromCod.Substring(strFromCod.Length - 3)
 
-                    strFromGun = CStr("000" & pri_srtCdtn.strShokuE.intGun.ToString)
-                    strFromCod = CStr("000" & pri_srtCdtn.strShokuE.intCode.ToString)
+                    strFromGun = "000" & pri_srtCdtn.strShokuE.intGun.ToString
+                    strFromCod = "000" & pri_srtCdtn.strShokuE.intCode.ToString
                     strTo = strFromGun.Substring(strFromGun.Length - 3) & strFromCod.Substring(strFromCod.Length - 3)
 
                     strWhereSql = "(SUBSTRING('000' + CAST(M_食品成分.食品成分群 AS nvarchar(3)),LEN(M_食品成分.食品成分群) + 1, 3) + "
