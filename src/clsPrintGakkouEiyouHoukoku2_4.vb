@@ -21,8 +21,8 @@ Public Class clsPrintGakkouEiyouHoukoku2_4
     ''' </summary>
     ''' <remarks></remarks>
     Private Enum c_list
-        row_max = CInt(33)
-        row_start_footer = CInt(43)
+        row_max = 33
+        row_start_footer = 43
     End Enum
 
     ''' <summary>
@@ -30,12 +30,12 @@ Public Class clsPrintGakkouEiyouHoukoku2_4
     ''' </summary>
     ''' <remarks></remarks>
     Private Enum c_list_col
-        kbn_nm = CInt(1)
-        sesshu_start = CInt(4)
-        kei = CInt(9)
-        heikin = CInt(10)
-        kijun = CInt(11)
-        jusoku = CInt(12)
+        kbn_nm = 1
+        sesshu_start = 4
+        kei = 9
+        heikin = 10
+        kijun = 11
+        jusoku = 12
     End Enum
 
 #End Region
