@@ -124,7 +124,6 @@ Public Class clsPrintGyoHacchuList
     ''' <remarks></remarks>
     Protected Overrides Function fncOvrGetDataTable() As DataTable
         Dim strSQL As String
-        Dim dtData As DataTable
 
         Try
             strSQL = ""
@@ -151,9 +150,7 @@ Public Class clsPrintGyoHacchuList
 
             ' Supplier names are printed on a change of code, so rows of one supplier must arrive
             ' next to each other or the name repeats.
-            dtData = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print27, "", strSQL, "", "", "")
-
-            Return dtData
+            Return pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print27, "", strSQL, "", "", "")
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name)

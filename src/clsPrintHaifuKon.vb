@@ -348,15 +348,13 @@ Public Class clsPrintHaifuKon
             strWhere &= "AND (T_献立予定食品.個付フラグ = 0 OR (T_献立予定食品.個付フラグ = 1 AND T_献立予定食品.個付番号 = 0))" & System.Environment.NewLine
 
 
-            Dim dt As DataTable
-            dt = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print2_yti, _
+            Return pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print2_yti, _
                                          "", _
                                          strWhere, _
                                          "", _
                                          "", _
                                          "", _
                                          clsEnum.e_db_kind.main)
-            Return dt
 
         Catch exThrow As clsShard.ThrowException
             exThrow.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name)

@@ -165,7 +165,6 @@ Public Class clsPrintSagyouKoutei
         Try
             Dim strSqlWhere As String = ""
             Dim strWhere As String
-            Dim dtData As DataTable
 
             strWhere = "T_献立予定料理.施設番号 = {0} " & Environment.NewLine
             strWhere = strWhere & "AND T_献立予定料理.時間区分 = {1} " & Environment.NewLine
@@ -182,9 +181,7 @@ Public Class clsPrintSagyouKoutei
             , pri_srtCdtn.srtDate.strE)
 
             '献立予定料理のデータ取得
-            dtData = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print3_yti, , strSqlWhere)
-
-            Return dtData
+            Return pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print3_yti, , strSqlWhere)
 
 
         Catch exThro As clsShard.ThrowException

@@ -147,7 +147,6 @@ Public Class clsPrintShnKsiEiyoList
 
         Try
             Dim strSQLWhere As String = ""
-            Dim dtRtn As DataTable = Nothing
 
             '献立種類の食品テーブル名
             Dim strTblShn As String = If(pri_srtCdtn.intKonKind = e_kon_kind.jisseki, "T_献立実績食品", "T_献立予定食品")
@@ -173,9 +172,7 @@ Public Class clsPrintShnKsiEiyoList
                 pri_srtCdtn.intKonKind = e_kon_kind.jisseki, e_data_kind.p_print2_jsk, e_data_kind.p_print2_yti)
 
             'データセット取得
-            dtRtn = pro_clsDb.fncGetTblData(intDesignId, , strSQLWhere)
-
-            Return dtRtn
+            Return pro_clsDb.fncGetTblData(intDesignId, , strSQLWhere)
 
         Catch exptThrow As ThrowException
             exptThrow.subAddKeiro(System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodInfo.GetCurrentMethod().Name)

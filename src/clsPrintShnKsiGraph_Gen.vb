@@ -184,12 +184,9 @@ Public Class clsPrintShnKsiGraph_Gen
                      "AND (T_献立基本食品.個付フラグ = 0 OR (T_献立基本食品.個付フラグ = 1 AND T_献立基本食品.個付番号 = " & pro_intBaseKozukeNo & "))" & System.Environment.NewLine
 
             'データセット取得
-            Dim dtRtn As DataTable
-            dtRtn = pro_clsDb.fncGetTblData(e_data_kind.p_print15 _
+            Return pro_clsDb.fncGetTblData(e_data_kind.p_print15 _
                                             , , _
                                             strSQL, pro_strTblNm_Pre)
-
-            Return dtRtn
 
         Catch exptThrow As ThrowException
             exptThrow.subAddKeiro(System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodInfo.GetCurrentMethod().Name)

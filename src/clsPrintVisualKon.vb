@@ -139,7 +139,6 @@ Public Class clsPrintVisualKon
     Protected Overrides Function fncOvrGetDataTable() As DataTable
         Try
             Dim strWhere As String = ""
-            Dim dtData As DataTable
 
             'WHERE句の取得
             strWhere = pro_clsPrintFunc.fncGetSqlWhere("T_献立実績料理", _
@@ -149,9 +148,7 @@ Public Class clsPrintVisualKon
             pri_srtCdtn.srtDate.strE)
 
             '対比表のデータ取得
-            dtData = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print3_jsk, , strWhere)
-
-            Return dtData
+            Return pro_clsDb.fncGetTblData(clsEnum.e_data_kind.p_Print3_jsk, , strWhere)
 
 
         Catch exThro As clsShard.ThrowException
