@@ -816,16 +816,12 @@ Public Class clsPrintEiyoList_M
     '----------------------------------------------------------------------------------------
     Protected Overridable Function fncOvrGetKonCnt() As Integer
         Try
-            Dim intKoncnt As Integer = 0
-
             ' 献立数の計算
-            intKoncnt = pro_clsPrintFunc.fncGetKonCnt(pri_srtCdtn.srtSchool.intNo, _
+            Return pro_clsPrintFunc.fncGetKonCnt(pri_srtCdtn.srtSchool.intNo, _
                                                     pri_srtCdtn.srtEda.intNo, _
                                                     pri_srtCdtn.srtDate.strS, _
                                                     pri_srtCdtn.srtDate.strE, _
                                                     pri_srtCdtn.intKonKind)
-
-            Return intKoncnt
 
         Catch exThrow As ThrowException
             exThrow.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)
@@ -841,12 +837,8 @@ Public Class clsPrintEiyoList_M
     '   戻値：栄養素ごとの基準量
     '----------------------------------------------------------------------------------------
     Protected Overridable Function fncOvrGetKijun(ByRef prm_hitoriBunG As Double) As Double()
-        Dim dblKijunRet() As Double
-
         Try
-            dblKijunRet = pro_clsCom.fncGetKijun(pro_srtEiyoInfo, pri_srtCdtn.srtSchool.intNo, Nothing, prm_hitoriBunG, 0)
-
-            Return dblKijunRet
+            Return pro_clsCom.fncGetKijun(pro_srtEiyoInfo, pri_srtCdtn.srtSchool.intNo, Nothing, prm_hitoriBunG, 0)
 
         Catch exThrow As ThrowException
             exThrow.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)

@@ -567,8 +567,7 @@ Public Class clsPrintKonGenList
         Try
             ' The menu number printed in column 1; a subclass may override this to print another
             ' key.
-            Dim work As Integer = Integer.Parse(prm_strKon)
-            Return work
+            Return Integer.Parse(prm_strKon)
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(MethodBase.GetCurrentMethod.DeclaringType.ToString, MethodBase.GetCurrentMethod.Name)
             Throw

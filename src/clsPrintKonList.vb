@@ -417,10 +417,8 @@ Public Class clsPrintKonList
                 ' times price.
                 dblOneTanka = pro_clsPrintFunc.fncGetKozukeKin(pri_srtCdtn.srtSchool.intNo, pri_srtCdtn.srtEda.intNo, CStr(prm_dtRow("献立日")), CInt(prm_dtRow("連番")), pri_srtCdtn.intKonKind, decZei)
             End If
-            Dim dblKingaku As Double = 0
             ' For example, (287.00 + 22.96) / 120 = 2.583, which gives 2.58.
-            dblKingaku = pro_clsCom.fncHasuShori(e_hasu_mode.sisyagonyu, CDec((dblOneTanka + CDbl(decZei)) / prm_Jitunin), 2)
-            Return dblKingaku
+            Return pro_clsCom.fncHasuShori(e_hasu_mode.sisyagonyu, CDec((dblOneTanka + CDbl(decZei)) / prm_Jitunin), 2)
         Catch ex As ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString(), _
              System.Reflection.MethodBase.GetCurrentMethod().Name)
