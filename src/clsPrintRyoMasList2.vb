@@ -405,7 +405,7 @@ Public Class clsPrintRyoMasList2
         Dim curCol As Integer
         Dim intTmp As Integer = 0
         curCol = 0
-        Dim intCol As Integer = 0
+        Dim intRow As Integer = 0
         Dim strWk As String = ""
         dblShiyouGTtl = 0
         ' With pro_intEiyoMax 0 this gives an empty array, and every nutrient loop below runs zero
@@ -483,13 +483,13 @@ Public Class clsPrintRyoMasList2
                 '料理名 料理番号
                 If srtPrintInfo.intKbn = c_data_kbn.ryo Then
                     '印刷位置
-                    intCol = pri_srtList.row_start_item + pro_intRowCnt
+                    intRow = pri_srtList.row_start_item + pro_intRowCnt
                     ' 指示文
                     For i = 0 To intSijiTtlRowCnt - 1
-                        ' intCol holds a sheet row here, not a column. The first instruction line
+                        ' The first instruction line
                         ' goes one row below the dish row, in column col_siji.
-                        intCol = intCol + 1
-                        subDataItemSet(c_list_ryosho.col_siji, intCol, prm_strChouriShiji(i).ToString, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                        intRow = intRow + 1
+                        subDataItemSet(c_list_ryosho.col_siji, intRow, prm_strChouriShiji(i).ToString, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
 
                     Next i
@@ -497,46 +497,46 @@ Public Class clsPrintRyoMasList2
                     curCol = c_list_ryosho.col_start
                     ' Back to the dish row. The dish cells sit on the same row where the
                     ' instructions began one row lower.
-                    intCol = pri_srtList.row_start_item + pro_intRowCnt
+                    intRow = pri_srtList.row_start_item + pro_intRowCnt
                     ' 調理形態名
                     strWk = pro_MONGON_CHOURI & srtPrintInfo.strChouriNm
-                    subDataItemSet(curCol, intCol, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                     ' 結合　調理行
-                    Call subMergeCells(curCol, intCol, curCol + 2, intCol)
+                    Call subMergeCells(curCol, intRow, curCol + 2, intRow)
 
                     ' 料理番号
                     curCol = curCol + 3
                     strWk = pro_MONGON_RYOURI & srtPrintInfo.intRyoNo
-                    subDataItemSet(curCol, intCol, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                     ' 料理名 料理名かな
                     curCol = curCol + 1
-                    subDataItemSet(curCol, intCol, srtPrintInfo.strRyouriNm, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, srtPrintInfo.strRyouriNm, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
                     ' The dish name spans columns 5 to 8. Column 8 is also col_siji, used by the
                     ' instruction lines below.
-                    Call subMergeCells(curCol, intCol, curCol + 3, intCol)
-                    Call subCellAlignHzn(curCol, intCol, curCol + 3, intCol, clsEnum.e_alm_hzn.left)
+                    Call subMergeCells(curCol, intRow, curCol + 3, intRow)
+                    Call subCellAlignHzn(curCol, intRow, curCol + 3, intRow, clsEnum.e_alm_hzn.left)
                     ' 料理かな　列位置 
                     curCol = 9
-                    subDataItemSet(curCol, intCol, srtPrintInfo.strHiragana, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, srtPrintInfo.strHiragana, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
                     ' The reading takes columns 9 to 13 on the dish row. These are the nutrient
                     ' columns on ingredient rows.
-                    Call subMergeCells(9, intCol, 13, intCol)
-                    Call subCellAlignHzn(9, intCol, 13, intCol, clsEnum.e_alm_hzn.left)
+                    Call subMergeCells(9, intRow, 13, intRow)
+                    Call subCellAlignHzn(9, intRow, 13, intRow, clsEnum.e_alm_hzn.left)
 
                     ' 区分名
                     curCol = c_list_ryosho.col_kubun1
                     strWk = pri_MONGON_KUBUN1 & srtPrintInfo.strRyoKbn
-                    subDataItemSet(curCol, intCol, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                     ' マージ　区分
-                    Call subMergeCells(c_list_ryosho.col_kubun1, intCol, 16, intCol)
-                    Call subCellAlignHzn(c_list_ryosho.col_kubun1, intCol, 16, intCol, clsEnum.e_alm_hzn.left)
+                    Call subMergeCells(c_list_ryosho.col_kubun1, intRow, 16, intRow)
+                    Call subCellAlignHzn(c_list_ryosho.col_kubun1, intRow, 16, intRow, clsEnum.e_alm_hzn.left)
 
                     ' 罫線（料理間）
                     ' 下罫線
-                    Call subSetLineBottom(1, c_list_ryosho.col_insatubi, intCol, CType(16777216, AdvanceSoftware.VBReport7.BorderStyle), CType(1879048200, xlColor), False)
+                    Call subSetLineBottom(1, c_list_ryosho.col_insatubi, intRow, CType(16777216, AdvanceSoftware.VBReport7.BorderStyle), CType(1879048200, xlColor), False)
                 End If
 
                 '食品 
@@ -552,11 +552,11 @@ Public Class clsPrintRyoMasList2
                     Next i
 
                     ' 印刷位置
-                    intCol = pri_srtList.row_start_item + pro_intRowCnt
+                    intRow = pri_srtList.row_start_item + pro_intRowCnt
 
                     curCol = c_list_ryosho.col_start
                     ' 管理番号
-                    subDataItemSet(curCol, intCol, srtPrintInfo.strKanri, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, srtPrintInfo.strKanri, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                     ' 食品コード
                     curCol = curCol + 1
@@ -566,32 +566,32 @@ Public Class clsPrintRyoMasList2
                     strFd = String.Format(String.Format("{0 :D2}", srtPrintInfo.srtShoku.intGun) & "-" & _
                                 String.Format("{0 :D3}", srtPrintInfo.srtShoku.intCode) & _
                                 strKnr)
-                    subDataItemSet(curCol, intCol, strFd, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, strFd, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                     ' 食品名
                     curCol = curCol + 1
-                    subDataItemSet(curCol, intCol, srtPrintInfo.strShokuNm, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, srtPrintInfo.strShokuNm, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                     ' 分量
                     curCol = curCol + 1
-                    subCellFormat(curCol, intCol, curCol, intCol, 2)
-                    subDataItemSet(curCol, intCol, Double.Parse(srtPrintInfo.dblHitoriBunG), CType(1879048192, xlColor))
+                    subCellFormat(curCol, intRow, curCol, intRow, 2)
+                    subDataItemSet(curCol, intRow, Double.Parse(srtPrintInfo.dblHitoriBunG), CType(1879048192, xlColor))
 
                     ' 使用量単位
                     curCol = curCol + 1
                     strWk = srtPrintInfo.strShiyouTani
-                    subDataItemSet(curCol, intCol, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                     ' 切り方
                     curCol = curCol + 1
                     strWk = srtPrintInfo.strKirikata
-                    subDataItemSet(curCol, intCol, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
+                    subDataItemSet(curCol, intRow, strWk, False, CType(1879048192, xlColor), CType(1879048192, xlColor))
 
                     ' 熱損耗
                     curCol = curCol + 1
                     If pro_sys_inf.netu Then
                         If srtPrintInfo.blnNetsuFlg Then
-                            subDataItemSet(curCol, intCol, "*", False, CType(1879048192, xlColor), CType(1879048192, xlColor))  '熱損耗フラグあり
+                            subDataItemSet(curCol, intRow, "*", False, CType(1879048192, xlColor), CType(1879048192, xlColor))  '熱損耗フラグあり
                         End If
                     End If
 
@@ -601,10 +601,10 @@ Public Class clsPrintRyoMasList2
                         intKeta = pro_srtEiyoInfo(j).deci_keta
                         ' Nutrient j goes in column eiyo_start + j. This must match the header,
                         ' which also starts at 9 with step 1.
-                        subCellFormat(c_list_ryosho.eiyo_start + j, intCol, _
-                                        c_list_ryosho.eiyo_start + j, intCol, intKeta)
+                        subCellFormat(c_list_ryosho.eiyo_start + j, intRow, _
+                                        c_list_ryosho.eiyo_start + j, intRow, intKeta)
                         intEiyou = pro_srtEiyoInfo(j).no
-                        subDataItemSet(c_list_ryosho.eiyo_start + j, intCol, Double.Parse(srtPrintInfo.dblEiyou(j)), CType(1879048192, xlColor))
+                        subDataItemSet(c_list_ryosho.eiyo_start + j, intRow, Double.Parse(srtPrintInfo.dblEiyou(j)), CType(1879048192, xlColor))
                     Next j
                 End If
                 pro_intRowCnt = pro_intRowCnt + 1
@@ -618,24 +618,24 @@ Public Class clsPrintRyoMasList2
             End If
             ' 合計行の出力
             '印刷位置
-            intCol = pri_srtList.row_start_item + pro_intRowCnt
+            intRow = pri_srtList.row_start_item + pro_intRowCnt
 
             '使用量　合計
-            subCellFormat(c_list_ryosho.col_hitori, intCol, c_list_ryosho.col_hitori, intCol, 2)
-            subDataItemSet(c_list_ryosho.col_hitori, intCol, Double.Parse(dblShiyouGTtl), CType(1879048192, xlColor))
+            subCellFormat(c_list_ryosho.col_hitori, intRow, c_list_ryosho.col_hitori, intRow, 2)
+            subDataItemSet(c_list_ryosho.col_hitori, intRow, Double.Parse(dblShiyouGTtl), CType(1879048192, xlColor))
 
             ' 栄養素　合計
             For k = 0 To pro_intEiyoMax - 1
                 intKeta = pro_srtEiyoInfo(k).deci_keta
-                subCellFormat(c_list_ryosho.eiyo_start + k, intCol, _
-                                c_list_ryosho.eiyo_start + k, intCol, intKeta)
+                subCellFormat(c_list_ryosho.eiyo_start + k, intRow, _
+                                c_list_ryosho.eiyo_start + k, intRow, intKeta)
                 intEiyou = pro_srtEiyoInfo(k).no
-                subDataItemSet(c_list_ryosho.eiyo_start + k, intCol, Double.Parse(dblEiyoTtl(k)), CType(1879048192, xlColor))
+                subDataItemSet(c_list_ryosho.eiyo_start + k, intRow, Double.Parse(dblEiyoTtl(k)), CType(1879048192, xlColor))
             Next k
             ' 上罫線
-            Call subSetLineTop(1, c_list_ryosho.col_insatubi, intCol, CType(16777216, AdvanceSoftware.VBReport7.BorderStyle), CType(1879048200, xlColor), True)
+            Call subSetLineTop(1, c_list_ryosho.col_insatubi, intRow, CType(16777216, AdvanceSoftware.VBReport7.BorderStyle), CType(1879048200, xlColor), True)
             ' 下罫線
-            Call subSetLineBottom(1, c_list_ryosho.col_insatubi, intCol, CType(16777216, AdvanceSoftware.VBReport7.BorderStyle), CType(1879048200, xlColor), False)
+            Call subSetLineBottom(1, c_list_ryosho.col_insatubi, intRow, CType(16777216, AdvanceSoftware.VBReport7.BorderStyle), CType(1879048200, xlColor), False)
             ' The totals row is the last row of the block and is already counted in intRowCnt.
             pro_intRowCnt = pro_intRowCnt + 1
 
