@@ -337,7 +337,7 @@ Public Class clsPrintAlrKonList_1
     Private Sub subSetMeisaiData(ByVal prm_strKonDate As String)
         Dim srtPri As clsPrintAlrKonList.srtPrintInfo
         Dim dt As Date                          '献立日
-        Dim intRyoSPos As Integer               '料理開始行
+        Dim intRyoEPos As Integer               '料理終了行
         Dim intColumn As Integer                '出力開始位置
         Dim strDate As String                   '献立日
         Dim strWeek As String                   '曜日
@@ -362,7 +362,7 @@ Public Class clsPrintAlrKonList_1
                     ' first dish, there is nothing to merge.
                     If intRowCnt <> pro_intRowCnt Then                               '最終行でない場合
                         '日付を印字
-                        subDateSetMergeCells(pro_intRowCnt, intRyoSPos, strDate, strWeek)
+                        subDateSetMergeCells(pro_intRowCnt, intRyoEPos, strDate, strWeek)
                     End If
                     '改頁する
                     Call subNewPage("Sheet1")
@@ -384,20 +384,20 @@ Public Class clsPrintAlrKonList_1
                 'アレルギーセット
                 Call subSetMeisaiDataAlr(intRowCnt, srtPri.intAlrKbnList)
 
-                ' Despite its name, this holds the row of the day's last dish so far. It ends
+                ' Holds the row of the day's last dish so far. It ends
                 ' as the lower bound of the merged date cells.
-                intRyoSPos = intRowCnt
+                intRyoEPos = intRowCnt
                 intRowCnt += 1
             Next
 
             ' Row 46 is the last list row of a page, so no separator line is drawn under a day
             ' that ends there.
-            If intRyoSPos <> 46 Then                                           '最終行でない場合
-                Call subWriteLine(pro_intRowCnt, intRyoSPos, 47, -1)
+            If intRyoEPos <> 46 Then                                           '最終行でない場合
+                Call subWriteLine(pro_intRowCnt, intRyoEPos, 47, -1)
             End If
 
             '日付を印字
-            subDateSetMergeCells(pro_intRowCnt, intRyoSPos, strDate, strWeek)
+            subDateSetMergeCells(pro_intRowCnt, intRyoEPos, strDate, strWeek)
 
             ' The next day starts on the row after this day's last dish.
             pro_intRowCnt = intRowCnt
