@@ -212,14 +212,12 @@ Public Class clsPrintHacchu_2
 
             '********** データセット開始 ********************************************************************************
             Dim intDataCnt As Integer
-            Dim intSstCnt As Integer
+            Dim intGyosyaCd As Integer
             Dim intPageRow As Integer = 1
 
             For intDataCnt = 0 To prm_dt.Rows.Count - 1
                 row_work = prm_dt.Rows(intDataCnt)
-                ' Despite its name, intSstCnt holds the supplier code (発注業者コード), not a facility
-                ' count.
-                intSstCnt = Integer.Parse(row_work("発注業者コード"))
+                intGyosyaCd = Integer.Parse(row_work("発注業者コード"))
                 '2段目処理
                 If Integer.Parse(row_work("発注業者コード")) <> sngGyosyaCdPrev Then
 
@@ -247,7 +245,7 @@ Public Class clsPrintHacchu_2
                     Call subClearOutputInfo()
 
                     '業者替りの時
-                    intMeisaiCnt = fncGetRowCnt(intSstCnt)
+                    intMeisaiCnt = fncGetRowCnt(intGyosyaCd)
                     Call subPageFormat(intMeisaiCnt)
 
                     '業者名
@@ -298,7 +296,7 @@ Public Class clsPrintHacchu_2
 
                 Call subSetOutputInfo(row_work, blnNouhinByde, blnChangeRec)
 
-                sngGyosyaCdPrev = intSstCnt
+                sngGyosyaCdPrev = intGyosyaCd
                 strNouDayPrev = row_work("納品日").ToString()
                 strTimePrev = row_work("納品時刻").ToString()
                 strKonDayPrev = row_work("献立日").ToString()
