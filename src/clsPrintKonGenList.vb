@@ -303,10 +303,10 @@ Public Class clsPrintKonGenList
         Try
 
             '初期設定
-            Dim lngCol As Integer = 1
+            Dim lngTitleRow As Integer = 1
             Dim lngRow As Integer = 1
 
-            subHeadItemSetTitle(16, lngCol)
+            subHeadItemSetTitle(16, lngTitleRow)
             lngRow = 3
             subHeadItemSetPrintDate(50, lngRow)
             '献立年月日から作成する
