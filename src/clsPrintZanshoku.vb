@@ -312,13 +312,13 @@ Public Class clsPrintZanshoku
     Protected Overrides Sub subOvrDataSet(ByVal prm_dt As DataTable)
 
         Try
-            Dim strLastShs As String
-            ' strLastShs holds the previous 献立日 and strCntrIdx the previous facility number. -1
+            Dim strLastKonDate As String
+            ' strLastKonDate holds the previous 献立日 and intLastSstNo the previous facility number. -1
             ' marks that no facility is buffered yet.
-            strLastShs = ""
+            strLastKonDate = ""
 
-            Dim strCntrIdx As Integer
-            strCntrIdx = -1
+            Dim intLastSstNo As Integer
+            intLastSstNo = -1
 
             'データ作成
             For ii As Integer = 0 To prm_dt.Rows.Count - 1
@@ -333,13 +333,13 @@ Public Class clsPrintZanshoku
                 intSstNo = Integer.Parse(j.Item("施設番号"))
 
                 '献立日または施設番号が変わったら前の施設を出力する
-                If strKonDate <> strLastShs Or intSstNo <> strCntrIdx Then
+                If strKonDate <> strLastKonDate Or intSstNo <> intLastSstNo Then
 
                     ' The buffered facility is written before the page change below, so it lands
                     ' on the page of its own date. subClearBuf must precede subSetShsInfo, because
                     ' it resets the headcounts that subSetShsInfo fills. After the loop, the last
                     ' buffered facility is written the same way.
-                    If strCntrIdx <> -1 Then
+                    If intLastSstNo <> -1 Then
 
                         '施設ごとの出力
                         subOutputSst()
@@ -354,11 +354,11 @@ Public Class clsPrintZanshoku
 
                 End If
 
-                If strKonDate <> strLastShs Then
+                If strKonDate <> strLastKonDate Then
 
                     ' The first date uses the page already open. Each later date gets a new Sheet1
                     ' page before its date and facility names are written.
-                    If strLastShs <> "" Then
+                    If strLastKonDate <> "" Then
                         'ヘッダ出力前にページを改める
                         subNewPage("Sheet1")
                     End If
@@ -373,8 +373,8 @@ Public Class clsPrintZanshoku
                 subAddRyoInfo(j)
 
                 '今の献立日、施設番号を保持
-                strLastShs = strKonDate
-                strCntrIdx = intSstNo
+                strLastKonDate = strKonDate
+                intLastSstNo = intSstNo
 
                 'プログレスバーを進める場合はこのメソッドを呼ぶだけでＯＫ
                 If fncPrgrsBarCountUp() = False Then
