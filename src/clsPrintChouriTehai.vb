@@ -431,16 +431,16 @@ Public Class clsPrintChouriTehai
         Dim strKonDate As String
         Dim intRyoNo As Integer
         Dim intRenban As Integer
-        Dim dblKkUryo As Decimal
-        Dim dblHitoriBun As Decimal
+        Dim decKkUryo As Decimal
+        Dim decHitoriBun As Decimal
         Dim blnKozuke As Boolean
         Dim intMeisaiSu As Integer
         Dim intK As Integer
         Dim strKonDateBef As String
         Dim intRyoNoBef As Integer
         Dim intRenbanBef As Integer
-        Dim dblKkUryoBef As Decimal
-        Dim dblHitoriBunBef As Decimal
+        Dim decKkUryoBef As Decimal
+        Dim decHitoriBunBef As Decimal
         Dim intMeisaiSuBef As Integer
         Dim intKBef As Integer
         Dim intKRow As Integer
@@ -456,8 +456,8 @@ Public Class clsPrintChouriTehai
             strKonDateBef = ""
             intRyoNoBef = -1
             intRenbanBef = -1
-            dblKkUryoBef = -1
-            dblHitoriBunBef = -1
+            decKkUryoBef = -1
+            decHitoriBunBef = -1
             intMeisaiSuBef = 0
             intKBef = -1
             intRyoMeisaiCnt = 0
@@ -471,8 +471,8 @@ Public Class clsPrintChouriTehai
                 strKonDate = dtRow.Item("献立日").ToString
                 intRyoNo = Integer.Parse(dtRow.Item("料理番号"))
                 intRenban = Integer.Parse(dtRow.Item("連番"))
-                dblKkUryo = Decimal.Parse(dtRow.Item("個付内容量"))
-                dblHitoriBun = Decimal.Parse(dtRow.Item("一人分量"))
+                decKkUryo = Decimal.Parse(dtRow.Item("個付内容量"))
+                decHitoriBun = Decimal.Parse(dtRow.Item("一人分量"))
                 blnKozuke = Boolean.Parse(dtRow.Item("個付フラグ"))
                 intMeisaiSu = Integer.Parse(dtRow.Item("明細数"))
                 intK = Integer.Parse(dtRow.Item("料理内表示番号"))
@@ -548,8 +548,8 @@ Public Class clsPrintChouriTehai
                     If strKonDate <> strKonDateBef _
                         Or intRyoNo <> intRyoNoBef _
                         Or intRenban <> intRenbanBef _
-                        Or dblKkUryo <> dblKkUryoBef _
-                        Or dblHitoriBun <> dblHitoriBunBef Then
+                        Or decKkUryo <> decKkUryoBef _
+                        Or decHitoriBun <> decHitoriBunBef Then
 
                         ' Only the first of a run of rows with equal date, dish, 連番, 個付内容量 and
                         ' 一人分量 prints, with quantities summed from the database. Each row is
@@ -563,8 +563,8 @@ Public Class clsPrintChouriTehai
                 strKonDateBef = strKonDate
                 intRyoNoBef = intRyoNo
                 intRenbanBef = intRenban
-                dblKkUryoBef = dblKkUryo
-                dblHitoriBunBef = dblHitoriBun
+                decKkUryoBef = decKkUryo
+                decHitoriBunBef = decHitoriBun
                 intMeisaiSuBef = intMeisaiSu
                 intKBef = intK
 

@@ -601,7 +601,7 @@ Public Class clsPrintEiyoHoukoku_M
     Private Sub subSetShokusuData()
 
         Dim row_start As Integer  '食数部行開始位置
-        Dim dblSyokusu As Decimal
+        Dim decSyokusu As Decimal
         Dim intRow As Integer
         Dim intCol As Integer
 
@@ -633,8 +633,8 @@ Public Class clsPrintEiyoHoukoku_M
                     subDataItemSet(intCol, intRow + 1, pri_srtShokusu.srtShokusu(ixCurr).intJitu_nin, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
                     '単価
-                    dblSyokusu = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, pri_srtShokusu.dec_tanka(ixCurr) / pri_intDayCnt, 2)
-                    subDataItemSet(intCol, intRow + 2, dblSyokusu, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
+                    decSyokusu = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, pri_srtShokusu.dec_tanka(ixCurr) / pri_intDayCnt, 2)
+                    subDataItemSet(intCol, intRow + 2, decSyokusu, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
                     ixColumn = ixColumn + 1
 
@@ -645,15 +645,15 @@ Public Class clsPrintEiyoHoukoku_M
             subDataItemSet(c_list_col.shokusu_gokei, row_start + 1, pri_srtShokusu.srtShokusu(0).intJitu_nin, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
             '単価
-            dblSyokusu = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, pri_srtShokusu.dec_jitu_tanka / pri_intDayCnt, 2)
-            subDataItemSet(c_list_col.shokusu_gokei, row_start + 2, dblSyokusu, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
+            decSyokusu = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, pri_srtShokusu.dec_jitu_tanka / pri_intDayCnt, 2)
+            subDataItemSet(c_list_col.shokusu_gokei, row_start + 2, decSyokusu, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
             '完了チェック
             subDataItemSet(c_list_col.shokusu_kanzan, row_start + 1, pri_srtShokusu.srtShokusu(0).dblKan_nin, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
             '単価
-            dblSyokusu = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, pri_srtShokusu.dec_kan_tanka / pri_intDayCnt, 2)
-            subDataItemSet(c_list_col.shokusu_kanzan, row_start + 2, dblSyokusu, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
+            decSyokusu = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, pri_srtShokusu.dec_kan_tanka / pri_intDayCnt, 2)
+            subDataItemSet(c_list_col.shokusu_kanzan, row_start + 2, decSyokusu, CType(&H70000000, AdvanceSoftware.VBReport7.xlColor))
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)

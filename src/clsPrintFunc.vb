@@ -1446,7 +1446,7 @@ Public Class clsPrintFunc
                     ByVal prm_dblTotal As Double, _
                     ByVal prm_lngDayCnt As Long, _
                     ByVal prm_decKeta As Decimal) As Double
-        Dim decAns As Double      '計算結果を取得する変数
+        Dim dblAns As Double      '計算結果を取得する変数
 
         Try
 
@@ -1457,9 +1457,9 @@ Public Class clsPrintFunc
 
             ' A zero total or zero days returns 0, so no division by zero happens. The number of
             ' digits comes from the caller.
-            decAns = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, prm_dblTotal / prm_lngDayCnt, prm_decKeta)
+            dblAns = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, prm_dblTotal / prm_lngDayCnt, prm_decKeta)
 
-            Return decAns
+            Return dblAns
         Catch ex As ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString,
                            System.Reflection.MethodBase.GetCurrentMethod.Name)
@@ -1484,9 +1484,9 @@ Public Class clsPrintFunc
                     ByVal prm_dblValue As Double, _
                     ByVal prm_dblCal As Double, _
                     ByVal prm_ratiokbn As clsEnum.e_cal_ratio_kbn) As Double
-        Dim decWork As Double
+        Dim dblWork As Double
         Try
-            decWork = 0
+            dblWork = 0
 
             '計算出来ない場合は結果は０
             If prm_dblValue = 0 Or prm_dblCal = 0 Then
@@ -1497,25 +1497,25 @@ Public Class clsPrintFunc
             Select Case prm_ratiokbn
                 'たん白質の場合
                 Case clsEnum.e_cal_ratio_kbn.Protein
-                    decWork = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, prm_dblValue / prm_dblCal * 100, 1)
+                    dblWork = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, prm_dblValue / prm_dblCal * 100, 1)
 
                     'いおう酸の場合
                 Case clsEnum.e_cal_ratio_kbn.Iou
                     ' The amount is multiplied by 4 before the percent of energy is taken.
                     ' Example: 20 against 800 gives 80 / 800 * 100 = 10.0.
-                    decWork = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, (prm_dblValue * 4) / prm_dblCal * 100, 1)
+                    dblWork = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, (prm_dblValue * 4) / prm_dblCal * 100, 1)
                     'いおう酸の場合
                 Case clsEnum.e_cal_ratio_kbn.Iou9
                     ' Same as the case above, but the amount is multiplied by 9.
-                    decWork = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, (prm_dblValue * 9) / prm_dblCal * 100, 1)
+                    dblWork = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, (prm_dblValue * 9) / prm_dblCal * 100, 1)
 
                     '糖類の場合
                 Case clsEnum.e_cal_ratio_kbn.Tou
-                    decWork = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, (prm_dblValue * 4) / prm_dblCal * 100, 1)
+                    dblWork = pri_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, (prm_dblValue * 4) / prm_dblCal * 100, 1)
 
             End Select
 
-            Return decWork
+            Return dblWork
 
         Catch ex As ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString,

@@ -420,7 +420,7 @@ Public Class clsPrintGekkanKon
         Dim iSpaceYoubi As Integer
         Dim dateHiduke As Date
         Dim strHiduke As String
-        Dim strMonthLast As Integer
+        Dim intMonthLast As Integer
 
         Try
 
@@ -429,9 +429,9 @@ Public Class clsPrintGekkanKon
             '月曜日始まりの場合
             If prm_blnSunday = False Then
                 '当該月の末日を取得
-                strMonthLast = Integer.Parse(pro_clsDate.fncGetMonthLastDay(strHiduke, clsEnum.e_date_type.text, "dd"))
+                intMonthLast = Integer.Parse(pro_clsDate.fncGetMonthLastDay(strHiduke, clsEnum.e_date_type.text, "dd"))
                 '月初から土曜日以外の最初の日を取得
-                For i1 As Integer = 1 To strMonthLast
+                For i1 As Integer = 1 To intMonthLast
                     dateHiduke = CDate(Format(Integer.Parse(strHiduke.Substring(0, 6) & i1.ToString("00")), "0000/00/00"))
                     If Weekday(dateHiduke) <> FirstDayOfWeek.Saturday Then
                         ' In the Monday-start grid, iOffet is the first day not on a Saturday:

@@ -358,8 +358,8 @@ Public Class clsPrintShnKsiEiyoList
 
             Dim key As clsBasePrint.srtShnKsi
 
-            Dim decKz As Double
-            Dim decTmp() As Double
+            Dim dblKz As Double
+            Dim dblTmp() As Double
             Dim intRow As Integer
 
             ' Walks the codes in ascending order rather than in Hashtable order, so the report
@@ -374,22 +374,22 @@ Public Class clsPrintShnKsiEiyoList
 
                 '食品名・食品数1・食品数2・食品数3・個付数は出力しない。
                 subDataItemSet(1, pro_intRowCnt, key.strNm)
-                decKz = key.decAverage
-                subDataItemSet(4, pro_intRowCnt, decKz)
+                dblKz = key.decAverage
+                subDataItemSet(4, pro_intRowCnt, dblKz)
 
                 If pro_intEiyoMax > 0 Then                   'スプレット表示の場合
 
                     '栄養素小数点桁数対応(2015/4/30) -------------start
                     Dim intipKetaEiyo() As Double = Nothing
                     ' Values are rounded to each nutrient's decimal digits before output.
-                    decTmp = pro_clsPrintFunc.fncEiyoDecKetaFormat(key.dblEiyo, pro_srtEiyoInfo, intipKetaEiyo)
+                    dblTmp = pro_clsPrintFunc.fncEiyoDecKetaFormat(key.dblEiyo, pro_srtEiyoInfo, intipKetaEiyo)
                     '栄養素小数点桁数対応(2015/4/30) -------------end
 
                     intRow = c_list_col.eiyo_start
                     ' Nutrient kk goes to column 6 + 3 * kk. This must match the start and
                     ' interval used for the headings in subOvrHeadItemSet.
                     For kk As Integer = 0 To pro_intEiyoMax - 1
-                        subDataItemSet(intRow, pro_intRowCnt, decTmp(kk))
+                        subDataItemSet(intRow, pro_intRowCnt, dblTmp(kk))
                         intRow = intRow + c_list_col.eiyo_interval
                     Next
                 End If

@@ -451,7 +451,7 @@ Public Class clsPrintShnKsiGraph
         Dim intRowStartList() As Integer
         Dim intTgtShnKsiCd As Integer
         Dim srtTgtShnKsi As srtShnKsi
-        Dim intWidth As Double
+        Dim dblWidth As Double
         Dim strTEXT() As String
         Dim k As Integer
 
@@ -520,10 +520,10 @@ Public Class clsPrintShnKsiGraph
 
             ' A total width of 376 is split evenly between the bars. For example, 16 bars are 23.5
             ' each.
-            intWidth = 376 / pri_intBarCnt
+            dblWidth = 376 / pri_intBarCnt
 
             Call subDataItemSetTxtBox(intPosX, intPosY, 0, 2, strTEXT, _
-                                      intWidth, 14)
+                                      dblWidth, 14)
 
             ' The image and the "(％)" scale label share the row 3 below the text boxes.
             intPosYTitle = intPosY + 3
