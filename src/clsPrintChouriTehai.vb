@@ -400,7 +400,7 @@ Public Class clsPrintChouriTehai
             If Not pro_sys_inf.netu Then
                 ' Column 37 is c_list_col.netsu. Its heading is cleared when pro_sys_inf.netu is
                 ' off, matching item rows that then print no mark.
-                subHeadItemSetItem(37, r, "", False)
+                subHeadItemSetItem(c_list_col.netsu, r, "", False)
             End If
 
             '例外補足処理

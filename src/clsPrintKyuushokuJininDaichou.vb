@@ -347,7 +347,7 @@ Public Class clsPrintKyuushokuJininDaichou
             subDataItemSet(9, intRow, pri_intKonDayCnt)
 
             ' Column 33 is c_list_col.sum.
-            subSetListDataSum(33, pri_ListShsSum)
+            subSetListDataSum(c_list_col.sum, pri_ListShsSum)
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)
             Throw

@@ -281,7 +281,7 @@ Public Class clsPrintRyoMasList2
             If pro_sys_inf.netu = False Then
                 ' Column 7 is where ingredient rows put the heat-loss "*". The heading is blanked
                 ' when the heat-loss setting is off, as no marks are printed then.
-                Call subHeadItemSetItem(7, row, "", False)
+                Call subHeadItemSetItem(c_list_ryosho.col_netsu, row, "", False)
             End If
 
 
