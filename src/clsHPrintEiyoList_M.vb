@@ -318,12 +318,12 @@ Public Class clsHPrintEiyoList_M
                     ' This expects an eight-character yyyyMMdd string. The last two characters
                     ' give the day number, e.g. "…15" prints 15. ParseExact below throws on any
                     ' other format.
-                    subDataItemSet(CInt(c_list_col.konday_start), CInt(pro_intRowCnt) _
+                    subDataItemSet(CInt(c_list_col.konday_start), pro_intRowCnt _
                                    , Integer.Parse(strday.Substring(6, 2)), CType(clsEnum.e_color.shiroBase, xlColor))
 
                     Dim yyyyMMdd As Date = DateTime.ParseExact(strday, "yyyyMMdd", Nothing)
                     ' 曜日の設定
-                    subDataItemSet(CInt(c_list_col.konday_start + 1), CInt(pro_intRowCnt) _
+                    subDataItemSet(CInt(c_list_col.konday_start + 1), pro_intRowCnt _
                                    , pro_clsDate.fncGetYoubiName(yyyyMMdd, clsEnum.e_week_fmt.str1), False, CType(clsEnum.e_color.shiroBase, xlColor), CType(clsEnum.e_color.shiroBase, xlColor))
 
                     '栄養素情報の合計値算出＆ペーパーへの設定
@@ -423,11 +423,11 @@ Public Class clsHPrintEiyoList_M
 
             '[栄養素桁数ループ(20)]
             For intCnt = 0 To pro_intEiyoMax - 1
-                subDataItemSet(c_list_col.eiyo_start + intCnt, CInt(pro_intRowCnt), prm_DayEiyo(intCnt))
+                subDataItemSet(c_list_col.eiyo_start + intCnt, pro_intRowCnt, prm_DayEiyo(intCnt))
             Next
 
             '日付の下に線を入れる
-            subSetLineBottom(c_list_col.konday_start, c_list.col_max, CInt(pro_intRowCnt))
+            subSetLineBottom(c_list_col.konday_start, c_list.col_max, pro_intRowCnt)
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)

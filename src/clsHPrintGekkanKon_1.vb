@@ -330,7 +330,7 @@ Public Class clsHPrintGekkanKon_1_1
                         ' The total is reset for each day. When pro_intEiyoMax is 0, the array is
                         ' not allocated, and every loop over it runs zero times.
                         If pro_intEiyoMax > 0 Then
-                            ReDim pri_dblEiyokaNetuTtl(CInt(pro_intEiyoMax) - 1)
+                            ReDim pri_dblEiyokaNetuTtl(pro_intEiyoMax - 1)
                         End If
 
                         ' For example, with a row start of 6, the third block in a half
@@ -436,7 +436,7 @@ Public Class clsHPrintGekkanKon_1_1
 
             ' The day total is built from values that have already passed through
             ' fncEiyoDecKetaFormat in fncGetEiyo, not from raw values.
-            For i = 0 To CInt(pro_intEiyoMax) - 1
+            For i = 0 To pro_intEiyoMax - 1
                 pri_dblEiyokaNetuTtl(i) += dblEiyokaNetu(i)
             Next
 
@@ -463,7 +463,7 @@ Public Class clsHPrintGekkanKon_1_1
 
             dblEiyo = pro_clsCom.fncGetKonEiyokaSisetu(prm_strEiyoInfo _
                                                 , pro_srtCdtn.srtShisetsu.intNo _
-                                                , CInt(prm_intTimeKbn) _
+                                                , prm_intTimeKbn _
                                                 , pro_srtCdtn.srtShokushu.intNo _
                                                 , pro_srtCdtn.srtEda.intNo _
                                                 , prm_strDate _
@@ -495,9 +495,9 @@ Public Class clsHPrintGekkanKon_1_1
             Dim dblAvr() As Double
             Dim dblEiyo() As Double
 
-            ReDim dblAvr(CInt(pro_intEiyoMax) - 1)
+            ReDim dblAvr(pro_intEiyoMax - 1)
 
-            For i = 0 To CInt(pro_intEiyoMax) - 1
+            For i = 0 To pro_intEiyoMax - 1
                 dblAvr(i) = Me.pri_dblEiyokaNetuTtl(i) / prm_intKonCnt
             Next
 
@@ -528,9 +528,9 @@ Public Class clsHPrintGekkanKon_1_1
             Dim dblSum() As Double
             Dim dblEiyo() As Double
 
-            ReDim dblSum(CInt(pro_intEiyoMax) - 1)
+            ReDim dblSum(pro_intEiyoMax - 1)
 
-            For i = 0 To CInt(pro_intEiyoMax) - 1
+            For i = 0 To pro_intEiyoMax - 1
                 dblSum(i) = pri_dblEiyokaNetuTtl(i)
             Next
 
