@@ -534,9 +534,9 @@ Public Class clsHPrintHacchuu_2
 
                 ' The supplier name, phone and fax go in rows 4, 5 and 6, on every sheet of the
                 ' set.
-                subDataItemSet(CInt(pro_h_col_gyousha), CInt(pro_row_start_header + 3), prm_strGyoushaNm)
-                subDataItemSet(CInt(pro_h_col_tel), CInt(pro_row_start_header + 4), prm_strGyoushaTel)
-                subDataItemSet(CInt(pro_h_col_fax), CInt(pro_row_start_header + 5), prm_strGyoushaFax)
+                subDataItemSet(pro_h_col_gyousha, pro_row_start_header + 3, prm_strGyoushaNm)
+                subDataItemSet(pro_h_col_tel, pro_row_start_header + 4, prm_strGyoushaTel)
+                subDataItemSet(pro_h_col_fax, pro_row_start_header + 5, prm_strGyoushaFax)
 
                 ' First facility index for this sheet: 0, 5, 10 and so on.
                 Dim intShisetsuCounter As Integer = CInt(c_list.col_item_max) * i
@@ -584,7 +584,7 @@ Public Class clsHPrintHacchuu_2
                 '納品日、時間は一枚で１度表示するだけ
                 If strNohinDayPre <> objKeyInfo.strNouhinDate Then
                     strNouhinDate = fncConvDateFormat(pro_DateFormat.NouhinDate, objKeyInfo.strNouhinDate)
-                    subDataItemSet(CInt(pro_d_col_nouhin_date), intNextRow, strNouhinDate)
+                    subDataItemSet(pro_d_col_nouhin_date, intNextRow, strNouhinDate)
                 End If
 
                 '時間が０でない
@@ -593,11 +593,11 @@ Public Class clsHPrintHacchuu_2
                     '納品日が以前と異なっていたら、納品時刻も必ず出力し
                     '納品日が以前と同じであれば、時刻が異なっていたら出力する
                     If strNohinDayPre <> objKeyInfo.strNouhinDate Then
-                        subDataItemSet(CInt(pro_d_col_nouhin_time), intNextRow, objKeyInfo.intNouhinTime)
+                        subDataItemSet(pro_d_col_nouhin_time, intNextRow, objKeyInfo.intNouhinTime)
 
                     Else
                         If intNohinTimePre <> objKeyInfo.intNouhinTime Then
-                            subDataItemSet(CInt(pro_d_col_nouhin_time), intNextRow, objKeyInfo.intNouhinTime)
+                            subDataItemSet(pro_d_col_nouhin_time, intNextRow, objKeyInfo.intNouhinTime)
                         End If
                     End If
                 End If
@@ -605,34 +605,34 @@ Public Class clsHPrintHacchuu_2
                 ' 30行毎に納品日を付ける
                 If (intNextRow - pro_row_start_item) Mod CInt(c_list.row_item_max) = 0 Then
                     strNouhinDate = fncConvDateFormat(pro_DateFormat.NouhinDate, objKeyInfo.strNouhinDate)
-                    subDataItemSet(CInt(pro_d_col_nouhin_date), intNextRow, strNouhinDate)
+                    subDataItemSet(pro_d_col_nouhin_date, intNextRow, strNouhinDate)
 
                     ' 30行毎に時間があれば時間を付ける
                     If objKeyInfo.intNouhinTime <> 0 Then
-                        subDataItemSet(CInt(pro_d_col_nouhin_time), intNextRow, objKeyInfo.intNouhinTime)
+                        subDataItemSet(pro_d_col_nouhin_time, intNextRow, objKeyInfo.intNouhinTime)
                     End If
                 End If
 
                 '食品名は左側のセルに出力するので常に出力
-                subDataItemSet(CInt(pro_d_col_shokuhin_nm), intNextRow, objPrintInfo.strShokuhinNM)    '食品名
+                subDataItemSet(pro_d_col_shokuhin_nm, intNextRow, objPrintInfo.strShokuhinNM)    '食品名
 
                 '前調理記号
-                subDataItemSet(CInt(pro_d_col_mae_thori), intNextRow, objPrintInfo.strMaeThori)
+                subDataItemSet(pro_d_col_mae_thori, intNextRow, objPrintInfo.strMaeThori)
 
                 '規格
-                subDataItemSet(CInt(pro_d_col_kikaku), intNextRow, objPrintInfo.strKikaku)
+                subDataItemSet(pro_d_col_kikaku, intNextRow, objPrintInfo.strKikaku)
 
                 '産地
-                subDataItemSet(CInt(pro_d_col_sanchi), intNextRow, objPrintInfo.strSanchi)
+                subDataItemSet(pro_d_col_sanchi, intNextRow, objPrintInfo.strSanchi)
 
                 '単位が１いじょうだったら内容量表示
                 If objKeyInfo.intHacchuTani > 1 Then
-                    subDataItemSet(CInt(pro_d_col_naiyou), intNextRow, objPrintInfo.dblNaiyouRyou)    '内容量(右寄せ)
+                    subDataItemSet(pro_d_col_naiyou, intNextRow, objPrintInfo.dblNaiyouRyou)    '内容量(右寄せ)
                 End If
 
                 '数量表示
-                subDataItemSet(CInt(pro_d_col_suuryou), intNextRow, objPrintInfo.dblSuuryou)    '数量(右寄せ)
-                subDataItemSet(CInt(pro_d_col_suuryou_tani), intNextRow, objPrintInfo.strSuuryouTani) '数量単位
+                subDataItemSet(pro_d_col_suuryou, intNextRow, objPrintInfo.dblSuuryou)    '数量(右寄せ)
+                subDataItemSet(pro_d_col_suuryou_tani, intNextRow, objPrintInfo.strSuuryouTani) '数量単位
 
                 '施設別の数量を表示することになるので
                 intSisetsuCounter = 0
@@ -661,11 +661,11 @@ Public Class clsHPrintHacchuu_2
                 Next
 
                 '使用日（一番左側の基本情報のみ）
-                subDataItemSet(CInt(pro_d_col_shiyou_date), intNextRow, fncConvDateFormat(pro_DateFormat.ShiyouDate, objPrintInfo.strKondateDate))
-                subDataItemSet(CInt(pro_d_col_shiyou_time), intNextRow, fncGetTimeKbnNm(CInt(objPrintInfo.intTimeKubun.ToString)))
+                subDataItemSet(pro_d_col_shiyou_date, intNextRow, fncConvDateFormat(pro_DateFormat.ShiyouDate, objPrintInfo.strKondateDate))
+                subDataItemSet(pro_d_col_shiyou_time, intNextRow, fncGetTimeKbnNm(CInt(objPrintInfo.intTimeKubun.ToString)))
 
                 '備考
-                subDataItemSet(CInt(pro_d_col_remarks), intNextRow, objPrintInfo.strRemarks)
+                subDataItemSet(pro_d_col_remarks, intNextRow, objPrintInfo.strRemarks)
 
                 ' Carried to the next line so that unchanged dates and times are not repeated.
                 strNohinDayPre = objKeyInfo.strNouhinDate
