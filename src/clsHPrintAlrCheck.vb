@@ -571,9 +571,9 @@ Public Class clsHPrintAlrCheck
                 ' With a restricted selection only slots 1, 3 and 5 are read, whatever slot codes
                 ' were passed in; the list is built from elements 1 to 3.
                 Dim ary(3) As Integer
-                ary(1) = CType(1, Integer)
-                ary(2) = CType(3, Integer)
-                ary(3) = CType(5, Integer)
+                ary(1) = 1
+                ary(2) = 3
+                ary(3) = 5
                 strWhere += String.Format(" AND WK.時間区分 IN({0},{1},{2}) ", ary(1).ToString, ary(2).ToString, ary(3).ToString)
             End If
 

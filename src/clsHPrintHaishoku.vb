@@ -913,14 +913,14 @@ Public Class clsHPrintHaishoku
                     Case 3      '食種(配食系)
                         If dt.Rows.Count > 0 Then
                             ItemCnt = dt.Rows.Count - 1
-                            ReDim pri_intSyokusyuKbn(CInt(intCnt))
+                            ReDim pri_intSyokusyuKbn(intCnt)
                         End If
 
                     Case 4       '食種(配食計)
                         If dt.Rows.Count > 0 Then
 
                             ItemCnt = dt.Rows.Count - 1
-                            ReDim pri_intSyokusyuKbnTotal(CInt(intCnt))
+                            ReDim pri_intSyokusyuKbnTotal(intCnt)
                         End If
                         ReDim pri_intMongon(pri_strMongon.Length)
                         ReDim pri_intMongonSum(pri_strMongon.Length)
@@ -929,14 +929,14 @@ Public Class clsHPrintHaishoku
                         ReDim pri_intMongon(pri_strMongon.Length)
 
                     Case 6                                                           '配食(集計用配列のサイズ指定)
-                        ReDim pri_intSyokusyuKbnSum(CInt(intCnt))
+                        ReDim pri_intSyokusyuKbnSum(intCnt)
                         ReDim pri_intKoteiSum(pri_strMongon.Length)
 
                     Case Else
                         If dt.Rows.Count > 0 Then
-                            ReDim pri_intSyokusyuKbn(CInt(intCnt))
-                            ReDim pri_intSyokusyuKbnTotal(CInt(intCnt))
-                            ReDim pri_intSyokusyuKbnSum(CInt(intCnt))
+                            ReDim pri_intSyokusyuKbn(intCnt)
+                            ReDim pri_intSyokusyuKbnTotal(intCnt)
+                            ReDim pri_intSyokusyuKbnSum(intCnt)
                             ReDim pri_intKoteiSum(pri_strMongon.Length)
                         End If
                 End Select
