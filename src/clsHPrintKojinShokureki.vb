@@ -837,7 +837,7 @@ Public Class clsHPrintKojinShokureki
                     ' this value and the period start use the same fixed-width year-month-day
                     ' digits. An entry dated before the period start is labelled as prior
                     ' information.
-                    If prmMeisai.strHenkouDate.ToString() < pro_srtCdtn.srtDate.strS Then
+                    If prmMeisai.strHenkouDate < pro_srtCdtn.srtDate.strS Then
                         strWk = "<事前情報>"
                     Else
                         strWk = ""
@@ -896,7 +896,7 @@ Public Class clsHPrintKojinShokureki
 
                     ' Meal text is wrapped at 16 per line. Each line goes one row lower, and a
                     ' record block is three rows tall.
-                    Dim strSplit() As String = pro_clsCom.fncGetNewLineText(strWk.ToString, 16)
+                    Dim strSplit() As String = pro_clsCom.fncGetNewLineText(strWk, 16)
 
                     For intCnt As Integer = 0 To strSplit.Length - 1
                         strWk = strSplit(intCnt)
