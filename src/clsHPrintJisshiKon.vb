@@ -906,8 +906,6 @@ Public Class clsHPrintJisshiKon
     ''' <returns>Sql文特定の: where, sort文</returns>
     ''' <remarks></remarks>
     Protected Overridable Function fncOvrGetSqlWhere() As String
-        Dim dtRet As String = ""
-
-        Return dtRet
+        Return ""
     End Function
 End Class
