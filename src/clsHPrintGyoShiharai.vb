@@ -820,10 +820,10 @@ Public Class clsHPrintGyoShiharai
             If pri_TaxRateMatchFlg Then
                 ' Column 8 is the goukei column, so the block's totals line up under the row
                 ' amounts.
-                subDataItemSet(8, prm_intMeisaiCnt, Convert.ToDouble(decShoukei1 + decShoukei2))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt, Convert.ToDouble(decShoukei1 + decShoukei2))
             Else
-                subDataItemSet(8, prm_intMeisaiCnt, Convert.ToDouble(decShoukei1))
-                subDataItemSet(8, prm_intMeisaiCnt + 2, Convert.ToDouble(decShoukei2))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt, Convert.ToDouble(decShoukei1))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + 2, Convert.ToDouble(decShoukei2))
             End If
 
             '不担税額
@@ -834,14 +834,14 @@ Public Class clsHPrintGyoShiharai
                 ' rounding.
                 decSetteiritsu = (decSotoZei1 + decSotoZei2) * (pro_sys_inf.tax_rate(1) / 100)
                 decHutanZei1 = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.kirisute, decSetteiritsu)
-                subDataItemSet(8, prm_intMeisaiCnt + 1, Convert.ToDouble(decHutanZei1))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + 1, Convert.ToDouble(decHutanZei1))
             Else
                 decSetteiritsu = decSotoZei1 * (pro_sys_inf.tax_rate(1) / 100)
                 decHutanZei1 = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.kirisute, decSetteiritsu)
-                subDataItemSet(8, prm_intMeisaiCnt + 1, Convert.ToDouble(decHutanZei1))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + 1, Convert.ToDouble(decHutanZei1))
                 decSetteiritsu = decSotoZei2 * (pro_sys_inf.tax_rate(2) / 100)
                 decHutanZei2 = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.kirisute, decSetteiritsu)
-                subDataItemSet(8, prm_intMeisaiCnt + 3, Convert.ToDouble(decHutanZei2))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + 3, Convert.ToDouble(decHutanZei2))
             End If
 
             ' The payment subtotal is all amounts of both rates plus the tax. A rate's tax is zero
@@ -851,7 +851,7 @@ Public Class clsHPrintGyoShiharai
             decSumShoukei2 = decSumShoukei
 
             '合計金額
-            subDataItemSet(8, prm_intMeisaiCnt + IIf(pri_TaxRateMatchFlg, 2, 4), Convert.ToDouble(decSumShoukei2))
+            subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + IIf(pri_TaxRateMatchFlg, 2, 4), Convert.ToDouble(decSumShoukei2))
 
             ' Totals receive the day taxes after rounding, so the supplier's tax total is the sum
             ' of per-day taxes, not tax worked on the period's sum.
@@ -1058,10 +1058,10 @@ Public Class clsHPrintGyoShiharai
 
             '支払小計1行目の各列に表示
             If pri_TaxRateMatchFlg Then
-                subDataItemSet(8, prm_intMeisaiCnt, Convert.ToDouble(decSotoZei1 + decSotoZei2))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt, Convert.ToDouble(decSotoZei1 + decSotoZei2))
             Else
-                subDataItemSet(8, prm_intMeisaiCnt, Convert.ToDouble(decSotoZei1))
-                subDataItemSet(8, prm_intMeisaiCnt + 2, Convert.ToDouble(decSotoZei2))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt, Convert.ToDouble(decSotoZei1))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + 2, Convert.ToDouble(decSotoZei2))
             End If
 
             '支払小計2行目の各列に表示
@@ -1069,18 +1069,18 @@ Public Class clsHPrintGyoShiharai
                 ' With matching rates, both tax sums are shown as one figure on the single tax
                 ' row.
                 decHutanZei1 = prm_Total.decTaxTot(1) + prm_Total.decTaxTot(2)
-                subDataItemSet(8, prm_intMeisaiCnt + 1, Convert.ToDouble(decHutanZei1))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + 1, Convert.ToDouble(decHutanZei1))
             Else
                 decHutanZei1 = prm_Total.decTaxTot(1)
-                subDataItemSet(8, prm_intMeisaiCnt + 1, Convert.ToDouble(decHutanZei1))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + 1, Convert.ToDouble(decHutanZei1))
                 decHutanZei2 = prm_Total.decTaxTot(2)
-                subDataItemSet(8, prm_intMeisaiCnt + 3, Convert.ToDouble(decHutanZei2))
+                subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + 3, Convert.ToDouble(decHutanZei2))
             End If
 
             decSumShoukei = decSotoZei1 + decSotoZei2 + decHutanZei1 + decHutanZei2
 
             '支払小計3行目の各列に表示
-            subDataItemSet(8, prm_intMeisaiCnt + IIf(pri_TaxRateMatchFlg, 2, 4), Convert.ToDouble(decSumShoukei))
+            subDataItemSet(CInt(c_list_col.goukei), prm_intMeisaiCnt + IIf(pri_TaxRateMatchFlg, 2, 4), Convert.ToDouble(decSumShoukei))
 
             ' Together with the last subtotal block, this must match the closing increment in
             ' fncMeisaiCount.

@@ -652,7 +652,7 @@ Public Class clsHPrintJisshiKon
                     ' The menu date is written at column 1, row 3 of every page group when one is
                     ' given.
                     If prm_strDateH <> "" Then
-                        Call subDataItemSet(1, 3, pro_clsDate.fncGetYmdJp(prm_strDateH, True, True))
+                        Call subDataItemSet(c_header_col.date_YMD, 3, pro_clsDate.fncGetYmdJp(prm_strDateH, True, True))
                     End If
 
                     intPrintCnt = 0
