@@ -455,7 +455,7 @@ Public Class clsHPrintEiyoList_M
             Dim dblKijunchi() As Double
             Dim dblKicitsu As Double
             ' Only entries 1 to 3 are filled and printed.
-            Dim strHiruYoru(3) As Double
+            Dim dblHiruYoru(3) As Double
 
             Dim strDate As String
             strDate = pri_srtCdtn.strDate
@@ -514,14 +514,14 @@ Public Class clsHPrintEiyoList_M
                 'SMP
                 dblKicitsu = Me.pri_clsPrintFuncEiyoHiritu.fncGetRatioSMP(intSmp)
                 If dblKicitsu = 0 Then
-                    strHiruYoru(intSmp) = 0
+                    dblHiruYoru(intSmp) = 0
                 Else
-                    strHiruYoru(intSmp) = dblKicitsu
+                    dblHiruYoru(intSmp) = dblKicitsu
                 End If
             Next
             ' Each SMP share prints with one decimal, e.g. 7.26 shows as "7.3" and 0 as "0.0". The
             ' three shares are joined as "a : b : c".
-            subDataItemSet(c_footer_col.smp, intRowBase, strHiruYoru(1).ToString("#0.0") & " : " & strHiruYoru(2).ToString("#0.0") & " : " & strHiruYoru(3).ToString("#0.0"), False, CType(clsEnum.e_color.shiroBase, xlColor), CType(clsEnum.e_color.shiroBase, xlColor))
+            subDataItemSet(c_footer_col.smp, intRowBase, dblHiruYoru(1).ToString("#0.0") & " : " & dblHiruYoru(2).ToString("#0.0") & " : " & dblHiruYoru(3).ToString("#0.0"), False, CType(clsEnum.e_color.shiroBase, xlColor), CType(clsEnum.e_color.shiroBase, xlColor))
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)
