@@ -981,23 +981,23 @@ Public Class clsHPrintKojinShokureki
 
             ' Full pages of 12 records, and the records left over. Example: 30 records give 2 full
             ' pages and 6 left over; 24 records give 2 and 0; 8 records give 0 and 8.
-            Dim decPageAmari As Integer = prm_MeisaiCnt \ c_list.row_item_cnt_max
-            Dim decRecordAmari As Integer = prm_MeisaiCnt Mod c_list.row_item_cnt_max
+            Dim intPageAmari As Integer = prm_MeisaiCnt \ c_list.row_item_cnt_max
+            Dim intRecordAmari As Integer = prm_MeisaiCnt Mod c_list.row_item_cnt_max
 
-            Dim decWk As Integer = 0
+            Dim intWk As Integer = 0
 
-            If decPageAmari >= 1 Then
+            If intPageAmari >= 1 Then
 
                 '印刷対象の間が12で割り切れる場合
-                If decRecordAmari = 0 Then
+                If intRecordAmari = 0 Then
 
                     ' Exactly 12 records give a count of 0 here.
-                    If decPageAmari = 1 Then
-                        decWk = 0
+                    If intPageAmari = 1 Then
+                        intWk = 0
                     Else
                         ' For an exact multiple of 12 over more than one page, the count is 12 +
                         ' (pages - 1) * 12 - 1. For example, 24 records give 23.
-                        decWk = c_list.row_item_cnt_max + ((decPageAmari - 1) * c_list.row_item_cnt_max - 1)
+                        intWk = c_list.row_item_cnt_max + ((intPageAmari - 1) * c_list.row_item_cnt_max - 1)
                     End If
 
 
@@ -1005,13 +1005,13 @@ Public Class clsHPrintKojinShokureki
 
                     ' When the count does not divide by 12, the record count itself is used, e.g.
                     ' 30.
-                    decWk = prm_MeisaiCnt
+                    intWk = prm_MeisaiCnt
 
                 End If
 
                 ' The last argument is three rows per counted record, so 30 records give 90. This
                 ' runs only once there are at least 12 records.
-                subNewPageLine(c_list.row_start_item - 1, c_list.col_max, c_list.row_item_row_max, decWk * 3)
+                subNewPageLine(c_list.row_start_item - 1, c_list.col_max, c_list.row_item_row_max, intWk * 3)
 
             Else
 
@@ -1033,13 +1033,13 @@ Public Class clsHPrintKojinShokureki
 
                 'プレビュー印刷の場合
 
-                Select Case decPageAmari
+                Select Case intPageAmari
 
                     Case 0
                         '１ページに32行ない場合
 
                     Case 1
-                        If decRecordAmari = 0 Then
+                        If intRecordAmari = 0 Then
                             '１ページの場合、分岐元に同じ
                         Else
                             ' One full page plus a remainder, e.g. 20 records, adds 12 rows.
@@ -1049,12 +1049,12 @@ Public Class clsHPrintKojinShokureki
                     Case Is > 1
                         ' Example: 24 records add (2 - 1) * 12 = 12 rows. 30 records add 2 * 12 =
                         ' 24 rows, so their final write lands on row 13 + 90 + 24 = 127.
-                        If decRecordAmari = 0 Then
+                        If intRecordAmari = 0 Then
                             '２ページ以上、前の条件に合致する場合
-                            intRowDisp = (decPageAmari - 1) * 12  '複数ページ印字
+                            intRowDisp = (intPageAmari - 1) * 12  '複数ページ印字
                         Else
                             '２ページ以上、間が12の倍数出ない場合
-                            intRowDisp = decPageAmari * 12  '複数ページ印字
+                            intRowDisp = intPageAmari * 12  '複数ページ印字
                         End If
 
                 End Select
