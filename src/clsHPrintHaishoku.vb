@@ -149,19 +149,19 @@ Public Class clsHPrintHaishoku
         Try
 
             '
-            Dim dblDayCnt As Integer                '対象月の日数(28 or 29 or 30 or 31)
+            Dim intDayCnt As Integer                '対象月の日数(28 or 29 or 30 or 31)
             Dim intDayCnt_Now As Integer            '日カウント
             Dim dt As DataTable
 
             '
-            dblDayCnt = pro_clsDate.fncGetDateDiff(pro_srtCdtn.srtDate.strS, pro_srtCdtn.srtDate.strE, e_date_term.day)
+            intDayCnt = pro_clsDate.fncGetDateDiff(pro_srtCdtn.srtDate.strS, pro_srtCdtn.srtDate.strE, e_date_term.day)
 
             dt = New DataTable
             dt.Columns.Add("ID", GetType(System.Int32))
 
 
             '
-            For intDayCnt_Now = 0 To dblDayCnt
+            For intDayCnt_Now = 0 To intDayCnt
                 dt.Rows.Add(intDayCnt_Now)
             Next
 
@@ -327,7 +327,7 @@ Public Class clsHPrintHaishoku
             Dim bef_row_add As Integer = 0
             Dim end_date_tim As Integer = 0
 
-            Dim intAddDays As String
+            Dim strAddDays As String
             Dim sqlWhere As String
             Dim dtKonHen As DataTable
 
@@ -343,7 +343,7 @@ Public Class clsHPrintHaishoku
             For rowcnt As Integer = 0 To prm_dt.Rows.Count - 1
               ' This row's date as yyyyMMdd. Only the row index of prm_dt is used, never its
               ' contents.
-              intAddDays = fncGetAddDays(pro_srtCdtn.srtDate.strS, rowcnt)
+              strAddDays = fncGetAddDays(pro_srtCdtn.srtDate.strS, rowcnt)
                 For intTimeKbnCnt = 0 To pro_srtCdtn.intTimeKbn.Length - 1
                     '献立変更がある日だけ処理する
                     '請求の時は献立変更の管理を行わないため必ずtrue
@@ -355,7 +355,7 @@ Public Class clsHPrintHaishoku
                     ' 7.
                     If Not pri_ShisetuKyusyoku(pro_srtCdtn.intTimeKbn(intTimeKbnCnt)) Then
                         sqlWhere = "施設番号={0} AND 時間区分={1} AND 献立枝番={2} AND 献立日='{3}'"
-                        sqlWhere = String.Format(sqlWhere, pro_srtCdtn.srtShisetsu.intNo, pro_srtCdtn.intTimeKbn(intTimeKbnCnt), pro_srtCdtn.srtEda.intNo, intAddDays)
+                        sqlWhere = String.Format(sqlWhere, pro_srtCdtn.srtShisetsu.intNo, pro_srtCdtn.intTimeKbn(intTimeKbnCnt), pro_srtCdtn.srtEda.intNo, strAddDays)
                         dtKonHen = pro_clsDb.fncGetTblData(e_data_kind.k_kon1, "", sqlWhere, "", "", "")
                         If dtKonHen.Rows.Count = 0 Then
                             bln_Read2 = False
@@ -363,7 +363,7 @@ Public Class clsHPrintHaishoku
                     End If
                     If bln_Read2 = True Then
                         Dim dtKojin As DataTable
-                        dtKojin = pro_clsDb.fncGetQueryData(subSetSqlString(intAddDays, intTimeKbnCnt), "")
+                        dtKojin = pro_clsDb.fncGetQueryData(subSetSqlString(strAddDays, intTimeKbnCnt), "")
                         Using dtKojin
                             If 0 < dtKojin.Rows.Count Then
                                 pro_blnDataExistsFlg = True
@@ -397,7 +397,7 @@ Public Class clsHPrintHaishoku
                                 Call subGetSyokusyuKbn(4)          '//4行目項目
                                 ' Column-2 totals are taken from the whole result set before the
                                 ' room columns are filled.
-                                Call subSetSyokusyuSum(dtKojin, intTimeKbnCnt, intAddDays) '対象カラムの食種区分集計
+                                Call subSetSyokusyuSum(dtKojin, intTimeKbnCnt, strAddDays) '対象カラムの食種区分集計
 
                                 For intRowCnt As Integer = 0 To dtKojin.Rows.Count - 1
                                     Dim row As DataRow = dtKojin.Rows(intRowCnt)
@@ -407,7 +407,7 @@ Public Class clsHPrintHaishoku
                                     Youbi = row("給食時間")
                                     intShyokuCat = row("時間区分")
                                     KyusyokuWeek = row("給食曜日")
-                                    week = day_tbl.getWeekday(pro_clsDate.fncSetYmdSlash(intAddDays, True))
+                                    week = day_tbl.getWeekday(pro_clsDate.fncSetYmdSlash(strAddDays, True))
                                     '
                                     Syori_Kbn = row("個人処理区分")
                                     '配食表の場合は献立のある日のみ配食表に表示します。
@@ -428,7 +428,7 @@ Public Class clsHPrintHaishoku
                                         ' intBefTan = -1, so the ward and room headers are written
                                         ' again for the current row.
                                         If pri_col_offset + 1 > c_list.col_max Then   '１枚目のｼｰﾄが最大列数を原いたら新規にシートを作る 
-                                            Call subDataItemSet(c_header_col.shisetsu, 3, String.Format("{0}{1}", pro_clsDate.fncGetYmdJp(intAddDays, False, True), pro_clsDate.fncGetYoubiName(intAddDays, e_week_fmt.kakko)), False)
+                                            Call subDataItemSet(c_header_col.shisetsu, 3, String.Format("{0}{1}", pro_clsDate.fncGetYmdJp(strAddDays, False, True), pro_clsDate.fncGetYoubiName(strAddDays, e_week_fmt.kakko)), False)
                                             Call subDataItemSet(c_header_col.timekbn, 3, subGetTimeKbn(intBefTimeKbn), False)
                                             If pri_col_offset > bef_row_add Then
                                                 Call subMergeCells(c_list.col_start_name + bef_row_add, c_list.row_start_header_m, 3 + pri_col_offset - 1, c_list.row_start_header_m)
@@ -506,7 +506,7 @@ Public Class clsHPrintHaishoku
                         ' so the last ward name merge covers its last column. It then writes the
                         ' totals and sets a page break if the rows spill past one page.
                         If bln_Read2 = True Then
-                            Call subDataItemSet(c_header_col.shisetsu, 3, String.Format("{0}{1}", pro_clsDate.fncGetYmdJp(intAddDays, False, True), pro_clsDate.fncGetYoubiName(intAddDays, e_week_fmt.kakko)), False)
+                            Call subDataItemSet(c_header_col.shisetsu, 3, String.Format("{0}{1}", pro_clsDate.fncGetYmdJp(strAddDays, False, True), pro_clsDate.fncGetYoubiName(strAddDays, e_week_fmt.kakko)), False)
                             Call subDataItemSet(c_header_col.timekbn, 3, subGetTimeKbn(intBefTimeKbn), False)
 
                             If pri_col_offset > bef_row_add Then
@@ -527,7 +527,7 @@ Public Class clsHPrintHaishoku
                 Next
                 ' bln_Read2 here holds the result of the day's last time slot only.
                 If bln_Read2 = True Then 'データ対象がない場合に合計を表記しない。
-                    Call subDataItemSet(c_header_col.shisetsu, 3, String.Format("{0}{1}", pro_clsDate.fncGetYmdJp(intAddDays, False, True), pro_clsDate.fncGetYoubiName(intAddDays, e_week_fmt.kakko)), False)
+                    Call subDataItemSet(c_header_col.shisetsu, 3, String.Format("{0}{1}", pro_clsDate.fncGetYmdJp(strAddDays, False, True), pro_clsDate.fncGetYoubiName(strAddDays, e_week_fmt.kakko)), False)
                     Call subDataItemSet(c_header_col.timekbn, 3, subGetTimeKbn(intBefTimeKbn), False)
 
                     If pri_col_offset > bef_row_add + 1 Then
