@@ -547,7 +547,7 @@ Public Class clsHPrintChouriShiji_2
                 ' The template gives each band 3 item rows (c_list.row_max). One copied row is
                 ' inserted for every row beyond that, so a maximum of 7 inserts 4 rows.
                 If SecondRowMeisaiMax > 3 Then
-                    For dblSpc As Long = 4 To SecondRowMeisaiMax
+                    For lngSpc As Long = 4 To SecondRowMeisaiMax
                         ' The lower band is grown before the upper one. Its insert point,
                         ' fncGetRowStart plus 11 (c_list.section_span), is measured on the
                         ' unshifted layout. Inserting into the upper band first would push the
@@ -558,7 +558,7 @@ Public Class clsHPrintChouriShiji_2
             End If
 
             If FirstRowMeisaiMax > 3 Then
-                For dblSpc As Long = 4 To FirstRowMeisaiMax
+                For lngSpc As Long = 4 To FirstRowMeisaiMax
                     subRowInsertCopied(fncGetRowStart + 1, fncGetRowStart + 2)
                 Next
             End If

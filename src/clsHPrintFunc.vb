@@ -784,9 +784,9 @@ Public Class clsHPrintFunc
             ' No condition is passed, so every 時間区分 row is loaded.
             Using w_dt = pri_clsDb.fncGetTblData(clsEnum.e_data_kind.m_timekbn, "", "", "", "", "", clsEnum.e_db_kind.main)
                 For W_count As Integer = 0 To w_dt.Rows.Count - 1
-                    Dim W_strKey As Integer = Integer.Parse(CStr(w_dt.Rows(W_count).Item("時間区分")))
+                    Dim W_intKey As Integer = Integer.Parse(CStr(w_dt.Rows(W_count).Item("時間区分")))
                     Dim W_strValue As String = w_dt.Rows(W_count).Item(prm_strItemNm).ToString
-                    W_ht.Add(W_strKey, W_strValue)
+                    W_ht.Add(W_intKey, W_strValue)
 
                 Next W_count
             End Using

@@ -316,8 +316,8 @@ Public Class clsHPrintKondate
 
         Dim blnLineFlg As Boolean
 
-        Dim dblMeisaiCntUp As Long
-        Dim dblMeisaiCntDown As Long
+        Dim lngMeisaiCntUp As Long
+        Dim lngMeisaiCntDown As Long
 
         Dim lngRowCnt() As Long
 
@@ -329,8 +329,8 @@ Public Class clsHPrintKondate
 
             '時間区分ごとの行数カウント
             ReDim lngRowCnt(7)
-            dblMeisaiCntUp = 0
-            dblMeisaiCntDown = 0
+            lngMeisaiCntUp = 0
+            lngMeisaiCntDown = 0
 
             ' Rows must arrive ordered by date, then time kbn, then dish number. Grouping only
             ' compares each row with the one before it, so a key that shows up again later
@@ -353,7 +353,7 @@ Public Class clsHPrintKondate
                         '１日の献立を出力するための改ページ処理
                         If strPreDate <> "" Then
                             '定時以外の最大行数を算出（その他欄の有無）
-                            Call subPageFormat(lngRowCnt, dblMeisaiCntUp, dblMeisaiCntDown)
+                            Call subPageFormat(lngRowCnt, lngMeisaiCntUp, lngMeisaiCntDown)
 
                             blnLineFlg = False
                             ' When time 6 and time 7 both have rows, time 7 is printed
@@ -365,14 +365,14 @@ Public Class clsHPrintKondate
                             ' this order, because the output reads the finished day's list and
                             ' counts. The first row skips this step, since strPreDate is still
                             ' empty.
-                            Call subOutputData(strPreDate, dblMeisaiCntUp, blnLineFlg, dblMeisaiCntDown)
+                            Call subOutputData(strPreDate, lngMeisaiCntUp, blnLineFlg, lngMeisaiCntDown)
 
                             Call subNewPage("Sheet1")
                         End If
 
                         intPreTimeKbn = -1
                         intPreRyoNo = -1
-                        dblMeisaiCntUp = 0
+                        lngMeisaiCntUp = 0
                         ReDim lngRowCnt(7)
 
                         pri_ListPrintInfo.Clear()
@@ -463,13 +463,13 @@ Public Class clsHPrintKondate
 
             '１日の献立を出力するための改ページ処理
             '定時以外の最大行数を算出（その他欄の有無）
-            Call subPageFormat(lngRowCnt, dblMeisaiCntUp, dblMeisaiCntDown)
+            Call subPageFormat(lngRowCnt, lngMeisaiCntUp, lngMeisaiCntDown)
 
             blnLineFlg = False
             If lngRowCnt(6) > 0 And lngRowCnt(7) > 0 Then blnLineFlg = True
 
             ' This also runs when the table has no rows, and then it passes an empty date.
-            Call subOutputData(strPreDate, dblMeisaiCntUp, blnLineFlg, dblMeisaiCntDown)
+            Call subOutputData(strPreDate, lngMeisaiCntUp, blnLineFlg, lngMeisaiCntDown)
 
         Catch ex As clsShard.ThrowException
             Call ex.subAddKeiro(Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString(), Reflection.MethodBase.GetCurrentMethod.Name)

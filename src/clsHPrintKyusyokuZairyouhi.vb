@@ -412,7 +412,7 @@ Public Class clsHPrintKyusyokuZairyouhi
             Dim decTotal As Decimal     '集計用
             Dim decZei As Decimal       '集計用
 
-            Dim dblRowCntFtr As Integer = 0   '出力行
+            Dim intRowCntFtr As Integer = 0   '出力行
             Dim strMeisaiDt As String = ""    '明細の献立日
             Dim cnt As Integer = 0      '行カウント用
             Dim inskei_kei As Integer = 0 '入所者計カウント用
@@ -440,7 +440,7 @@ Public Class clsHPrintKyusyokuZairyouhi
             Call Me.subPageFormat(Dt_Cal.Rows.Count + 3 + IIf(pro_clsCom.fncTaxRateMatchChk(pro_sys_inf) = False, 1, 0))
 
             'データ行のみ開始行から設定
-            dblRowCntFtr = Me.fncGetRowStart
+            intRowCntFtr = Me.fncGetRowStart
 
             '初期化
             Dim drDtIns As DataRow = Me.fncTryGetDataRow(Dt_Cal, intShokuin)
@@ -474,9 +474,9 @@ Public Class clsHPrintKyusyokuZairyouhi
 
                         'データ出力
                         strKeyDt = strKondate_1
-                        Call subOutputDataZero(strKeyDt, dblRowCntFtr)
+                        Call subOutputDataZero(strKeyDt, intRowCntFtr)
 
-                        dblRowCntFtr += 1
+                        intRowCntFtr += 1
 
                         '明細を次の行に移動
                         intNyusyo += 1
@@ -585,9 +585,9 @@ Public Class clsHPrintKyusyokuZairyouhi
                         'データ出力
                         strKeyDt = strMeisaiDt
                         ' Reads the day arrays, so it must run before they are reset below.
-                        Call subOutputData(strKeyDt, dblRowCntFtr)
+                        Call subOutputData(strKeyDt, intRowCntFtr)
 
-                        dblRowCntFtr += 1
+                        intRowCntFtr += 1
 
                         ' Cleared after every printed day so one day's figures never carry into
                         ' the next.
@@ -608,9 +608,9 @@ Public Class clsHPrintKyusyokuZairyouhi
 
                         'データ出力
                         strKeyDt = strKondate_1
-                        Call subOutputDataZero(strKeyDt, dblRowCntFtr)
+                        Call subOutputDataZero(strKeyDt, intRowCntFtr)
 
-                        dblRowCntFtr += 1
+                        intRowCntFtr += 1
 
                         '行を次の行に移動
                         intShokuin += 1
@@ -641,14 +641,14 @@ Public Class clsHPrintKyusyokuZairyouhi
             '５）日合計
             ' データセット済のデータ行数から集計箇所の行数を加算
             ' (タイトル４行＝「合計」＋「消費税」×２＋「総計」)
-            Call subOutputDataTotal(dblRowCntFtr)
+            Call subOutputDataTotal(intRowCntFtr)
             ' プログレスバーカウントを行う。
             If Not Me.fncPrgrsBarCountUp() Then
                 Return
             End If
 
             '出力後の行数
-            Dim intRow As Integer = dblRowCntFtr - (fncGetRowStart() - 1) + 2
+            Dim intRow As Integer = intRowCntFtr - (fncGetRowStart() - 1) + 2
 
             ' intRow counts the day rows and the 合計 row, plus 2. Example: detail starting at row 7
             ' with 30 days leaves the counter at 37, giving 37 − 6 + 2 = 33.
