@@ -171,9 +171,9 @@ Public Class clsHPrintHacchuu
                     wk_CndStr(0) = "DETAIL"
             End Select
 
-            Dim dt_dummy As DataTable = pro_clsCom.fncGetHattyuGrpSisetuInfo(pri_srtCdtn.intHacchuuNo)
+            Dim dtHattyuGrpSisetu As DataTable = pro_clsCom.fncGetHattyuGrpSisetuInfo(pri_srtCdtn.intHacchuuNo)
             ' Zero or one facility in the group counts as SINGLE.
-            If dt_dummy.Rows.Count > 1 Then
+            If dtHattyuGrpSisetu.Rows.Count > 1 Then
                 wk_CndStr(1) = "MULTI" 'マルチページ（複数施設であり、施設名 出力可能）
             Else
                 wk_CndStr(1) = "SINGLE" 'シングルページ（単一施設であり、施設名 出力不可能）
