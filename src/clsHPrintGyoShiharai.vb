@@ -282,7 +282,7 @@ Public Class clsHPrintGyoShiharai
                 Case pro_DateFormat.NouhinDate
                     ' NouhinDate uses only prm_Date1 and gives month/day followed by the weekday
                     ' from fncGetYoubiName.
-                    strDate = CStr(String.Format("{0}/{1}{2}", Integer.Parse(prm_Date1.Substring(4, 2)), Integer.Parse(prm_Date1.Substring(6)), pro_clsDate.fncGetYoubiName(prm_Date1, clsEnum.e_week_fmt.kakko)))
+                    strDate = String.Format("{0}/{1}{2}", Integer.Parse(prm_Date1.Substring(4, 2)), Integer.Parse(prm_Date1.Substring(6)), pro_clsDate.fncGetYoubiName(prm_Date1, clsEnum.e_week_fmt.kakko))
                 Case pro_DateFormat.kikan
                     strDate = String.Format("{0}年 {1}月 {2}日 ～　{3}年 {4}月 {5}日", prm_Date1.Substring(0, 4), Integer.Parse(prm_Date1.Substring(4, 2)), Integer.Parse(prm_Date1.Substring(6, 2)), prm_Date2.Substring(0, 4), Integer.Parse(prm_Date2.Substring(4, 2)), Integer.Parse(prm_Date2.Substring(6, 2)))
             End Select
