@@ -597,7 +597,7 @@ Partial Public Class clsHPrintNenreibetuSessyuAvg_1
                         totalRowCnt = totalRowCnt + 1
 
                         '合計人数を加算
-                        tmpTotal.intTotalNinnzu = tmpTotal.intTotalNinnzu + CInt(tmpSum.intSumNinnzu(bfShintaiLv))
+                        tmpTotal.intTotalNinnzu = tmpTotal.intTotalNinnzu + tmpSum.intSumNinnzu(bfShintaiLv)
 
                         'TOTAL月データ
                         intCntEI = 0
@@ -929,7 +929,7 @@ Partial Public Class clsHPrintNenreibetuSessyuAvg_1
                 totalRowCnt = totalRowCnt + 1
 
                 '合計人数を加算
-                tmpTotal.intTotalNinnzu = tmpTotal.intTotalNinnzu + CInt(tmpSum.intSumNinnzu(m))
+                tmpTotal.intTotalNinnzu = tmpTotal.intTotalNinnzu + tmpSum.intSumNinnzu(m)
 
                 'TOTAL月データ
                 intCntEI = 0
