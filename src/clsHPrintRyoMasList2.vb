@@ -631,8 +631,8 @@ Public Class clsHPrintRyoMasList2
                     ' branch after a hyphen unless the branch is "_". Group 1, code 23 gives
                     ' 01-023 with branch "_" and 01-023-2 with branch "2".
                     strEdaban = CStr(IIf(srtPrintInfo.srtShoku.strEda = "_", "", "-" & srtPrintInfo.srtShoku.strEda))
-                    Dim strShokuhinMoji As String = CStr(String.Format(String.Format("{0 :D2}", srtPrintInfo.srtShoku.intGun) & "-" & _
-                                                            String.Format("{0 :D3}", srtPrintInfo.srtShoku.intCode) & strEdaban))
+                    Dim strShokuhinMoji As String = String.Format(String.Format("{0 :D2}", srtPrintInfo.srtShoku.intGun) & "-" & _
+                                                            String.Format("{0 :D3}", srtPrintInfo.srtShoku.intCode) & strEdaban)
                     Call subDataItemSet(intColStart, intRowStart, strShokuhinMoji, False)
 
 

@@ -418,7 +418,7 @@ Public Class clsHPrintRyoMasList3
             For Each udtRyoInfo In pri_ListPrintInfo
 
                 If udtRyoInfo.intKbn = c_data_kbn.ryo Then
-                    subDataItemSet(c_list_ryosho.col_chouri, c_list_ryosho.row_chouri, udtRyoInfo.strChouriNm.ToString)
+                    subDataItemSet(c_list_ryosho.col_chouri, c_list_ryosho.row_chouri, udtRyoInfo.strChouriNm)
                     strKBun1 = pro_MONGON_RYOURI + udtRyoInfo.intRyoNo.ToString
                     subDataItemSet(c_list_ryosho.col_ryouriNo, c_list_ryosho.row_ryouriNo, strKBun1)
                     subDataItemSet(c_list_ryosho.col_ryouriNm, c_list_ryosho.row_ryouriNm, udtRyoInfo.strRyouriNm)
