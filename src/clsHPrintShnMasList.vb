@@ -676,7 +676,7 @@ Public Class clsHPrintShnMasList
             ' before the next line is written.
             For i = 0 To prm_dt.Rows.Count - 1
 
-                If pro_intRowCnt = CInt(pri_srtList.row_max) Then
+                If pro_intRowCnt = pri_srtList.row_max Then
                     Call subNewPage("Sheet1")
                 End If
                 intCol = 1
@@ -694,7 +694,7 @@ Public Class clsHPrintShnMasList
                 ' Displayed code: the group as two digits, the code as three, then "-" and the
                 ' branch unless the branch is "_". Group 5, code 12, branch "a" gives "05-012-a",
                 ' and branch "_" gives "05-012".
-                Call subDataItemSet(intCol, intRow, strCode.ToString, False)
+                Call subDataItemSet(intCol, intRow, strCode, False)
                 intCol += 1
 
                 'データセット[管理コード]
@@ -830,7 +830,7 @@ Public Class clsHPrintShnMasList
 
             For i = 0 To prm_dt.Rows.Count - 1
 
-                If pro_intRowCnt = CInt(pri_srtList.row_max) Then
+                If pro_intRowCnt = pri_srtList.row_max Then
                     Call subNewPage("Sheet1")
                 End If
 
@@ -844,7 +844,7 @@ Public Class clsHPrintShnMasList
                 'データセット[食品コード]
                 '------------------------------------------------------------------------------------------------
                 strCode = String.Format(String.Format("{0 :D2}", prm_dt.Rows(i).Item("食品群")) + "-" + String.Format("{0 :D3}", prm_dt.Rows(i).Item("食品コード")) + strUms)
-                Call subDataItemSet(intCol, intRow, strCode.ToString, False)
+                Call subDataItemSet(intCol, intRow, strCode, False)
                 intCol += 1
 
                 'データセット[呼び名]
@@ -1131,7 +1131,7 @@ Public Class clsHPrintShnMasList
                                 intCoRow = pri_srtList.row_start_item + pro_intRowCnt
                             End If
                             intListCol = 1
-                            Call subDataItemSet(intListCol, intCoRow, strCode.ToString, False)
+                            Call subDataItemSet(intListCol, intCoRow, strCode, False)
                             intListCol += 1
 
                             Call subDataItemSet(intListCol, intCoRow, _
@@ -1368,7 +1368,7 @@ Public Class clsHPrintShnMasList
                                 intCoRow = pri_srtList.row_start_item + pro_intRowCnt
                             End If
                             intListCol = 1
-                            Call subDataItemSet(intListCol, intCoRow, strCode.ToString, False)
+                            Call subDataItemSet(intListCol, intCoRow, strCode, False)
                             intListCol += 1
 
                             Call subDataItemSet(intListCol, intCoRow, _
@@ -1561,7 +1561,7 @@ Public Class clsHPrintShnMasList
 
             For i = 0 To prm_dt.Rows.Count - 1
 
-                If pro_intRowCnt = CInt(pri_srtList.row_max) Then
+                If pro_intRowCnt = pri_srtList.row_max Then
                     Call subNewPage("Sheet1")
                 End If
 
@@ -1575,7 +1575,7 @@ Public Class clsHPrintShnMasList
                 'データセット[食品コード]
                 '------------------------------------------------------------------------------------------------
                 strCode = String.Format(String.Format("{0 :D2}", prm_dt.Rows(i).Item("食品群")) + "-" + String.Format("{0 :D3}", prm_dt.Rows(i).Item("食品コード")) + strUms)
-                Call subDataItemSet(intCol, intRow, strCode.ToString, False)
+                Call subDataItemSet(intCol, intRow, strCode, False)
                 intCol += 1
 
                 'データセット[呼び名]
@@ -1652,7 +1652,7 @@ Public Class clsHPrintShnMasList
             For i = 0 To prm_dt.Rows.Count - 1
 
                 ' Starts a new page when the count reaches row_max, which is 60 for this report.
-                If pro_intRowCnt = CInt(pri_srtList.row_max) Then
+                If pro_intRowCnt = pri_srtList.row_max Then
                     Call subNewPage("Sheet1")
                 End If
 
@@ -1754,7 +1754,7 @@ Public Class clsHPrintShnMasList
             Next
 
             '最終データの罫線
-            If pro_intRowCnt < CInt(pri_srtList.row_max) Then
+            If pro_intRowCnt < pri_srtList.row_max Then
 
                 ' Draws a closing border under the last line, but only when the page is not full.
                 intRow = pri_srtList.row_start_item + pro_intRowCnt
