@@ -120,9 +120,7 @@ Public Class clsHPrintPFCGraph
                             , pri_srtCdtn.srtShokushu.intNo _
                             , pri_srtCdtn.srtEda.intNo)
 
-            Dim dtRtn As DataTable = pro_clsDb.fncGetTblData(enmDataKind, , strWhr)
-
-            Return dtRtn
+            Return pro_clsDb.fncGetTblData(enmDataKind, , strWhr)
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)

@@ -109,9 +109,7 @@ Public Class clsHPrintPFCGraph_Gen
 
             Dim enmDataKind As clsEnum.e_data_kind = clsEnum.e_data_kind.p_Print120_khn
 
-            Dim dtRtn As DataTable = pro_clsDb.fncGetTblData(enmDataKind, , strWhere, pro_strTblNm_Pre)
-
-            Return dtRtn
+            Return pro_clsDb.fncGetTblData(enmDataKind, , strWhere, pro_strTblNm_Pre)
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)

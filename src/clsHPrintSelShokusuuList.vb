@@ -278,7 +278,7 @@ Public Class clsHPrintSelShokusuuList
             strWhere = Me.pro_srtCdtn.srtDate.strS & vbTab & Me.pro_srtCdtn.srtDate.strE
             strParam = strWhere & vbTab & strOrder
 
-            Dim dtList As DataTable = pro_clsDb.fncGetTblData( _
+            Return pro_clsDb.fncGetTblData( _
                                          clsEnum.e_data_kind.s_shs28 _
                                        , "" _
                                        , strGet _
@@ -286,8 +286,6 @@ Public Class clsHPrintSelShokusuuList
                                        , strParam _
                                        , "" _
                                        )
-
-            Return dtList
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)

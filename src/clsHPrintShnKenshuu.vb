@@ -176,9 +176,7 @@ Public Class clsHPrintShnKenshuu
             End Select
             Dim clsPHPrtCom = New clsPrintHachuCom()
             Dim strSql = clsPHPrtCom.fncGetShnKenshuuSql(strSortOrder, strWhere, strWhereGyousha)
-            Dim dt As DataTable = Me.pro_clsDb.fncGetQueryData(strSql)
-
-            Return dt
+            Return Me.pro_clsDb.fncGetQueryData(strSql)
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, _

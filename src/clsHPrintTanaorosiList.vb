@@ -486,13 +486,9 @@ Public Class clsHPrintTanaorosiList
 
         Try
 
-            Dim strDate As String = ""
-
             ' Only the first six characters (yyyymm) are used. Parsing the month as an Integer
             ' drops its leading zero, so month 03 prints as 3月.
-            strDate = String.Format("{0}年{1}月", prm_Date.Substring(0, 4), Integer.Parse(prm_Date.Substring(4, 2)))
-
-            Return strDate
+            Return String.Format("{0}年{1}月", prm_Date.Substring(0, 4), Integer.Parse(prm_Date.Substring(4, 2)))
 
         Catch ue As clsShard.ThrowException
             '呼び出し元へスロー

@@ -271,7 +271,6 @@ Public Class clsHPrintTokuteiEiyouHoukoku
     '-------------------------------------------------------------------------------
     Protected Overrides Function fncOvrGetDataTable() As DataTable
         Dim strSql As String
-        Dim dt As DataTable
         Dim kon_tbl_mei As String
         Try
 
@@ -296,10 +295,9 @@ Public Class clsHPrintTokuteiEiyouHoukoku
                 strSql &= " AND (" & kon_tbl_mei & ".ロット番号 = 0)" & Environment.NewLine
             End If
 
-            dt = pro_clsDb.fncGetTblData(data_kind, "",
+            Return pro_clsDb.fncGetTblData(data_kind, "",
                                           strSql,
                                           "", pri_srtCdtn.srtShnKsiGrp.intNo, "")
-            Return dt
 
         Catch ex As ThrowException
             ex.subAddKeiro(System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.ToString,
