@@ -746,17 +746,17 @@ Public Class clsHPrintRyoChouriSiji
                                     Dim baisuu As Double = PrintInfoRow.dblJyunSiyouryo1 + PrintInfoRow.dblJyunSiyouryo2 + PrintInfoRow.dblJyunSiyouryo3 + PrintInfoRow.dblJyunSiyouryo4 + PrintInfoRow.dblJyunSiyouryo5
                                     ' Both values pass through strings into Decimal, so the
                                     ' division and the rounding are done in Decimal.
-                                    Dim intKosuu As Decimal = Decimal.Parse(CStr(baisuu)) / Decimal.Parse(CStr(PrintInfoRow.dblKanzan))
+                                    Dim decKosuu As Decimal = Decimal.Parse(CStr(baisuu)) / Decimal.Parse(CStr(PrintInfoRow.dblKanzan))
                                     ' An amount above 0 but below 0.005 would round to 0.00, so it
                                     ' is raised to 0.01 and a used ingredient never prints as
                                     ' zero. Other amounts are rounded to 2 places by fncHasuShori.
-                                    If CDbl(intKosuu) < 0.005 And intKosuu > 0 Then
-                                        intKosuu = 0.01D
+                                    If CDbl(decKosuu) < 0.005 And decKosuu > 0 Then
+                                        decKosuu = 0.01D
                                     Else
-                                        intKosuu = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, intKosuu, 2)
+                                        decKosuu = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decKosuu, 2)
                                     End If
 
-                                    subDataItemSet(intDataCol, intTimekbnline, CDbl(intKosuu))
+                                    subDataItemSet(intDataCol, intTimekbnline, CDbl(decKosuu))
 
                                     intDataCol = c_list_col.siyou_tani
                                     subDataItemSet(intDataCol, intTimekbnline, PrintInfoRow.strShiyouTani, False)
