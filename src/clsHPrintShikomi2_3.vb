@@ -697,7 +697,7 @@ Public Class clsHPrintShikomi2_3
         Dim wstrKonDateNormal As String
         Dim wstrKonDateJp As String
         Dim wstrKonDateInfo() As strKonDateInfo
-        Dim intTimeKbn() As String
+        Dim strTimeKbn() As String
         Dim strOutput As strOutPut
 
         Dim wstrWhere As String
@@ -727,19 +727,19 @@ Public Class clsHPrintShikomi2_3
             wstrRowKonDate = ""
             wintKonCnt = 0
             wstrKonDateJp = ""         ' 仕込日(和暦・漢字)
-            intTimeKbn = New String() {}
+            strTimeKbn = New String() {}
             wstrWhere = ""             ' Where句       2012-10-16
 
             '食種の項目見出し
             If UBound(pro_srtCdtn.intTimeKbn, 1) + 1 < 2 Then
                 ' １つ選択時は添字1にその時間区分
-                ReDim intTimeKbn(1)
-                intTimeKbn(1) = pro_srtCdtn.intTimeKbn(0).ToString
+                ReDim strTimeKbn(1)
+                strTimeKbn(1) = pro_srtCdtn.intTimeKbn(0).ToString
             Else
                 ' ３つ以上選択時は選択された時間区分を全て読む
-                ReDim intTimeKbn(UBound(pro_srtCdtn.intTimeKbn, 1) + 1)
+                ReDim strTimeKbn(UBound(pro_srtCdtn.intTimeKbn, 1) + 1)
                 For intTime As Integer = 1 To UBound(pro_srtCdtn.intTimeKbn, 1) + 1
-                    intTimeKbn(intTime) = pro_srtCdtn.intTimeKbn(intTime - 1).ToString
+                    strTimeKbn(intTime) = pro_srtCdtn.intTimeKbn(intTime - 1).ToString
                 Next
             End If
 
@@ -858,8 +858,8 @@ Public Class clsHPrintShikomi2_3
                     ' builds its hash keys from it.
                     Call subInitPrintAreaOutPut2(wintShoku, strOutput.strOutPutData(wintGrpCnt))
 
-                    For intIdx As Integer = 1 To UBound(intTimeKbn)
-                        wstrWhere2 = "献立日 = '" & wstrKonDateInfo(konIdx).strKonDate & "' AND 時間区分 IN(" & intTimeKbn(intIdx) & ")"
+                    For intIdx As Integer = 1 To UBound(strTimeKbn)
+                        wstrWhere2 = "献立日 = '" & wstrKonDateInfo(konIdx).strKonDate & "' AND 時間区分 IN(" & strTimeKbn(intIdx) & ")"
                         wstrOrder = "食種区分"
 
                         Dim dtrJikankbn() As DataRow = prm_dt.Select(wstrWhere2, wstrOrder)
@@ -872,7 +872,7 @@ Public Class clsHPrintShikomi2_3
 
                         For intLoop As Integer = 1 To wintShoku
 
-                            wstrWhere = "献立日 = '" & wstrKonDateInfo(konIdx).strKonDate & "' AND 食種区分 = " & pro_srtKonSyokushu(konIdx).intColShokushu(intLoop) & " AND 時間区分 = " & intTimeKbn(intIdx)
+                            wstrWhere = "献立日 = '" & wstrKonDateInfo(konIdx).strKonDate & "' AND 食種区分 = " & pro_srtKonSyokushu(konIdx).intColShokushu(intLoop) & " AND 時間区分 = " & strTimeKbn(intIdx)
                             Dim dtrRyoriInfo() As DataRow = prm_dt.Select(wstrWhere)
 
                             If dtrRyoriInfo.Length > 0 Then
@@ -883,7 +883,7 @@ Public Class clsHPrintShikomi2_3
                                 wintSyokusuTimeTtl = 0
                             End If
 
-                            wstrWhere = "献立日 = '" & wstrKonDateInfo(konIdx).strKonDate & "' AND 食種区分 = " & pro_srtKonSyokushu(konIdx).intColShokushu(intLoop) & " AND 時間区分 = " & intTimeKbn(intIdx)
+                            wstrWhere = "献立日 = '" & wstrKonDateInfo(konIdx).strKonDate & "' AND 食種区分 = " & pro_srtKonSyokushu(konIdx).intColShokushu(intLoop) & " AND 時間区分 = " & strTimeKbn(intIdx)
                             wstrSort = "料理表示順, 食品表示順"
                             Dim dtrPrevRyori() As DataRow = prm_dt.Select(wstrWhere, wstrSort)
 
@@ -901,16 +901,16 @@ Public Class clsHPrintShikomi2_3
                                 wintSyokusu = dtrPrevRyori(intRyori).Item("食数")
                                 wintChouriIdx = wintChouriDispJun
 
-                                wstrHashKey = String.Format("{0}-{1}-{2}-{3}", wstrKonDateInfo(konIdx).strKonDate, intTimeKbn(intIdx), wintChouriIdx, wstrRyoriName)
+                                wstrHashKey = String.Format("{0}-{1}-{2}-{3}", wstrKonDateInfo(konIdx).strKonDate, strTimeKbn(intIdx), wintChouriIdx, wstrRyoriName)
                                 ' The index comes from the hashtable filled while building the
                                 ' data table. A missing key converts to 0, which the row-count
                                 ' and sum loops starting at 1 never read.
                                 wintRyoriIdx = CInt(pro_RyoriIndex(wstrHashKey))
 
-                                strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strTimeNm = dtrPrevRyori(intRyori).Item("時間区分名")
-                                strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).intSyokusu(intLoop) = wintSyokusuTimeTtl
+                                strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strTimeNm = dtrPrevRyori(intRyori).Item("時間区分名")
+                                strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).intSyokusu(intLoop) = wintSyokusuTimeTtl
 
-                                With strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop)
+                                With strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop)
 
                                     .strRyouriNm = wstrRyoriName
                                     .intSyokusu = wintSyokusu
@@ -923,7 +923,7 @@ Public Class clsHPrintShikomi2_3
                                     End If
                                     .blnExist = True
 
-                                    With strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku)
+                                    With strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku)
                                         .strRyouriNm = wstrRyoriName
                                     End With
 
@@ -960,7 +960,7 @@ Public Class clsHPrintShikomi2_3
                                             ' The mirror entry at intLoop + wintShoku is resized
                                             ' in step so the same food index is valid in both
                                             ' halves.
-                                            ReDim Preserve strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt)
+                                            ReDim Preserve strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt)
 
                                             If fncGetSyokuhinData(.strShn(wintShnCnt), dtrPrevRyori(intRyori), wintShnCnt) = False Then
                                                 '続行
@@ -969,12 +969,12 @@ Public Class clsHPrintShikomi2_3
                                             ' Only the identifying fields, per-person amount,
                                             ' unit and 集計用連番 are copied to the mirror entry.
                                             ' Usage, name and allergy flag are not.
-                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).intShnGun = .strShn(wintShnCnt).intShnGun
-                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).intShnCode = .strShn(wintShnCnt).intShnCode
-                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).strShnEda = .strShn(wintShnCnt).strShnEda
-                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).dblHitoriBun = .strShn(wintShnCnt).dblHitoriBun
-                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).strTani = .strShn(wintShnCnt).strTani
-                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).intSumRenban = .strShn(wintShnCnt).intSumRenban
+                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).intShnGun = .strShn(wintShnCnt).intShnGun
+                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).intShnCode = .strShn(wintShnCnt).intShnCode
+                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).strShnEda = .strShn(wintShnCnt).strShnEda
+                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).dblHitoriBun = .strShn(wintShnCnt).dblHitoriBun
+                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).strTani = .strShn(wintShnCnt).strTani
+                                            strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx).strRyouri(wintRyoriIdx).strSyokusyu(intLoop + wintShoku).strShn(wintShnCnt).intSumRenban = .strShn(wintShnCnt).intSumRenban
 
                                             ''2012-10-16
                                             If pro_srtCdtn.blnSum = False And pro_srtKonSyokushu(konIdx).intColShokushu(intLoop) = 1 Then
@@ -1000,7 +1000,7 @@ Public Class clsHPrintShikomi2_3
                                     wintShnCnt = wintShnCnt + 1
                                 End If
 
-                                With strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), wintChouriIdx)
+                                With strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), wintChouriIdx)
                                     ' Diets print side by side in the same row slot, so the
                                     ' slot keeps the height of its longest diet.
                                     If .intMaxRowCnt(wintRyoriIdx) < wintShnCnt Then
@@ -1019,11 +1019,11 @@ Public Class clsHPrintShikomi2_3
                         ' which converts to 0, so its inner loop does not run.
                         For intChouri As Integer = 1 To pro_ChouriDispMax
 
-                            wstrHashKey = String.Format("{0}-{1}-{2}", wstrKonDateInfo(konIdx).strKonDate, intTimeKbn(intIdx), intChouri)
+                            wstrHashKey = String.Format("{0}-{1}-{2}", wstrKonDateInfo(konIdx).strKonDate, strTimeKbn(intIdx), intChouri)
                             wintTimeKbnMaxRow = pro_TimeRyoMax(wstrHashKey)
 
                             For intRow As Integer = 1 To wintTimeKbnMaxRow
-                                wintLastKonRow = wintLastKonRow + strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), intChouri).intMaxRowCnt(intRow)
+                                wintLastKonRow = wintLastKonRow + strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), intChouri).intMaxRowCnt(intRow)
                             Next
 
                         Next
@@ -1043,12 +1043,12 @@ Public Class clsHPrintShikomi2_3
                             'ループ①　料理名数
                             For intChouri As Integer = 1 To pro_ChouriDispMax
 
-                                wstrHashKey = String.Format("{0}-{1}-{2}", wstrKonDateInfo(konIdx).strKonDate, intTimeKbn(intIdx), intChouri)
+                                wstrHashKey = String.Format("{0}-{1}-{2}", wstrKonDateInfo(konIdx).strKonDate, strTimeKbn(intIdx), intChouri)
                                 wintTimeKbnMaxRow = pro_TimeRyoMax(wstrHashKey)
 
                                 'ループ②　最大行数迄
                                 For intRow As Integer = 1 To wintTimeKbnMaxRow
-                                    subOvrDataCompSum(strOutput.strOutPutData(wintGrpCnt).strSyokusyuNm, wintShoku, strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(intTimeKbn(intIdx)), intChouri).strRyouri(intRow))
+                                    subOvrDataCompSum(strOutput.strOutPutData(wintGrpCnt).strSyokusyuNm, wintShoku, strOutput.strOutPutData(wintGrpCnt).strTimeInfo(CInt(strTimeKbn(intIdx)), intChouri).strRyouri(intRow))
                                 Next
                             Next
 
