@@ -1474,10 +1474,10 @@ Public Class clsHPrintShnMasList
                     strAlrKbn = CStr(IIf(prm_dt.Rows(i).Item("食品枝番").ToString = "_", "", "-" + prm_dt.Rows(i).Item("食品枝番").ToString))
 
                     ' Displayed code such as "05-012-a", or "05-012" when the branch is "_".
-                    Dim intDelCo As String = String.Format(String.Format("{0 :D2}", prm_dt.Rows(i).Item("食品群")) + "-" + String.Format("{0 :D3}", prm_dt.Rows(i).Item("食品コード")) + strAlrKbn)
+                    Dim strCode As String = String.Format(String.Format("{0 :D2}", prm_dt.Rows(i).Item("食品群")) + "-" + String.Format("{0 :D3}", prm_dt.Rows(i).Item("食品コード")) + strAlrKbn)
 
                     '食品コード
-                    Call subDataItemSet(intListCol, intListRow, intDelCo.ToString, False)
+                    Call subDataItemSet(intListCol, intListRow, strCode.ToString, False)
                     intListCol += 1
 
                     '食品名称
@@ -1637,7 +1637,7 @@ Public Class clsHPrintShnMasList
         ' rows fill columns 1, 2 and 6. Component rows fill columns 3, 4, 5, 7 and 8.
         Dim intRow As Integer       '出力する行位置
         Dim strInatsubi As String   '作成日
-        Dim strKigou As Integer     '種別
+        Dim intShubetu As Integer   '種別
         Dim i As Integer
         Dim strUms As String
         Dim strCode As String
@@ -1660,9 +1660,9 @@ Public Class clsHPrintShnMasList
 
                 ' 種別 decides which columns the row fills. A row of any other kind is left blank
                 ' but still takes a line.
-                strKigou = Integer.Parse(CStr(prm_dt.Rows(i).Item("種別")))
+                intShubetu = Integer.Parse(CStr(prm_dt.Rows(i).Item("種別")))
 
-                If strKigou = clsEnum.e_disp_shubetu.食品 Then
+                If intShubetu = clsEnum.e_disp_shubetu.食品 Then
 
                     ' A top border across columns 1 to col_max separates each food from the lines
                     ' above it. The border is skipped when the row count equals fncGetRowStart().
@@ -1677,7 +1677,7 @@ Public Class clsHPrintShnMasList
                 End If
 
                 '種別=1（食品）の行のみ
-                If strKigou = clsEnum.e_disp_shubetu.食品 Then
+                If intShubetu = clsEnum.e_disp_shubetu.食品 Then
                     'データセット[食品枝番]
                     '------------------------------------------------------------------------------------------------
                     strUms = CStr(IIf(prm_dt.Rows(i).Item("食品枝番").ToString = "_", "", "-" + prm_dt.Rows(i).Item("食品枝番").ToString))
@@ -1694,7 +1694,7 @@ Public Class clsHPrintShnMasList
                 End If
 
                 '種別=2（食品構成）の行のみ
-                If strKigou = clsEnum.e_disp_shubetu.食品構成 Then
+                If intShubetu = clsEnum.e_disp_shubetu.食品構成 Then
 
                     'データセット[構成食品コード]
                     '------------------------------------------------------------------------------------------------
@@ -1720,7 +1720,7 @@ Public Class clsHPrintShnMasList
                 End If
 
 
-                If strKigou = clsEnum.e_disp_shubetu.食品 Then
+                If intShubetu = clsEnum.e_disp_shubetu.食品 Then
                     'データセット[製品重量]
                     '------------------------------------------------------------------------------------------------
                     Call subDataItemSet(6, intRow, _
@@ -1728,7 +1728,7 @@ Public Class clsHPrintShnMasList
                                             "製品重量")))))
                 End If
 
-                If strKigou = clsEnum.e_disp_shubetu.食品構成 Then
+                If intShubetu = clsEnum.e_disp_shubetu.食品構成 Then
 
                     'データセット[構成分量]
                     '------------------------------------------------------------------------------------------------
