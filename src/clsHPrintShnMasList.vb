@@ -1477,7 +1477,7 @@ Public Class clsHPrintShnMasList
                     Dim strCode As String = String.Format(String.Format("{0 :D2}", prm_dt.Rows(i).Item("食品群")) + "-" + String.Format("{0 :D3}", prm_dt.Rows(i).Item("食品コード")) + strAlrKbn)
 
                     '食品コード
-                    Call subDataItemSet(intListCol, intListRow, strCode.ToString, False)
+                    Call subDataItemSet(intListCol, intListRow, strCode, False)
                     intListCol += 1
 
                     '食品名称
