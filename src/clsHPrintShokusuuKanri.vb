@@ -489,7 +489,7 @@ Public Class clsHPrintShokusuuKanri
                     ' 履歴が存在する場合
 
                     If dr.Item("範囲外").ToString = "1" AndAlso _
-                       CDbl(dr.Item("個人処理区分").ToString) = 11 Then
+                       CDbl(dr.Item("個人処理区分").ToString) = clsEnum.e_kojin_syori_kbn.taisyo Then
                         ' 範囲外の場合は対象外
 
                     Else
@@ -515,7 +515,7 @@ Public Class clsHPrintShokusuuKanri
                         End If
 
                         If dr.Item("範囲外").ToString = "0" AndAlso _
-                           CDbl(dr.Item("個人処理区分").ToString) = 1 Then
+                           CDbl(dr.Item("個人処理区分").ToString) = clsEnum.e_kojin_syori_kbn.nyusyo Then
                             ' 該期間内に入所日がある場合
                             blnHohou = True
                         End If
