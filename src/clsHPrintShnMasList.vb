@@ -922,7 +922,7 @@ Public Class clsHPrintShnMasList
         ' Prints foods against food-composition group columns. The group list is split into blocks
         ' of column_max (6) groups, and each block is printed on its own pages with one line per
         ' food and a code/name pair per group.
-        Dim blnIsTemp As Boolean            '出力継続フラグ
+        Dim blnContinue As Boolean          '出力継続フラグ
         Dim intSubStart As Integer          'グループ項目の取得開始位置
         Dim intGun As Integer               'グループ単位のカウント
         Dim intListCol As Integer           '出力する列位置
@@ -963,15 +963,15 @@ Public Class clsHPrintShnMasList
             ReDim strGroupNmList(CInt(c_list_Shn3.column_max) - 1)
 
             strGunKey = String.Empty
-            blnIsTemp = False
+            blnContinue = False
 
             intCoRow = pri_srtList.row_start_item + pro_intRowCnt
 
             If prm_dt.Rows.Count > 0 Then
-                blnIsTemp = True
+                blnContinue = True
             End If
 
-            Do While blnIsTemp = True
+            Do While blnContinue = True
 
                 ' Ends the loop when the previous block's loop ran to the end of the group list.
                 ' This happens when the group count is an exact multiple of column_max. With 6
@@ -1049,7 +1049,7 @@ Public Class clsHPrintShnMasList
                     strWhereStr &= " AND SW.食品構成グループコード BETWEEN " & prm_dt.Rows((intGun * intGroupMax) - intGroupMax).Item("食品構成グループコード") & " AND " & prm_dt.Rows(prm_dt.Rows.Count - 1).Item("食品構成グループコード")
                     ' Last, partial block: the upper bound is the final group in the list, and the
                     ' outer loop ends after this block.
-                    blnIsTemp = False
+                    blnContinue = False
                 End If
 
                 intGun += 1
@@ -1187,7 +1187,7 @@ Public Class clsHPrintShnMasList
         ' Same block-and-page layout as subDetailsPrint_Yoshiki3, but with order groups instead of
         ' composition groups: up to 8 groups per page, each with a supplier code and abbreviation
         ' column.
-        Dim blnIsTemp As Boolean            '出力継続フラグ
+        Dim blnContinue As Boolean          '出力継続フラグ
         Dim intSubStart As Integer          'グループ項目の取得開始位置
         Dim intGun As Integer               'グループ単位のカウント
         Dim intListCol As Integer           '出力する列位置
@@ -1228,15 +1228,15 @@ Public Class clsHPrintShnMasList
             ReDim strGroupNmList(CInt(c_list_Shn4.column_max) - 1)
 
             strGunKey = String.Empty
-            blnIsTemp = False
+            blnContinue = False
 
             intCoRow = pri_srtList.row_start_item + pro_intRowCnt
 
             If prm_dt.Rows.Count > 0 Then
-                blnIsTemp = True
+                blnContinue = True
             End If
 
-            Do While blnIsTemp = True
+            Do While blnContinue = True
 
                 ' Same guard as in subDetailsPrint_Yoshiki3, for a group count that is an exact
                 ' multiple of column_max.
@@ -1299,7 +1299,7 @@ Public Class clsHPrintShnMasList
                 Else
                     '最後のグループの場合
                     strWhereStr &= " AND SW.発注グループ番号 BETWEEN " & prm_dt.Rows((intGun * intGroupMax) - intGroupMax).Item("KEY1") & " AND " & prm_dt.Rows(prm_dt.Rows.Count - 1).Item("KEY1")
-                    blnIsTemp = False
+                    blnContinue = False
                 End If
 
                 intGun += 1
