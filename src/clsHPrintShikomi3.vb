@@ -123,7 +123,7 @@ Public Class clsHPrintShikomi3
         Dim intShonyu As Integer
         Dim intShokusu As Integer
         Dim strKbn As String
-        Dim strHasComma As String
+        Dim strKosuDisp As String
 
         Dim intHojiSyokusu As Integer
         Dim intHaniStart As Integer
@@ -163,7 +163,7 @@ Public Class clsHPrintShikomi3
             intHojiSyokusu = 0
             intShokushuCnt = 0
             strKondateKey = ""
-            strHasComma = "0"
+            strKosuDisp = "0"
 
 
             For k = 1 To UBound(prm_strOutput.strOutPutData)
@@ -263,15 +263,15 @@ Public Class clsHPrintShikomi3
                                 Next
                                 strKosu = intKosu.ToString & "食"
 
-                                strHasComma = strKosu
+                                strKosuDisp = strKosu
 
                                 ' Under the dish-based count rule the header cell is left blank;
                                 ' the dish rows still print their own counts.
                                 If pro_clsCom.fncGetSisetuKijunSsu(pro_srtCdtn.srtShisetsu.intNo, 1, "") = clsEnum.e_kijun_shokusuu.ryouri Then
-                                    strHasComma = ""
+                                    strKosuDisp = ""
                                 End If
 
-                                Call subDataItemSet(intShonyu, intSyokusyu, strHasComma)
+                                Call subDataItemSet(intShonyu, intSyokusyu, strKosuDisp)
                                 Call subCellAlignHzn(intShonyu, intSyokusyu, intShonyu, intSyokusyu, clsEnum.e_alm_hzn.right)
 
                                 intShonyu += 1
