@@ -430,7 +430,7 @@ Partial Public Class frmBaseEditKonAdjJsk
             '=====================================================================
             '料理実績、食品実績DB追加
             '=====================================================================
-            For intCnt = 0 To CInt(pro_srtPrmkey.kon.Length - 1)                    ' 20120321
+            For intCnt = 0 To pro_srtPrmkey.kon.Length - 1                    ' 20120321
                 With pro_srtPrmkey.kon(intCnt)                                      ' 20120321
                     '料理
                     intKeyRcdCnt += 1                                    ' 20120321

@@ -207,7 +207,7 @@ Public Class frmBaseEditKonAdjYti
             ' Both differences must be taken before .jitu_nin and .kan_nin are overwritten.
             ' Otherwise they would always be zero.
             jituNinDif = CInt(prm_edit_value - .jitu_nin)
-            kanNinDif = CDec(kanNin - .kan_nin)
+            kanNinDif = kanNin - .kan_nin
             .jitu_nin = CInt(prm_edit_value)
             .kan_nin = kanNin
             kodukeNo = .koduke_no
@@ -1385,7 +1385,7 @@ Public Class frmBaseEditKonAdjYti
             strSql(intNo) += ",1 [実施フラグ] "
             strSql(intNo) += ",'{2}','{3}' "
             ' 料理数 is the number of dishes in pro_srtPrmkey.kon, not the number of grid rows.
-            strSql(intNo) = String.Format(strSql(intNo), Where, pro_srtPrmkey.kon.Length, pro_clsDb.fncStzSql(CStr(pro_srtPrmkey.user_nm)), strNewTime)
+            strSql(intNo) = String.Format(strSql(intNo), Where, pro_srtPrmkey.kon.Length, pro_clsDb.fncStzSql(pro_srtPrmkey.user_nm), strNewTime)
 
             For j = 0 To pro_srtPrmkey.kon.Length - 1
 
@@ -1413,7 +1413,7 @@ Public Class frmBaseEditKonAdjYti
                     strSql(intNo) = String.Format(strTxt.ToString, Where, .ryo_no, .mei_cnt, .t_dai, .t_sho _
                                                   , pro_clsDb.fncStzSql(.name), pro_clsDb.fncStzSql(.kana) _
                                                   , pro_clsDb.fncStzSql(.tyori_siji) _
-                                                  , pro_clsDb.fncStzSql(CStr(pro_srtPrmkey.user_nm)), strNewTime _
+                                                  , pro_clsDb.fncStzSql(pro_srtPrmkey.user_nm), strNewTime _
                                                   )
 
                     '----------------------------------------------------------------
@@ -1460,14 +1460,14 @@ Public Class frmBaseEditKonAdjYti
                             ' edit_mode is written as its integer enum code.
                             strSql(intNo) = String.Format(strTxt.ToString, Where _
                                                           , .mei_no, .koduke_no, ryo_no, .koduke_flg, .koduke_naiyo _
-                                                          , .shnGun, .shnCode, pro_clsDb.fncStzSql(CStr(.shnEda)) _
+                                                          , .shnGun, .shnCode, pro_clsDb.fncStzSql(.shnEda) _
                                                           , .h_tani, .u_tani _
                                                           , strData1(0) + strData1(1) _
                                                           , .tanka, .netu, .cut_cd _
                                                           , .gyo_cd _
                                                           , Integer.Parse(CStr(CInt(.edit_mode))).ToString _
                                                           , .disp_no _
-                                                          , pro_clsDb.fncStzSql(CStr(pro_srtPrmkey.user_nm)), strNewTime _
+                                                          , pro_clsDb.fncStzSql(pro_srtPrmkey.user_nm), strNewTime _
                                                           )
                         End With
                     Next
