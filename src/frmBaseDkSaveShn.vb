@@ -342,10 +342,10 @@ Public Class frmBaseDkSaveShn
             ' 開始側の枝番 "_"（枝番なし）は最も小さい枝番なので、開始キーには付けない（枝番が空の食品も範囲に入る）
             Dim strStartKey As String = Me.uscShnCode.Prp_FromGunValue.ToString.PadLeft(3, "0"c) &
                         Me.uscShnCode.Prp_FromCodeValue.ToString.PadLeft(3, "0"c) &
-                        Me.uscShnCode.Prp_FromEdaValue.ToString.Replace("'", "''").Replace("_", "")
+                        Me.uscShnCode.Prp_FromEdaValue.Replace("'", "''").Replace("_", "")
             Dim strEndKey As String = Me.uscShnCode.Prp_ToGunValue.ToString.PadLeft(3, "0"c) &
                         Me.uscShnCode.Prp_ToCodeValue.ToString.PadLeft(3, "0"c) &
-                        Me.uscShnCode.Prp_ToEdaValue.ToString.Replace("'", "''")
+                        Me.uscShnCode.Prp_ToEdaValue.Replace("'", "''")
 
             Dim strShnWhere As String = ""
             strShnWhere = " WHERE " & System.Environment.NewLine

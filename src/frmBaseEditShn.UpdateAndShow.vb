@@ -361,7 +361,7 @@ Partial Public Class frmBaseEditShn
 
       Dim strShnGun As String = intShnGun.ToString.Trim
       Dim strCode As String = intShnCode.ToString.Trim
-      Dim strEda1 As String = strEda.ToString.Trim
+      Dim strEda1 As String = strEda.Trim
 
       '--- v2.5.0 ADD STR
       Dim intIdx As Integer

@@ -99,7 +99,7 @@ Public Class frmBaseEditShnFukugo
         Dim blnRituFlg As Boolean
 
         Try
-            blnRituFlg = CBool(uscNyuryokuRdo.Prp_rdoSelectedIdx = CInt(e_nyuryoku_idx.jyuryo))
+            blnRituFlg = (uscNyuryokuRdo.Prp_rdoSelectedIdx = CInt(e_nyuryoku_idx.jyuryo))
             spdList.subSetLock(0, CInt(e_col_no.juryo), 68, , Not blnRituFlg)
             spdList.subSetLock(0, CInt(e_col_no.ritu), 68, , blnRituFlg)
             uscJyuryoNum.Enabled = Not blnRituFlg
@@ -201,7 +201,7 @@ Public Class frmBaseEditShnFukugo
                         ' without a preset key.
                         pro_srtPrmkey.shnGun = CInt(strPrmKey.Split("-"c)(0))
                         pro_srtPrmkey.shnCode = CInt(strPrmKey.Split("-"c)(1))
-                        pro_srtPrmkey.shnEda = CStr(strPrmKey.Split("-"c)(2))
+                        pro_srtPrmkey.shnEda = strPrmKey.Split("-"c)(2)
                     End If
                     pro_clsCom.subShowNextForm(Me, "frmListSelShn", pro_srtPrmkey, False)
                     If pro_srtPrmkey.selected = True Then
@@ -794,7 +794,7 @@ Public Class frmBaseEditShnFukugo
                             ' ucpSpd_Change sets the product weight to the weight total (capped)
                             ' before calling this. That keeps the divisor positive whenever a row
                             ' weight is positive.
-                            decLastRitu = CDec(decKei / decJyuryo * 100)
+                            decLastRitu = decKei / decJyuryo * 100
                             '行の率を四捨五入
                             decLastRitu = cls_WkClsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decLastRitu, 2)
                             spdList.subSetValue(intRowCnt, CInt(e_col_no.ritu), decLastRitu)
@@ -870,7 +870,7 @@ Public Class frmBaseEditShnFukugo
                     decRitu = CDec(IIf(.fncGetText(intRow, CInt(e_col_no.ritu), True) = "", 0, .fncGetValue(intRow, CInt(e_col_no.ritu), True)))
                     If Me.fncShnExist(intRow) Then
                         If decRitu > 0 Then
-                            decWk = CDec(decRitu / 100 * decJuryo)
+                            decWk = decRitu / 100 * decJuryo
                             decWk = cls_WkClsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decWk, 2)
                             .subSetValue(intRow, CInt(e_col_no.juryo), decWk)
                         Else

@@ -303,7 +303,7 @@ Public Class frmBaseListSelShn
             ' The hidden column splits into group, code and branch at indices 0, 1 and 2.
             aryRowData = Me.spdList.fncGetText(prm_intRow, 0, True).Split(vbTab)   '隠し項目
             ' shn_eda takes the text of the yobina column.
-            shn_eda = Me.spdList.fncGetText(prm_intRow, e_col_no.yobina, True).ToString
+            shn_eda = Me.spdList.fncGetText(prm_intRow, e_col_no.yobina, True)
             ' The caller receives group, code, branch and the yobina text in this order.
             pro_srtPrmkey.select_inf = New String() {aryRowData(0), aryRowData(1), aryRowData(2), shn_eda}
 

@@ -302,7 +302,7 @@ Public Class frmBasePrintMasShnList
     Protected Function fncGetEdaS() As String
         ' Branch values are returned as strings, unlike group and code, which are returned as
         ' Integer.
-        Return uscShnCode.Prp_FromEdaValue.ToString
+        Return uscShnCode.Prp_FromEdaValue
 
     End Function
 #End Region
@@ -314,7 +314,7 @@ Public Class frmBasePrintMasShnList
     '　戻値：終了食品枝
     '----------------------------------------------------------------------
     Protected Function fncGetEdaE() As String
-        Return uscShnCode.Prp_ToEdaValue.ToString
+        Return uscShnCode.Prp_ToEdaValue
 
     End Function
 #End Region

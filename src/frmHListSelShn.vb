@@ -116,12 +116,12 @@ Public Class frmHListSelShn
 
             strSortPass = ""
             strWhere = ""
-            If Not CBool(strKanriCode.Trim() = "") Then
+            If Not (strKanriCode.Trim() = "") Then
                 '2014-07-15-----------------------------------------
                 strWhere += If(strWhere.Length > 0, " AND ", "") & _
                             "M_食品.管理コード LIKE '" & clsDb.fncStzSql(strKanriCode.Trim()).Replace("%", "％").Replace("_", "＿") & "%'"
 
-            ElseIf Not CBool(strYobina.Trim() = "") Then
+            ElseIf Not (strYobina.Trim() = "") Then
                 '2014-07-15-----------------------------------------
                 strWhere += If(strWhere.Length > 0, " AND ", "")
                 strWhere += String.Format("(M_食品.呼び名 + ' ' LIKE '%{0}%' OR M_食品.ひらがな + ' ' LIKE '%{0}%')", clsDb.fncStzSql(strYobina.Trim()).Replace("%", "％").Replace("_", "＿"))
