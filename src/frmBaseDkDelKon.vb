@@ -272,7 +272,7 @@ Public Class frmBaseDkDelKon
 
                    '各日付毎に処理を行う
                    Dim intKonEda(0) As Integer
-                   intKonEda(0) = CType(uscEdaCmb.Prp_SelectedValue, Integer)
+                   intKonEda(0) = uscEdaCmb.Prp_SelectedValue
 
                    For i As Integer = 0 To dtKonDel.Rows.Count - 1
 
@@ -308,7 +308,7 @@ Public Class frmBaseDkDelKon
                        If IsCont = True Then
                            strHasei(0) = CType(dtKonDel.Rows(i).Item("献立日"), String)
                            '当日分の食数の取得
-                           Using dtKonset As DataTable = pro_clsCom.fncGetKonGrpDt(uscSisetuCmb.Prp_SelectedValue, CType(pro_srtPrmkey.time_div, Integer), CType(pro_srtPrmkey.shokusyu_kbn, Integer), intKonEda, strHasei, True)
+                           Using dtKonset As DataTable = pro_clsCom.fncGetKonGrpDt(uscSisetuCmb.Prp_SelectedValue, pro_srtPrmkey.time_div, pro_srtPrmkey.shokusyu_kbn, intKonEda, strHasei, True)
                                ' Reset for each day so one day's statements never carry into the
                                ' next. The count holds the last used index, so -1 means empty and
                                ' the first ReDim Preserve makes one slot.
@@ -322,8 +322,8 @@ Public Class frmBaseDkDelKon
                                        Call pro_clsCom.subGetHatyuRyoUpdSql(clsEnum.e_db_kind.sqlcpt, _
                                                                             strSqlHatRyoUpdKonGrp, intSqlHatRyoUpdKonGrpCount, _
                                                                             CType(.Item("施設番号"), Integer), _
-                                                                            CType(pro_srtPrmkey.time_div, Integer), _
-                                                                            CType(pro_srtPrmkey.shokusyu_kbn, Integer), _
+                                                                            pro_srtPrmkey.time_div, _
+                                                                            pro_srtPrmkey.shokusyu_kbn, _
                                                                             CType(.Item("献立枝番"), Integer), _
                                                                             CType(.Item("献立日"), String), _
                                                                             pro_srtPrmkey, True, _

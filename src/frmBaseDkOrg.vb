@@ -75,7 +75,7 @@ Partial Public Class frmBaseDkOrg
         Catch exTh As clsShard.ThrowException
             ' Access-denied errors are recognised by their message text. Only the directory of
             ' strBiko is shown, and the file helpers here put the target path in strBiko.
-            If exTh.Message.ToString.IndexOf("アクセスが拒否されました") > 0 Then
+            If exTh.Message.IndexOf("アクセスが拒否されました") > 0 Then
                 Dim wk As String = System.IO.Path.GetDirectoryName(exTh.strBiko)
 
                 Call clsShard.fncShowMessage(clsEnum.e_msg_no.w_access_kyohi, pro_strGmnNm, _

@@ -44,7 +44,7 @@ Public Class frmBaseDkSaveMst
             Dim blnChkd As Boolean
             ' blnChkd is True only when the sender is btnChkOn. A click from btnChkOff, or any
             ' other sender, clears every box.
-            blnChkd = btnChkOn.Equals(CType(sender, Object))
+            blnChkd = btnChkOn.Equals(sender)
 
             Call subSetChkBoxChecked(blnChkd)
 
