@@ -469,7 +469,7 @@ Public Class frmBaseEditAllergySet
             For pic As Integer = 0 To CInt(e_col.max_col_cnt) - 1 Step 1
                 For row = 0 To CInt(e_col.max_row_cnt) - 1 Step 1
                     row = CInt(row)
-                    col = CInt(pic * CInt(e_col.col_set_cnt))
+                    col = pic * CInt(e_col.col_set_cnt)
                     If CBool(spdList.fncGetValue(row, col + 1, True)) = True Then
                         tmp_max_row_no += 1
                         ReDim Preserve strSql(tmp_max_row_no)
@@ -574,7 +574,7 @@ Public Class frmBaseEditAllergySet
             For pic As Integer = 0 To CInt(e_col.max_col_cnt) - 1 Step 1
                 For row = 0 To CInt(e_col.max_row_cnt) - 1 Step 1
                     row = CInt(row)
-                    col = CInt(pic * CInt(e_col.col_set_cnt) + CInt(e_col.chk))
+                    col = pic * CInt(e_col.col_set_cnt) + CInt(e_col.chk)
                     spdList.subSetValue(row, col, False)
                 Next row
             Next pic

@@ -218,7 +218,7 @@ Public Class frmBaseEditMas
                 ' Each case adds columns in the order key (0), code (1), then data. The argument
                 ' compared by fncGetColTag (for example "産地名") is the table column that column
                 ' reads from and saves to. Key and code share one tag.
-                Select Case CType(pro_srtPrmkey.gmn_prt_no, clsEnum.e_gmn_prt_no)
+                Select Case pro_srtPrmkey.gmn_prt_no
                     Case clsEnum.e_gmn_prt_no.g_gyousha
                         'リスト設定
                         subInitSetGyousya()

@@ -983,7 +983,7 @@ Public Class frmBaseEditUserKanri
 
             intCodeCol = 0
 
-            dblHeight = CInt((prm_disp_row_cnt * 20) + 4)
+            dblHeight = (prm_disp_row_cnt * 20) + 4
 
             spdList.subSetExecFlg(True)
 
@@ -1079,7 +1079,7 @@ Public Class frmBaseEditUserKanri
 
                 setRowCnt = If(intSelList_CNT > 5, 5, intSelList_CNT)
 
-                dblHeight = CInt((setRowCnt * 20) + 4)
+                dblHeight = (setRowCnt * 20) + 4
 
                 spdList.subSetExecFlg(True)
 
