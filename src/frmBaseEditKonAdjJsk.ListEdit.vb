@@ -176,9 +176,7 @@ Partial Public Class frmBaseEditKonAdjJsk
     '******************************************************************************************************************
     Protected Overrides Function fncOvrGetEditFlg() As Boolean
         '純正
-        Dim blnEditFlg As Boolean = pro_clsKonEditJsk.pub_blnEditFlg
-
-        Return blnEditFlg
+        Return pro_clsKonEditJsk.pub_blnEditFlg
     End Function
     '******************************************************************************************************************
     Protected Overrides Sub subOvrSetEditFlg(Optional ByVal prm_edit_flg As Boolean = True)

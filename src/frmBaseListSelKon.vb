@@ -239,9 +239,7 @@ Public Class frmBaseListSelKon : Inherits frmBaseListSelOrg
     ''' and is empty here.
     ''' </summary>
     Protected Overridable Function fncGetFlg() As String
-        Dim strFlg As String = ""
-
-        Return strFlg
+        Return ""
     End Function
 
     '一覧の列用enum

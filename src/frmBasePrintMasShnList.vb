@@ -232,13 +232,8 @@ Public Class frmBasePrintMasShnList
     '----------------------------------------------------------------------
     Protected Function fncGetYousiki() As Integer
 
-        Dim intRtn As Integer = -1	 '戻り値
-
-        ' Returns the selected radio index as the control reports it. The -1 above is always
-        ' overwritten.
-        intRtn = UscRadioGrpEx.Prp_BtnSelectedIdx()
-
-        Return intRtn
+        ' Returns the selected radio index as the control reports it.
+        Return UscRadioGrpEx.Prp_BtnSelectedIdx()
 
     End Function
 #End Region
