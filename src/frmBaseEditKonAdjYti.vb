@@ -174,15 +174,15 @@ Public Class frmBaseEditKonAdjYti
     ''' in subOvrMenuOther.
     ''' </summary>
     Private Sub btnHitoriConv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHitoriConv.Click
-        Call subOvrMenuOther(CStr(430))
+        Call subOvrMenuOther(CStr(pro_menu_id.t_hitori_cnv))
     End Sub
 
     Private Sub btnPfc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPfc.Click
-        Call subOvrMenuOther(CStr(510))
+        Call subOvrMenuOther(CStr(pro_menu_id.p_print_pfc))
     End Sub
 
     Private Sub btnShnKosei_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShnKosei.Click
-        Call subOvrMenuOther(CStr(520))
+        Call subOvrMenuOther(CStr(pro_menu_id.p_print_shoks))
     End Sub
 
     Private Sub spdSsuSet_evtEditModeOff(ByVal prm_intRow As Integer, ByVal prm_intCol As Integer, ByVal prm_edit_value As Object) Handles spdSsuSet.evtEditModeOff
@@ -581,7 +581,7 @@ Public Class frmBaseEditKonAdjYti
         Try
             Select Case strMenuId
 
-                Case CStr(151)
+                Case CStr(pro_menu_id.f_change)
                     blnOk = True
 
                     If fncOvrGetEditFlg() = True Then
@@ -651,7 +651,7 @@ Public Class frmBaseEditKonAdjYti
 
                 ' Reading a menu asks for confirmation first, then opens the list only if the user
                 ' did not cancel.
-                Case CStr(170)
+                Case CStr(pro_menu_id.f_read2)
                     Dim blnCol As Boolean = False
                     ' blnCol is passed by reference, and the date button handler sets it when the
                     ' user declines to discard edits.
@@ -664,16 +664,16 @@ Public Class frmBaseEditKonAdjYti
                         End If
                     End If
 
-                Case CStr(180)
+                Case CStr(pro_menu_id.f_recycle)
                     Call subRcycel()
                     ' subRcycel picks its source table by kon_kind, which may be an actual-record
                     ' kind. It is reset to planned afterwards.
                     pro_srtPrmkey.kon_kind = clsEnum.e_kon_kind.yotei
 
-                Case CStr(222)
+                Case CStr(pro_menu_id.e_ryo_del)
                     Call subRyoLineDel()
 
-                Case CStr(430)
+                Case CStr(pro_menu_id.t_hitori_cnv)
 
                     ' The grid is copied to memory before conversion, and usage amounts are
                     ' recalculated from the converted per-serving values.
@@ -681,7 +681,7 @@ Public Class frmBaseEditKonAdjYti
                     Call subHitoriCnv()
                     Call pro_clsKonEditOrg.subCalcUseRyoAll()
 
-                Case CStr(510), CStr(520)
+                Case CStr(pro_menu_id.p_print_pfc), CStr(pro_menu_id.p_print_shoks)
                     Call subSetKonMem()
 
                     ' The in-memory menu must pass the update checks before any work table is
@@ -700,7 +700,7 @@ Public Class frmBaseEditKonAdjYti
 
                     ' 510 opens the PFC graph, and 520 opens the food-composition graph. Both
                     ' cover the single day kon_day.
-                    If CDbl(strMenuId) = 510 Then
+                    If CDbl(strMenuId) = pro_menu_id.p_print_pfc Then
                         pro_srtPrmkey.gmn_prt_no = clsEnum.e_gmn_prt_no.p_PfcGraph
 
                         Dim pfc_graph As New clsPrintPFCGraph(Me, 68, clsEnum.e_youshi.a4, pro_srtPrmkey, pro_clsDb)
@@ -719,17 +719,17 @@ Public Class frmBaseEditKonAdjYti
 
                     End If
 
-                Case CStr(410)
+                Case CStr(pro_menu_id.t_to_ryomst)
                     Call pro_clsCom.subShowNextForm(CType(Me, frmBaseOrg), "frmEditRyo", pro_srtPrmkey, False, True, True, True)
                     ' Food and dish masters may have changed in the called form, so food info is
                     ' refreshed afterwards.
                     Call pro_clsKonEditOrg.subUpdShnInfo()
 
-                Case CStr(420)
+                Case CStr(pro_menu_id.t_to_shnmst)
                     Call pro_clsCom.subShowNextForm(CType(Me, frmBaseOrg), "frmEditShn", pro_srtPrmkey, False, True, True, True)
                     Call pro_clsKonEditOrg.subUpdShnInfo()
 
-                Case CStr(481)
+                Case CStr(pro_menu_id.t_eiyoka)
                     Call subOvrEiyokaSelect()
                 Case Else
 
