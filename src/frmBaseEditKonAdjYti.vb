@@ -267,24 +267,24 @@ Public Class frmBaseEditKonAdjYti
             Call subAddMenuDic(pro_menu_id.f_change, "学校・枝番・献立日の変更", clsEnum.e_menu_kbn.file, clsEnum.e_tool_menu_kind.tool_any, False) 'ツールバーは非表示
             Call subAddMenuDic(pro_menu_id.f_recycle, "過去の献立再利用", clsEnum.e_menu_kbn.file, clsEnum.e_tool_menu_kind.tool_recycle, False)
 
-            Call subAddToolMenu(110, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.f_new, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
             Call subAddMenu(pro_menu_id.f_change, "学校・枝番・献立日変更", clsEnum.e_menu_kbn.file, clsEnum.e_tool_menu_kind.tool_any)
-            Call subAddToolMenu(170, clsEnum.e_tool_kind.tool, False, "献立読込", "", False, Nothing, False)
-            Call subAddToolMenu(180, clsEnum.e_tool_kind.tool, False, "過去の献立再利用", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.f_read2, clsEnum.e_tool_kind.tool, False, "献立読込", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.f_recycle, clsEnum.e_tool_kind.tool, False, "過去の献立再利用", "", False, Nothing, False)
             Call subAddMenu(Nothing, "-", clsEnum.e_menu_kbn.file, clsEnum.e_tool_menu_kind.tool_any)
-            Call subAddToolMenu(140, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
-            Call subAddToolMenu(222, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.f_save, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.e_ryo_del, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
 
             Call subAddMenu(Nothing, "-", clsEnum.e_menu_kbn.edit, clsEnum.e_tool_menu_kind.tool_any)
-            Call subAddToolMenu(210, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
-            Call subAddToolMenu(211, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
-            Call subAddToolMenu(212, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
-            Call subAddToolMenu(430, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.e_line_ins, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.e_line_del, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.e_line_clr, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.t_hitori_cnv, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
 
-            Call subAddToolMenu(510, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
-            Call subAddToolMenu(520, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.p_print_pfc, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.p_print_shoks, clsEnum.e_tool_kind.tool, False, "", "", False, Nothing, False)
 
-            Call subAddToolMenu(189, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
+            Call subAddToolMenu(pro_menu_id.f_exit, clsEnum.e_tool_kind.tool, True, "", "", False, Nothing, False)
 
             Call subAddMenu(pro_menu_id.t_to_ryomst, "", clsEnum.e_menu_kbn.par, clsEnum.e_tool_menu_kind.tool_any)
             Call subAddMenu(pro_menu_id.t_to_shnmst, "", clsEnum.e_menu_kbn.par, clsEnum.e_tool_menu_kind.tool_any)
