@@ -19,7 +19,7 @@ Partial Public Class frmBaseEditRyoMstCnv
 
                 ' The flag is flipped after the column is shown or hidden, so it always matches
                 ' column 24's current visibility. It starts hidden.
-                Case 1001
+                Case pri_menu_id.e_ryoKana_show
                     '量_日本語表示
                     spdList.subSetColVisible(
                         Integer.Parse(24),
@@ -28,28 +28,28 @@ Partial Public Class frmBaseEditRyoMstCnv
                     )
                     pri_blnRyoKanaShow = Not pri_blnRyoKanaShow
 
-                Case 1000
+                Case pri_menu_id.e_shn_read
                     '商品検索
 
                     subReadRyoShn()
 
-                Case 243
+                Case pro_menu_id.e_copy
                     'ｺﾋﾟー
 
                     subCopyClick()
 
-                Case 245
+                Case pro_menu_id.e_paste
                     '貼付
 
                     subPasteClick()
 
-                Case 242
+                Case pro_menu_id.e_clr
                     'クリア
 
                     subClearClick()
 
                 ' Runs the full check, confirm and write sequence with messages.
-                Case 198
+                Case pri_menu_id.e_henkan
                     '変換
 
                     subOvrUpdateMain(True)
