@@ -701,13 +701,12 @@ Public Class frmBaseEditHoliday
                 If name_value.ToString <> "" Then
                     If IsNothing(from_date_value) = True Then
                         clsShard.fncShowMessage(clsEnum.e_msg_no.any, Me.pro_strGmnNm, strMesNoSetDate, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, "", False)
-                        ' Column 3 is e_col_no.from_date and column 4 is e_col_no.to_date.
-                        spdList.subSetActiveCell(i, 3, clsEnum.e_focus_set.fcs_next)
+                        spdList.subSetActiveCell(i, e_col_no.from_date, clsEnum.e_focus_set.fcs_next)
                         Return False
                     End If
                     If IsNothing(to_date_value) = True Then
                         clsShard.fncShowMessage(clsEnum.e_msg_no.any, Me.pro_strGmnNm, strMesNoSetDate, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, "", False)
-                        spdList.subSetActiveCell(i, 4, clsEnum.e_focus_set.fcs_next)
+                        spdList.subSetActiveCell(i, e_col_no.to_date, clsEnum.e_focus_set.fcs_next)
                         Return False
                     End If
                     strDate = CDate(from_date_value).ToString("yyyy/MM/dd").Split("/"c)
@@ -737,11 +736,11 @@ Public Class frmBaseEditHoliday
                     '期限エラー
                     If (strEndNyi <= strFromDate AndAlso strEnyi >= strFromDate) = False Then
                         clsShard.fncShowMessage(clsEnum.e_msg_no.any, Me.pro_strGmnNm, strMesOutoftermDate, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, "", False)
-                        spdList.subSetActiveCell(i, 3, clsEnum.e_focus_set.fcs_next)
+                        spdList.subSetActiveCell(i, e_col_no.from_date, clsEnum.e_focus_set.fcs_next)
                         Return False
                     ElseIf (strEndNyi <= strToDate AndAlso strEnyi >= strToDate) = False Then
                         clsShard.fncShowMessage(clsEnum.e_msg_no.any, Me.pro_strGmnNm, strMesOutoftermDate, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, "", False)
-                        spdList.subSetActiveCell(i, 4, clsEnum.e_focus_set.fcs_next)
+                        spdList.subSetActiveCell(i, e_col_no.to_date, clsEnum.e_focus_set.fcs_next)
                         Return False
                     End If
 
@@ -752,14 +751,14 @@ Public Class frmBaseEditHoliday
                     ' than strMesReverseDate.
                     If CInt(strDate(1)) < 4 And CInt(strDateTo(1)) > 3 Then
                         clsShard.fncShowMessage(clsEnum.e_msg_no.any, Me.pro_strGmnNm, strMesNextYearDate, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, "", False)
-                        spdList.subSetActiveCell(i, 4, clsEnum.e_focus_set.fcs_next)
+                        spdList.subSetActiveCell(i, e_col_no.to_date, clsEnum.e_focus_set.fcs_next)
                         Return False
                     End If
                     ' Both values are yyyyMMdd strings, so plain string comparison finds a start
                     ' later than the end.
                     If strFromDate > strToDate Then
                         clsShard.fncShowMessage(clsEnum.e_msg_no.any, Me.pro_strGmnNm, strMesReverseDate, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, "", False)
-                        spdList.subSetActiveCell(i, 4, clsEnum.e_focus_set.fcs_next)
+                        spdList.subSetActiveCell(i, e_col_no.to_date, clsEnum.e_focus_set.fcs_next)
                         Return False
                     End If
                 End If
