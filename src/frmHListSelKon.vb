@@ -76,7 +76,7 @@ Public Class frmHListSelKon
                                     Nothing, Nothing, _
                                     Nothing, Nothing, _
                                     Nothing, _
-                                    CType(If(uscKonKind.Prp_rdoSelectedIdx = 1, 2, 3), clsEnum.e_kon_kind), Nothing, _
+                                    If(uscKonKind.Prp_rdoSelectedIdx = 1, clsEnum.e_kon_kind.yotei, clsEnum.e_kon_kind.jisseki), Nothing, _
                                     Nothing, Nothing, _
                                     False, Nothing, _
                                     Nothing)
@@ -105,7 +105,7 @@ Public Class frmHListSelKon
             ' This is the inverse of the mapping in uscSerch_Changed: kind 3 selects index 2 and
             ' any other kind selects index 1, which writes back kind 2.
             uscKonKind.Prp_rdoSelectedIdx = _
-                If(pro_srtPrmkey.kon_kind = Integer.Parse(CStr(3)), 2, 1)
+                If(pro_srtPrmkey.kon_kind = clsEnum.e_kon_kind.jisseki, 2, 1)
 
             'スプレッドの初期化（列非表示）
             spdList.subSetColVisible(2, 4, True)
@@ -183,7 +183,7 @@ Public Class frmHListSelKon
             'Where
             Dim strWhere As String = fncGetWhere()
             Dim dtTable As DataTable = _
-                     pro_clsDb.fncGetTblData(CType(If(uscKonKind.Prp_rdoSelectedIdx = 1, 3029, 7029), clsEnum.e_data_kind), _
+                     pro_clsDb.fncGetTblData(If(uscKonKind.Prp_rdoSelectedIdx = 1, clsEnum.e_data_kind.k_kon29, clsEnum.e_data_kind.k_jsk29), _
                                                  "", _
                                                  strWhere, _
                                                  kon_table, "", "", _
