@@ -294,7 +294,7 @@ Public Class frmBaseDkSaveOrg
                     ' The progress bar maximum equals the number of statements about to run.
                     uscProgress.subPrgrsBarSetMaxValue(strInsSql.Length)
 
-                    pro_clsDb.fncDbExec(strInsSql, strDbConnTo, uscProgress, 1, 10, CType(0, clsEnum.e_db_kind))
+                    pro_clsDb.fncDbExec(strInsSql, strDbConnTo, uscProgress, 1, 10, clsEnum.e_db_kind.none)
                 Else
                     clsShard.fncShowMessage(clsEnum.e_msg_no.any, pro_strGmnNm, "保存対象のデータが存在しません。", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, "", False)
                     ' Exit Sub still runs the Finally block. Because blnAggree is False there, the

@@ -137,7 +137,7 @@ Public Class frmBaseEditOuin
                                                              "", _
                                                              "", _
                                                              "", _
-                                                             CType(0, clsEnum.e_db_kind))
+                                                             clsEnum.e_db_kind.none)
 
                 If dtb.Rows.Count > 0 Then
                     'コントロールへ設定
@@ -225,7 +225,7 @@ Public Class frmBaseEditOuin
 
             ' The DELETE is sent ahead of the INSERTs in the same array. Reordering them would
             ' wipe the rows just inserted.
-            pro_clsDb.fncDbExec(strSql, "", Nothing, 1, 10, CType(0, clsEnum.e_db_kind))
+            pro_clsDb.fncDbExec(strSql, "", Nothing, 1, 10, clsEnum.e_db_kind.none)
 
         Catch exp As clsShard.ThrowException
             exp.subAddKeiro(System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodInfo.GetCurrentMethod.Name)
@@ -259,7 +259,7 @@ Public Class frmBaseEditOuin
             pro_srtPrmkey.data_kind = clsEnum.e_data_kind.m_gamen_print
             strWhere = "画面帳票番号={0}"
             strWhere = String.Format(strWhere, CInt(pro_srtPrmkey.gmn_prt_no))
-            Using dtb As DataTable = pro_clsDb.fncGetTblData(pro_srtPrmkey.data_kind, "", strWhere, "", "", "", CType(0, clsEnum.e_db_kind))
+            Using dtb As DataTable = pro_clsDb.fncGetTblData(pro_srtPrmkey.data_kind, "", strWhere, "", "", "", clsEnum.e_db_kind.none)
 
                 If dtb.Rows.Count < 1 Then
 

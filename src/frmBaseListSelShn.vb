@@ -576,7 +576,7 @@ Public Class frmBaseListSelShn
                     "M_食品.お気に入りフラグ= " + If(bolOkiniiri = True, "1", "0") + ""
             End If
 
-            dt1 = dbL.fncGetTblData(clsEnum.e_data_kind.m_shnMst3, "", strCmd, "", "", "", CType(0, clsEnum.e_db_kind))
+            dt1 = dbL.fncGetTblData(clsEnum.e_data_kind.m_shnMst3, "", strCmd, "", "", "", clsEnum.e_db_kind.none)
 
             Try
                 ' The grid is sized to the row count before any cell is written.
@@ -676,7 +676,7 @@ Public Class frmBaseListSelShn
     Protected Overridable Function fncOvrGetGunDt() As DataTable
 
         ' Overridable so that a derived form can supply its own group table.
-        Return pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_shokuhingun2, "食品群", "", "M_食品", "", "", CType(0, clsEnum.e_db_kind))
+        Return pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_shokuhingun2, "食品群", "", "M_食品", "", "", clsEnum.e_db_kind.none)
 
     End Function
     '================================================================================

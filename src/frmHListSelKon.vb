@@ -187,7 +187,7 @@ Public Class frmHListSelKon
                                                  "", _
                                                  strWhere, _
                                                  kon_table, "", "", _
-                                                 CType(0, clsEnum.e_db_kind))
+                                                 clsEnum.e_db_kind.none)
 
             Try
                 Dim i, j As Integer
