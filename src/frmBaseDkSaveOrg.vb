@@ -166,7 +166,7 @@ Public Class frmBaseDkSaveOrg
                 Exit Sub
             End If
 
-            If pro_JikkouKind <> Integer.Parse(CStr(60)) Then
+            If pro_JikkouKind <> clsEnum.e_save_kind.all Then
                 If Me.fncDbFileExistsCheck(pro_strTempDbFileNm, True, "テンプレート") = False Then
                     Exit Sub
                 End If
