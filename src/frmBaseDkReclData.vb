@@ -559,83 +559,83 @@ Public Class frmBaseDkReclData
 			' One WHERE clause is built for each checked school only. For example, schools 1 and 3
 			' give two clauses and 20 table reads. With no school checked, the array stays Nothing
 			' and the loop is skipped.
-			Dim strKonWhere As Integer = 0
-			Dim strCnt As Integer
+			Dim intKonWhereCnt As Integer = 0
+			Dim intCnt As Integer
 
 			If Me.uscObjKon1.Prp_Checked = True Then
-				ReDim Preserve strSqlKon(strKonWhere)
-				strSqlKon(strKonWhere) = "WHERE 施設番号=1"
-				strKonWhere += 1
+				ReDim Preserve strSqlKon(intKonWhereCnt)
+				strSqlKon(intKonWhereCnt) = "WHERE 施設番号=1"
+				intKonWhereCnt += 1
 			End If
 			If Me.uscObjKon2.Prp_Checked = True Then
-				ReDim Preserve strSqlKon(strKonWhere)
-				strSqlKon(strKonWhere) = "WHERE 施設番号=2"
-				strKonWhere += 1
+				ReDim Preserve strSqlKon(intKonWhereCnt)
+				strSqlKon(intKonWhereCnt) = "WHERE 施設番号=2"
+				intKonWhereCnt += 1
 			End If
 			If Me.uscObjKon3.Prp_Checked = True Then
-				ReDim Preserve strSqlKon(strKonWhere)
-				strSqlKon(strKonWhere) = "WHERE 施設番号=3"
-				strKonWhere += 1
+				ReDim Preserve strSqlKon(intKonWhereCnt)
+				strSqlKon(intKonWhereCnt) = "WHERE 施設番号=3"
+				intKonWhereCnt += 1
 			End If
 			If Me.uscObjKon4.Prp_Checked = True Then
-				ReDim Preserve strSqlKon(strKonWhere)
-				strSqlKon(strKonWhere) = "WHERE 施設番号=4"
-				strKonWhere += 1
+				ReDim Preserve strSqlKon(intKonWhereCnt)
+				strSqlKon(intKonWhereCnt) = "WHERE 施設番号=4"
+				intKonWhereCnt += 1
 			End If
 			If Me.uscObjKon5.Prp_Checked = True Then
-				ReDim Preserve strSqlKon(strKonWhere)
-				strSqlKon(strKonWhere) = "WHERE 施設番号=5"
-				strKonWhere += 1
+				ReDim Preserve strSqlKon(intKonWhereCnt)
+				strSqlKon(intKonWhereCnt) = "WHERE 施設番号=5"
+				intKonWhereCnt += 1
 			End If
 
 			If IsNothing(strSqlKon) = False Then
-				For strCnt = 0 To strSqlKon.Length - 1
+				For intCnt = 0 To strSqlKon.Length - 1
 					' Each school's tables are read with that school's WHERE clause, so only that
 					' school's rows are replaced.
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_kon_memo, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_konyti, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_konyti_ryo, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_konyti_shn, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_konjsk, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_konjsk_ryo, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_konjsk_shn, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_ssu_base, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_ssu_yti, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
 					subGetDelAndInsSqlAllAnyTbl(pro_strRcyMotoDbConn, _
 													 clsEnum.e_tblId.t_ssu_jsk, _
-													 strSqlAry, intDelIdx, strSqlKon(strCnt))
+													 strSqlAry, intDelIdx, strSqlKon(intCnt))
 					subPrgrsbarCountUp()
-				Next 'strCnt = 0 To strSqlKon.Length - 1
+				Next 'intCnt = 0 To strSqlKon.Length - 1
 			End If
 
 			' The reading bar is closed and a new bar is sized to the statement count for the
