@@ -151,7 +151,7 @@ Partial Public Class frmBaseEditKonAdjJsk
     Protected Overrides Sub subOvrRead()
         Try
             Dim dtKon As System.Data.DataTable = Nothing
-            Dim dtWhere As String
+            Dim strWhere As String
             Dim strEiyoSelectSql As String
             Dim tblkon As System.Data.DataTable  'ADD 2021/12/22 #1387
             Dim intRecNo As Integer
@@ -163,18 +163,18 @@ Partial Public Class frmBaseEditKonAdjJsk
             Dim intRow As Integer
             Dim intRowNo As Integer
 
-            dtWhere = ""
-            dtWhere = "{0}.施設番号 = {1} "
-            dtWhere = dtWhere & "AND {0}.時間区分 = {2} "
-            dtWhere = dtWhere & "AND {0}.食種区分 = {3} "
-            dtWhere = dtWhere & "AND {0}.献立枝番 = {4} "
-            dtWhere = dtWhere & "AND {0}.献立日   ='{5}' "
+            strWhere = ""
+            strWhere = "{0}.施設番号 = {1} "
+            strWhere = strWhere & "AND {0}.時間区分 = {2} "
+            strWhere = strWhere & "AND {0}.食種区分 = {3} "
+            strWhere = strWhere & "AND {0}.献立枝番 = {4} "
+            strWhere = strWhere & "AND {0}.献立日   ='{5}' "
 
             ' The first format argument is the literal "{0}", so the placeholder survives for a
             ' second String.Format that plugs in the table name. With facility 3 and day
             ' 2020-04-02, the text becomes "{0}.施設番号 = 3 ... AND {0}.献立日   ='2020-04-02' ", and
             ' the same clause later serves both T_献立実績料理 and T_献立実績.
-            dtWhere = String.Format(dtWhere, "{0}", pro_srtPrmkey.sisetu, pro_srtPrmkey.time_div,
+            strWhere = String.Format(strWhere, "{0}", pro_srtPrmkey.sisetu, pro_srtPrmkey.time_div,
                                     pro_srtPrmkey.shokusyu_kbn, pro_srtPrmkey.eda, pro_srtPrmkey.kon_day)
 
             'add 2014/07/07 栄養価項目設定
@@ -184,7 +184,7 @@ Partial Public Class frmBaseEditKonAdjJsk
             strEiyoSelectSql = String.Format(pro_EiyoSelectSql, "一人分量g1", "熱損耗フラグ")
             ' The dish and detail rows come from T_献立実績料理, with the two column names passed into
             ' the nutrient select template.
-            dtKon = pro_clsDb.fncGetTblData(e_data_kind.k_jsk3, strEiyoSelectSql, String.Format(dtWhere, "T_献立実績料理"), "", "", "", e_db_kind.kon)
+            dtKon = pro_clsDb.fncGetTblData(e_data_kind.k_jsk3, strEiyoSelectSql, String.Format(strWhere, "T_献立実績料理"), "", "", "", e_db_kind.kon)
             'mod end 2013/12/16
 
             Try
@@ -309,7 +309,7 @@ Partial Public Class frmBaseEditKonAdjJsk
             Dim dt As System.Data.DataTable
 
             '環境項目をセットする
-            dt = pro_clsDb.fncGetTblData(e_data_kind.k_jsk1, "", String.Format(dtWhere, "T_献立実績"), "", "", "", e_db_kind.kon)
+            dt = pro_clsDb.fncGetTblData(e_data_kind.k_jsk1, "", String.Format(strWhere, "T_献立実績"), "", "", "", e_db_kind.kon)
 
             Try
                 Dim rowEnv As System.Data.DataRow
