@@ -295,17 +295,17 @@ Public Class frmBaseListSelShn
     Private Sub spdList_evtCellClick(ByVal prm_intRow As Integer, ByVal prm_intCol As Integer, ByRef prm_cancel As Boolean) Handles spdList.evtCellClick
         Try
             Dim aryRowData() As String
-            Dim shn_eda As String
+            Dim strYobina As String
 
             ' The result is marked as a selection before the form closes.
             pro_srtPrmkey.selected = True
 
             ' The hidden column splits into group, code and branch at indices 0, 1 and 2.
             aryRowData = Me.spdList.fncGetText(prm_intRow, 0, True).Split(vbTab)   '隠し項目
-            ' shn_eda takes the text of the yobina column.
-            shn_eda = Me.spdList.fncGetText(prm_intRow, e_col_no.yobina, True)
+            ' strYobina takes the text of the yobina column.
+            strYobina = Me.spdList.fncGetText(prm_intRow, e_col_no.yobina, True)
             ' The caller receives group, code, branch and the yobina text in this order.
-            pro_srtPrmkey.select_inf = New String() {aryRowData(0), aryRowData(1), aryRowData(2), shn_eda}
+            pro_srtPrmkey.select_inf = New String() {aryRowData(0), aryRowData(1), aryRowData(2), strYobina}
 
             subOvrFormClose()
         Catch ex As ComCalLib.clsShard.ThrowException
