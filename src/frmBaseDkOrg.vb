@@ -76,13 +76,13 @@ Partial Public Class frmBaseDkOrg
             ' Access-denied errors are recognised by their message text. Only the directory of
             ' strBiko is shown, and the file helpers here put the target path in strBiko.
             If exTh.Message.IndexOf("アクセスが拒否されました") > 0 Then
-                Dim wk As String = System.IO.Path.GetDirectoryName(exTh.strBiko)
+                Dim strDir As String = System.IO.Path.GetDirectoryName(exTh.strBiko)
 
                 Call clsShard.fncShowMessage(clsEnum.e_msg_no.w_access_kyohi, pro_strGmnNm, _
                                              "", MessageBoxButtons.YesNo, _
                                              MessageBoxIcon.Error, _
                                              MessageBoxDefaultButton.Button1, _
-                                             wk, False)
+                                             strDir, False)
             Else
                 Call exTh.subErrMsgDisp(exTh.strClassName, exTh.strMethodName, Me.Text, exTh.Message, MessageBoxIcon.Error, exTh.strBiko)
             End If

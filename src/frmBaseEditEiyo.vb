@@ -482,7 +482,7 @@ Public Class frmBaseEditEiyo
     Private Sub subSetMeishouCmb()
         Try
             pri_intMaxSelSu = 0
-            Dim wk As Integer = pro_srtPrmkey.gmn_prt_no
+            Dim intGmnPrtNo As Integer = pro_srtPrmkey.gmn_prt_no
 
             Dim msgErrNm As String   'メッセージボックスのキャプション
 
@@ -491,10 +491,10 @@ Public Class frmBaseEditEiyo
             ' A number of 500 or above selects that one entry and locks the combo. Exactly 100
             ' lists every entry from 100 up to 499. Any other number stops the screen with an
             ' error.
-            If wk >= 500 Then
+            If intGmnPrtNo >= 500 Then
                 strWhere = "画面帳票番号={0}"
                 strWhere = String.Format(strWhere, CInt(pro_srtPrmkey.gmn_prt_no))
-            ElseIf wk = 100 Then
+            ElseIf intGmnPrtNo = 100 Then
                 strWhere = "画面帳票番号>={0} AND 画面帳票番号<{1}"
                 strWhere = String.Format(strWhere, 100, 500)
             Else
@@ -533,7 +533,7 @@ Public Class frmBaseEditEiyo
                 uscMeishouCmb.subSetDataSource("NO", "名称", pri_dt_cmb)
                 uscMeishouCmb.Prp_SelectedIndex = 0
                 '帳票の時は使用不可にする
-                If wk >= 500 Then
+                If intGmnPrtNo >= 500 Then
                     uscMeishouCmb.Enabled = False
                 End If
             End Using
