@@ -88,10 +88,10 @@ Public Class dtpDateTimePicker
 
     Private Sub ucpDateTimePacker_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
 
-        If CInt(e.X) < CType(c_ym_pos.ympos, Integer) Then
+        If e.X < CType(c_ym_pos.ympos, Integer) Then
             p_forcus = c_forcus.year
         Else
-            If CInt((e.X)) < CType(c_ym_pos.mdpos, Integer) Then
+            If e.X < CType(c_ym_pos.mdpos, Integer) Then
                 p_forcus = c_forcus.month
             Else
                 p_forcus = c_forcus.day

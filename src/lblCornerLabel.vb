@@ -101,8 +101,8 @@ Public Class lblCornerLabel
             If (Me.Prp_RadiusTopRight > 0 AndAlso shouldDrawRadius) Then
                 ' Clamped so the arc fits, e.g. radius 20 on a 15-pixel-high label gives a height
                 ' of 14.
-                Dim xRadius As Integer = CInt(If(Me.Prp_RadiusTopRight > innerRect.Width, innerRect.Width, Me.Prp_RadiusTopRight))
-                Dim yRadius As Integer = CInt(If(Me.Prp_RadiusTopRight > innerRect.Height, innerRect.Height, Me.Prp_RadiusTopRight))
+                Dim xRadius As Integer = If(Me.Prp_RadiusTopRight > innerRect.Width, innerRect.Width, Me.Prp_RadiusTopRight)
+                Dim yRadius As Integer = If(Me.Prp_RadiusTopRight > innerRect.Height, innerRect.Height, Me.Prp_RadiusTopRight)
                 ' Corners are added clockwise from top-right. The path joins each piece to the
                 ' next with a straight edge, so this order must be kept.
                 path.AddArc(innerRect.Right - xRadius, innerRect.Top, xRadius, yRadius, 270, 90)
@@ -114,8 +114,8 @@ Public Class lblCornerLabel
 
 
             If (Me.Prp_RadiusBottomRight > 0 AndAlso shouldDrawRadius) Then
-                Dim xRadius As Integer = CInt(If(Me.Prp_RadiusBottomRight > innerRect.Width, innerRect.Width, Me.Prp_RadiusBottomRight))
-                Dim yRadius As Integer = CInt(If(Me.Prp_RadiusBottomRight > innerRect.Height, innerRect.Height, Me.Prp_RadiusBottomRight))
+                Dim xRadius As Integer = If(Me.Prp_RadiusBottomRight > innerRect.Width, innerRect.Width, Me.Prp_RadiusBottomRight)
+                Dim yRadius As Integer = If(Me.Prp_RadiusBottomRight > innerRect.Height, innerRect.Height, Me.Prp_RadiusBottomRight)
                 path.AddArc(innerRect.Right - xRadius, innerRect.Bottom - yRadius, xRadius, yRadius, 0, 90)
             Else
                 path.AddLine(Me.ClientRectangle.Right, Me.ClientRectangle.Bottom, _
@@ -124,8 +124,8 @@ Public Class lblCornerLabel
 
 
             If (Me.Prp_RadiusBottomLeft > 0 AndAlso shouldDrawRadius) Then
-                Dim xRadius As Integer = CInt(If(Me.Prp_RadiusBottomLeft > innerRect.Width, innerRect.Width, Me.Prp_RadiusBottomLeft))
-                Dim yRadius As Integer = CInt(If(Me.Prp_RadiusBottomLeft > innerRect.Height, innerRect.Height, Me.Prp_RadiusBottomLeft))
+                Dim xRadius As Integer = If(Me.Prp_RadiusBottomLeft > innerRect.Width, innerRect.Width, Me.Prp_RadiusBottomLeft)
+                Dim yRadius As Integer = If(Me.Prp_RadiusBottomLeft > innerRect.Height, innerRect.Height, Me.Prp_RadiusBottomLeft)
                 path.AddArc(innerRect.Left, innerRect.Bottom - yRadius, xRadius, yRadius, 90, 90)
             Else
                 path.AddLine(Me.ClientRectangle.Left, Me.ClientRectangle.Bottom, _
@@ -133,8 +133,8 @@ Public Class lblCornerLabel
             End If
 
             If (Me.Prp_RadiusTopLeft > 0 AndAlso shouldDrawRadius) Then
-                Dim xRadius As Integer = CInt(If(Me.Prp_RadiusTopLeft > innerRect.Width, innerRect.Width, Me.Prp_RadiusTopLeft))
-                Dim yRadius As Integer = CInt(If(Me.Prp_RadiusTopLeft > innerRect.Height, innerRect.Height, Me.Prp_RadiusTopLeft))
+                Dim xRadius As Integer = If(Me.Prp_RadiusTopLeft > innerRect.Width, innerRect.Width, Me.Prp_RadiusTopLeft)
+                Dim yRadius As Integer = If(Me.Prp_RadiusTopLeft > innerRect.Height, innerRect.Height, Me.Prp_RadiusTopLeft)
                 path.AddArc(innerRect.Left, innerRect.Top, xRadius, yRadius, 180, 90)
             Else
                 path.AddLine(Me.ClientRectangle.Left, Me.ClientRectangle.Top, _

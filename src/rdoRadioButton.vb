@@ -47,7 +47,7 @@ Public Class rdoRadioButton
             ' 破線にする
             myPen.DashStyle = DashStyle.Dot
             ' 枠線を描く
-            pe.Graphics.DrawRectangle(myPen, 0, 0, CInt(Me.Width) - 5, CInt(Me.Height) - 2)
+            pe.Graphics.DrawRectangle(myPen, 0, 0, Me.Width - 5, Me.Height - 2)
         Finally
             'Pen の破棄
             If Not (myPen Is Nothing) Then myPen.Dispose()

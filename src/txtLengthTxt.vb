@@ -58,7 +58,7 @@ Public Class txtLengthTxt
     '処理説明    :初期設定
     '=====================================================================================
     Public Sub New()
-        Prp_MaxByteLength = CInt(pri_conMaxByteLength)
+        Prp_MaxByteLength = pri_conMaxByteLength
         Prp_MaxCrlfCnt = pri_conMaxCrlfCnt
         ' An empty strip replaces the built-in right-click menu, taking away its Paste and
         ' other edit commands.
