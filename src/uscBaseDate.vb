@@ -509,7 +509,7 @@ Public Class uscBaseDate
             ' Digits are refused once the unselected text already fills the limit. For example,
             ' "2024" with nothing selected gives 4 - 0 = 4, which is blocked. With all four digits
             ' selected it gives 4 - 4 = 0, so the typed digit replaces them.
-            Dim intLen As Integer = ctl.Text.ToString.Length
+            Dim intLen As Integer = ctl.Text.Length
             ' This relies on the NumericUpDown child order, where index 1 is its editing TextBox.
             Dim intSelLen As Integer = CType(ctl.Controls(1), System.Windows.Forms.TextBox).SelectionLength
             '数字の時

@@ -341,7 +341,7 @@ Public Class uscBaseDateLarge
                  Keys.NumPad0, Keys.NumPad1, Keys.NumPad2, Keys.NumPad3, _
                  Keys.NumPad4, Keys.NumPad5, Keys.NumPad6, Keys.NumPad7, Keys.NumPad8, Keys.NumPad9
 
-                text_length = ctl.Text.ToString.Length
+                text_length = ctl.Text.Length
                 ' The second child of the NumericUpDown is cast to TextBox for its selection.
                 ' Selected characters will be replaced, so they do not count. With "2024" and two
                 ' digits selected, 4 - 2 = 2 and the digit is allowed.

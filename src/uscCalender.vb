@@ -137,7 +137,7 @@ Public Class uscCalender
                     ' Only the first six characters of 年月日 are compared with pri_strYm, so prm_ym
                     ' must use that same six-character form, or every day counts as outside the
                     ' month.
-                    strYmNow = CType(dtbKaisi.Rows(intRi)("年月日").ToString, String).Substring(0, 6)
+                    strYmNow = dtbKaisi.Rows(intRi)("年月日").ToString.Substring(0, 6)
                     ' blnOth is True here for any day that may be used: a day of the shown month,
                     ' or every day when Prp_ThisMonth is off. That meaning is what fncGetWeekColor
                     ' receives.

@@ -273,7 +273,7 @@ Public Class uscComDateFromTo : Inherits uscBaseOrg
     '　コントロールプロパティ　[日数]
     '-----------------------------------------------------
     <System.ComponentModel.Description("日付範囲が日数(days)の時の日数を取得・設定します。")>
-        <System.ComponentModel.DefaultValue(CInt(pri_conRangeDays))>
+        <System.ComponentModel.DefaultValue(pri_conRangeDays)>
     Public Property Prp_RangeDays() As Integer
 
     '-----------------------------------------------------

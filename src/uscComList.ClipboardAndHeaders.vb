@@ -233,7 +233,7 @@ Partial Public Class uscComList
             ' Clearing ContainsSelection before the base paint makes each header draw as if no
             ' selected cell lies in its column.
             appearance.ContainsSelection = False
-            MyBase.PaintCell(CType(g, Graphics), r, appearance, value, isSelected, isLocked, zoomFactor)
+            MyBase.PaintCell(g, r, appearance, value, isSelected, isLocked, zoomFactor)
         End Sub
     End Class
 
@@ -252,7 +252,7 @@ Partial Public Class uscComList
             ' Same as the column header: each row header draws as if no selected cell lies in its
             ' row.
             appearance.ContainsSelection = False
-            MyBase.PaintCell(CType(g, Graphics), r, appearance, value, isSelected, isLocked, zoomFactor)
+            MyBase.PaintCell(g, r, appearance, value, isSelected, isLocked, zoomFactor)
         End Sub
     End Class
 

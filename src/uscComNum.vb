@@ -104,7 +104,7 @@ Public Class uscComNum
     'フォーカス取得時
     Private Sub nudNum_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudNum.GotFocus
         ' Selecting everything on entry lets typing replace the whole number.
-        nudNum.Select(0, nudNum.Text.ToString.Length)
+        nudNum.Select(0, nudNum.Text.Length)
         RaiseEvent evtGotFocus(sender, e)
     End Sub
 

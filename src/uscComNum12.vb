@@ -180,7 +180,7 @@ Partial Public Class uscComNum12
     ''' <remarks></remarks>
     Private Sub nudNum_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles nudNum.GotFocus
         ' Selecting all text on entry means typing replaces the value instead of appending to it.
-        nudNum.Select(0, nudNum.Text.ToString.Length) '表示：反転
+        nudNum.Select(0, nudNum.Text.Length) '表示：反転
         RaiseEvent evtGotFocus(sender, e)
     End Sub
 

@@ -203,7 +203,7 @@ Public Class uscGraphImg
     ''' </summary>
     Public Sub subSetDataCnt(ByVal prm_intDataCnt As Integer)
 
-        If CInt(prm_intDataCnt) < 3 Then
+        If prm_intDataCnt < 3 Then
             Me.pro_intDataCnt = prm_intDataCnt
         End If
     End Sub

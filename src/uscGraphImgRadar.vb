@@ -120,7 +120,7 @@ Public Class uscGraphImgRadar
             ' NoMarker draws only the line, with no point markers.
             .PointMarker = New NoMarker()
             ' Every series shares the category row for its axis names.
-            .CategoryNames.DataSource = New SeriesDataField(CType(Me.spdListImg, FarPoint.Win.Spread.FpSpread), _
+            .CategoryNames.DataSource = New SeriesDataField(Me.spdListImg, _
                 "DataFieldCategoryName", _
                 fncGetCellRefStr(c_data_kind.categry), _
                 SegmentDataType.Text)

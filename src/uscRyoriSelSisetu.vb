@@ -531,7 +531,7 @@ Partial Public Class uscRyoriSelSisetu
     Private Sub uscRdoRyoShn_EvtCheckedChanged(ByVal prm_Index As Integer) Handles uscRdoRyoShn.EvtCheckedChanged
         Try
             'txtSerchTextが空の場合refreshしない
-            If txtSerchText.Text.ToString().Trim.Length > 0 Then
+            If txtSerchText.Text.Trim.Length > 0 Then
                 subSerchTextChange()
             End If
         Catch exTh As clsShard.ThrowException
