@@ -406,8 +406,7 @@ Public Class uscRadioGrpEx12
     Public Function fncGetMaxBtnCnt() As Integer
         ' This is the fixed capacity, 12, not the number of titles in use. Use fncGetBntCnt for
         ' that.
-        Dim intRet As Integer = rdoBtn.Length
-        Return intRet
+        Return rdoBtn.Length
     End Function
 
 #Region "プロパティ定義"
