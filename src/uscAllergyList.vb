@@ -132,7 +132,7 @@ Public Class uscAllergyList : Inherits ComCalLib.uscBaseOrg
         intLstCol = 0
 
         ' The master table is disposed once its codes and names have been copied into the grid.
-        Using dtData As DataTable = clsDbMain.fncGetTblData(clsEnum.e_data_kind.m_arlkmk, "", "", "", "", "", 0)
+        Using dtData As DataTable = clsDbMain.fncGetTblData(clsEnum.e_data_kind.m_arlkmk, "", "", "", "", "", clsEnum.e_db_kind.none)
 
             ' This is the last item index. It is -1 when the master table has no rows.
             intRowMaxCount = dtData.Rows.Count - 1

@@ -406,7 +406,7 @@ Public Class uscCheckGrpEx
             Next
 
             ' prm_strWhere is passed through unchanged; the all kind passes an empty string.
-            Dim dt As DataTable = clsDB.fncGetTblData(prm_gyoumu_kind, "", prm_strWhere, "", "", "", 0)
+            Dim dt As DataTable = clsDB.fncGetTblData(prm_gyoumu_kind, "", prm_strWhere, "", "", "", clsEnum.e_db_kind.none)
             Try
 
                 If dt.Rows.Count > 0 Then

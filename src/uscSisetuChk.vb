@@ -107,7 +107,7 @@ Public Class uscSisetuChk
                 Dim intSeq As Integer
 
                 '施設情報を取得
-                dtbMain = .fncGetTblData(clsEnum.e_data_kind.n_sisetu, "施設番号", "", "", "", "", CType(0, clsEnum.e_db_kind))
+                dtbMain = .fncGetTblData(clsEnum.e_data_kind.n_sisetu, "施設番号", "", "", "", "", clsEnum.e_db_kind.none)
                 Using dtbMain
                     ' With no rows, every box stays disabled and unchecked, and pri_intFirstSisetu
                     ' keeps its earlier value.
