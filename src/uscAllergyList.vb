@@ -453,7 +453,7 @@ Public Class uscAllergyList : Inherits ComCalLib.uscBaseOrg
     '備考：
     '---------------------------------------------------------------------------------
     <Description("列数を取得・設定します。"), _
-     DefaultValue(4)> _
+     DefaultValue(pri_conColCnt)> _
     Public Property Prp_ColCnt() As Integer
         Get
             Return _Prp_ColCnt
@@ -476,7 +476,7 @@ Public Class uscAllergyList : Inherits ComCalLib.uscBaseOrg
     '備考：
     '---------------------------------------------------------------------------------
     <Description("行数を取得・設定します。"), _
-        DefaultValue(16)> _
+        DefaultValue(pri_conRowCnt)> _
     Public Property Prp_RowCnt() As Integer
         Get
             Return _Prp_RowCnt
@@ -497,7 +497,7 @@ Public Class uscAllergyList : Inherits ComCalLib.uscBaseOrg
     '備考：
     '---------------------------------------------------------------------------------
     <Description("列１（チェックボックス）の幅を取得・設定します。"), _
-        DefaultValue(0)> _
+        DefaultValue(pri_conColWidth1)> _
     Public Property Prp_ColWidth1() As Integer
         Get
             Return _Prp_ColWidth1
@@ -518,7 +518,7 @@ Public Class uscAllergyList : Inherits ComCalLib.uscBaseOrg
     '備考：
     '---------------------------------------------------------------------------------
     <Description("列２（栄養価名）の幅を取得・設定します。"), _
-        DefaultValue(180)> _
+        DefaultValue(pri_conColWidth2)> _
     Public Property Prp_ColWidth2() As Integer
         Get
             Return _Prp_ColWidth2
@@ -540,7 +540,7 @@ Public Class uscAllergyList : Inherits ComCalLib.uscBaseOrg
     '備考：
     '---------------------------------------------------------------------------------
     <Description("列３（栄養価）の幅を取得・設定します。"), _
-        DefaultValue(56)> _
+        DefaultValue(pri_conColWidth3)> _
     Public Property Prp_ColWidth3() As Integer
         Get
             Return _Prp_ColWidth3
@@ -561,7 +561,7 @@ Public Class uscAllergyList : Inherits ComCalLib.uscBaseOrg
     '備考：
     '---------------------------------------------------------------------------------
     <Description("列４（単位名）の幅を取得・設定します。"), _
-        DefaultValue(30)> _
+        DefaultValue(pri_conColWidth4)> _
     Public Property Prp_ColWidth4() As Integer
         Get
             Return _Prp_ColWidth4

@@ -253,7 +253,7 @@ Public Class uscShnCode
     End Property
 
     Private _Prp_uscGunValue As Integer
-    <System.ComponentModel.DefaultValue(1), _
+    <System.ComponentModel.DefaultValue(pri_conShnGun), _
     System.ComponentModel.Description("食品群の値を設定・参照")> _
     Public Property Prp_uscGunValue() As Integer
         Get
@@ -268,7 +268,7 @@ Public Class uscShnCode
         End Set
     End Property
     Private _Prp_uscCodeValue As Integer
-    <System.ComponentModel.DefaultValue(1), _
+    <System.ComponentModel.DefaultValue(pri_conShnCode), _
     System.ComponentModel.Description("食品コードの値を設定・参照")> _
     Public Property Prp_uscCodeValue() As Integer
         Get

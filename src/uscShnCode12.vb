@@ -149,7 +149,7 @@ Public Class uscShnCode12
     Dim _Prp_uscEdaValue As String
     '食品群の最大値
     <ComponentModel.Description("食品群の最大値を設定・参照")>
-    <ComponentModel.DefaultValue(99)>
+    <ComponentModel.DefaultValue(pri_conShnGunMaxValue)>
     Public Property Prp_GunMaxValue As Integer
         Get
             Return uscGun.Prp_MaxValue

@@ -274,7 +274,7 @@
     ''' <summary>食品群From初期値設定プロパティ</summary>
     ''' <value>Integer型の値をセットする</value>
     ''' <returns>食品群の値が返ります</returns>
-    <System.ComponentModel.DefaultValue(1)> _
+    <System.ComponentModel.DefaultValue(pri_FromShnGun)> _
    <System.ComponentModel.Description("食品群の値を設定・参照")> _
     Public Property Prp_FromGunValue() As Integer
 
@@ -292,7 +292,7 @@
     ''' <summary>食品コードFrom初期値設定プロパティ</summary>
     ''' <value>Integer型の値をセットする</value>
     ''' <returns>食品コードの値が返ります</returns>
-    <System.ComponentModel.DefaultValue(1)> _
+    <System.ComponentModel.DefaultValue(pri_FromShnCode)> _
     <System.ComponentModel.Description("食品コードの値を設定・参照")> _
     Public Property Prp_FromCodeValue() As Integer
         Get
@@ -331,7 +331,7 @@
     ''' <value>Integer型の値をセットする</value>
     ''' <returns>食品群の値が返ります</returns>
     <System.ComponentModel.Description("食品群の値を設定・参照"), _
-    System.ComponentModel.DefaultValue(99)> _
+    System.ComponentModel.DefaultValue(pri_ToShnGun)> _
     Public Property Prp_ToGunValue() As Integer
         Get
             Return CInt(uscTo.uscGun.Prp_Value)
@@ -385,7 +385,7 @@
     ''' <value>Integer型の値をセットする</value>
     ''' <returns>食品群の最大が返ります</returns>
     <System.ComponentModel.Description("食品群の最大値を設定・参照"), _
-    System.ComponentModel.DefaultValue(99)> _
+    System.ComponentModel.DefaultValue(pri_conShnGunMaxValue)> _
     Public Property Prp_GunMaxValue() As Integer
         Get
             Return _Prp_GunMaxValue
