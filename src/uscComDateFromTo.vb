@@ -492,51 +492,51 @@ Public Class uscComDateFromTo : Inherits uscBaseOrg
     ' 戻り値：なし
     '---------------------------------------------------------------------------
     Public Sub subSetInit(ByVal prmKey As clsShard.srtPrmKey, Optional ByVal strInitDate As String = "")
-        Dim xStrInitDate As Date
+        Dim dtmInitDate As Date
 
         'プロパティを元に初期レコードの表示
         '---------------------------------------------
-        xStrInitDate = System.DateTime.Today
+        dtmInitDate = System.DateTime.Today
 
         ' this_m and today leave today's date unchanged here. The difference between them shows
         ' only in the date snapping below.
         Select Case Prp_InitDate
             Case e_init_date.last_m
-                xStrInitDate = xStrInitDate.AddMonths(-1)
+                dtmInitDate = dtmInitDate.AddMonths(-1)
             Case e_init_date.last_year
-                xStrInitDate = xStrInitDate.AddYears(-1)
+                dtmInitDate = dtmInitDate.AddYears(-1)
             Case e_init_date.next_m
-                xStrInitDate = xStrInitDate.AddMonths(1)
+                dtmInitDate = dtmInitDate.AddMonths(1)
         End Select
 
         '日付範囲 が年度の場合
         If Prp_DateRange = e_date_range.year Then
             ' A fiscal year starts in April. January to March belong to the previous year's fiscal
             ' year, so 2024/02/15 becomes 2023/02/15 and then 2023/04/01 below.
-            Select Case xStrInitDate.ToString("MM")
+            Select Case dtmInitDate.ToString("MM")
                 Case "01", "02", "03"
-                    xStrInitDate = xStrInitDate.AddYears(-1)
+                    dtmInitDate = dtmInitDate.AddYears(-1)
             End Select
         End If
 
-        Dim strFromDate As Date
+        Dim dtmFromDate As Date
         ' The culture's short date text holds no time of day, so CDate reads it back in any
         ' culture.
-        strFromDate = CDate(If(strInitDate = "", xStrInitDate.ToShortDateString, pro_clsDate.fncSetYmdSlash(strInitDate, True)))
+        dtmFromDate = CDate(If(strInitDate = "", dtmInitDate.ToShortDateString, pro_clsDate.fncSetYmdSlash(strInitDate, True)))
 
         '2013.1.11 原本修正）日付設定
         If Prp_VisibleTo And strInitDate = "" And Not Prp_InitDate = e_init_date.today Then
             ' Only when the end date is shown, no date was passed and the initial mode is not
             ' today. The start then snaps to April 1 for a fiscal-year range, or to the 1st of the
             ' month otherwise.
-            Dim dtmDate As String
-            dtmDate = ""
+            Dim strFromYmd As String
+            strFromYmd = ""
             If Prp_DateRange = e_date_range.year Then
-                dtmDate = strFromDate.ToString("yyyy") & "0401"
+                strFromYmd = dtmFromDate.ToString("yyyy") & "0401"
             Else
-                dtmDate = strFromDate.ToString("yyyyMM") & "01"
+                strFromYmd = dtmFromDate.ToString("yyyyMM") & "01"
             End If
-            strFromDate = System.DateTime.ParseExact(dtmDate, "yyyyMMdd", Nothing)
+            dtmFromDate = System.DateTime.ParseExact(strFromYmd, "yyyyMMdd", Nothing)
         End If
 
         ' The key is stored before the dates are set, so a list opened later uses it.
@@ -548,7 +548,7 @@ Public Class uscComDateFromTo : Inherits uscBaseOrg
         pri_blnLoadFlg = False
 
         '開始日単体の設定
-        Prp_FromDate = strFromDate
+        Prp_FromDate = dtmFromDate
         uscDateFrom.subSetInit()
 
         '終了日がある場合
@@ -557,7 +557,7 @@ Public Class uscComDateFromTo : Inherits uscBaseOrg
             Dim tmpDate As Date
             Dim tmpTo As Date
 
-            tmpFrom = strFromDate
+            tmpFrom = dtmFromDate
             ' The end date defaults to the last day of the start month, for example 2024/02/10
             ' gives 2024/02/29. Any range other than none replaces this with the range end.
             tmpDate = New Date(tmpFrom.Year, tmpFrom.Month, DateTime.DaysInMonth(tmpFrom.Year, tmpFrom.Month))
