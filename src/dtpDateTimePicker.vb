@@ -63,7 +63,7 @@ Public Class dtpDateTimePicker
 
 #Region "Controlイベント処理(入力不可時コントロール全体を四角で囲む)"
     Private Sub subEnabledChanged(sender As Object, e As System.EventArgs) Handles MyBase.EnabledChanged
-        Dim Undef As String
+        Dim strYmd As String
 
         If Me.Enabled = False Then
             Me.BackColor = Color.WhiteSmoke
@@ -72,10 +72,10 @@ Public Class dtpDateTimePicker
             ' The label text is only refreshed while the picker shows text. Otherwise the label
             ' keeps its previous text.
             If Me.Text.Length > 0 Then
-                Undef = Value.ToString("yyyyMMdd")
+                strYmd = Value.ToString("yyyyMMdd")
                 ' Month and day lose any leading zero and are right-aligned to two characters,
                 ' e.g. month 03 becomes " 3".
-                lbl.Text = Undef.Substring(0, 4) & "年" & "  " & Int32.Parse(Undef.Substring(4, 2)).ToString.PadLeft(2) & "月" & "  " & Int32.Parse(Undef.Substring(6, 2)).ToString.PadLeft(2) & "日"
+                lbl.Text = strYmd.Substring(0, 4) & "年" & "  " & Int32.Parse(strYmd.Substring(4, 2)).ToString.PadLeft(2) & "月" & "  " & Int32.Parse(strYmd.Substring(6, 2)).ToString.PadLeft(2) & "日"
             End If
             lbl.Visible = True
         Else

@@ -211,11 +211,11 @@ Public Class uscBaseOrg
         ' The factor applies to whichever width is chosen, and any size other than 12 uses 1.17. A
         ' zero or negative prm_intPanelSize means the current width is used. For example, at size
         ' 12 with Width 960 and splitter 125: (960 - 125) × 0.87 = 726.45.
-        Dim intWidth As Single = If(prm_intPanelSize > 0, prm_intPanelSize, Me.Width - Me.slcPanel.SplitterDistance) * dblSize
+        Dim sngWidth As Single = If(prm_intPanelSize > 0, prm_intPanelSize, Me.Width - Me.slcPanel.SplitterDistance) * dblSize
         With Me
             ' CInt rounds to the nearest integer, so 125 + 726.45 gives 851. The width is taken
             ' from the current size, so the factor is applied only when the size changes.
-            .Size = New System.Drawing.Size(CInt(.slcPanel.SplitterDistance + intWidth), intHeight)
+            .Size = New System.Drawing.Size(CInt(.slcPanel.SplitterDistance + sngWidth), intHeight)
         End With
 
     End Sub

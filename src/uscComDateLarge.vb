@@ -251,7 +251,7 @@ Public Class uscComDateLarge
     Private Sub dtpDate_ValueChanged() Handles uscDateFrom.evtYmdChanged
         Dim strSelectedDate As String
         Dim blnRet As Boolean
-        Dim dblCancel As Boolean
+        Dim blnCancel As Boolean
 
         ' Until subSetInit clears the load flag, date changes raise no host events, including
         ' those from the constructor defaults.
@@ -263,12 +263,12 @@ Public Class uscComDateLarge
 
             If blnRet Then
 
-                dblCancel = False
+                blnCancel = False
                 ' The inner control goes back to the previous date before the host is asked, so a
                 ' cancelling handler sees the old value and nothing further needs undoing.
                 uscDateFrom.Prp_Date = Me.pri_beforeSelectedDate
-                RaiseEvent evtBeforeYmdChanged(dblCancel)
-                If dblCancel Then
+                RaiseEvent evtBeforeYmdChanged(blnCancel)
+                If blnCancel Then
                     'キャンセルの場合
                 Else
                     Me.pri_beforeSelectedDate = strSelectedDate

@@ -293,7 +293,7 @@ Public Class uscPFCGraph
         Try
 
             Dim intketa As Integer = 1
-            Dim decFontColor As Color = Drawing.Color.Black
+            Dim objFontColor As Color = Drawing.Color.Black
 
             ' The ratio column always uses 1 as the digit count; the other columns use the digits
             ' set for the row.
@@ -309,11 +309,11 @@ Public Class uscPFCGraph
                 ' The comparison is inclusive: with a threshold of 100, a ratio of exactly 100.0
                 ' is already shown in red.
                 If prm_decVal >= Me.pri_intSesshuRed Then
-                    decFontColor = Drawing.Color.Red
+                    objFontColor = Drawing.Color.Red
                 End If
             End If
 
-            Me.spdList_Sesshu.subSetCellText(prm_inRowIdx, prm_intColIdx, strVal, decFontColor, 0, 99, 99, Nothing, Nothing, "", False, clsEnum.e_alm_hzn.none)
+            Me.spdList_Sesshu.subSetCellText(prm_inRowIdx, prm_intColIdx, strVal, objFontColor, 0, 99, 99, Nothing, Nothing, "", False, clsEnum.e_alm_hzn.none)
 
         Catch ec As clsShard.ThrowException
             '内部で例外が発生していれば
