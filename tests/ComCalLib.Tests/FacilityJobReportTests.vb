@@ -1,5 +1,5 @@
 ''' <summary>
-''' 施設版の帳票一つに一つ：施設版のホストの印刷画面から試験データ（TestData.sql の issue 22 と issue 20 facility の行）で印刷し、本に出た値を確かめる
+''' 施設版の帳票一つに一つ：施設版のホストの印刷画面から試験データ（TestData.sql の施設版の帳票の二つのブロック：施設 2201・2202 の2022年1月の献立と、それに足りない行）で印刷し、本に出た値を確かめる
 ''' </summary>
 Public Class FacilityJobReportTests
 

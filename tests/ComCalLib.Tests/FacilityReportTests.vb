@@ -1,5 +1,5 @@
 ''' <summary>
-''' 施設版の帳票（clsHPrint*）を施設版のホストの印刷画面から出すテスト（データは TestData.sql の issue 22）
+''' 施設版の帳票（clsHPrint*）を施設版のホストの印刷画面から出すテスト（データは TestData.sql の施設 2201・2202、2022年1月の献立）
 ''' </summary>
 Public Class FacilityReportTests
 
@@ -111,7 +111,7 @@ Public Class FacilityReportTests
         Assert.Contains(lstRows, Function(s) s.Contains("|作成日：2022年 1月 5日 (水)|"))
     End Sub
 
-    ''' <summary>栄養価マスタが帳票の栄養価番号（clsEnum.e_eiyo_no）を全て持つこと：issue 18 の M_栄養価の番号付けを待つ</summary>
+    ''' <summary>栄養価マスタが帳票の栄養価番号（clsEnum.e_eiyo_no）を全て持つこと</summary>
 
     <Fact>
     Public Sub PfcGraphNamesEveryNutrient()
@@ -126,7 +126,7 @@ Public Class FacilityReportTests
         Assert.Contains("Page3!65.0|||||4.8||||7.4|0|||0||0", lstRows)
     End Sub
 
-    ''' <summary>配列の条件（カンマ区切り）を起動が受け取ること：issue 14 を待つ</summary>
+    ''' <summary>配列の条件（カンマ区切り）を起動が受け取ること</summary>
 
     <Fact>
     Public Sub ResidentChangeListNamesTheAllergies()

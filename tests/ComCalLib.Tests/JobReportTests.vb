@@ -1,5 +1,5 @@
 ''' <summary>
-''' 帳票一つに一つ：ホストの印刷画面から試験データ（TestData.sql の issue 20 の行）で印刷し、本に出た値を確かめる
+''' 帳票一つに一つ：ホストの印刷画面から試験データ（TestData.sql の学校 20 の2020年6月の献立の行）で印刷し、本に出た値を確かめる
 ''' </summary>
 Public Class JobReportTests
 

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' 印刷条件画面（料理一覧・食品一覧・報告・支払分類別）のテスト：名前で開き、条件の欄が試験データ（g7 の行、コード 29xx）から
+''' 印刷条件画面（料理一覧・食品一覧・報告・支払分類別）のテスト：名前で開き、条件の欄が試験データ（TestData.sql の印刷条件画面の行、コード 29xx）から
 ''' 埋まること、画面の入力チェックが断る場合と通す場合
 ''' </summary>
 Public Class PrintScreenTests

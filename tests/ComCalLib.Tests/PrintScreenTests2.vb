@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' 印刷画面（栄養計・原案栄養計・支出・発注書）のテスト：名前で開き、条件欄が試験データ（TestData.sql の g8）から
+''' 印刷画面（栄養計・原案栄養計・支出・発注書）のテスト：名前で開き、条件欄が試験データ（TestData.sql の学校 4・枝番 8・業者 3001 の行）から
 ''' 埋まること、印刷実行の入力チェックが範囲の逆転と空の一覧を断り、正しい条件を通すことを確かめる
 ''' </summary>
 Public Class PrintScreenTests2

@@ -4,7 +4,7 @@ Imports FarPoint.Win.Spread
 
 ''' <summary>
 ''' 食品・料理の画面（食品の一覧検索、複合食品設定、食品一括設定、料理移動、料理マスタ食品変換、料理一覧）のテスト。
-''' 試験の食品は群 21 の 1～3、料理は調理形態 21 の料理 1・2（issue 21 の番号）
+''' 試験の食品は群 21 の 1～3、料理は調理形態 21 の料理 1・2
 ''' </summary>
 Public Class ShnRyoScreenTests
 
