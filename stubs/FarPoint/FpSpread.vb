@@ -124,7 +124,7 @@ Namespace FarPoint.Win.Spread
 
         ''' <summary>編集を確定して終える。編集中でなければ False</summary>
         Public Function StopCellEditing() As Boolean
-            Return subStopEdit(True)
+            Return fncStopEdit(True)
         End Function
 
         ''' <summary>座標 (x, y) のデータセル。セルが無ければ (-1, -1, -1, -1)</summary>
@@ -498,7 +498,7 @@ Namespace FarPoint.Win.Spread
             If s.pri_rows.Count = 0 OrElse s.pri_cols.Count = 0 Then Return False
             prm_row = Math.Max(0, Math.Min(prm_row, s.pri_rows.Count - 1))
             prm_col = Math.Max(0, Math.Min(prm_col, s.pri_cols.Count - 1))
-            subStopEdit(True)
+            fncStopEdit(True)
             If prm_row <> s.ActiveRowIndex OrElse prm_col <> s.ActiveColumnIndex Then
                 Dim le As New LeaveCellEventArgs(pri_view, s.ActiveRowIndex, s.ActiveColumnIndex, prm_row, prm_col)
                 RaiseEvent LeaveCell(Me, le)
@@ -536,7 +536,7 @@ Namespace FarPoint.Win.Spread
 #Region "マウス"
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
             If Not Focused Then Focus()
-            subStopEdit(True)
+            fncStopEdit(True)
             MyBase.OnMouseDown(e)
             Dim s As SheetView = ActiveSheet
             If s Is Nothing OrElse Not pro_area.Contains(e.Location) Then Return
@@ -800,7 +800,7 @@ Namespace FarPoint.Win.Spread
             End If
             pri_edit_row = r : pri_edit_col = c
             AddHandler ed.KeyDown, AddressOf subEditorKeyDown
-            AddHandler ed.Leave, Sub() If pri_editor Is ed Then subStopEdit(True)
+            AddHandler ed.Leave, Sub() If pri_editor Is ed Then fncStopEdit(True)
             pri_editor = ed
             subPlaceEditor()
             Controls.Add(ed)
@@ -844,7 +844,7 @@ Namespace FarPoint.Win.Spread
         End Sub
 
         ''' <summary>編集を終える。prm_commit なら入力をセル型で変換して値にする</summary>
-        Private Function subStopEdit(ByVal prm_commit As Boolean) As Boolean
+        Private Function fncStopEdit(ByVal prm_commit As Boolean) As Boolean
             Dim ed As Control = pri_editor
             If ed Is Nothing Then Return False
             pri_editor = Nothing
@@ -883,15 +883,15 @@ Namespace FarPoint.Win.Spread
             Dim multi As Boolean = TypeOf sender Is GeneralEditor AndAlso DirectCast(sender, GeneralEditor).Multiline
             Select Case e.KeyCode
                 Case Keys.Escape
-                    subStopEdit(False)
+                    fncStopEdit(False)
                 Case Keys.Enter
                     If multi AndAlso e.Alt Then Return
-                    subStopEdit(True) : subStep(If(e.Shift, -1, 1), 0)
+                    fncStopEdit(True) : subStep(If(e.Shift, -1, 1), 0)
                 Case Keys.Tab
-                    subStopEdit(True) : subStep(0, If(e.Shift, -1, 1))
+                    fncStopEdit(True) : subStep(0, If(e.Shift, -1, 1))
                 Case Keys.Up, Keys.Down
                     If multi OrElse TypeOf sender Is FpCombo Then Return
-                    subStopEdit(True) : subStep(If(e.KeyCode = Keys.Up, -1, 1), 0)
+                    fncStopEdit(True) : subStep(If(e.KeyCode = Keys.Up, -1, 1), 0)
                 Case Else
                     Return
             End Select

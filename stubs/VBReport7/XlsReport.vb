@@ -174,7 +174,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
             pri_names.Clear()      'セルがずれるので差し込み名は探し直す
             Dim sh As ISheet = fncSheet()
             If pri_colClip Is Nothing Then subRaise(ErrorNo.NotStarted, "ColumnCopy がされていません。")
-            Dim intMax As Integer = subMoveColumns(prm_col, 1)
+            Dim intMax As Integer = fncMoveColumns(prm_col, 1)
             For c As Integer = intMax + 1 To prm_col + 1 Step -1
                 sh.SetColumnWidth(c, sh.GetColumnWidth(c - 1))
             Next
@@ -190,7 +190,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
             Dim sh As ISheet = fncSheet()
             Dim n As Integer = prm_col2 - prm_col + 1
             subEditMerges(Function(m) If(m.LastColumn < prm_col, m, If(m.FirstColumn > prm_col2, New CellRangeAddress(m.FirstRow, m.LastRow, m.FirstColumn - n, m.LastColumn - n), Nothing)))
-            Dim intMax As Integer = subMoveColumns(prm_col2 + 1, -n)
+            Dim intMax As Integer = fncMoveColumns(prm_col2 + 1, -n)
             For c As Integer = prm_col To intMax - n
                 sh.SetColumnWidth(c, sh.GetColumnWidth(c + n))
             Next
@@ -199,7 +199,7 @@ Namespace AdvanceSoftware.VBReport7.Xls
         ''' <summary>
         ''' prm_from 列から右の全セルを prm_n 列ずらす（負は左へ。上書きされる列は消える）。元の最大列を返す
         ''' </summary>
-        Private Function subMoveColumns(ByVal prm_from As Integer, ByVal prm_n As Integer) As Integer
+        Private Function fncMoveColumns(ByVal prm_from As Integer, ByVal prm_n As Integer) As Integer
             Dim intMax As Integer = prm_from
             For Each row As IRow In fncSheet()
                 Dim last As Integer = row.LastCellNum - 1
