@@ -238,8 +238,8 @@ Public Class JobScreenTests
         Try
             ScreenTests.fncFind(Of uscComCmb)(frm, "uscSisetuCmb").Prp_SelectedValue = 2250
             ScreenTests.fncFind(Of uscComCmb)(frm, "uscEdaCmb").Prp_SelectedValue = 2250
-            Dim dt = ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate")
-            dt.Prp_FromDate = #8/1/2020# : dt.Prp_ToDate = #8/31/2020#
+            Dim dte = ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate")
+            dte.Prp_FromDate = #8/1/2020# : dte.Prp_ToDate = #8/31/2020#
             subClick(frm, "btnExec")
         Finally
             frm.Close()
@@ -367,8 +367,8 @@ Public Class JobScreenTests
         Try
             ScreenTests.fncFind(Of uscComCmb)(frm, "uscSisetuCmb").Prp_SelectedValue = 2250
             ScreenTests.fncFind(Of uscComCmb)(frm, "uscEdaCmb").Prp_SelectedValue = 2250
-            Dim dt = ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate")
-            dt.Prp_FromDate = #9/1/2020# : dt.Prp_ToDate = #9/30/2020#
+            Dim dte = ScreenTests.fncFind(Of uscComDateFromTo)(frm, "uscDate")
+            dte.Prp_FromDate = #9/1/2020# : dte.Prp_ToDate = #9/30/2020#
             subClick(frm, "btnExec")
         Finally
             frm.Close()
