@@ -398,7 +398,7 @@ Public Class clsPrintChouriTehai
             End If
             subHeadItemSetItem(c_list_col.s_ryou, r, strData, False)
             If Not pro_sys_inf.netu Then
-                ' Column 37 is c_list_col.netsu. Its heading is cleared when pro_sys_inf.netu is
+                ' The netsu column's heading is cleared when pro_sys_inf.netu is
                 ' off, matching item rows that then print no mark.
                 subHeadItemSetItem(c_list_col.netsu, r, "", False)
             End If

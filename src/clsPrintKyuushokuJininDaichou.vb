@@ -346,7 +346,6 @@ Public Class clsPrintKyuushokuJininDaichou
             ' Column 9 of row 3 holds the count of menu days.
             subDataItemSet(9, intRow, pri_intKonDayCnt)
 
-            ' Column 33 is c_list_col.sum.
             subSetListDataSum(c_list_col.sum, pri_ListShsSum)
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name)
