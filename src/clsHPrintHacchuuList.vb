@@ -230,7 +230,7 @@ Public Class clsHPrintHacchuuList
             strQuery_sel &= "   WHERE {0} " & System.Environment.NewLine
             strQuery_sel &= "   {1} " & System.Environment.NewLine
             ' Both halves of the UNION take only rows with 発注登録区分 = 2.
-            strQuery_sel &= "    AND KS.発注登録区分 = " & Integer.Parse(CStr(2)) & " " & System.Environment.NewLine
+            strQuery_sel &= "    AND KS.発注登録区分 = " & 2 & " " & System.Environment.NewLine
             ' The first half takes only rows with an empty 発注グループ年; rows carrying a group year are
             ' reached only through the work table.
             strQuery_sel &= "    AND KS.発注グループ年='' " & System.Environment.NewLine
@@ -239,7 +239,7 @@ Public Class clsHPrintHacchuuList
             strQuery_sel &= String.Format("  INNER JOIN [{0}W_発注グループ] WHG ", clsShard.pub_strWkPlace) & System.Environment.NewLine
             strQuery_sel &= "    ON  KS.発注グループ年 = WHG.発注グループ年 " & System.Environment.NewLine
             strQuery_sel &= "    AND KS.発注グループ番号 = WHG.発注グループ番号 " & System.Environment.NewLine
-            strQuery_sel &= "   WHERE KS.発注登録区分 = " & Integer.Parse(CStr(2)) & " " & System.Environment.NewLine
+            strQuery_sel &= "   WHERE KS.発注登録区分 = " & 2 & " " & System.Environment.NewLine
             strQuery_sel &= "     {1} "
             strQuery_sel &= " ) KS  " & System.Environment.NewLine
 

@@ -190,8 +190,8 @@ Partial Public Class clsHPrintNenreibetuSessyuAvg_1
             whereSql = "画面帳票番号 IN ({0}) AND " & _
                        "デフォルト区分 = {1} "
             whereSql = String.Format(whereSql, _
-                        Integer.Parse(26081), _
-                        Integer.Parse(1))
+                        CInt(clsEnum.e_gmn_prt_no.p_hNenreibetuSessyuAvg_1), _
+                        1)
 
             ' 栄養価マスタ情報取得
             dtEiyoka = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka, "", whereSql, "", "", "", clsEnum.e_db_kind.main)
@@ -265,12 +265,12 @@ Partial Public Class clsHPrintNenreibetuSessyuAvg_1
                                 Dim tableName As String = "M_栄養価.栄養価番号 IN ({0}) "
                                 If intEiyoNo = 3 Then
                                     tableName = String.Format(tableName, _
-                                                Integer.Parse(4) & ", " & _
-                                                Integer.Parse(5))
+                                                CInt(clsEnum.e_eiyo_no.TANPAKU_D) & ", " & _
+                                                CInt(clsEnum.e_eiyo_no.TANPAKU_S))
                                 Else
                                     tableName = String.Format(tableName, _
-                                                Integer.Parse(8) & ", " & _
-                                                Integer.Parse(9))
+                                                CInt(clsEnum.e_eiyo_no.SHISHITSU_D) & ", " & _
+                                                CInt(clsEnum.e_eiyo_no.SHISHITSU_S))
                                 End If
 
                                 ' 栄養価一覧(M_栄養価)から栄養価名称を取得

@@ -232,7 +232,7 @@ Public Class clsHPrintNenreibetuSessyuAvg_2
             ''②)栄養価テーブル 
             '栄養価名称を取得
             strWhere = "画面帳票番号 IN ({0}) AND デフォルト区分 = {1} "
-            strWhere = String.Format(strWhere, Integer.Parse(CStr(26082)), Integer.Parse(CStr(1)))
+            strWhere = String.Format(strWhere, CInt(clsEnum.e_gmn_prt_no.p_hNenreibetuSessyuAvg_2), 1)
 
             dt_m_out_eiyoka = pro_clsDb.fncGetTblData(e_data_kind.m_out_eiyoka, "", strWhere, "", "", "", e_db_kind.cot_Base)
 
@@ -308,11 +308,11 @@ Public Class clsHPrintNenreibetuSessyuAvg_2
                                 'SQL文文字取得(栄養価)
                                 strWhere = "M_栄養価.栄養価番号 IN ({0}) "
                                 If intEiyoLoop = 3 Then
-                                    strWhere = String.Format(strWhere, Integer.Parse(CStr(4)) & ", " & _
-                                                             Integer.Parse(CStr(5)))
+                                    strWhere = String.Format(strWhere, CInt(clsEnum.e_eiyo_no.TANPAKU_D) & ", " & _
+                                                             CInt(clsEnum.e_eiyo_no.TANPAKU_S))
                                 Else
-                                    strWhere = String.Format(strWhere, Integer.Parse(CStr(8)) & ", " & _
-                                                             Integer.Parse(CStr(9)))
+                                    strWhere = String.Format(strWhere, CInt(clsEnum.e_eiyo_no.SHISHITSU_D) & ", " & _
+                                                             CInt(clsEnum.e_eiyo_no.SHISHITSU_S))
                                 End If
 
                                 ' The extra entries come from m_eiyoka as columns named

@@ -187,8 +187,8 @@ Public Class clsHPrintShnKsiEiyoList
             '-------------------------------------------------------------------------
             strSql = "画面帳票番号 IN ({0}) AND デフォルト区分 = {1} "
             strSql = String.Format(strSql, _
-                                   Integer.Parse(CStr(26071)), _
-                                   Integer.Parse(CStr(1)))
+                                   CInt(clsEnum.e_gmn_prt_no.p_hShnKouseiEiyoka), _
+                                   1)
 
             Using dt_eiyo As DataTable = pro_clsDb.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka _
                                                             , "" _

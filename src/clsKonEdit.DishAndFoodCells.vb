@@ -90,7 +90,7 @@ Partial Public Class clsKonEdit
 
                         strBTanka = strBTanka & If(IsNothing(strBTanka), "", vbTab) & strTanka
                         ' The price unit entry is always "1" for a portioned item.
-                        strBTankaTani = strBTankaTani & If(IsNothing(strBTankaTani), "", vbTab) & Integer.Parse(1).ToString
+                        strBTankaTani = strBTankaTani & If(IsNothing(strBTankaTani), "", vbTab) & 1.ToString
 
                         '常に使用量はロードしておく
                         If Not blnKonTeikei And Me.pro_intUseColStart(0) > 0 And Me.pro_kon_edit_mode <> clsEnum.e_kon_edit_mode.genan Then

@@ -623,11 +623,11 @@ Public Class clsPrintPFCGraph
 
             ' IndexOf returns -1 when the number is missing from the list, and the array read then
             ' fails.
-            intIndex = pri_EiyoNoList.IndexOf(Integer.Parse(1))
+            intIndex = pri_EiyoNoList.IndexOf(CInt(clsEnum.e_eiyo_no.KCAL))
             dblEnergy = prm_dblNetu(intIndex)
-            intIndex = pri_EiyoNoList.IndexOf(Integer.Parse(3))
+            intIndex = pri_EiyoNoList.IndexOf(CInt(clsEnum.e_eiyo_no.TANPAKU))
             dblTanpaku = prm_dblNetu(intIndex)
-            intIndex = pri_EiyoNoList.IndexOf(Integer.Parse(7))
+            intIndex = pri_EiyoNoList.IndexOf(CInt(clsEnum.e_eiyo_no.SHISHITSU))
             dblShibou = prm_dblNetu(intIndex)
 
             If dblEnergy <> 0 Then

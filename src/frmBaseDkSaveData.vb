@@ -128,7 +128,7 @@ Public Class frmBaseDkSaveData
                                       , Integer.Parse(CType(pro_JikkouKind, String)) _
                                       , pro_clsDb.fncStzSql(pro_srtPrmkey.user_nm) _
                                       , pro_clsDb.fncGetUpdTime() _
-                                      , Integer.Parse(CStr(0)) _
+                                      , 0 _
                                      )
 
             pro_clsDb.fncDbExec(strSql, prm_strDbCon, Nothing, 1, 10, clsEnum.e_db_kind.none)

@@ -480,10 +480,10 @@ Public Class frmBaseDkSaveOrg
                                                           , Integer.Parse(CStr(drwAny("Revision"))) _
                                                           , strTblNm _
                                                           , prm_intSaveKind _
-                                                          , If(intAddVerKbn = Integer.Parse(CStr(0)), pro_clsDb.fncStzSql(prm_strSaveJoken), Replace(drwAny("保存条件").ToString, "'", "''")) _
-                                                          , If(intAddVerKbn = Integer.Parse(CStr(0)), pro_clsDb.fncStzSql(prm_strComment), Replace(drwAny("コメント").ToString, "'", "''")) _
-                                                          , If(intAddVerKbn = Integer.Parse(CStr(0)), Replace(pro_srtPrmkey.user_nm, "'", "''"), Replace(drwAny("更新ユーザー名").ToString, "'", "''")) _
-                                                          , If(intAddVerKbn = Integer.Parse(CStr(0)), pro_clsDb.fncGetUpdTime, drwAny("更新日付").ToString) _
+                                                          , If(intAddVerKbn = 0, pro_clsDb.fncStzSql(prm_strSaveJoken), Replace(drwAny("保存条件").ToString, "'", "''")) _
+                                                          , If(intAddVerKbn = 0, pro_clsDb.fncStzSql(prm_strComment), Replace(drwAny("コメント").ToString, "'", "''")) _
+                                                          , If(intAddVerKbn = 0, Replace(pro_srtPrmkey.user_nm, "'", "''"), Replace(drwAny("更新ユーザー名").ToString, "'", "''")) _
+                                                          , If(intAddVerKbn = 0, pro_clsDb.fncGetUpdTime, drwAny("更新日付").ToString) _
                                                           )
             End If
 

@@ -125,9 +125,9 @@ Partial Public Class frmBaseEditRyoMstCnv
                             ' Headers 20 and 21 sort by columns 15 and 16, not by their own
                             ' column; headers 19, 22, 25 and 26 sort by themselves.
                             Case 20
-                                leftcolnm = Integer.Parse(CStr(15))
+                                leftcolnm = 15
                             Case 21
-                                leftcolnm = Integer.Parse(CStr(16))
+                                leftcolnm = 16
                         End Select
                         Call subSort(leftcolnm, -1)
                 End Select

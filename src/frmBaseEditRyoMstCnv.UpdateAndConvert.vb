@@ -22,8 +22,8 @@ Partial Public Class frmBaseEditRyoMstCnv
                 Case pri_menu_id.e_ryoKana_show
                     '量_日本語表示
                     spdList.subSetColVisible(
-                        Integer.Parse(24),
-                        Integer.Parse(24),
+                        24,
+                        24,
                         Not pri_blnRyoKanaShow
                     )
                     pri_blnRyoKanaShow = Not pri_blnRyoKanaShow

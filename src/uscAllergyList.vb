@@ -252,7 +252,7 @@ Public Class uscAllergyList : Inherits ComCalLib.uscBaseOrg
         If pri_enter_flg = True Then
             ' With four groups the last mark column is (4 - 1) × 3 + 2 = 11. Entering row 0 past
             ' it wraps focus to the first mark cell.
-            If prm_intRow = 0 And prm_intCol > ((_Prp_ColCnt - 1) * 3) + Int32.Parse(2) Then
+            If prm_intRow = 0 And prm_intCol > ((_Prp_ColCnt - 1) * 3) + 2 Then
                 spdList.subSetActiveCell(0, 2, clsEnum.e_focus_set.fcs_none)
             Else
                 intRow = prm_intRow

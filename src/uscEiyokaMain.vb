@@ -57,7 +57,7 @@ Public Class uscEiyokaMain
             Next y
             '　主栄養価データ取得
             sSQLwhere = "M_出力栄養価設定.画面帳票番号 = {0} AND M_出力栄養価設定.デフォルト区分 = 1 "
-            sSQLwhere = String.Format(sSQLwhere, Integer.Parse(CStr(100)).ToString)
+            sSQLwhere = String.Format(sSQLwhere, CInt(clsEnum.e_gmn_prt_no.g_eiyoka_main).ToString)
 
             Using tbl As DataTable = objDb.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka, , sSQLwhere, , , , clsEnum.e_db_kind.process)
 

@@ -63,17 +63,17 @@ Public Class uscPrintSelect
                 Case "rdoA3"
                     ' -1 means no override was set. The built-in defaults are A3 100, B4 84 and A4
                     ' 68.
-                    ax = CDec(IIf(pri_intBairitsuA3 = -1, decimal.Parse(CStr(100)), pri_intBairitsuA3))
+                    ax = CDec(IIf(pri_intBairitsuA3 = -1, 100D, pri_intBairitsuA3))
 
                     Me.nudScale.Value = ax
                 Case "rdoB4"
 
-                    ax = CDec(IIf(pri_intBairitsuB4 = -1, decimal.Parse(CStr(84)), pri_intBairitsuB4))
+                    ax = CDec(IIf(pri_intBairitsuB4 = -1, 84D, pri_intBairitsuB4))
 
                     Me.nudScale.Value = ax
                 Case "rdoA4"
 
-                    ax = CDec(IIf(pri_intBairitsuA4 = -1, decimal.Parse(CStr(68)), pri_intBairitsuA4))
+                    ax = CDec(IIf(pri_intBairitsuA4 = -1, 68D, pri_intBairitsuA4))
 
                     Me.nudScale.Value = ax
             End Select

@@ -489,7 +489,7 @@ Public Class uscRyoriSel
                         "AND M_出力栄養価設定.デフォルト区分 = 1 "
             ' This resolves to screen number 100. Only its rows with デフォルト区分 1 become the main
             ' nutrients.
-            strSql = String.Format(strSql, Integer.Parse(CStr(100)).ToString)
+            strSql = String.Format(strSql, CInt(clsEnum.e_gmn_prt_no.g_eiyoka_main).ToString)
 
             dtMout = db.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka, , strSql)
 

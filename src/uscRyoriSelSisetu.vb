@@ -702,7 +702,7 @@ Partial Public Class uscRyoriSelSisetu
 
             ' Reads only the default nutrient rows configured for screen number 100.
             strWhere = "M_出力栄養価設定.画面帳票番号 = {0} AND M_出力栄養価設定.デフォルト区分 = 1 "
-            strWhere = String.Format(strWhere, Integer.Parse(CStr(100)).ToString)
+            strWhere = String.Format(strWhere, CInt(clsEnum.e_gmn_prt_no.g_eiyoka_main).ToString)
 
             Using dtNutri As DataTable = pri_clsDb.fncGetTblData(clsEnum.e_data_kind.m_out_eiyoka, , strWhere)
 
