@@ -869,13 +869,11 @@ Partial Public Class clsDbSqlPri
                 strRet += "       AND KR.食種区分 = KT.食種区分" + Environment.NewLine
                 strRet += "       AND KR.献立枝番 = KT.献立枝番" + Environment.NewLine
                 strRet += "       AND KR.献立日   = KT.献立日" + Environment.NewLine
+                ' strWhere02 extends the ON clause of the T_献立実績 INNER JOIN, so conditions in the
+                ' second where field decide which rows are returned.
+                strRet += "       {2}"
                 strRet += " LEFT JOIN M_時間区分 JKN " + Environment.NewLine
                 strRet += "       ON KR.時間区分 = JKN.時間区分" + Environment.NewLine
-
-                ' strWhere02 lands directly after the ON clause of the M_時間区分 LEFT JOIN and
-                ' extends that join condition. Conditions in the second where field therefore
-                ' decide which rows get a 時間区分略称, not which rows are returned.
-                strRet += "       {2}"
 
                 strRet += " {1} "
 

@@ -45,4 +45,16 @@ Public Class DbMainDataTests
         Assert.Equal(1, db.fncGetQueryData("SELECT 休日名" & strWhere).Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub ServedDishListKeepsOnlyTheMenusOfItsSecondCondition()
+        Dim db As New clsDbMain
+        Const strKey As String = "施設番号 = 4400"
+        db.fncDbExec({"DELETE FROM T_献立実績 WHERE " & strKey, "DELETE FROM T_献立実績料理 WHERE " & strKey,
+                      "INSERT INTO T_献立実績 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理数) VALUES (4400, 2, 4400, 4400, '20440401', 1), (4400, 2, 4400, 4400, '20440402', 2)",
+                      "INSERT INTO T_献立実績料理 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 料理番号, 明細数, 料理名) VALUES (4400, 2, 4400, 4400, '20440401', 1, 1, '一品'), (4400, 2, 4400, 4400, '20440402', 1, 1, '二品A'), (4400, 2, 4400, 4400, '20440402', 2, 1, '二品B')"})
+        ' 2つ目の条件（タブの後）で献立見出しを料理数 2 の日に絞ると、その日の料理だけが返る
+        Dim dt = db.fncGetTblData(clsEnum.e_data_kind.Jissi_sisyoku, "", "T_献立実績料理." & strKey & vbTab & "T_献立実績.料理数 = 2")
+        Assert.Equal({"二品A", "二品B"}, dt.Rows.Cast(Of DataRow).Select(Function(r) r("料理名").ToString))
+    End Sub
+
 End Class
