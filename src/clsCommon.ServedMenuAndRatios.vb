@@ -56,8 +56,8 @@ Partial Public Class clsCommon
 				strSelFrom &= ", CASE WHEN 食品マスタ存在フラグ=0 THEN 0 ELSE (CASE WHEN 一人分量単位=0 THEN 0 ELSE 一人分量 END) END [純一人分量] " & Environment.NewLine	'一人分量単位換算があればそこから
 				strSelFrom &= ", CASE WHEN 食品マスタ存在フラグ=0 THEN 0 " & Environment.NewLine
 				' In gram units the net amount divides by kan_nin, not jitu_nin, and takes out
-				' waste: 3000 / 50 × (100 − 10) / 100 = 54.
-				strSelFrom &= "      ELSE (CASE WHEN 一人分量単位=0 THEN ROUND(使用量g/ {1} * ((100-廃棄率) / 100),2) " & Environment.NewLine	'使用量単位の場合（廃棄率を使用）
+				' waste: 3000 / 50 × (100 − 10) / 100 = 54. A kan_nin of 0 gives 0.
+				strSelFrom &= "      ELSE (CASE WHEN 一人分量単位=0 AND {1}=0 THEN 0 WHEN 一人分量単位=0 THEN ROUND(使用量g/ {1} * ((100-廃棄率) / 100),2) " & Environment.NewLine	'使用量単位の場合（廃棄率を使用）
 				strSelFrom &= "  	   ELSE ROUND(一人分量 * 一人分量単位換算,2) END) END [純一人分量g] " & Environment.NewLine						'一人分量単位の場合はそのまま
 				strSelFrom &= "FROM ( " & Environment.NewLine
 				strSelFrom &= "	SELECT 連番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 廃棄率, 旧使用量1, 一人分量単位換算, 使用量単位換算 " & Environment.NewLine

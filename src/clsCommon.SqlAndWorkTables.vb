@@ -233,9 +233,9 @@ Partial Public Class clsCommon
                 strKSselect += "SELECT * "
                 strKSselect += ", CASE WHEN 一人分量単位=0 THEN 0 ELSE 一人分量 END [純一人分量] " & Environment.NewLine
                 ' Unit 0 is gram-based: the gram amount is the usage grams shared over the
-                ' planned headcount and reduced by the waste rate. Other units convert the
-                ' per-person amount back to grams.
-                strKSselect += ", CASE WHEN 一人分量単位=0 THEN ROUND(使用量g/ {1} * ((100-廃棄率) / 100),2) " & Environment.NewLine
+                ' converted headcount and reduced by the waste rate, or 0 when the converted
+                ' headcount is 0. Other units convert the per-person amount back to grams.
+                strKSselect += ", CASE WHEN 一人分量単位=0 AND {1}=0 THEN 0 WHEN 一人分量単位=0 THEN ROUND(使用量g/ {1} * ((100-廃棄率) / 100),2) " & Environment.NewLine
                 strKSselect += "  		 ELSE ROUND(一人分量 * 一人分量単位換算,2) END [純一人分量g] " & Environment.NewLine
                 strKSselect += "FROM ( " & Environment.NewLine
                 strKSselect += "	SELECT 連番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 廃棄率, 旧使用量1, 一人分量単位換算, 使用量単位換算 " & Environment.NewLine

@@ -734,3 +734,19 @@ GO
 INSERT INTO T_献立実績食品 (施設番号, 時間区分, 食種区分, 献立枝番, 献立日, 連番, 個付番号, 料理番号, 食品群, 食品コード, 食品枝番, 一人分量単位, 使用量単位, 一人分量1, 一人分量g1, 使用量1, 使用量単価, 納品量, 納品単価, 料理内表示番号, 納品量単位) VALUES
  (20, 0, 0, 20, '20290201', 1, 0, 1, 20, 2001, '', 1, 1, 100, 100, 5000, 0.4, 5000, 0.4, 1, 1)
 GO
+-- School 4600 (two grades, no conversion rate in M_換算率) and facility 4601 (two resident classes at conversion rate 0):
+-- served diners but a converted head count of 0
+DELETE FROM M_施設 WHERE 施設番号 IN (4600, 4601)
+GO
+INSERT INTO M_施設 (施設番号, 施設名, 施設略称, 献立枝番, 施設区分) VALUES (4600, '試験四六小学校', '四六小', 4600, 1), (4601, '試験四六施設', '四六施設', 0, 1)
+GO
+DELETE FROM M_学年クラス WHERE 施設番号 = 4600
+GO
+INSERT INTO M_学年クラス (施設番号, 個付番号, 学年番号, クラス番号, 学年名, クラス名, 換算率) VALUES (4600, 0, 1, 1, '1年', '1組', 1), (4600, 0, 2, 1, '2年', '1組', 1)
+GO
+DELETE FROM M_換算率 WHERE 施設番号 = 4600
+GO
+DELETE FROM M_施設入所者 WHERE 施設番号 = 4601
+GO
+INSERT INTO M_施設入所者 (施設番号, 入所者区分, 換算率, 対象) VALUES (4601, 1, 0, 1), (4601, 2, 0, 1)
+GO
