@@ -451,7 +451,7 @@ Partial Public Class clsCommon
         If fncChkTableExists(prm_tbl_name) Then
             ' Errors during the drop are swallowed, just as for tables.
             Try
-                strDrop(0) = String.Format("DROP INDEX [{0}.{1}]", prm_tbl_name, prm_idx_name)
+                strDrop(0) = String.Format("DROP INDEX [{0}].[{1}]", prm_tbl_name, prm_idx_name)
                 objDB.fncDbExec(strDrop)
             Catch ex As Exception
             End Try

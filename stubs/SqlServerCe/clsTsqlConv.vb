@@ -59,9 +59,9 @@ Namespace System.Data.SqlServerCe
                 ' TRUNCATE TABLE t → DELETE FROM t
                 lst(0).T = "DELETE" : lst(1).T = "FROM"
             ElseIf fncIsW(lst(0), "DROP") AndAlso fncIsW(fncAt(lst, 1), "INDEX") Then
-                ' DROP INDEX [t].[i] / [t.i] → DROP INDEX [i]
+                ' DROP INDEX [t].[i] → DROP INDEX [i]（[t.i] は一つの名前で、表名が無いので通さない）
                 Dim strName As String = lst(lst.Count - 1).T.Trim("["c, "]"c)
-                Return "DROP INDEX [" & strName.Substring(strName.LastIndexOf("."c) + 1) & "]"
+                Return "DROP INDEX [" & strName & "]"
             ElseIf fncIsW(lst(0), "ALTER") AndAlso lst.Exists(Function(t) fncIsW(t, "CONSTRAINT")) AndAlso lst.Exists(Function(t) fncIsW(t, "PRIMARY")) Then
                 ' ALTER TABLE t ADD CONSTRAINT c PRIMARY KEY (…) → CREATE UNIQUE INDEX c ON t (…)
                 Dim intCon As Integer = lst.FindIndex(Function(t) fncIsW(t, "CONSTRAINT"))
