@@ -254,8 +254,8 @@
         System.ComponentModel.DefaultValue(True)> _
     Public Property Prp_VisibleEda() As Boolean
         Get
-            ' This reads the stored mode, not the children. When the mode is True, only the From
-            ' side shows its branch.
+            ' This reads the stored mode, not the children. The mode shows or hides the branch on
+            ' both sides.
             Return _Prp_VisibleMode
         End Get
         Set(ByVal value As Boolean)
@@ -265,8 +265,7 @@
                 uscTo.Prp_VisibleEda = False
             Else
                 uscFrom.Prp_VisibleEda = True
-                ' The To side's branch stays hidden in both modes.
-                uscTo.Prp_VisibleEda = False
+                uscTo.Prp_VisibleEda = True
             End If
         End Set
     End Property
