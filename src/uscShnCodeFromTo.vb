@@ -162,7 +162,9 @@
                               MessageBoxIcon.Error, _
                               "なし")
         Finally
-            ' The cursor goes back to the default whether or not the selection failed.
+            ' The flag is cleared and the cursor goes back to the default whether or not the
+            ' selection failed.
+            pri_blnLoadFlg = False
             Me.Cursor = Cursors.Default
         End Try
     End Sub

@@ -12,7 +12,25 @@ Public Class PrintScreenTests
 
     ''' <summary>メッセージは本文を読んで先頭のボタンで答える</summary>
     Private Sub subAnswer(sender As Object, e As EventArgs)
-        ScreenTests.subAnswerAll(pri_msgs)
+        ScreenTests.subAnswerAll(pri_msgs, pri_pick)
+    End Sub
+
+    ''' <summary>メッセージ以外の画面に行うこと（食品一覧での選択）</summary>
+    Private pri_pick As Action(Of Form)
+
+    ''' <summary>食品コード範囲の開始側の一覧検索を押し、開いた食品一覧で呼び名 prm_strName を探してその行をクリックする</summary>
+    Private Sub subPickFrom(ByVal prm_shn As uscShnCodeFromTo, ByVal prm_strName As String)
+        pri_pick = Sub(f)
+                       If Not (TypeOf f Is frmBaseListSelShn AndAlso f.Visible) Then Return
+                       pri_pick = Nothing
+                       Dim txt = ScreenTests.fncFind(Of uscComText)(f, "uscName")
+                       f.ActiveControl = txt
+                       txt.Prp_Text = prm_strName
+                       Dim lst = ScreenTests.fncFind(Of uscComList)(f, "spdList")
+                       GridTests.subClick(ScreenTests.fncFind(Of FarPoint.Win.Spread.FpSpread)(lst, "spdList"), Enumerable.Range(0, lst.Prp_RowCnt).First(Function(r) lst.fncGetText(r, 3) = prm_strName), 3)
+                   End Sub
+        Dim usc = ScreenTests.fncFind(Of uscShnCode)(prm_shn, "uscFrom")
+        usc.Controls.Find("btnList", True).Concat(usc.Controls.Find("btnListDown", True)).OfType(Of Button).First(Function(b) b.Visible).PerformClick()
     End Sub
 
     ''' <summary>試験データを入れ（prm_strSql があればその後に流し）、画面を名前で開き、メッセージに答えながら prm_sub を行う</summary>
@@ -88,7 +106,7 @@ Public Class PrintScreenTests
             End Sub)
     End Sub
 
-    ''' <summary>食品一覧：食品群の範囲は 1～99、出力栄養価は様式５でだけ選べ、様式が印刷の番号を決める</summary>
+    ''' <summary>食品一覧：食品群の範囲は 1～99、出力栄養価は様式５でだけ選べ、様式が印刷の番号を決める。一覧検索で選んだ食品が範囲に入る</summary>
     <Fact>
     Public Sub FoodListPrintOffersNutrientsForFormat5()
         subRun(Of frmBasePrintMasShnList)("frmPrintMasShnList",
@@ -105,6 +123,21 @@ Public Class PrintScreenTests
                 rdo.Prp_BtnSelectedIdx = 5
                 Assert.False(eiyo.Enabled)
                 Assert.Equal(clsEnum.e_gmn_prt_no.p_ShnList6, frm.fncGetPrmkey().gmn_prt_no)
+                ' 開始側に選んだ食品：枝番表示を True にしても枝番が入り、群が上限 99 を超える製造食品で断られた後も終了側の群は開始側より下がらない
+                Dim db As New clsDbMain
+                db.fncDbExec({"DELETE FROM M_食品 WHERE 食品群 IN (45, 450)",
+                              "INSERT INTO M_食品 (食品群, 食品コード, 食品枝番, 呼び名) VALUES (45, 45, 'a', '試験四五枝'), (450, 45, '', '試験四五製造')"})
+                Try
+                    shn.Prp_VisibleEda = True
+                    subPickFrom(shn, "試験四五枝")
+                    Assert.Equal({"45", "45", "a"}, {CStr(shn.Prp_FromGunValue), CStr(shn.Prp_FromCodeValue), shn.Prp_FromEdaValue})
+                    subPickFrom(shn, "試験四五製造")
+                    Assert.Equal(1, pri_msgs.Count)
+                    shn.Prp_ToGunValue = 10
+                    Assert.Equal(45, shn.Prp_ToGunValue)
+                Finally
+                    db.fncDbExec({"DELETE FROM M_食品 WHERE 食品群 IN (45, 450)"})
+                End Try
             End Sub)
     End Sub
 
