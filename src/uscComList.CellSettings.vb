@@ -513,9 +513,6 @@ Partial Public Class uscComList
             Select Case prm_inti_focus
                 Case clsEnum.e_focus_set.fcs_form
                     Me.ParentForm.ActiveControl = Me
-                    ' With the focus moved to the form, the previous row is treated as none. The
-                    ' new row is then highlighted without restoring any other row.
-                    intSelRowIdx = -1
 
                 Case clsEnum.e_focus_set.fcs_list
                     Me.Focus()

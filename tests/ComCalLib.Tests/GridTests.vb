@@ -114,6 +114,21 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub ActiveCellSetWithTheFormFocusGivesTheOldRowItsColourBack()
+        Dim frm As Form = Nothing
+        Dim lst As uscComList = fncEditList(frm)
+        Try
+            ' 行 0 が選択色の時にフォームのフォーカスで行 2 へ移ると、行 0 は触れていない行 1 と同じ色に戻る
+            Assert.Equal(clsShard.fncGetColor(clsEnum.e_color.list_sel), lst.fncGetCellBackColor(0, 0))
+            lst.subSetActiveCell(2, 0, clsEnum.e_focus_set.fcs_form)
+            Assert.Equal(clsShard.fncGetColor(clsEnum.e_color.list_sel), lst.fncGetCellBackColor(2, 0))
+            Assert.Equal(lst.fncGetCellBackColor(1, 0), lst.fncGetCellBackColor(0, 0))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub KeyPressedInTheGridReachesKeyDownBeforeThenKeyDown()
         Dim frm As Form = Nothing
         Dim lst As uscComList = fncEditList(frm)
