@@ -142,7 +142,7 @@ Public Class clsHPrintNyushosha
 
         Try
 
-            Return pro_clsCom.fncGetKojinDt(pro_srtCdtn.srtShisetsu.intNo,
+            Dim dt As System.Data.DataTable = pro_clsCom.fncGetKojinDt(pro_srtCdtn.srtShisetsu.intNo,
                                   pro_srtCdtn.srtDate.strS,
                                   False, False, True,
                                   -1, 0, "", "",
@@ -150,6 +150,11 @@ Public Class clsHPrintNyushosha
                                   0, 0,
                                   7,
                                   "", False, False)
+            ' Only the residents whose codes the caller selected are printed; an empty list keeps every resident of the ward and room.
+            For Each dr As System.Data.DataRow In dt.Select()
+                If pro_srtCdtn.intKojinCode.Length > 0 AndAlso Array.IndexOf(pro_srtCdtn.intKojinCode, CInt(dr("個人情報_個人コード"))) < 0 Then dt.Rows.Remove(dr)
+            Next
+            Return dt
         Catch ue As clsShard.ThrowException
             ue.subAddKeiro(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, System.Reflection.MethodBase.GetCurrentMethod().Name)
             Throw

@@ -71,6 +71,23 @@ Public Class FacilityJobReportTests
         End Try
     End Sub
 
+    ''' <summary>入所者一覧表は選ばれた入所者だけを出す（試験一郎・試験花子は同じ 22 棟 1 号室、選ぶのは試験花子だけ）</summary>
+    <Fact>
+    Public Sub ResidentListPrintsOnlyTheSelectedResidents()
+        Dim key As clsShard.srtPrmKey = ComCalHost.modStart.fncInitKey()
+        ReportTests.subLoadData()
+        Dim kind = clsShard.pub_PkgInfo.pkg_shohin_kind
+        clsShard.pub_PkgInfo.pkg_shohin_kind = clsEnum.e_shohin_kind.sisetsu
+        Try
+            key.gmn_prt_no = clsEnum.e_gmn_prt_no.p_hNyushosyaList
+            Dim lstRows = ReportTests.fncPrintBook(key, "clsHPrintNyushosha", "2201;試験施設A;20220110;22;1;2202;excel_out".Split(";"c))
+            Assert.Contains(lstRows, Function(s) s.Contains("【ID2202】"))
+            Assert.DoesNotContain(lstRows, Function(s) s.Contains("【ID2201】"))
+        Finally
+            clsShard.pub_PkgInfo.pkg_shohin_kind = kind
+        End Try
+    End Sub
+
     ''' <summary>配列の条件（カンマ区切り）を起動が配列にして渡す帳票。
     ''' 区分1 12×80 g ＝ 960、区分2 3×80 g ＝ 240。試験一郎 165 cm・60.5 kg → BMI 22.2、体重は 1 月 60.5・2 月 59。</summary>
     <Theory>
