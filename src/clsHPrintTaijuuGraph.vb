@@ -397,10 +397,10 @@ Public Class clsHPrintTaijuuGraph
                         ' prints a change of 0.
                         Dim decZougen As Decimal = Nothing
                         If dblT > 0 Then
-                            ' The change is measured against the last weight, not the first. For
-                            ' example, a first weight of 50 and a last of 55 give (55 - 50) / 55 *
-                            ' 100 = 9.0909, printed as 9.09 after rounding.
-                            decZougen = ((Decimal.Parse(CStr(dblT)) - Decimal.Parse(CStr(dblS))) / Decimal.Parse(CStr(dblT))) * 100
+                            ' The change is measured against the first weight. For example, a
+                            ' first weight of 50 and a last of 55 give (55 - 50) / 50 * 100 = 10,
+                            ' printed as 10 after rounding.
+                            decZougen = ((Decimal.Parse(CStr(dblT)) - Decimal.Parse(CStr(dblS))) / Decimal.Parse(CStr(dblS))) * 100
                         End If
                         Dim strZougen As String = pro_clsCom.fncHasuShori(clsEnum.e_hasu_mode.sisyagonyu, decZougen, 2) & "％"
 

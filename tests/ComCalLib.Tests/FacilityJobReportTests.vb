@@ -89,7 +89,7 @@ Public Class FacilityJobReportTests
     End Sub
 
     ''' <summary>配列の条件（カンマ区切り）を起動が配列にして渡す帳票。
-    ''' 区分1 12×80 g ＝ 960、区分2 3×80 g ＝ 240。試験一郎 165 cm・60.5 kg → BMI 22.2、体重は 1 月 60.5・2 月 59。</summary>
+    ''' 区分1 12×80 g ＝ 960、区分2 3×80 g ＝ 240。試験一郎 165 cm・60.5 kg → BMI 22.2、体重は 1 月 60.5・2 月 59（増減率は始めの体重に対して (59 − 60.5) ÷ 60.5 ＝ -2.48%）。</summary>
     <Theory>
     <InlineData("clsHPrintChouriShiji_2", "p_hChouriShiji_2", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;False", "12|3|0|0|0|15;　試験米|80|ｇ|1200|")>
     <InlineData("clsHPrintHaishoku", "p_hHaishokuList", "2201;試験施設A;0;基本;20220110;20220110;1,2,3,5", "配食数|2|")>
@@ -110,7 +110,7 @@ Public Class FacilityJobReportTests
     <InlineData("clsHPrintShikomi3", "p_hShikomi3", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1;False;仕込;excel_out;False", "|朝食|15食|;ごはん|15食;　試験米|||80|1.2|")>
     <InlineData("clsHPrintShuukanKon", "p_hShuukanKondate", "2201;試験施設A;20220110;2201;試験常食;1,2,3,5;0;True", "朝|基本|ごはん;夕|基本|卵焼き")>
     <InlineData("clsHPrintSokuteiList", "p_hTukibetuSokutei", "2201;試験施設A;202201;202212;22;1;2201;0;excel_out", "試験一郎|ID2201|試験棟|101号|60.5|59")>
-    <InlineData("clsHPrintTaijuuGraph", "p_hTaijuuSuiiGraph", "2201;試験施設A;202201;202212;22;1;2201;40;80", "2022/01/05|2022/02/05|;Page1!60.5|59")>
+    <InlineData("clsHPrintTaijuuGraph", "p_hTaijuuSuiiGraph", "2201;試験施設A;202201;202212;22;1;2201;40;80", "2022/01/05|2022/02/05|;Page1!60.5|59;Page1!-2.48％")>
     <InlineData("clsHPrintKenshoku", "p_hKenshoku", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;朝,おやつ,昼,夕", "Page1!朝;Page1!卵焼き")>
     <InlineData("clsHPrintKenshoku2", "p_hKenshoku_2", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;朝,おやつ,昼,夕", "朝| 1月10日;Page1!卵焼き")>
     <InlineData("clsHSelectMenuKei", "p_hSelectMenuKei", "2201;試験施設A;20220110;20220110;2201;試験常食;0;基本;1,2,3,5;朝,おやつ,昼,夕;excel_out", "Page1!ごはん")>
