@@ -356,9 +356,7 @@ Public Class clsHPrintEiyouSuitou
                 pri_ListEiyo(prm_intShnKsiCd) = dblSumEiyo ' 合計を更新した配列をHashtableにセット
             End If
 
-            ' CInt rounds half to even. Example: 12.5 becomes 12 and 13.5 becomes 14, so the ratio
-            ' sums get whole grams.
-            pri_clsPrintFuncEiyoHiritu.subSumEiyo(prm_srtShnKey, CInt(prm_dblHitoriBunG))
+            pri_clsPrintFuncEiyoHiritu.subSumEiyo(prm_srtShnKey, prm_dblHitoriBunG)
 
         Catch ex As clsShard.ThrowException
             ex.subAddKeiro(Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString, Reflection.MethodBase.GetCurrentMethod().Name)

@@ -123,7 +123,7 @@ Public Class clsPrintFuncEiyoHiritu
     ''*********************************************************************************
     ''機能      : データを取得して、栄養価にデータを加算する 食事栄養計算用
     ''*********************************************************************************
-    Public Sub subSumEiyo(ByVal prm_srtShnKey As clsBasePrint.srtShnKey, ByVal prm_dblHitoriBunG As Integer)
+    Public Sub subSumEiyo(ByVal prm_srtShnKey As clsBasePrint.srtShnKey, ByVal prm_dblHitoriBunG As Double)
 
         Dim dblEiyoCal() As Double '栄養素データ 食品エネルギー+穀類エネルギー
         Dim dblEiyoCal_Koku() As Double '栄養素データ 穀類エネルギーだけ

@@ -5,7 +5,7 @@ Public Class FacilityJobReportTests
 
     ''' <summary>
     ''' prm_strCond は subSetCondition の引数を「;」で区切ったもの、prm_strExpect は本のどこかの行に出る文字列を「;」で区切ったもの。
-    ''' 値の出所：米 80 g（342 kcal/100 g）＝274、芋 50 g（100）＝50、卵 50 g（150）＝75 kcal → 1/10 は 399、1/11 は 274（月計は日の値の和 673）。
+    ''' 値の出所：米 80 g（342 kcal/100 g）＝274、芋 50 g（100）＝50、卵 50 g（150）＝75 kcal → 1/10 は 399、1/11 は 274（月計は日の値の和 673）。施設 4201 の栄養素等摂取割合は一人分量 12.5 g の卵を端数のまま足す：米 80 g・卵 12.5 g で炭水化物 84.1%、脂質 6.5%。
     ''' 単価 米・芋 1 円/g、卵 2 円/g → 1/10 の一人分 230 円、納品 米 1200 g×2 日、芋 750 g、卵 750 g×2 円 → 計 4650 円。
     ''' 食数 1/10 朝 区分1 12・区分2 3 ＝ 15（米 80 g×15 ＝ 1200 g）。試験茶 100 g×3 円 ＝ 300 円、税 10% 30 円。
     ''' 穀類（食品構成 2050）は米 80 g/日、基準 200 g → 40%。食品構成割当の穀類 200 g（350 kcal/100 g）＝700 kcal は基準 1800 の 38.9%。所要量は施設 2202 の年齢区分 13 の 2050 kcal、在庫は米 500 g×1 円、料理 2050 と基本献立 2050 の 1 番は米 40 g ＝ 137 kcal（1800 の 7.6%）、たんぱく質 2.4 g（65 の 3.7%）。
@@ -17,6 +17,7 @@ Public Class FacilityJobReportTests
     <InlineData("clsHPrintEiyoList_Y", "p_hEiyouListY", "2201;試験施設A;202201;202201;2201;試験常食;0;基本;yotei;予定", "1|2|260|673|")>
     <InlineData("clsHPrintEiyouNippou", "p_hEiyouNippou", "2201;試験施設A;20220110;20220111;2201;試験常食;0;基本;yotei;予定;False", "　試験卵|50|75|;Page1!180|399")>
     <InlineData("clsHPrintEiyouSuitou", "p_hEiyouSuitou", "2201;試験施設A;20220110;20220111;2201;試験常食;0;基本;yotei;予定;2050;試験構成", "穀類|160|80|200|-120|40")>
+    <InlineData("clsHPrintEiyouSuitou", "p_hEiyouSuitou", "4201;試験施設42;20420110;20420110;4201;試験食;0;基本;yotei;予定;4201;試験構成", "試験四二構成|92.5|;Page1!0|84.1|6.5|0|0")>
     <InlineData("clsHPrintGekkanKon_2", "p_hGekkanKondate_2", "2201;試験施設A;202201;2201;試験常食;0;基本;1;朝;p_Print3_yti", "10日;ごはん")>
     <InlineData("clsHPrintGyoShiharaiKei_Y", "p_hGyoShiharaiKei_Y", "2201;試験グループ;2201;試験業者;202007;202007;excel_out", "2201|試験業者|330|330;10% 対象(税抜)|300|300")>
     <InlineData("clsHPrintHacchuu_1", "p_hHacchuu1", "2201;試験グループ;20220110;20220111;2201;False;25341", "1/10(月)|900|試験米||||1200|g|1/10")>
