@@ -17,12 +17,12 @@ Public Class HostEntryTests2
     ''' <summary>実績食品の一人分量を使用量と実績人数から計算し直す（学校版：試験校 1801・換算率の無い 4600、施設版：施設 2201・換算率 0 の 4601）</summary>
     <Fact>
     Public Sub ActualPerPersonAmountsAreRecomputedFromUsage()
-        For Each tplCase In {(False, "1801, 2, 1801, 1801"), (True, "2201, 1, 2201, 0"), (False, "4600, 2, 1801, 4600"), (True, "4601, 1, 2201, 0")}
+        For Each tplCase In {(False, "1801, 2, 1801, 1801", "1:20:20|2:0:12|3:7:7"), (True, "2201, 1, 2201, 0", "1:60:60|2:0:36|3:7:7"),
+                              (False, "4600, 2, 1801, 4600", "1:60:60|2:0:0|3:7:7"), (True, "4601, 1, 2201, 0", "1:60:60|2:0:0|3:7:7")}
             ' 学校版は予定 1年 60・2年 40 食に実績の増減 30・20 食を足して 150 人、施設版は入所者区分 1・2 の実績 30・20 食で 50 人
             ' 4600・4601 は予定が無く実績 50 人で換算人数 0：グラム単位の行は 0 になる
             Dim blnSisetu As Boolean = tplCase.Item1
             Dim strKey As String = tplCase.Item2
-            Dim blnNoKan As Boolean = strKey.StartsWith("46")
             Dim strWhere As String = " FROM T_献立実績食品 WHERE 施設番号 = " & strKey.Split(","c)(0) & " AND 献立日 = '20340601'"
             Dim intKey() As Integer = strKey.Split(","c).Select(Function(x) CInt(x)).ToArray
             ' 施設版は献立カレンダーで実施の日の予定献立だけを数える
@@ -50,7 +50,7 @@ Public Class HostEntryTests2
             db.fncDbExec(strSql)
             ' 豚肉 3000 g ÷ 人数、グラム単位のにんじんは分量 0・2000 g ÷ 人数 × (100 − 廃棄率 10)%、個付の行はそのまま
             Dim dt = db.fncGetQueryData("SELECT 連番, 一人分量1, 一人分量g1" & strWhere & " ORDER BY 連番")
-            Assert.Equal(If(blnNoKan, {"1:60:60", "2:0:0", "3:7:7"}, If(blnSisetu, {"1:60:60", "2:0:36", "3:7:7"}, {"1:20:20", "2:0:12", "3:7:7"})),
+            Assert.Equal(tplCase.Item3.Split("|"c),
                          dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join(":", r.ItemArray.Select(Function(o) CDec(o).ToString("0.##")))).ToArray)
         Next
     End Sub
